@@ -1,0 +1,52 @@
+Partial Class ItemsTree
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents ImageList1 As ImageList
+    Friend WithEvents btnAceptar As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnCancelar As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents MenuCAsignarFormula As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
+    Friend WithEvents txtDescCorta As TextBox
+    Friend WithEvents MenuCAisgnarConstantes As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents MenuCAsignarImagen As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents OpenFileDialog1 As OpenFileDialog
+    Friend WithEvents PictureBox1 As PictureBox
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents MenuCImportar As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents MenuCEliminar As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PopupMenu1 As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents Conceptos1 As Conceptos
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents TextEdit1 As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents GridControl2 As DevExpress.XtraGrid.GridControl
+    Friend WithEvents GridView3 As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents colVariable As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colValor As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents RepositoryCalculadora As DevExpress.XtraEditors.Repository.RepositoryItemCalcEdit
+    Friend WithEvents MenuCDefinirVariables As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents MenuCEliminarImagen As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents Panel5 As Panel
+    Friend WithEvents Panel6 As Panel
+    Friend WithEvents btnBajar As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnSubir As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents ColReferencia As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents RepositorExcel As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents RepositorAbrirExcel As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents MenuCCopiarEstructura As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents MenuCPegarEstructura As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents TxtUnidItems As TextBox
+    Friend WithEvents GroupSalidaXLS As GroupBox
+    Friend WithEvents BtnSalidaXls As Button
+    Friend WithEvents TxtSalidaXLS As TextBox
+    Friend WithEvents Splitter1 As Splitter
+    Friend WithEvents Splitter2 As Splitter
+    Friend WithEvents Panel7 As Panel
+    Friend WithEvents ColSalidaExcel As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents RepositorSalidaExcel As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents RepositorCeldaXLS As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents btnTests As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents Splitter3 As Splitter
+End Class

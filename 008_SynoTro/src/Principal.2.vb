@@ -1,0 +1,4 @@
+Partial Public Class Principal
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,6 @@
+using JalreRex.Windows;
+using JalreRex.Commons.ModelSys;
+
+namespace Opus.BusinessComponents
+{
+}

@@ -1,0 +1,6 @@
+using JalreRex.Windows;
+using Opus.BusinessDomain;
+
+namespace Opus.BusinessComponents.Services.Import
+{
+}

@@ -1,0 +1,6 @@
+''' <summary>
+''' Test host whose OPUSCad control fills the whole form.
+''' </summary>
+Public Class Form2
+
+End Class

@@ -1,0 +1,51 @@
+Partial Class OPUSCad
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents SplitContainerControl1 As DevExpress.XtraEditors.SplitContainerControl
+    Friend WithEvents ControlCad1 As ControlCad
+    Friend WithEvents BarAndDockingController1 As DevExpress.XtraBars.BarAndDockingController
+    Friend WithEvents BarManager1 As DevExpress.XtraBars.BarManager
+    Friend WithEvents Bar2 As DevExpress.XtraBars.Bar
+    Friend WithEvents BarStatus As DevExpress.XtraBars.Bar
+    Friend WithEvents barDockControlTop As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlBottom As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlLeft As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlRight As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents btnAbrirCad As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnGuardarCad As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnAbrirExcel As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnEtiquetarSeleccionar As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnEtiquetarDibujar As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents menuEtiquetas As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents btnEtiquetar As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnEnviarExcel As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnMedirDistancia As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnMedirArea As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnMedirPiezas As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnLinea As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnPolilinea As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnAreaEntidades As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnCantidadPiezas As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnFactorEscala As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemSpinEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemSpinEdit
+    Friend WithEvents menuOsnap1 As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents btnOsnap As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnCapas As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnZoom As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents menuZoom As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents btnZoomVentana As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnZoomMas As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnZoomMenos As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnZoomAnterior As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnZoomExtender As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnZoomTodo As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnMover As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnUndo As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnRedo As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnToolbarExcel As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnGuardarReferencias As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents StandaloneBarDockControl1 As DevExpress.XtraBars.StandaloneBarDockControl
+    Friend WithEvents barCad As DevExpress.XtraBars.Bar
+    Friend WithEvents btnBarAbrirPlano As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnBarGuardarPlano As DevExpress.XtraBars.BarLargeButtonItem
+End Class

@@ -1,0 +1,49 @@
+Partial Class OPUSCad
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents btnBarSplitter As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnBarEnviarOPUS As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents lblPlano As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents btnBarAyuda As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnBarPantallaCompleta As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnBarEspañol As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnBarIngles As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnCopiarGeneradoraBase As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnAbrirGeneradora As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PopupOpcionesExcel As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents btnEstablecerGeneradoraBase As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarStaticItem1 As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents btnEliminarEtiquetas As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents DockManager1 As DevExpress.XtraBars.Docking.DockManager
+    Friend WithEvents panelOPUS As DevExpress.XtraBars.Docking.DockPanel
+    Friend WithEvents DockPanel1_Container As DevExpress.XtraBars.Docking.ControlContainer
+    Friend WithEvents treeHP As DevExpress.XtraTreeList.TreeList
+    Friend WithEvents barOPUS As DevExpress.XtraBars.StandaloneBarDockControl
+    Friend WithEvents PanelControl2 As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents Bar1 As DevExpress.XtraBars.Bar
+    Friend WithEvents btnEnviaraCelda As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents colPre_Iduni As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents colPre_Idpad As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents colPre_Tip As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents colPre_Com As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents btnNuevaHoja As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnConfigCeldas As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents popupConfigCeldas As DevExpress.XtraBars.PopupControlContainer
+    Friend WithEvents lblCeldaCantidad As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtCeldaCantidades As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents btnCeldaCantidades As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnCeldaDsc As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents lblCeldaDsc As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtCeldaDsc As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents btnLeeCantidades As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnOpus As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents colDescripcion As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents colPre_Nivel As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents btnDescObra As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents lblDescObra As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtDescObra As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents colPre_Vol As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents btnVerParametros As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents cmdPlanoCompleto As DevExpress.XtraBars.BarButtonItem
+End Class
