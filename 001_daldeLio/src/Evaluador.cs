@@ -18,7 +18,7 @@ namespace daldeLio
             ICodeCompiler compilador = new CSharpCodeProvider().CreateCompiler();
             CompilerParameters parametros = new CompilerParameters();
 
-            parametros.ReferencedAssemblies.Add("system.dll");
+            parametros.ReferencedAssemblies.Add("System.dll");
             parametros.GenerateExecutable = false;
             parametros.GenerateInMemory = true;
 
@@ -54,7 +54,7 @@ namespace daldeLio
             ICodeCompiler compilador = new VBCodeProvider().CreateCompiler();
             CompilerParameters parametros = new CompilerParameters();
 
-            parametros.ReferencedAssemblies.Add("system.dll");
+            parametros.ReferencedAssemblies.Add("System.dll");
             parametros.ReferencedAssemblies.Add("Microsoft.VisualBasic.dll");
             parametros.GenerateExecutable = false;
             parametros.GenerateInMemory = true;
