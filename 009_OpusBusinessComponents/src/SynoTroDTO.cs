@@ -1,4 +1,3 @@
-using JalreRex.Commons.ModelSys;
 using JalreRex.Windows.Views.DataTransfer;
 using Opus.BusinessDomain;
 using System;

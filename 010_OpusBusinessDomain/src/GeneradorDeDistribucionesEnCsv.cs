@@ -5,7 +5,6 @@ using System.Text;
 using JalreRex.Commons.Data.Programacion;
 using Opus.BusinessDomain;
 using JalreRex.Commons.Services;
-using JalreRex.Commons.Extensions;
 using Jalrerex.Commons.BusinessServices.Programacion;
 using Opus.BusinessDomain.Propuesta;
 

@@ -1,6 +1,7 @@
 using Jalrerex.Commons.Services.Utility.DataBaseManagement;
 using JalreRex.Dao;
 using JalreRex.Windows.ProjectDataRepository;
+using NHibernate.Tool.hbm2ddl;
 using NHibernateConfiguration = NHibernate.Cfg.Configuration;
 
 namespace Opus.DBSchemaExport
@@ -18,15 +19,30 @@ namespace Opus.DBSchemaExport
 
 		public OpusDBHelper(InfoConexion infoConexion)
 		{
+			this.infoConexion = infoConexion;
 		}
 
+		/// <summary>
+		/// Creates the project's database on the server, unless it is already there.
+		/// </summary>
 		public void CrearBaseDeDatos(string projectName)
 		{
+			var manager = Opus.Commons.Services.DatabaseServicesFactory.BuildSqlServerManagerFromInfoConexion(infoConexion);
+			var dataBaseName = ObtenerDataRepositoryInfo(projectName).DataBaseName;
+			if (!manager.ExistsDatabase(dataBaseName))
+			{
+				manager.CreateDatabase(dataBaseName);
+			}
 		}
 
+		/// <summary>
+		/// Creates the tables of the project's data mappings in its database (replacing any that are there).
+		/// </summary>
 		public NHibernateConfiguration GenerarEsquemaBD(string projectName)
 		{
-			return null;
+			var config = ObtenerConfiguracion(ObtenerDataRepositoryInfo(projectName));
+			InicializarBaseDeDatos(config);
+			return config;
 		}
 
 		/// <summary>
@@ -34,7 +50,11 @@ namespace Opus.DBSchemaExport
 		/// </summary>
 		public NHibernateConfiguration GenerarEsquemaBD(string[] mappings, string projectName)
 		{
-			return null;
+			var config = CrearConfiguracionDeBaseDeDatos().CreateConfiguration(mappings);
+			config.SetProperty(CnnStringElement,
+				SQLServerConnectionStringFactory.CreateForDataBase(ObtenerDataRepositoryInfo(projectName), false));
+			InicializarBaseDeDatos(config);
+			return config;
 		}
 
 		/// <summary>
@@ -42,26 +62,48 @@ namespace Opus.DBSchemaExport
 		/// </summary>
 		public NHibernateConfiguration TirarEsquemaBD(string projectName)
 		{
-			return null;
+			var config = ObtenerConfiguracion(ObtenerDataRepositoryInfo(projectName));
+			new SchemaExport(config).Drop(false, true);
+			return config;
 		}
 
+		/// <summary>
+		/// The project's database: on the server of the connection, named after the project (a local instance
+		/// names it by its file in the data folder).
+		/// </summary>
 		private DataRepositoryInfo ObtenerDataRepositoryInfo(string projectName)
 		{
-			return null;
+			return new DataRepositoryInfo
+			{
+				ProjectName = projectName,
+				Path = infoConexion.Server,
+				DataBaseName = Opus.Commons.Services.DatabaseServicesFactory.BuildDatabaseNameFromInfoConexion(infoConexion, projectName),
+				UserId = infoConexion.Usuario,
+				Password = infoConexion.Password,
+				IntegratedSecurity = infoConexion.IntegratedSecurity
+			};
 		}
 
 		private void InicializarBaseDeDatos(NHibernateConfiguration config)
 		{
+			new SchemaExport(config).Create(false, true);
 		}
 
+		/// <summary>
+		/// The project databases' set-up: the server's dialect and driver, and the domain's mappings.
+		/// </summary>
 		private DataBaseConfig CrearConfiguracionDeBaseDeDatos()
 		{
-			return null;
+			var dataBaseConfig = new DataBaseConfig();
+			dataBaseConfig.MappingAssemblies.Add("Opus.BusinessDomain");
+			return dataBaseConfig;
 		}
 
 		private NHibernateConfiguration ObtenerConfiguracion(DataRepositoryInfo dri)
 		{
-			return null;
+			var config = CrearConfiguracionDeBaseDeDatos().CreateConfiguration();
+			config.SetProperty(CnnStringElement, SQLServerConnectionStringFactory.CreateForDataBase(dri, false));
+			return config;
 		}
 	}
 }

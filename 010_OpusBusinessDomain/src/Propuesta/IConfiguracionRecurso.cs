@@ -1,9 +1,6 @@
 using System.Collections.Generic;
-using Opus.BusinessDomain.Recursos.Costos;
 using Opus.BusinessDomain.Recursos;
 using Opus.BusinessDomain.Recursos.Matrices;
-using Opus.BusinessDomain.Descriptores;
-using Opus.BusinessDomain.Almacenes;
 
 namespace Opus.BusinessDomain.Propuesta
 {

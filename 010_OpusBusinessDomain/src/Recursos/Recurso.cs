@@ -1319,7 +1319,7 @@ namespace Opus.BusinessDomain.Recursos
             var o = obj as Recurso;
             // Both objects must have the same runtime type. Keys are compared through the getter,
             // so stored case differences are ignored.
-            return o != null && Clave == o.Clave && Tipo == o.Tipo && Unidad == o.Unidad;
+            return o != null && Clave == o.Clave && Tipo == o.Tipo && Equals(Unidad, o.Unidad);
         }
 
         public override int GetHashCode()
@@ -1345,6 +1345,9 @@ namespace Opus.BusinessDomain.Recursos
         /// </summary>
         protected virtual void OnPropertyChanged(string propertyName)
         {
+            // A change of formula, nature or composition makes the parsed formula stale.
+            if (propertyName == "ExpressionTreeMN") expressionTreeMN = null;
+            if (propertyName == "ExpressionTreeME") expressionTreeME = null;
             if (PropertyChanged != null)
             {
                 PropertyChanged(this, new PropertyChangedEventArgs(propertyName));
@@ -1530,9 +1533,9 @@ namespace Opus.BusinessDomain.Recursos
         {
             get
             {
-                // The tree is parsed on first use and then reused for every later evaluation. The
-                // variable types come from the decimal fields, so every variable is declared as
-                // System.Decimal.
+                // The tree is parsed on first use and then reused until a change notified as
+                // "ExpressionTreeMN" clears it. The variable types come from the decimal fields, so
+                // every variable is declared as System.Decimal.
                 if (expressionTreeMN == null)
                 {
                     Parser parser = new ParserOpus();

@@ -1,6 +1,5 @@
 using Opus.BusinessDomain.Repositories;
 using System;
-using JalreRex.Commons.Specifications;
 
 namespace Opus.BusinessDomain.Recursos
 {

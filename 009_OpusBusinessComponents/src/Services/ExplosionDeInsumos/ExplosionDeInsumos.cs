@@ -2,7 +2,6 @@ using JalreRex.Commons;
 using JalreRex.Windows;
 using Opus.BusinessDomain;
 using Opus.BusinessDomain.Recursos;
-using JalreRex.Commons.ModelSys;
 using Opus.BusinessDomain.Presupuesto;
 using Opus.BusinessDomain.ProgramaDeObra;
 

@@ -1,0 +1,18 @@
+using Opus.BusinessDomain.ExplosionDeInsumos.Interfaces;
+using Opus.BusinessDomain.Recursos;
+
+namespace Opus.BusinessDomain.ExplosionDeInsumos
+{
+    /// <summary>One input that an explosion of inputs finds in a resource or concept, with its quantity.</summary>
+    public abstract class DetalleExplosionBase
+    {
+        public virtual decimal CantidadOriginal { get; set; }
+    }
+
+    /// <summary>An input (Recurso) found in the explosion of a resource (RecursoExplosionable).</summary>
+    public class DetalleExplosionRecurso : DetalleExplosionBase
+    {
+        public virtual Recurso Recurso { get; set; }
+        public virtual IRecursoExplosionable RecursoExplosionable { get; set; }
+    }
+}

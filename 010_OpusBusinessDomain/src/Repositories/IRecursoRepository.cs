@@ -1,0 +1,7 @@
+namespace Opus.BusinessDomain.Repositories
+{
+    public interface IRecursoRepository
+    {
+        bool ExistenRecursosPorClave(string clave);
+    }
+}
