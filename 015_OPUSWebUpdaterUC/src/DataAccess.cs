@@ -77,14 +77,14 @@ namespace OPUSWebUpdaterUC
         /// <param name="insertInexistant">Flag para indica si los registros que no existan se agregaran o no</param>
         private void SaveValues(bool insertInexistant)
         {
-            // Only dBase does any work. MSAccess and SQLServerCE return without touching the data
-            // or closing the connection.
+            // Only dBase does any work. MSAccess and SQLServerCE are refused without touching the
+            // data, so the caller does not report them as written.
             if (dbtype == DatabaseTypes.DatabaseType.MSAccess)
             {
-                return;
+                throw new NotSupportedException(dbtype.ToString());
             }
             if (dbtype == DatabaseTypes.DatabaseType.SQLServerCE)
-                return;
+                throw new NotSupportedException(dbtype.ToString());
             if (dbtype == DatabaseTypes.DatabaseType.dBase)
             {
                 foreach (DataRow row in items.Rows)
@@ -192,12 +192,12 @@ namespace OPUSWebUpdaterUC
             foreach (DataColumn col in item.Table.Columns)
             {
                 // These three columns are supplied from the item itself, so they are left out of
-                // the defaults.
-                if (col.ColumnName == "CLV_BDOPUS" || col.ColumnName == "Descripcio" || col.ColumnName == "precio")
+                // the defaults, in whatever case the provider names them (VFP gives lower case).
+                if (string.Equals(col.ColumnName, "CLV_BDOPUS", StringComparison.OrdinalIgnoreCase) || string.Equals(col.ColumnName, "Descripcio", StringComparison.OrdinalIgnoreCase) || string.Equals(col.ColumnName, "precio", StringComparison.OrdinalIgnoreCase))
                     continue;
                 namesSB.AppendFormat("{0},", col.ColumnName);
-                // Columns of any type not listed still add a name but no value. The column list
-                // and the value list then differ in length.
+                // Columns of any type not listed take back their name and are left to the table's
+                // own blank value, so the column list and the value list keep the same length.
                 if (col.DataType == typeof(Int32) || col.DataType == typeof(Int64) || col.DataType == typeof(decimal) || col.DataType == typeof(double))
                 {
                     valuesSB.AppendFormat("{0},", 0);
@@ -208,10 +208,12 @@ namespace OPUSWebUpdaterUC
                 }
                 else if (col.DataType == typeof(DateTime))
                 {
-                    // The date is written unquoted in day/month/year form, so the provider has to
-                    // read it in that layout.
-                    valuesSB.AppendFormat("{0},", DateTime.Now.ToString("dd/MM/yyyy"));
+                    // The date is written as a strict date literal, {^yyyy-MM-dd}, which the
+                    // provider reads whatever its date setting.
+                    valuesSB.AppendFormat("{{^{0}}},", DateTime.Now.ToString("yyyy-MM-dd"));
                 }
+                else
+                    namesSB.Length -= col.ColumnName.Length + 1;
             }
         }
     }
