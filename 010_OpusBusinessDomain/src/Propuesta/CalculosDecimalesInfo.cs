@@ -4,7 +4,7 @@ using System.Text;
 namespace Opus.BusinessDomain.Propuesta
 {
     /// <summary>The decimals a project rounds each kind of figure to.</summary>
-    public class CalculosDecimalesInfo
+    public partial class CalculosDecimalesInfo
     {
         public CalculosDecimalesInfo()
         {

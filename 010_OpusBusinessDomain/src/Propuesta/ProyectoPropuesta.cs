@@ -6,7 +6,7 @@ using Opus.BusinessDomain.Recursos.EquipoCostoHorario;
 namespace Opus.BusinessDomain.Propuesta
 {
     /// <summary>The project (proposal) of a project database: its data, decimals, taxes and overheads.</summary>
-    public class ProyectoPropuesta
+    public partial class ProyectoPropuesta
     {
         public ProyectoPropuesta()
         {
@@ -69,7 +69,7 @@ namespace Opus.BusinessDomain.Propuesta
     {
     }
 
-    public class ConfiguracionManoObra
+    public partial class ConfiguracionManoObra
     {
         /// <summary>The FASAR category new labour takes its real-salary factor from; null when there is none.</summary>
         public virtual string CategoriaFasar { get; set; }

@@ -25,7 +25,7 @@ namespace Opus.BusinessDomain.Recursos
     /// <summary>
     /// Almacena la información sobre un determinado recurso.
     /// </summary>
-    public class Recurso : Aduable, IDomainObject, IRecurso, IInsumo, INotifyPropertyChanged, IRecursoExplosionable, IEntidadConExplosionAjustable<DetalleExplosionRecurso>, IDocumentosAdjuntos
+    public partial class Recurso : Aduable, IDomainObject, IRecurso, IInsumo, INotifyPropertyChanged, IRecursoExplosionable, IEntidadConExplosionAjustable<DetalleExplosionRecurso>, IDocumentosAdjuntos
     {
         public virtual event PropertyChangedEventHandler PropertyChanged;
         

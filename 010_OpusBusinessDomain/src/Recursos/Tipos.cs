@@ -12,7 +12,10 @@ namespace Opus.BusinessDomain.Recursos
         Auxiliar = 6,
         Concepto = 7,
         Contrato = 8,
-        Flete = 9
+        Flete = 9,
+        Imp_IVA = 10,
+        Imp_FondoGarantia = 11,
+        Imp_ISR = 12
     }
 
     public enum ComposicionDeRecurso

@@ -10,7 +10,6 @@ using Opus.BusinessDomain.Recursos;
 using Opus.Extensions;
 using Opus.Gantt;
 using Opus.Planet.Importador.DominioOpusPlanet.Fabricas;
-using Opus.Planet.Importador.DominioOpusPlanet.Utilidades;
 
 namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
 {
@@ -43,7 +42,7 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
         public BuscadorRenglonesDePresupuesto(ProcessInformationService informationService)
         {
             this.processInfoService = informationService;
-            contextoDeImportacion = ContextoDeImportacion.ObtenerContexto();
+            contextoDeImportacion = ContextoDeImportacion.ObtenerInstancia();
 
             //Obtenemos los servicios
             serviciosDeImportacion = ServiciosDeImportacion.ObtenerServicios();
@@ -65,7 +64,7 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
             listaTabla3 = contextoDeImportacion.ListaTabla3;
 
             //1. Obtener renglones de tabla 1 (jerarquía general)
-            List<DataRow> renglonesEnJerarquiaGeneral = listaTabla1.FindAll(dr => true);
+            List<DataRow> renglonesEnJerarquiaGeneral = listaTabla1.FindAll(dr => dr["jerarquia"].ValueOrDefault<int>() == 0);
 
             //Obtenemos el IdProyecto y la IdEstructura desde el contexto
             contextoDeImportacion.ProgramaDeObraService.IdProyecto = contextoDeImportacion.IdProyectoEnBD;
@@ -90,9 +89,8 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
             //con la información de la concordancia entre el id de la tabla1 y el identificador de la tablaG
             foreach (DataRow dr in renglonesEnJerarquiaGeneral)
             {
-                // A null parent marks each row as top level; the recursion below visits children
-                // again, so a row with a nonzero jerarquia can be processed both here and under
-                // its parent.
+                // A null parent marks each row as top level; the recursion below visits the
+                // children.
                 this.ProcesarRenglonDePresupuesto(contextoDeImportacion.ProgramaDeObraService, null, dr);
             }
             this.processInfoService.Information.AdicionarLineaInformacion("Fin Búsqueda de renglones...");
@@ -214,9 +212,8 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
             if (identificadorRenglonPadre != 0)
             {
                 DataRow renglonConcordancia;
-                // The predicate accepts every row, so this always takes the first row of tabla 3
-                // whatever the current row is, and the counter can only reach 1.
-                if ((renglonConcordancia = this.listaTabla3.Find(dr => true)) != null)
+                // The row's suministro2 is its identificador in tabla 3.
+                if ((renglonConcordancia = this.listaTabla3.Find(dr => dr["identificador"].ValueOrDefault<string>() == datosDelRenglon["suministro2"].ValueOrDefault<string>())) != null)
                 {
                     identificadorDeRenglonEnTabla3 = renglonConcordancia["identificador"].ValueOrDefault<string>();
                     numeroDeRenglonesEncontradosEspecificos++;
@@ -233,11 +230,11 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
             // 4. Si el renglon es concepto de obra: asignar clave e insertarlo en el programa de obra
             if (!String.IsNullOrEmpty(identificadorDeRenglonEnTabla3) && numeroDeRenglonesEncontradosEspecificos == 1)
             {
-                // Dates are obtained before the concept is created and receive renglonPadre, so
-                // activities are registered under the parent's clave and the gantt unit comes from
-                // the parent.
-                this.ObtenerFechas(programaDeObraService, renglonPadre, identificadorDeRenglonEnTabla3);
-                this.CrearConceptoDePresupuesto(programaDeObraService, renglonPadre, datosDelRenglon, identificadorRenglonPadre, renglonId);
+                // Dates are obtained once the concept is in the programme, so its activities are
+                // registered under its clave.
+                var concepto = this.CrearConceptoDePresupuesto(programaDeObraService, renglonPadre, datosDelRenglon, identificadorRenglonPadre, renglonId);
+                if (concepto != null)
+                    this.ObtenerFechas(programaDeObraService, concepto, identificadorDeRenglonEnTabla3);
             }
             
             //5. Invocar rutina recursivamente (Obtener renglones hijos y procesarlos)            
@@ -271,15 +268,17 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
         /// Builds one unit-price row, sets its parent clave and inserts it into the work programme.
         /// A failed insert is only logged.
         /// </summary>
-        private void CrearConceptoDePresupuesto(ProgramaDeObraService programaDeObraService, RenglonDePresupuesto renglonPadre, DataRow datosDelRenglon, int identificadorRenglonPadre, int renglonId)
+        private RenglonDePresupuesto CrearConceptoDePresupuesto(ProgramaDeObraService programaDeObraService, RenglonDePresupuesto renglonPadre, DataRow datosDelRenglon, int identificadorRenglonPadre, int renglonId)
         {
             // a) Crear un renglon (1 solo renglon)
+            this.contextoDeImportacion.RenglonEnProceso = renglonId;
             RenglonDePresupuesto renglonDePresupuesto = this.CrearRenglonPrecioUnitario();
 
             if (renglonDePresupuesto == null)
             {
-                return;
+                return null;
             }
+            renglonDePresupuesto.AtributosImportados.RenglonDeBasePCInicial = renglonId;
 
             // With no grouping row above, the parent clave falls back to the numeric jerarquia
             // value as text.
@@ -309,6 +308,7 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
             {
                 this.processInfoService.Information.AdicionarLineaInformacion($"Error despues de insertar el renglon Clave {renglonDePresupuesto.Clave} con padre {renglonDePresupuesto.ClaveDelPadre}");
             }
+            return renglonDePresupuesto;
         }
 
         /// <summary>

@@ -44,9 +44,9 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
             contrato.Caption = this.servicios.EnsambladorPropiedades.EstablecerValor("nombre", string.Empty) + sufijo;
             contrato.UnidadDeMedida = this.servicios.EnsambladorPropiedades.EstablecerValor("tipounid", ParametrosDefaultDeMapeo.UnidadContrato);
             contrato.Cantidad = 1;
-            contrato.PrecioUnitario = costo;
-            contrato.TipoDeRecurso = TipoDeRecurso.Contrato;
-            contrato.Moneda = this.contexto.ProyectoPropuesta.ConfiguracionMonedas.MonedaGeneral;
+            contrato.CostoUnitario = costo;
+            contrato.Tipo = TipoDeRecurso.Contrato;
+            contrato.Moneda = this.contexto.ProyectoPropuesta.ConfiguracionMonedas.MonedaBase;
             contrato.ValidacionHabilitada = false;
             contrato.AtributosImportados.ClaveImportada = this.servicios.EnsambladorPropiedades.EstablecerValor("clavecontrato", string.Empty);
         }
@@ -81,8 +81,8 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
             //Nos aseguramos de que la asignacion de salarios será en base a la categoria asignada de la tabla DBF
             recurso.AtributosImportados.CategoriaFSRAsignada = true;            
             // Salaries are assigned before costs, so when AsignarCostos applies it overwrites the
-            // PrecioUnitario set from the salary.
-            this.AsignarSalarios(recurso, parametrosImportacion.AsignacionSalariosCategorias);
+            // CostoUnitario set from the salary.
+            this.AsignarSalarios(recurso, parametrosImportacion.RespetarCategoriaFSR);
             this.AsignarCostos(recurso);
         }        
 
@@ -107,7 +107,7 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
             if (this.contexto.IngresarSalarioAlRecurso 
                 && this.contexto.ProyectoPropuesta.ConfiguracionManoDeObra != null )
             {
-                recurso.PrecioUnitario = this.contexto.ProyectoPropuesta.ConfiguracionManoDeObra
+                recurso.CostoUnitario = this.contexto.ProyectoPropuesta.ConfiguracionManoDeObra
                     .LeerSalario(respetarCategoriaFSR, recurso.ClaveCategoria, this.contexto.EmpresaActual.Id);
                 recurso.AtributosImportados.SalarioImportado = true;
             }
@@ -124,8 +124,8 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
             if (this.contexto.PrincipalLigado == null ||
                 (this.contexto.PrincipalLigado != null && this.contexto.RenglonesDeCantidadLigado != null))
             {
-                recurso.PrecioUnitario = this.servicios.EnsambladorPropiedades.EstablecerValor("preciouni", 0m);
-                recurso.AtributosImportados.CostoEnLaSiguiente = recurso.PrecioUnitario;
+                recurso.CostoUnitario = this.servicios.EnsambladorPropiedades.EstablecerValor("preciouni", 0m);
+                recurso.AtributosImportados.CostoEnLaSiguiente = recurso.CostoUnitario;
             }
 
             // Quantity is reset to 1 whatever the source holds.
@@ -135,11 +135,11 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
         private CalculosDecimalesInfo ObtenerCalculosDecimalesInfo()
         {
             CalculosDecimalesInfo configuracionDeDecimales = new CalculosDecimalesInfo();
-            configuracionDeDecimales.DecimalesCantidadConceptos = this.contexto.ProyectoPropuesta.Calculos.CalculosDecimales.DecimalesCantidadConceptos;
-            configuracionDeDecimales.DecimalesHorasMaquinaria = this.contexto.ProyectoPropuesta.Calculos.CalculosDecimales.DecimalesHorasMaquinaria;
-            configuracionDeDecimales.DecimalesHorasMano = this.contexto.ProyectoPropuesta.Calculos.CalculosDecimales.DecimalesHorasMano;
-            configuracionDeDecimales.DecimalesPreciosGenerales = this.contexto.ProyectoPropuesta.Calculos.CalculosDecimales.DecimalesPreciosGenerales;
-            configuracionDeDecimales.DecimalesTransporte = this.contexto.ProyectoPropuesta.Calculos.CalculosDecimales.DecimalesTransporte;
+            configuracionDeDecimales.CantidadesEnPresupuesto = this.contexto.ProyectoPropuesta.CalculosDecimales.CantidadesEnPresupuesto;
+            configuracionDeDecimales.DecimalesHorasMaquinaria = this.contexto.ProyectoPropuesta.CalculosDecimales.DecimalesHorasMaquinaria;
+            configuracionDeDecimales.DecimalesHorasMano = this.contexto.ProyectoPropuesta.CalculosDecimales.DecimalesHorasMano;
+            configuracionDeDecimales.Costos = this.contexto.ProyectoPropuesta.CalculosDecimales.Costos;
+            configuracionDeDecimales.DecimalesTransporte = this.contexto.ProyectoPropuesta.CalculosDecimales.DecimalesTransporte;
 
             return configuracionDeDecimales;
         }

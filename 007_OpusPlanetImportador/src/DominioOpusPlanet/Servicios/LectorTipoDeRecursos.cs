@@ -3,7 +3,7 @@ using Opus.BusinessDomain.Recursos;
 namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
 {
     /// <summary>
-    /// Maps the two-character resource prefix to its type; unknown prefixes give Desconocido.
+    /// Maps the two-character resource prefix to its type; unknown prefixes give Ninguno.
     /// </summary>
     public class LectorTipoDeRecursos
     {
@@ -20,12 +20,12 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
                     return TipoDeRecurso.ManoDeObra;
                 case "01":
                 case "03":
-                    return TipoDeRecurso.Insumo;
+                    return TipoDeRecurso.Material;
                 case "02":
                 case "10":
                     return TipoDeRecurso.Equipo;
                 case "08":
-                    return TipoDeRecurso.Transporte;
+                    return TipoDeRecurso.Flete;
                 case "90":
                     return TipoDeRecurso.Imp_IVA;
                 case "91":
@@ -36,7 +36,7 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
                     break;
             }
 
-            return TipoDeRecurso.Desconocido;
+            return TipoDeRecurso.Ninguno;
         }
     }
 }

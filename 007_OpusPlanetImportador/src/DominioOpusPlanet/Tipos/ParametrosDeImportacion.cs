@@ -20,6 +20,11 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Tipos
         public bool ImportarComoCostoHorario { get; private set; }
 
         /// <summary>
+        /// The longest key an imported resource keeps; longer keys are cut.
+        /// </summary>
+        public int LONGITUDIDOPUS { get; private set; } = 25;
+
+        /// <summary>
         /// All values are fixed at construction. The importarCHcomoCostoRenta argument sets
         /// ImportarComoCostoHorario.
         /// </summary>

@@ -8,14 +8,13 @@ namespace Opus.Planet.Importador.LectorBinario.Servicios
     {
         public List<FileInfo> Buscar(string directorioDeBusqueda, string expresionDeBusqueda)
         {
-            // "*", "**" or null return every file whose extension is exactly ".DBF". The
-            // comparison is case-sensitive, so ".dbf" files are not listed.
+            // "*", "**" or null return every file whose extension is ".DBF", in either case.
             if (expresionDeBusqueda == "*"
                 || expresionDeBusqueda == "**"
                 || expresionDeBusqueda == null)
             {
                 var todoslosDbfs = new DirectoryInfo(directorioDeBusqueda).GetFiles()
-                    .Where(a => a.Extension == ".DBF")
+                    .Where(a => a.Extension.Equals(".DBF", System.StringComparison.OrdinalIgnoreCase))
                     .ToList();
 
                 return todoslosDbfs;
@@ -51,7 +50,7 @@ namespace Opus.Planet.Importador.LectorBinario.Servicios
 
             // The whole file name, extension included, must equal the name.
             var archivosFiltrados = new DirectoryInfo(directorioDeBusqueda).GetFiles()
-                .Where(a => a.Extension == ".DBF")
+                .Where(a => a.Extension.Equals(".DBF", System.StringComparison.OrdinalIgnoreCase))
                 .Where(a => a.Name == nombreDeObra)
                 .ToList();
 

@@ -31,6 +31,7 @@ namespace Opus.Planet.Importador.LectorBinario.Servicios
             var estructuraArchivoDbf = new EstructuraArchivoDbf();
             estructuraArchivoDbf.Encabezado = new EncabezadoDbf(lectorBinario);
             estructuraArchivoDbf.Campos = CampoDbf.LeerCampos(lectorBinario);
+            lectorBinario.BaseStream.Position = estructuraArchivoDbf.Encabezado.PosicionDePrimerRegistro;
             return estructuraArchivoDbf;
         }
 
@@ -42,7 +43,7 @@ namespace Opus.Planet.Importador.LectorBinario.Servicios
             // Each record is one status byte followed by the fields at their declared lengths,
             // back to back. Reading any other number of bytes for a field shifts every later
             // value.
-            for (int i = 1; i < estructuraArchivoDbf.Encabezado.Records; i++)
+            for (int i = 1; i <= estructuraArchivoDbf.Encabezado.Records; i++)
             {
                 var nuevoRegistro = tablaDeAlmacenamiento.NewRow();
 

@@ -34,12 +34,14 @@ namespace Opus.Planet.Importador.LectorBinario.Servicios
 
             using (var lectorBinario = new BinaryReader(File.OpenRead(rutaDeArchivoFpt), Encoding.UTF8))
             {
+                lectorBinario.BaseStream.Position = 4;
+                var tamañoDeBloque = this.ObtenerTamañoDeBloque(lectorBinario);
                 for (int i = 0; i < posicionesDeCamposMemo.Count; i++)
                 {
                     var posicionActual = posicionesDeCamposMemo[i];
-                    // The position is multiplied by 8 to get the byte offset. For example,
-                    // position 3 starts at byte 24.
-                    var posicionAInspeccionar = 8 * posicionActual;
+                    // The position is multiplied by the block size of the file's header to get the
+                    // byte offset. For example, with blocks of 64 bytes, position 3 starts at byte 192.
+                    var posicionAInspeccionar = tamañoDeBloque * posicionActual;
 
                     // This empty block is kept when the offset is too near the end of the file or
                     // the stored size is negative.

@@ -6,7 +6,7 @@ namespace Opus.Planet.Importador.LectorBinario.Tipos
     /// CampoDbf
     /// </summary>
     [StructLayout(LayoutKind.Sequential, Pack = 1)]
-    public struct CampoDbf
+    public partial struct CampoDbf
     {
         /// <summary>
         /// Nombre

@@ -7,7 +7,7 @@ namespace Opus.Planet.Importador.LectorBinario.Tipos
     /// EncabezadoDbf
     /// </summary>
     [StructLayout(LayoutKind.Sequential, Pack = 1)]
-    public struct EncabezadoDbf
+    public partial struct EncabezadoDbf
     {
         /// <summary>
         /// Version
