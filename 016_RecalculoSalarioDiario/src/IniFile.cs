@@ -4,7 +4,7 @@ using System.Runtime.InteropServices;
 
 namespace RecalculoSalarioDiario
 {
-    public class IniFile
+    public partial class IniFile
     {
         public string path;
 
@@ -24,7 +24,7 @@ namespace RecalculoSalarioDiario
         {
             // In this Win32 call a null Key removes the whole section, and a null Value removes
             // the key.
-            WritePrivateProfileString(Section, Key, Value, this.path);
+            if (OnWindows) WritePrivateProfileString(Section, Key, Value, this.path); else ProfileWrite(Section, Key, Value, this.path);
         }
 
         public string IniReadValue(string Section, string Key)
@@ -32,7 +32,7 @@ namespace RecalculoSalarioDiario
             System.Text.StringBuilder temp = new System.Text.StringBuilder(255);
             // Values that don't fit the 255-character buffer come back truncated. A missing key
             // yields an empty string through the "" default.
-            int i = GetPrivateProfileString(Section, Key, "", temp, 255, this.path);
+            int i = OnWindows ? GetPrivateProfileString(Section, Key, "", temp, 255, this.path) : ProfileRead(Section, Key, "", temp, 255, this.path);
             return temp.ToString();
         }
     }

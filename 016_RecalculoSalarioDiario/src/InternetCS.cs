@@ -3,7 +3,7 @@ using System.Runtime.InteropServices;
 
 namespace RecalculoSalarioDiario
 {
-    public static class InternetCS
+    public static partial class InternetCS
     {
         [Flags]
         private enum InternetConnectionState : int
@@ -39,7 +39,7 @@ namespace RecalculoSalarioDiario
             InternetConnectionState state = 0;
             // The API result is returned unchanged. The flag text below is built from state
             // whether or not the call reports a connection.
-            bool result = InternetGetConnectedState(ref state, 0);
+            bool result = Environment.OSVersion.Platform == PlatformID.Win32NT ? InternetGetConnectedState(ref state, 0) : NetworkConnectedState(ref state);
 
             status = string.Empty;
 

@@ -13,10 +13,10 @@ namespace RecalculoSalarioDiario
         private const string ExpresionRFC = @"\w+([-+.']\w+)*@\w+([-.]\w+)*\.\w+([-.]\w+)*";
         private const string ExpresionEMail = @"\w+([-._]+\w*)*@\w+([-._]\w*)*\.\w+([-._]\w*)*";
         private const string ExpresionTelefono = @"(\(\d\d\d\))?\d{1,2}-\d\d-\d\d-\d\d";
-        private const string ExpresionIP = @"/^(([1-9]?[0-9]|1[0-9]{2}|2[0-4][0-9]|25[0-5]).){3}([1-9]?[0-9]|1[0-9]{2}|2[0-4][0-9]|25[0-5])$/";
+        private const string ExpresionIP = @"^(([1-9]?[0-9]|1[0-9]{2}|2[0-4][0-9]|25[0-5])\.){3}([1-9]?[0-9]|1[0-9]{2}|2[0-4][0-9]|25[0-5])$";
         private const string ExpresionCP = @"^([1-9]{2}|[0-9][1-9]|[1-9][0-9])[0-9]{3}$";
-        private const string ExpresionFecha = @"#^(((0?[1-9]|1d|2[0-8]){[/-.]}(0?[1-9]|1[012])|(29|30){[/-.]}(0?[13456789]|1[012])|31{[/-.]}(0?[13578]|1[02])){[/-.]}(19|[2-9]d)d{2}|29{[/-.]}0?2{[/-.]}((19|[2-9]d)(0[48]|[2468][048]|[13579][26])|(([2468][048]|[3579][26])00)))$#";
-        private const string ExpresionTarjetaCredito = @"^((67d{2})|(4d{3})|(5[1-5]d{2})|(6011))(-?s?d{4}){3}|(3[4,7]) d{2}-?s?d{6}-?s?d{5}$";
+        private const string ExpresionFecha = @"^(((0?[1-9]|1\d|2[0-8])[/.-](0?[1-9]|1[012])|(29|30)[/.-](0?[13456789]|1[012])|31[/.-](0?[13578]|1[02]))[/.-](19|[2-9]\d)\d{2}|29[/.-]0?2[/.-]((19|[2-9]\d)(0[48]|[2468][048]|[13579][26])|(([2468][048]|[3579][26])00)))$";
+        private const string ExpresionTarjetaCredito = @"^((67\d{2})|(4\d{3})|(5[1-5]\d{2})|(6011))(-?\s?\d{4}){3}|(3[4,7])\d{2}-?\s?\d{6}-?\s?\d{5}$";
 
         private static bool ValidaExpresion(string expresion, string expresionRegular)
         {
