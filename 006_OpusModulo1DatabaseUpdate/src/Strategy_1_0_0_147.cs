@@ -10,7 +10,7 @@ namespace Opus.Modulo1.DatabaseUpdate
     /// Moves overhead percentages from the catalog and HP configuration columns into the Sobrecosto
     /// table.
     /// </summary>
-    public class Strategy_1_0_0_147 : ModuloUnoUpdateStrategy
+    public partial class Strategy_1_0_0_147 : ModuloUnoUpdateStrategy
     {
         [MethodImpl(MethodImplOptions.NoInlining)]
         public override void Update(string version)

@@ -172,14 +172,12 @@ namespace Opus.Modulo1.DatabaseUpdate
         }
 
         /// <summary>
-        /// Converts the font string from the JSON back into a Font through FontConverter, using the
-        /// system default encoding for the bytes.
+        /// Converts the font string from the JSON back into a Font through FontConverter.
         /// </summary>
         private Font GetFont(string serializedFont)
         {
             var converter = new System.Drawing.FontConverter();
-            var inputByteArray = Encoding.Default.GetBytes(serializedFont);
-            return (Font)converter.ConvertFrom(inputByteArray);
+            return (Font)converter.ConvertFromInvariantString(serializedFont);
         }
 
         #endregion

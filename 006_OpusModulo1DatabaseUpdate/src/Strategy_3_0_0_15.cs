@@ -5,6 +5,7 @@ using System.Data.SqlClient;
 using System.Linq;
 using System.Runtime.CompilerServices;
 using Jalrerex.Commons.Extensions;
+using JalreRex.Dao;
 
 namespace Opus.Modulo1.DatabaseUpdate
 {
@@ -12,7 +13,7 @@ namespace Opus.Modulo1.DatabaseUpdate
     /// Rebuilds the edited daily, weekly, fortnightly and monthly distributions of activities with
     /// rounding carry-over.
     /// </summary>
-    public class Strategy_3_0_0_15 : ModuloUnoUpdateStrategy
+    public partial class Strategy_3_0_0_15 : ModuloUnoUpdateStrategy
     {
         [MethodImpl(MethodImplOptions.NoInlining)]
         public override void Update(string version)

@@ -17,7 +17,7 @@ namespace Opus.Modulo1.DatabaseUpdate
     /// Upgrade step that regenerates the FSR workbook stored in the document table and exports it
     /// as a report template.
     /// </summary>
-    public class Strategy_3_0_0_33 : ModuloUnoUpdateStrategy
+    public partial class Strategy_3_0_0_33 : ModuloUnoUpdateStrategy
     {
         public override void Update(string version)
         {
@@ -73,7 +73,7 @@ namespace Opus.Modulo1.DatabaseUpdate
             capituloSheet.Name = "Datos de Ingreso";
             capituloSheet.Activate();
             ManejadorReportes manejador = new ManejadorReportes();
-            manejador.Exportar(capitulos, "06, FSR a utilizar.xlsx", ExportadorResultado.SOLO_ARCHIVOS);
+            manejador.Exportar(capituloSheet, "06, FSR a utilizar.xlsx", ExportadorResultado.SOLO_ARCHIVOS);
 
             new GuardadoPlantillaReporteExcelV7().Guardar(NombreActual, GeneraCarpetaTemporalReporte(), manejador.FolderReportes.Carpetas, "02 Catalogo de Actividades.xlsx", "06, FSR a utilizar.xlsx");
             return false;

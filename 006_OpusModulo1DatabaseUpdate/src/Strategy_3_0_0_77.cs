@@ -11,7 +11,7 @@ namespace Opus.Modulo1.DatabaseUpdate
     /// Upgrade step that trims activity-to-circuit links down to the circuits recorded on each work
     /// and renumbers them.
     /// </summary>
-    public class Strategy_3_0_0_77 : ModuloUnoUpdateStrategy
+    public partial class Strategy_3_0_0_77 : ModuloUnoUpdateStrategy
     {
         public override void Update(string version)
         {

@@ -6,7 +6,7 @@ namespace Opus.Modulo1.DatabaseUpdate
     /// <summary>
     /// Upgrade step that seeds the INEGI family row.
     /// </summary>
-    public class Strategy_5_0_0_11 : ModuloUnoUpdateStrategy
+    public partial class Strategy_5_0_0_11 : ModuloUnoUpdateStrategy
     {
         public override void Update(string version)
         {
@@ -15,8 +15,8 @@ namespace Opus.Modulo1.DatabaseUpdate
 
         private void CrearFamiliasInegi()
         {
-            // The new Hi is derived from the current maximum Hi in the table.
-            var hiNueva = this.GetNextHi();
+            // The new Hi is the one above the current maximum Hi in the table.
+            var hiNueva = this.GetNextHi() + 1;
             var query = $@"INSERT INTO {Tables.FamiliasInegi} VALUES( {hiNueva}, 'INEGI', 1, 'INEGI', 1, 1, 1 )";
 
             this.EjecutaSQL(query);

@@ -15,7 +15,7 @@ namespace Opus.Modulo1.DatabaseUpdate
     /// <summary>
     /// Upgrade step that links report views to their control presentation templates.
     /// </summary>
-    public class Strategy_5_0_0_21 : ModuloUnoUpdateStrategy
+    public partial class Strategy_5_0_0_21 : ModuloUnoUpdateStrategy
     {
         #region private structs
 

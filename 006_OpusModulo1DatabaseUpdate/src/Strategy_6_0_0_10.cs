@@ -19,7 +19,7 @@ namespace Opus.Modulo1.DatabaseUpdate
     /// <summary>
     /// Upgrade step that gives every closing record the same VAT value.
     /// </summary>
-    public class Strategy_6_0_0_10 : BasicUpdateStrategy
+    public partial class Strategy_6_0_0_10 : BasicUpdateStrategy
     {
         public override void Update(string version)
         {

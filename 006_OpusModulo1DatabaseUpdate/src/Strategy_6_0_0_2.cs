@@ -27,7 +27,7 @@ namespace Opus.Modulo1.DatabaseUpdate
     /// Upgrade step that clears unassigned equipment costs and moves hourly cost histories to new
     /// Hi keys.
     /// </summary>
-    public class Strategy_6_0_0_2 : ModuloUnoUpdateStrategy
+    public partial class Strategy_6_0_0_2 : ModuloUnoUpdateStrategy
     {
         public override void Update(string version)
         {
@@ -72,7 +72,7 @@ namespace Opus.Modulo1.DatabaseUpdate
 
             foreach (DataRow dr in historiaCostosHorario.Rows)
             {
-                var historiaCostoHorarioId = Convert.ToInt32(dr[HistoriaCostoHorario]);
+                var historiaCostoHorarioId = Convert.ToInt32(dr[Periodos]);
                 var hi = this.ExecuteHiLoScalar(Tables.HA_EQUIPO_PRESUPUESTO_CATALOGO);
 
                 // Marking Ha_Existe = 1 keeps a rerun from processing the same history again.

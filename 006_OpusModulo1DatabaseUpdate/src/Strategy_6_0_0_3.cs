@@ -29,7 +29,7 @@ namespace Opus.Modulo1.DatabaseUpdate
     /// Upgrade step that switches the decimal separator in work-unit values from a comma to a
     /// point.
     /// </summary>
-    public class Strategy_6_0_0_3 : ModuloUnoUpdateStrategy
+    public partial class Strategy_6_0_0_3 : ModuloUnoUpdateStrategy
     {
         public override void Update(string version)
         {

@@ -85,6 +85,12 @@ namespace SpreadsheetGear
             return Added(new IWorkbook(set, book, path, null));
         }
 
+        /// <summary>A workbook read from the stream (an .xls or .xlsx file's bytes); it has no file.</summary>
+        public IWorkbook OpenFromStream(Stream stream)
+        {
+            return Added(new IWorkbook(set, WorkbookFactory.Create(stream), null, "Book" + (list.Count + 1)));
+        }
+
         public IWorkbook Add()
         {
             var book = new XSSFWorkbook();
@@ -129,6 +135,7 @@ namespace SpreadsheetGear
         public ISheets Sheets => new ISheets(this);
         public IWorksheet ActiveSheet => active;
         public IWorksheet ActiveWorksheet => active;
+        public ICustomDocumentProperties CustomDocumentProperties => new ICustomDocumentProperties(this);
 
         public void Save()
         {

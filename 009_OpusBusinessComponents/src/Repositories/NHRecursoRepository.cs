@@ -7,7 +7,7 @@ namespace Opus.BusinessComponents.Repositories
     /// <summary>
     /// The resources of a project's database (through NHibernate), for the project session given.
     /// </summary>
-    public class NHRecursoRepository
+    public partial class NHRecursoRepository
     {
         private readonly ISessionFactory fabricaDeSesiones;
 

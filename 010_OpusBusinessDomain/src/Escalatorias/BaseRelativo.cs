@@ -4,7 +4,7 @@ using Opus.BusinessDomain.Recursos;
 namespace Opus.BusinessDomain.Escalatorias
 {
     /// <summary>An escalation (price adjustment) of the project.</summary>
-    public class Escalatoria
+    public partial class Escalatoria
     {
         public virtual int Id { get; set; }
     }

@@ -6,7 +6,7 @@ namespace Opus.BusinessDomain.Recursos
     /// Equipment priced by its hourly cost (table CostoHorario): fixed charges, consumptions and operation, whose
     /// components are kept in its matrix.
     /// </summary>
-    public class CostoHorario : Recurso
+    public partial class CostoHorario : Recurso
     {
         public CostoHorario() : base(TipoDeRecurso.EquipoCostoHorario)
         {

@@ -7,7 +7,7 @@ namespace JalreRex.Commons.Services
     /// The application's folders: the common one (shared data: templates, formats, reports) under the machine's
     /// common application data, and the user's settings folder.
     /// </summary>
-    public class PathProviderService
+    public partial class PathProviderService
     {
         public PathProviderService(string applicationPath, string templatesFolder, string formatsFolder, string userFolder,
             string systemFolder, string reportsFolder, string headersFolder)
@@ -29,12 +29,17 @@ namespace JalreRex.Commons.Services
         public string ReportsFolder { get; }
         public string HeadersFolder { get; }
 
+        /// <summary>
+        /// The application's common data, where its installer put it; on a machine where it was not installed (the
+        /// program only built), the data shipped beside the program.
+        /// </summary>
         public string CommonApplicationPath
         {
             get
             {
-                return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData),
+                string common = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData),
                     ApplicationPath.Replace('\\', Path.DirectorySeparatorChar));
+                return Directory.Exists(common) ? common : AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar);
             }
         }
 

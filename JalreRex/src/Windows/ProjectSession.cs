@@ -11,7 +11,7 @@ namespace JalreRex.Windows.ProjectSession
     }
 
     /// <summary>A project open in the application, and where its database is.</summary>
-    public class ProjectSessionInfo : IDataRepositoryInfo
+    public partial class ProjectSessionInfo : IDataRepositoryInfo
     {
         public string ProjectSessionId { get; set; }
         public string ShortName { get; set; }

@@ -1,0 +1,70 @@
+using System;
+using System.Data;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Runtime.Serialization.Formatters.Binary;
+using JalreRex.DataBaseUpdate;
+using Opus.BusinessDomain;
+using Xunit;
+
+namespace Opus.Modulo1.DatabaseUpdate.Tests
+{
+    /// <summary>Steps that work through the framework's helpers, run on a project database made by 012.</summary>
+    public class PasosPorLosAuxiliaresTests : IClassFixture<BaseDeDatos>
+    {
+        private readonly BaseDeDatos baseDeDatos;
+        private readonly DataBaseUpdater updater;
+
+        public PasosPorLosAuxiliaresTests(BaseDeDatos baseDeDatos)
+        {
+            this.baseDeDatos = baseDeDatos;
+            updater = new DataBaseUpdater(baseDeDatos.Proyecto, typeof(ModuloUnoUpdateStrategy).Assembly);
+        }
+
+        [Fact]
+        public void ReportTemplatesAreRebuiltOnTheDefaultHeader()
+        {
+            baseDeDatos.Consulta("INSERT INTO VistaReporteEncabezado VALUES (5, 0), (7, 1); " +
+                "INSERT INTO VistaReportePlantilla (Oid, VistaNombre, PlantillaNombre) VALUES ('vieja', 'Vista', 'Vista')");
+
+            updater.Run(new Strategy_5_0_0_7());
+
+            var plantillas = baseDeDatos.Consulta("SELECT * FROM VistaReportePlantilla").Rows.Cast<DataRow>().ToList();
+            Assert.Equal(23, plantillas.Count);
+            Assert.All(plantillas, p => Assert.Equal(7, p["EncabezadoReporteOid"]));
+            Assert.Equal(23, plantillas.Select(p => Guid.Parse((string)p["Oid"])).Distinct().Count());
+            var generadores = plantillas.Where(p => (string)p["VistaNombre"] == AccionesRapidas.IMPORTE_GENERADORES_ACUM)
+                .OrderBy(p => p["Indice"]).ToList();
+            Assert.Equal(new[] { 0, 1, 2 }, generadores.Select(p => (int)p["Indice"]));
+            Assert.Equal(new[] { "Formatos/A CAUU.xlsx", "Formatos/B CAUU.xlsx", "Formatos/C CAUU.xlsx" }, generadores.Select(p => (string)p["Descripcion"]));
+            Assert.All(generadores, p => Assert.Equal("Exportar", p["Metodo"]));
+        }
+
+        [Fact]
+        public void FontsMoveFromTheJsonConfigurationIntoTheirSerializedColumns()
+        {
+            baseDeDatos.Consulta("INSERT INTO ExcelRangoColumna (Id, Config) VALUES " +
+                "(1, '{\"Font\": \"Arial, 10pt\", \"HeaderFont\": \"Arial, 12pt, style=Bold\"}'), (2, NULL); " +
+                "INSERT INTO ExcelRangoRenglon (Id, Config) VALUES (1, '{\"Font\": \"Arial, 9pt\"}'), (2, '{\"Alto\": 15}')");
+
+            updater.Run(new Strategy_3_0_0_14());
+
+            var columnas = baseDeDatos.Consulta("SELECT * FROM ExcelRangoColumna ORDER BY Id").Rows;
+            Assert.Equal(10f, Fuente(columnas[0]["FontSerialized"]).Size);
+            var encabezado = Fuente(columnas[0]["HeaderFontSerialized"]);
+            Assert.Equal(12f, encabezado.Size);
+            Assert.True(encabezado.Bold);
+            Assert.Equal(DBNull.Value, columnas[1]["FontSerialized"]);
+            var renglones = baseDeDatos.Consulta("SELECT * FROM ExcelRangoRenglon ORDER BY Id").Rows;
+            Assert.Equal(9f, Fuente(renglones[0]["FontSerialized"]).Size);
+            Assert.Equal(DBNull.Value, renglones[1]["FontSerialized"]);
+        }
+
+        private static Font Fuente(object bytes)
+        {
+            using (var stream = new MemoryStream((byte[])bytes))
+                return (Font)new BinaryFormatter().Deserialize(stream);
+        }
+    }
+}
