@@ -14,7 +14,6 @@ using NHibernate;
 using System.Windows.Forms;
 using JalreRex.Commons.Services.Reporting.Custom;
 using Opus.BusinessComponents.Repositories;
-using Opus.Commons.Utils;
 
 #endregion
 

@@ -1,3 +1,4 @@
+using JalreRex.Commons.Data.Programacion;
 using System;
 using JalreRex.Commons.Services.Reporting.IU;
 using Opus.Planet.AdministradorReportes.Reportes;

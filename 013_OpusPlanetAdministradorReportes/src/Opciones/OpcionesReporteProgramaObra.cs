@@ -1,12 +1,8 @@
-using Opus.DataAccess;
-
+using JalreRex.Commons.Data.Programacion;
 namespace Opus.Planet.AdministradorReportes.Opciones
 {
     using Opus.BusinessDomain;
-    using Opus.BusinessDomain.ListadosManoObra;
     using Opus.BusinessDomain.Recursos;
-    using Opus.Core.DAOInterface;
-    using Opus.Core.DomainUtils;
     using Opus.Gantt.JalreRex;
     using Planet.AdministradorReportes.Reportes;
     using System.Drawing;

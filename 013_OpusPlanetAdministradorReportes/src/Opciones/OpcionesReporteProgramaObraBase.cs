@@ -1,3 +1,4 @@
+using JalreRex.Commons.Data.Programacion;
 using System;
 using System.Drawing;
 using JalreRex.Commons.Services.Reporting.IU;

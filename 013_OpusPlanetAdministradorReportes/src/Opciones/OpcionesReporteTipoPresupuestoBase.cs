@@ -1,18 +1,12 @@
-using Jalrerex.Windows.ProjectSession;
+using JalreRex.Windows.ProjectSession;
 using JalreRex.Commons.Services.Reporting.IU;
-using Opus.DataAccess;
 
 namespace Opus.Planet.AdministradorReportes.Opciones
 {
     using Opus.BusinessDomain;
     using Opus.BusinessDomain.Indirectos;
-    using Opus.BusinessDomain.Nomina;
-    using Opus.BusinessDomain.Nomina.Util;
-    using Opus.BusinessDomain.Presupuesto.Analisis;
     using Opus.BusinessDomain.Presupuesto.Sobrecostos;
     using Opus.BusinessDomain.Recursos;
-    using Opus.Core.DAOInterface;
-    using Opus.Core.DomainUtils;
     using Planet.AdministradorReportes.Reportes;
     using System.Collections.Generic;
 

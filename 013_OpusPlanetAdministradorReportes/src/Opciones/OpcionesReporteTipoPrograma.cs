@@ -1,19 +1,8 @@
-using Opus.Core.DomainUtils;
-
+using JalreRex.Commons.Data.Programacion;
 namespace Opus.Planet.AdministradorReportes.Opciones
 {
     using Opus.BusinessDomain;
-    using Opus.BusinessDomain.DataInterface;
-    using Opus.BusinessDomain.MecanismoIndicadores.SistemaDeIndicadores;
-    using Opus.BusinessDomain.Nomina;
-    using Opus.BusinessDomain.Nomina.Util;
-    using Opus.BusinessDomain.Presupuesto.Analisis;
-    using Opus.BusinessDomain.Programa;
-    using Opus.BusinessDomain.ProgramaGantt;
     using Opus.BusinessDomain.Recursos;
-    using Opus.BusinessDomain.Util;
-    using Opus.Core.DAOInterface;
-    using Opus.DomainUtility.DistribucionPersonal;
     using Opus.Gantt;
     using Opus.Gantt.JalreRex;
     using Planet.AdministradorReportes.Reportes;

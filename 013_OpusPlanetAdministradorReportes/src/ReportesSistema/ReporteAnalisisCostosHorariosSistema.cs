@@ -4,6 +4,7 @@ using System.ComponentModel;
 using System.Linq;
 using DevExpress.XtraReports.UI;
 using Jalrerex.Commons.Services.VisualReporting;
+using JalreRex.Commons.Services.Reporting.Custom;
 using Opus.BusinessDomain.Datos;
 using Opus.BusinessDomain.Recursos;
 using Opus.Planet.AdministradorReportes.Datos;

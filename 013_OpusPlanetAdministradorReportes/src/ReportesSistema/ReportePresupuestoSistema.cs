@@ -100,13 +100,13 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
         List<RenglonDePresupuesto> renglonesConPadres = new List<RenglonDePresupuesto>();
         // With every row printed and no grouper breakdown, the full budget with its parents is
         // used and oidsList is ignored; any other combination starts from the selected ids.
-        if (Configuracion.RangoDeImpresion == RangoImpresion.TodosLosRenglones && Configuracion.ImprimirDesgloseDeAgrupadores == OpcionesDesgloseDeAgrupadores.NoMostrarDesglose)
+        if (Configuracion.RangoDeImpresion == RangoImpresion.TodosLosRenglones && Configuracion.ImprimirDesgloseDeAgrupadores == OpcionesReporteTipoPresupuestoBase.ImprimirDesgloseAgrupadores.SinImportar)
         {
           renglonesConPadres = ObtenerRenglonesIncluyendoPadres().ToList();
         }
         else
         {
-          if (Configuracion.RangoDeImpresion == RangoImpresion.Seleccionado && Configuracion.ImprimirDesgloseDeAgrupadores == OpcionesDesgloseDeAgrupadores.NoMostrarDesglose)
+          if (Configuracion.RangoDeImpresion == RangoImpresion.Seleccionado && Configuracion.ImprimirDesgloseDeAgrupadores == OpcionesReporteTipoPresupuestoBase.ImprimirDesgloseAgrupadores.SinImportar)
           {
             // Descendants are added before ancestors so that the ancestor lookup also climbs from
             // the newly added rows. The Contains check keeps each id once, so oidsList, which is

@@ -11,7 +11,6 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
     using Jalrerex.Commons.Services.VisualReporting;
     using JalreRex.Presentation;
 
-    using DataEntities;
     using DevExpress.XtraReports.UI;
     using Services;
     using BusinessDomain.Presupuesto;
@@ -58,7 +57,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
         private void AfterFormatReport(Band band, int nivel)
         {
             var servicioTags = new ServicioManejoDeTags<ReporteModulo1Base>(this);
-            if (ViewPresentation != null && ViewPresentation.TipoDeFormato == TipoDeFormato.Tabular)
+            if (ViewPresentation != null && ViewPresentation.TipoDeFormato == TipoDeFormato.Estructurado)
             {
                 // Band puede ser un GroupHeader, GroupFooter o el Detalle del reporte
                 var rowPresentation = ViewPresentation.Rows.FirstOrDefault(r => r.Level == nivel + 1);
@@ -67,7 +66,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
                     servicioTags.ProcesarFormatoRow(band, rowPresentation, Configuracion.AplicarColor == ColorEnImpresion.FormatoDePresentacion, OnProcessControlToFormatRow);
                 }
             }
-            else if (ViewPresentation != null && ViewPresentation.TipoDeFormato == TipoDeFormato.Resumen)
+            else if (ViewPresentation != null && ViewPresentation.TipoDeFormato == TipoDeFormato.Presentado)
             {
                 if (band is GroupBand)
                 {
@@ -88,7 +87,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
 
         private void Detalle_BeforePrint(object sender, System.Drawing.Printing.PrintEventArgs e)
         {
-            if (ViewPresentation != null && ViewPresentation.TipoDeFormato == TipoDeFormato.Tabular)
+            if (ViewPresentation != null && ViewPresentation.TipoDeFormato == TipoDeFormato.Estructurado)
             {
                 Band band = (Band)sender;
                 var renglon = GetCurrentRow() as BusinessDomain.Presupuesto.RenglonDePresupuesto;
@@ -166,8 +165,8 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
                 if (columna != null)
                 {
                     var dataRowType = (dataRow as Opus.BusinessDomain.Presupuesto.RenglonDePresupuesto).Tipo;
-                    string[] columnasNoVisibles = ServicioReportesPresupuesto.columnasNoVisibles;
-                    string[] columnasUnitarias = ServicioReportesPresupuesto.columnasUnitarias;
+                    string[] columnasNoVisibles = ServicioReportesPresupuesto.columnasNoVisibles.ToArray();
+                    string[] columnasUnitarias = ServicioReportesPresupuesto.columnasUnitarias.ToArray();
                     if ((dataRowType == TipoDeRenglonPresupuesto.Concepto && columnasNoVisibles.Contains(columna, StringComparer.OrdinalIgnoreCase)) ||
                         (dataRowType == TipoDeRenglonPresupuesto.Concepto && (!DatosReporte.Proyecto.HojaDePresupuesto.CantidadesEnAgrupadores) && columnasUnitarias.Contains(columna, StringComparer.OrdinalIgnoreCase)))
                     {

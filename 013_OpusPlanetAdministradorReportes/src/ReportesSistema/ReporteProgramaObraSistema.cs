@@ -75,7 +75,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema {
 
       if (ViewPresentation != null) {
 
-        if (ViewPresentation.TipoDeFormato == TipoDeFormato.Personalizado) {
+        if (ViewPresentation.TipoDeFormato == TipoDeFormato.Estructurado) {
           var servicioManejoDeTags = new ServicioManejoDeTags<ReporteModulo1Base>(this);
           var band = Bands[BandKind.Detail];
           // The level 0 view row is the format for detail rows and for the report and page
@@ -96,7 +96,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema {
 
       if (ViewPresentation != null) {
 
-        if (ViewPresentation.TipoDeFormato == TipoDeFormato.Personalizado) {
+        if (ViewPresentation.TipoDeFormato == TipoDeFormato.Estructurado) {
           // Group bands at WBS level n take the view row format of level n + 1, because view level
           // 0 is used for detail and footer rows.
           var rw = ViewPresentation.Rows.FirstOrDefault(r => r.Level == nivel + 1);
@@ -104,7 +104,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema {
             servicioManejoDeTags.ProcesarFormatoRow(band, rw, Configuracion.AplicarColor == ColorEnImpresion.FormatoDePresentacion, OnProcessControlToFormatRow);
           }
         }
-        else if (ViewPresentation.TipoDeFormato == TipoDeFormato.Simple && band is GroupBand) {
+        else if (ViewPresentation.TipoDeFormato == TipoDeFormato.Presentado && band is GroupBand) {
           servicioManejoDeTags.ProcesaBoldRow(band);
         }
       }
@@ -199,7 +199,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema {
         RowPresentation prw = null;
         if (ViewPresentation != null) {
 
-          if (ViewPresentation.TipoDeFormato == TipoDeFormato.Personalizado) {
+          if (ViewPresentation.TipoDeFormato == TipoDeFormato.Estructurado) {
             if (((Opus.BusinessDomain.Presupuesto.RenglonDePresupuesto)row).Tipo == Opus.BusinessDomain.Presupuesto.TipoDeRenglonPresupuesto.Partida) {
               // Line-item rows take the view format one level below their own depth, other rows
               // take level 0. The row is cloned so the font change below does not alter the

@@ -75,12 +75,12 @@ namespace Opus.Planet.AdministradorReportes.Services
 
         public DateTime FechaInicio
         {
-            get { return this.concepto.FechaInicio; }
+            get { return this.concepto.FechaInicio.GetValueOrDefault(); }
         }
 
         public DateTime FechaFin
         {
-            get { return this.concepto.FechaFin; }
+            get { return this.concepto.FechaFin.GetValueOrDefault(); }
         }
 
         public IDictionary<DateTime, DateTime> InterrupcionesFechas

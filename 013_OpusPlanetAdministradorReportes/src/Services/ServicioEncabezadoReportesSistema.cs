@@ -8,16 +8,8 @@ using Jalrerex.Commons.Services.Utility.DataBaseManagement;
 using DevExpress.XtraReports.UI;
 using DevExpress.XtraPrinting;
 using Opus.BusinessDomain;
-using Opus.BusinessDomain.Contratos;
 using Opus.BusinessDomain.Estimaciones;
 using Opus.BusinessDomain.Escalatorias;
-using Opus.BusinessDomain.ExplosionHH;
-using Opus.BusinessDomain.LibretaDeConceptos;
-using Opus.BusinessDomain.LibretaDeConceptos.Repositories;
-using Opus.BusinessDomain.ListaRaya;
-using Opus.BusinessDomain.Movimientos.Repositories;
-using Opus.BusinessDomain.Operals;
-using Opus.BusinessDomain.FormatoTextoOpus;
 using Opus.Commons;
 using Opus.Planet.AdministradorReportes.Opciones;
 

@@ -209,8 +209,8 @@ namespace Opus.Planet.AdministradorReportes.Services
 			ServicioExplosionPorConcepto servicioPrimerNivel = null;
 			if (true)
 			{
-				ParametrosDeExplosionArgs parametrosConceptoPrimerNivel = new ParametrosDeExplosionArgs(NivelDeExplosion.SoloConceptosPrimerNivel);
-				ParametrosDeExplosionArgs parametrosRecursoPrimerNivel = new ParametrosDeExplosionArgs(NivelDeExplosion.Todo);
+				ParametrosDeExplosionArgs parametrosConceptoPrimerNivel = new ParametrosDeExplosionArgs(NivelDeExplosion.PrimerNivel);
+				ParametrosDeExplosionArgs parametrosRecursoPrimerNivel = new ParametrosDeExplosionArgs(NivelDeExplosion.RecursosBasicos);
 				Dictionary<RenglonDePresupuesto, List<RenglonDePresupuesto>> explotacionConceptoAConceptoMaterial = new Dictionary<RenglonDePresupuesto, List<RenglonDePresupuesto>>();
 
 				servicioPrimerNivel = new ServicioExplosionPorConcepto(reporte.ProjectContext.ProjectSessionId, parametrosConceptoPrimerNivel);

@@ -5,13 +5,9 @@ using DevExpress.XtraPrinting;
 
 using Jalrerex.Commons.Services.VisualReporting;
 
-using Opus.BusinessDomain.Comparativos;
-using Opus.BusinessDomain.LibretaDeConceptos;
-using Opus.BusinessDomain.LibretaDeConceptos.Repositories;
 
 using Opus.Planet.AdministradorReportes.Opciones;
 using Opus.Planet.AdministradorReportes.Reportes;
-using Opus.Planet.AdministradorReportes.Repositories;
 
 namespace Opus.Planet.AdministradorReportes.Services
 {

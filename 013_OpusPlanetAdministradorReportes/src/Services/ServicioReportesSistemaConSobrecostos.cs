@@ -7,19 +7,12 @@ using System.Runtime.ConstrainedExecution;
 using DevExpress.XtraReports.UI;
 using DevExpress.XtraPrinting;
 
-using Jalrerex.Commons.Services.Reporting.Custom;
-using Jalrerex.Commons.Services.Reporting.Custom.Tables.Template;
 using Jalrerex.Commons.Services.VisualReporting;
 
-using JalreRex.Commons.Services.Reporting.TextDecorators;
 using JalreRex.Commons.Services.Reporting.Custom;
 
-using Opus.Gantt.Reporting.Services;
-using Opus.Gantt.Reporting.Services.VisualReporting;
 using Opus.BusinessDomain.Propuesta;
-using Opus.BusinessDomain.LibretaDeConceptos;
 using Opus.Commons;
-using Opus.Commons.Services.Reporting;
 using Opus.Planet.AdministradorReportes;
 using Opus.Planet.AdministradorReportes.Opciones;
 namespace Opus.Planet.AdministradorReportes.Services

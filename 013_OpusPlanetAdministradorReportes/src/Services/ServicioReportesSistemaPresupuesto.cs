@@ -12,7 +12,7 @@ using Opus.Planet.AdministradorReportes.Opciones;
 using Opus.Planet.AdministradorReportes.Reportes;
 using Opus.Planet.AdministradorReportes.ReportesSistema;
 using Opus.BusinessDomain.Presupuesto.Sobrecostos;
-using Jalrerex.Windows.ProjectSession;
+using JalreRex.Windows.ProjectSession;
 using Opus.BusinessDomain;
 
 
@@ -138,7 +138,7 @@ namespace Opus.Planet.AdministradorReportes.Services
                     ProcesarSubtotalDePresupuesto(tbReportFooter, maskCostos);
                 }
 
-                if (opDialogoPresupuesto.PrecioDeConceptos == PrecioDeConceptos.CostoDirecto)
+                if (opDialogoPresupuesto.PrecioDeConceptos == OpcionesReporteTipoPresupuestoBase.PrecioDeConcepto.CostoDirecto)
                 {
                     ProcesarSobrecostos(tbReportFooter, maskCostos);
                 }
@@ -166,7 +166,7 @@ namespace Opus.Planet.AdministradorReportes.Services
                 // PRESUPUESTO".
                 if (opDialogoPresupuesto.TotalizarReporte)
                 {
-                    if (opDialogoPresupuesto.PrecioDeConceptos == PrecioDeConceptos.CostoDirecto || opDialogoPresupuesto.ImprimirImpuesto)
+                    if (opDialogoPresupuesto.PrecioDeConceptos == OpcionesReporteTipoPresupuestoBase.PrecioDeConcepto.CostoDirecto || opDialogoPresupuesto.ImprimirImpuesto)
                     {
                         // Total del presupuesto
                         ProcesarTotalDePresupuesto(tbReportFooter, maskCostos);
@@ -498,7 +498,7 @@ namespace Opus.Planet.AdministradorReportes.Services
 
                     // This uses the same condition as the grand total row. When no grand total row
                     // follows, this row is labelled as the total.
-                    if (opDialogoPresupuesto.PrecioDeConceptos == PrecioDeConceptos.CostoDirecto || opDialogoPresupuesto.ImprimirImpuesto)
+                    if (opDialogoPresupuesto.PrecioDeConceptos == OpcionesReporteTipoPresupuestoBase.PrecioDeConcepto.CostoDirecto || opDialogoPresupuesto.ImprimirImpuesto)
                     {
                         descripcionSubtotal = "SUBTOTAL DEL PRESUPUESTO";
                     }

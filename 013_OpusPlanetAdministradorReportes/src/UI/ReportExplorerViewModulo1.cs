@@ -12,6 +12,7 @@ namespace Opus.Planet.AdministradorReportes.UI
     {
         public ReportExplorerViewModulo1()
         {
+            InitializeComponent();
         }
 
         /// <summary>

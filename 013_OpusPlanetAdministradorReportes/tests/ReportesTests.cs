@@ -1,0 +1,234 @@
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using JalreRex.Commons.Data.Programacion;
+using JalreRex.Commons.Services.Reporting;
+using Opus.BusinessComponents.Repositories;
+using Opus.BusinessDomain.Datos;
+using Opus.BusinessDomain.Presupuesto;
+using Opus.Planet.AdministradorReportes.Opciones;
+using Opus.Planet.AdministradorReportes.Reportes;
+using Xunit;
+
+namespace Opus.Planet.AdministradorReportes.Tests
+{
+    /// <summary>The system reports run on the project: the jobs (preview, print, export, parameters) and the rows and totals they print.</summary>
+    [Collection("Proyecto")]
+    public class ReportesTests
+    {
+        private readonly Proyecto proyecto;
+
+        public ReportesTests(Proyecto proyecto)
+        {
+            this.proyecto = proyecto;
+        }
+
+        /// <summary>The rows of the report exported to Excel.</summary>
+        private static List<string> Ejecuta(string reporte, Servicio servicio = null)
+        {
+            string xls = Temporal(".xls");
+            (servicio ?? new Servicio()).Ejecuta(Proyecto.Layout(reporte), AccionReporte.ExportarExcel, xls);
+            var renglones = Servicio.Renglones(xls);
+            File.Delete(xls);
+            return renglones;
+        }
+
+        private static string Temporal(string extension)
+        {
+            return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + extension);
+        }
+
+        private static string[] Renglon(List<string> renglones, string inicio)
+        {
+            return renglones.Single(r => r.StartsWith(inicio)).Split('\t');
+        }
+
+        private static decimal Numero(string texto)
+        {
+            return decimal.Parse(texto, NumberStyles.Float, CultureInfo.CurrentCulture);
+        }
+
+        private IList<RenglonDePresupuesto> Presupuesto()
+        {
+            return new NHHojaDePresupuestoRepository(proyecto.Contexto.ProjectSessionId).ObtenerRenglones();
+        }
+
+        [Fact]
+        public void VistaPreviaMuestraElReporte()
+        {
+            new Servicio().Ejecuta(Proyecto.Layout("Presupuesto"), AccionReporte.VistaPrevia);
+            var vistas = Application.OpenForms.OfType<PrintPreviewDialog>().ToList();
+            Assert.NotEmpty(vistas);
+            foreach (var vista in vistas)
+                vista.Close();
+        }
+
+        [Fact]
+        public void ImprimeElReportePreparado()
+        {
+            var servicio = new Servicio();
+            servicio.Ejecuta(Proyecto.Layout("Presupuesto"), AccionReporte.Imprimir);
+            Assert.Contains(Servicio.Renglones(servicio.Impreso), r => r.StartsWith("EXC-01\tExcavación a mano"));
+        }
+
+        [Fact]
+        public void ExportaAExcel()
+        {
+            var renglones = Ejecuta("Presupuesto");
+            Assert.Contains("Edificio de oficinas", renglones);
+            Assert.Contains(renglones, r => r.StartsWith("LOS-01\tLosa de concreto"));
+        }
+
+        [Fact]
+        public void ExportaAPdf()
+        {
+            string pdf = Temporal(".pdf");
+            new Servicio().Ejecuta(Proyecto.Layout("Presupuesto"), AccionReporte.ExportarPdf, pdf);
+            string contenido = File.ReadAllText(pdf, System.Text.Encoding.GetEncoding(28591));
+            Assert.StartsWith("%PDF", contenido);
+            Assert.Contains("MUR-01", contenido);
+            File.Delete(pdf);
+        }
+
+        [Fact]
+        public void LosParametrosCambianElReporte()
+        {
+            var servicio = new Servicio { Parametros = r => r.Parameters["Escala"].Value = Periodicidad.Semanal };
+            var reporte = servicio.Ejecuta(Proyecto.Layout("Programa de obra"), AccionReporte.Parametros);
+            Application.OpenForms.OfType<PrintPreviewDialog>().ToList().ForEach(v => v.Close());
+            var titulos = Servicio.Renglones(reporte)[0].Split('\t');
+            Assert.Equal("06/01-12/01", titulos[6]);
+            Assert.Equal(12, titulos.Length - 6);
+        }
+
+        [Fact]
+        public void PresupuestoConSusImportesYTotales()
+        {
+            var renglones = Ejecuta("Presupuesto");
+            Assert.Contains("Cliente:\t\tGobierno del Estado de Nuevo León", renglones);
+            decimal subtotal = 0;
+            foreach (var concepto in Presupuesto().Where(r => r.Tipo == TipoDeRenglonPresupuesto.Concepto))
+            {
+                var renglon = Renglon(renglones, concepto.ClaveDeRenglon + "\t");
+                decimal importe = Math.Round(concepto.PrecioUnitario * concepto.Cantidad, 2, MidpointRounding.AwayFromZero);
+                Assert.Equal(concepto.Cantidad, Numero(renglon[4]));
+                Assert.Equal(concepto.PrecioUnitario, Numero(renglon[5]));
+                Assert.Equal(importe, Numero(renglon[6]));
+                subtotal += importe;
+            }
+            Assert.Equal(Numero(Renglon(renglones, "A01\t")[6]) + Numero(Renglon(renglones, "A02\t")[6]), subtotal);
+            Assert.Equal(subtotal, Numero(Renglon(renglones, "PRES\t")[6]));
+            Assert.Equal(subtotal, Numero(Renglon(renglones, "\tSUBTOTAL DEL PRESUPUESTO")[6]));
+            decimal iva = Math.Round(subtotal * 0.16m, 2, MidpointRounding.AwayFromZero);
+            Assert.Equal(iva, Numero(Renglon(renglones, "\tIVA (16.00%)")[6]));
+            Assert.Equal(subtotal + iva, Numero(Renglon(renglones, "\tIMPORTE TOTAL DEL PRESUPUESTO")[6]));
+            Assert.Contains(renglones, r => r.StartsWith("(DOSCIENTOS OCHENTA Y SEIS MIL") && r.EndsWith("/100 M.N.)"));
+        }
+
+        [Fact]
+        public void PresupuestoACostoDirectoConSobrecostos()
+        {
+            var servicio = new Servicio
+            {
+                Opciones = d => Servicio.Opcion(d, OpcionesReporteTipoPresupuesto.OPCPREPRECIODECONCEPTOS, OpcionesReporteTipoPresupuestoBase.PrecioDeConcepto.CostoDirecto)
+            };
+            var renglones = Ejecuta("Presupuesto", servicio);
+            decimal directo = 0;
+            foreach (var concepto in Presupuesto().Where(r => r.Tipo == TipoDeRenglonPresupuesto.Concepto))
+            {
+                Assert.Equal(concepto.Concepto.CostoUnitario, Numero(Renglon(renglones, concepto.ClaveDeRenglon + "\t")[5]));
+                directo += Math.Round(concepto.Concepto.CostoUnitario * concepto.Cantidad, 2, MidpointRounding.AwayFromZero);
+            }
+            var indirectos = Renglon(renglones, "\tIndirectos de oficina y de campo");
+            decimal importeIndirectos = Math.Round(directo * 0.15m, 2, MidpointRounding.AwayFromZero);
+            Assert.Equal(importeIndirectos, Numero(indirectos.Last()));
+            Assert.Contains("15.00%", indirectos);
+            decimal conSobrecostos = directo + importeIndirectos + Math.Round(directo * 0.10m, 2, MidpointRounding.AwayFromZero);
+            Assert.Equal(conSobrecostos, Numero(Renglon(renglones, "\tSubtotal\t")[6]));
+            Assert.Equal(conSobrecostos + Math.Round(conSobrecostos * 0.16m, 2, MidpointRounding.AwayFromZero),
+                Numero(Renglon(renglones, "\tIMPORTE TOTAL DEL PRESUPUESTO")[6]));
+        }
+
+        [Fact]
+        public void PresupuestoConTotalesAlPieDeLosAgrupadores()
+        {
+            var servicio = new Servicio
+            {
+                Opciones = d => Servicio.Opcion(d, OpcionesReporteTipoPresupuesto.OPCPREPOSICIONDETOTALES, PosicionTotales.AlPieDeAgrupador)
+            };
+            var renglones = Ejecuta("Presupuesto", servicio);
+            var cimentacion = Presupuesto().Where(r => r.Tipo == TipoDeRenglonPresupuesto.Concepto && r.RenglonPadre.ClaveDeRenglon == "A01")
+                .Sum(r => Math.Round(r.PrecioUnitario * r.Cantidad, 2, MidpointRounding.AwayFromZero));
+            Assert.Equal(cimentacion, Numero(Renglon(renglones, "\tIMPORTE DE PRELIMINARES Y CIMENTACIÓN")[6]));
+            Assert.True(renglones.IndexOf(renglones.Single(r => r.StartsWith("\tIMPORTE DE PRELIMINARES"))) > renglones.FindIndex(r => r.StartsWith("PLA-01")));
+        }
+
+        [Fact]
+        public void ProgramaDeObraPorPeriodo()
+        {
+            var renglones = Ejecuta("Programa de obra");
+            Assert.Equal(new[] { "Jan 2025", "Feb 2025", "Mar 2025" }.Select(m => DateTime.ParseExact(m, "MMM yyyy", CultureInfo.InvariantCulture).ToString("MMM yyyy")),
+                renglones[0].Split('\t').Skip(6));
+            var muro = Renglon(renglones, "MUR-01\t");
+            decimal febrero = Numero(muro[7]), marzo = Numero(muro[8]);
+            Assert.Equal(Numero(muro[5]), febrero + marzo);
+            var dias = Enumerable.Range(0, 40).Select(d => new DateTime(2025, 2, 10).AddDays(d))
+                .Where(d => d <= new DateTime(2025, 3, 21) && d.DayOfWeek != DayOfWeek.Saturday && d.DayOfWeek != DayOfWeek.Sunday).ToList();
+            Assert.Equal(dias.Count(d => d.Month == 2), dias.Count(d => d.Month == 3));
+            Assert.True(Math.Abs(febrero - marzo) < 10m);
+            var estructura = Renglon(renglones, "A02\t");
+            Assert.Equal(Numero(estructura[7]), febrero);
+            Assert.Equal(Numero(estructura[8]), marzo + Numero(Renglon(renglones, "LOS-01\t")[8]));
+        }
+
+        [Fact]
+        public void ProgramaDeObraPorAgrupador()
+        {
+            var renglones = Ejecuta("Programa de obra por agrupador");
+            Assert.DoesNotContain(renglones, r => r.StartsWith("EXC-01"));
+            var cimentacion = Renglon(renglones, "A01\t");
+            Assert.Equal(Numero(cimentacion[5]), Numero(cimentacion[6]) + Numero(cimentacion[7]));
+            Assert.Equal(Numero(Renglon(renglones, "PRES\t")[5]), Numero(cimentacion[5]) + Numero(Renglon(renglones, "A02\t")[5]));
+        }
+
+        [Fact]
+        public void ProgramaDeSuministrosPorConceptoYPorAgrupador()
+        {
+            var porConcepto = Ejecuta("Programa de suministros por concepto");
+            var cemento = porConcepto.Where(r => r.StartsWith("CEM-01\t")).Select(r => Numero(r.Split('\t')[4])).ToList();
+            Assert.Equal(new[] { 80 * 0.05m * 0.35m, 250 * 0.01m, 180 * 0.1m * 0.35m }, cemento);
+            var porAgrupador = Ejecuta("Programa de suministros por agrupador");
+            Assert.Equal(new[] { 1.4m, 8.8m }, porAgrupador.Where(r => r.StartsWith("CEM-01\t")).Select(r => Numero(r.Split('\t')[4])));
+            Assert.Contains("A02\tESTRUCTURA Y MUROS", porAgrupador);
+
+            var sinMateriales = new Servicio { Parametros = r => r.Parameters["IncluirMateriales"].Value = false };
+            var reporte = sinMateriales.Ejecuta(Proyecto.Layout("Programa de suministros por concepto"), AccionReporte.Parametros);
+            Application.OpenForms.OfType<PrintPreviewDialog>().ToList().ForEach(v => v.Close());
+            var renglones = Servicio.Renglones(reporte);
+            Assert.DoesNotContain(renglones, r => r.StartsWith("CEM-01"));
+            Assert.Contains(renglones, r => r.StartsWith("MO-01\tPeón"));
+        }
+
+        [Fact]
+        public void AnalisisDeCostosHorarios()
+        {
+            var renglones = Ejecuta("Análisis de costos horarios").Select(Valores).ToList();
+            Assert.Contains(new[] { "EQ-01", "Revolvedora de 1 saco" }, renglones);
+            Assert.Contains(new[] { "Total de cargos fijos", "45.5", "22.75", "9.1" }, renglones);
+            Assert.Contains(new[] { "Costo horario", "133", "66.5", "26.6" }, renglones);
+
+            var enDosMonedas = new Servicio { Opciones = d => Servicio.Opcion(d, "Formato", FormatoDatos.PesosYDolares) };
+            var dosMonedas = Ejecuta("Análisis de costos horarios", enDosMonedas).Select(Valores).ToList();
+            Assert.Contains(new[] { "Total de cargos fijos" }, dosMonedas);
+            Assert.Contains(new[] { "Costo horario", "133", "0" }, dosMonedas);
+        }
+
+        private static string[] Valores(string renglon)
+        {
+            return renglon.Split(new[] { '\t' }, StringSplitOptions.RemoveEmptyEntries);
+        }
+    }
+}
