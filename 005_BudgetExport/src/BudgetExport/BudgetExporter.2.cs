@@ -10,102 +10,102 @@ namespace BudgetExport
     {
         private void BuildItemRows(TablaP n)
         {
-            // Builds a type 8 resource whose description is the item's description prefixed with
-            // "C.F.". It copies the item's key, unit, grouping, family, chapter, group and
-            // currency, and leaves every amount at zero.
+            // Builds a type 8 resource whose key is the item's key prefixed with "C.F.". It copies
+            // the item's price, FSR, date and totals in each currency, and leaves every other
+            // amount at zero.
             TablaP o = new TablaP();
-            o.Nivel = 0;
-            o.Tipo = 8;
-            o.Descripcion = "C.F. " + n.Descripcion;
-            o.Observaciones = string.Empty;
-            o.Indicador = "S";
-            o.Referencia = string.Empty;
-            o.Clave = n.Clave;
-            o.Unidad = n.Unidad;
-            o.Agrupador = n.Agrupador;
-            o.Cantidad = 0m;
-            o.CostoDirecto = 0m;
-            o.PrecioUnitario = 0m;
-            o.Importe = 0m;
-            o.Formula = string.Empty;
-            o.Especificacion = string.Empty;
+            o.Oid = 0;
+            o.Prefijo = 8;
+            o.Nombre = "C.F. " + n.Nombre;
+            o.Unidad = string.Empty;
+            o.Basico = "S";
+            o.Fsr_minimo = string.Empty;
+            o.Precio = n.Precio;
+            o.Fsr = n.Fsr;
+            o.Fecha = n.Fecha;
+            o.Materiales = 0m;
+            o.Mano_deo = 0m;
+            o.Herramient = 0m;
+            o.Equipo = 0m;
+            o.Marca1 = string.Empty;
+            o.Marca2 = string.Empty;
+            o.Marca3 = string.Empty;
+            o.Marca4 = string.Empty;
+            o.Marca5 = "S";
+            o.Marca6 = string.Empty;
+            o.Descripcio = string.Empty;
             o.Comentario = string.Empty;
-            o.Etiqueta = string.Empty;
-            o.Visible = "S";
-            o.CuentaContable = string.Empty;
-            o.CentroDeCosto = string.Empty;
-            o.Ubicacion = string.Empty;
-            o.Plano = string.Empty;
-            o.Partida = string.Empty;
-            o.CostoMaterial = 0m;
-            o.CostoManoDeObra = 0m;
-            o.CostoEquipo = 0m;
-            o.CostoSubcontrato = 0m;
-            o.Proveedor = string.Empty;
-            o.Familia = n.Familia;
-            o.Capitulo = n.Capitulo;
-            o.Mascara = "FSROTR";
-            o.Marca = string.Empty;
-            o.Modelo = string.Empty;
-            o.Rendimiento = 0m;
-            o.Desperdicio = 0m;
-            o.Factor = 0m;
-            o.Porcentaje = 0m;
-            o.Grupo = n.Grupo;
-            o.CostoMn = 0m;
-            o.CostoMe = 0m;
-            o.PrecioMn = 0m;
-            o.MonedaId = n.MonedaId;
-            o.PrecioMe = 0m;
-            o.ImporteMn = 0m;
-            o.ImporteMe = 0m;
-            o.CantidadPresupuestada = 0m;
-            o.CantidadEjecutada = 0m;
-            o.CodigoAlterno = string.Empty;
-            o.Serie = string.Empty;
-            o.DescripcionLarga = "C.F. " + n.Descripcion;
-            o.Nota = string.Empty;
-            o.Bloqueado = false;
-            o.EsSubtotal = false;
+            o.Claveusuar = string.Empty;
+            o.Archifoto = string.Empty;
+            o.Acumulador = 0m;
+            o.Sal_base = 0m;
+            o.Punit = 0m;
+            o.Auxiliares = 0m;
+            o.Desccorta = string.Empty;
+            o.Totalmn = n.Totalmn;
+            o.Totalme = n.Totalme;
+            o.Catfsr = "FSROTR";
+            o.Ele_grupo = string.Empty;
+            o.Ele_refbas = string.Empty;
+            o.Ele_relbas = 0m;
+            o.Punitmn = 0m;
+            o.Punitme = 0m;
+            o.Sal_gra = 0m;
+            o.Pbasemn = n.Pbasemn;
+            o.A = 0m;
+            o.B = 0m;
+            o.C = 0m;
+            o.Pbaseme = n.Pbaseme;
+            o.D = 0m;
+            o.E = 0m;
+            o.F = 0m;
+            o.Peso = 0m;
+            o.Ctd_mob = 0m;
+            o.Wbs = string.Empty;
+            o.Wbs1 = string.Empty;
+            o.Clv_bdopus = "C.F. " + n.Nombre;
+            o.Clv_provee = string.Empty;
+            o.Perse = false;
+            o.Porgen = false;
             // The resource is added before the component line is built, because the line takes its
-            // concept id, key, family and chapter from it.
+            // prefix, key, price and totals from it.
             resources.Add(o);
 
             TablaF n2 = new TablaF();
-            // The component points back to the item named by ConceptoOrigenId, so that item must
-            // already be loaded or its fields cannot be read.
-            TablaP source = FindPriceItemById(n.ConceptoOrigenId);
-            n2.Tipo = 8;
-            n2.DescripcionOrigen = source.Descripcion;
-            n2.ConceptoId = o.Id;
-            n2.Descripcion = o.Descripcion;
+            // The component belongs to the item's analysis; the item is looked up again by its id,
+            // so it must already be loaded or its fields cannot be read.
+            TablaP source = FindPriceItemById(n.Oid);
+            n2.Pref = 8;
+            n2.Nombre = source.Nombre;
+            n2.Prefcomp = o.Prefijo;
+            n2.Componente = o.Nombre;
             // The row number comes from the shared row counter as it stands now; this method does
             // not advance it.
-            n2.Renglon = rowCounter.ToString();
+            n2.Clavenum = rowCounter;
             // Quantity, factor and yield of 1 make the component carry exactly one unit of the new
             // resource.
+            n2.Noele = 1m;
+            n2.Costo = o.Precio;
+            n2.Totalmn = o.Totalmn;
+            n2.Totalme = o.Totalme;
+            n2.Camporend = string.Empty;
+            n2.Tipoch = "5";
+            n2.Importe = source.Precio;
+            n2.Importemn = source.Totalmn;
+            n2.Importeme = source.Totalme;
             n2.Cantidad = 1m;
-            n2.Clave = o.Clave;
-            n2.Familia = o.Familia;
-            n2.Capitulo = o.Capitulo;
-            n2.Observaciones = string.Empty;
-            n2.Clase = "5";
-            n2.ClaveOrigen = source.Clave;
-            n2.FamiliaOrigen = source.Familia;
-            n2.CapituloOrigen = source.Capitulo;
-            n2.Factor = 1m;
-            n2.Rendimiento = 1m;
-            n2.Version = "1";
-            n2.Referencia = string.Empty;
-            n2.Formula = string.Empty;
-            n2.Comentario = string.Empty;
-            n2.Etiqueta = string.Empty;
-            n2.Ubicacion = string.Empty;
-            n2.Bloqueado = false;
-            n2.Nota = string.Empty;
-            n2.EsSubtotal = false;
+            n2.Rendto = 1m;
+            n2.Expresion = "1";
+            n2.Expresionm = string.Empty;
+            n2.Expresiono = string.Empty;
+            n2.Tiporend = string.Empty;
+            n2.Camporendm = string.Empty;
+            n2.Camporendo = string.Empty;
+            n2.Darendim = false;
+            n2.Memocad = string.Empty;
+            n2.Marcaaju = false;
 
-            SetStatusText("Componente: " + n2.Descripcion);
+            SetStatusText("Componente: " + n2.Componente);
             componentLines.Add(n2);
         }
 
@@ -293,7 +293,7 @@ namespace BudgetExport
             // The currency id is loaded right after the connection opens, because later export
             // steps may read currencyId.
             connection = new DataAccess();
-            connection.Open(exportOptions);
+            ((DataAccess)connection).Open((string)exportOptions);
             LoadCurrencyId();
 
             var currentSql = "SELECT * FROM Recurso LEFT OUTER JOIN ManoDeObra ON Recurso.RecursoId = ManoDeObra.RecursoId";
@@ -308,7 +308,7 @@ namespace BudgetExport
             ApplyMatrixYields();
             BuildTables();
             // The connection is closed only when every step succeeds; an exception leaves it open.
-            connection.Close();
+            ((DataAccess)connection).Close();
         }
 
         void BuildTables()
@@ -328,29 +328,29 @@ namespace BudgetExport
         {
             // The header starts from fixed values; the exchange rate is copied only when it is
             // non-zero, so a zero rate keeps the model's default.
-            n.Metas = 2000m;
-            n.CierreActivo = false;
+            n.VERSION = 2000m;
+            n.PONOTR = false;
             if (exchangeRate != 0m)
             {
-                n.TipoDeCambio = exchangeRate;
+                n.OBRPOTR = exchangeRate;
             }
             // Every field calls LoadProjectTable again, so each read goes back to the project
             // table.
-            n.Autor = GetStringValue(LoadProjectTable(), "Autor");
-            n.FechaCreacion = GetDateValue(LoadProjectTable(), "FechaCreacion");
-            n.FechaInicioProyecto = GetDateValue(LoadProjectTable(), "FechaFinProyecto");
-            n.FechaFinProyecto = GetDateValue(LoadProjectTable(), "FechaFinProyecto");
-            n.Descripcion = GetStringValue(LoadProjectTable(), "Descripcion");
-            n.ConcursoFechaDeConcurso = GetDateValue(LoadProjectTable(), "ConcursoFechaDeConcurso");
-            n.ConcursoNumero = GetStringValue(LoadProjectTable(), "ConcursoNumero");
-            n.CalculosDecimalesEnCantidadesMatrices = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCantidadesMatrices");
-            n.CalculosDecimalesEnCantidadesPresupuesto = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCantidadesPresupuesto");
-            n.CalculosDecimalesEnCostos = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCostos");
-            n.CalculosDecimalesEnPorcentajes = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnPorcentajes");
-            n.CalculosNombreImpuesto = GetStringValue(LoadProjectTable(), "CalculosNombreImpuesto");
-            n.CalculosPorcentajeImpuesto = GetDecimalValue(LoadProjectTable(), "CalculosPorcentajeImpuesto");
-            n.Ciudad = GetStringValue(LoadProjectTable(), "Calle");
-            n.Ciudad = GetStringValue(LoadProjectTable(), "Ciudad");
+            n.AUTOR = GetStringValue(LoadProjectTable(), "Autor");
+            n.OBRFEC = GetDateValue(LoadProjectTable(), "FechaCreacion");
+            n.OBRFINI = GetDateValue(LoadProjectTable(), "FechaFinProyecto");
+            n.OBRFTER = GetDateValue(LoadProjectTable(), "FechaFinProyecto");
+            n.OBRDES = GetStringValue(LoadProjectTable(), "Descripcion");
+            n.CONFEC = GetDateValue(LoadProjectTable(), "ConcursoFechaDeConcurso");
+            n.CONNUM = GetStringValue(LoadProjectTable(), "ConcursoNumero");
+            n.DECCAND = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCantidadesMatrices");
+            n.DECCANP = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCantidadesPresupuesto");
+            n.DECPRE = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCostos");
+            n.DECPORCE = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnPorcentajes");
+            n.TITIVA = GetStringValue(LoadProjectTable(), "CalculosNombreImpuesto");
+            n.Impuesto = GetDecimalValue(LoadProjectTable(), "CalculosPorcentajeImpuesto");
+            n.OBRUBI = GetStringValue(LoadProjectTable(), "Calle");
+            n.OBRUBI = GetStringValue(LoadProjectTable(), "Ciudad");
         }
     }
 }

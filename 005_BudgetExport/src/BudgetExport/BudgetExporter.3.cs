@@ -12,11 +12,11 @@ namespace BudgetExport
 		private void LoadHeaders(TablaC tablaC, TablaZ tablaZ)
 		{
 			int contactIndex;
-			tablaC.NombreCliente = GetStringValue(LoadClientTable(), "Nombre");
-			tablaC.Division1 = GetStringValue(LoadClientTable(), "Division1");
-			tablaC.Division2 = GetStringValue(LoadClientTable(), "Division2");
-			tablaC.Division3 = GetStringValue(LoadClientTable(), "Division3");
-			tablaC.Division4 = GetStringValue(LoadClientTable(), "Division4");
+			tablaC.DEPREN1 = GetStringValue(LoadClientTable(), "Nombre");
+			tablaC.DEPREN2 = GetStringValue(LoadClientTable(), "Division1");
+			tablaC.DEPREN3 = GetStringValue(LoadClientTable(), "Division2");
+			tablaC.DEPREN4 = GetStringValue(LoadClientTable(), "Division3");
+			tablaC.DEPREN5 = GetStringValue(LoadClientTable(), "Division4");
 			contactIndex = 0;
 			// Contacts fill slots 1 to 5 in row order. Rows after the fifth are read but dropped,
 			// and slots with no matching row keep whatever they held before.
@@ -38,24 +38,24 @@ namespace BudgetExport
 				switch (contactIndex)
 				{
 				case 1:
-					tablaZ.NombreContacto1 = nombre;
-					tablaZ.CargoContacto1 = cargo;
+					tablaZ.LEY1 = nombre;
+					tablaZ.CAMPO1 = cargo;
 					break;
 				case 2:
-					tablaZ.NombreContacto2 = nombre;
-					tablaZ.CargoContacto2 = cargo;
+					tablaZ.LEY2 = nombre;
+					tablaZ.CAMPO2 = cargo;
 					break;
 				case 3:
-					tablaZ.NombreContacto3 = nombre;
-					tablaZ.CargoContacto3 = cargo;
+					tablaZ.LEY3 = nombre;
+					tablaZ.CAMPO3 = cargo;
 					break;
 				case 4:
-					tablaZ.NombreContacto4 = nombre;
-					tablaZ.CargoContacto4 = cargo;
+					tablaZ.LEY4 = nombre;
+					tablaZ.CAMPO4 = cargo;
 					break;
 				case 5:
-					tablaZ.NombreContacto5 = nombre;
-					tablaZ.CargoContacto5 = cargo;
+					tablaZ.LEY5 = nombre;
+					tablaZ.CAMPO5 = cargo;
 					break;
 				}
 			}
@@ -72,14 +72,14 @@ namespace BudgetExport
 			{
 				prima /= 100m;
 			}
-			tablaZ.PrimaSeguroAnual = prima;
+			tablaZ.SEGURO = prima;
 			// Only calculation type 2 marks fixed charges as percentages.
-			tablaZ.CargosFijosPorcentuales = GetIntValue(LoadEquipmentTable(), "TipoDeCalculoCargosFijos") == 2;
+			tablaZ.CFARG = GetIntValue(LoadEquipmentTable(), "TipoDeCalculoCargosFijos") == 2;
 			// The horsepower-to-kilowatt factor and the 24-hour day are fixed here and not read
 			// from the data.
-			tablaZ.FactorHpKw = 0.746m;
-			tablaZ.HorasPorDia = 24m;
-			tablaC.PermitirAnalisisEnRentaEquipo = GetStringValue(LoadEquipmentTable(), "PermitirAnalisisEnRentaEquipo") == "True";
+			tablaZ.FHPKW = 0.746m;
+			tablaZ.HORASDIA = 24m;
+			tablaC.REGLA5 = GetStringValue(LoadEquipmentTable(), "PermitirAnalisisEnRentaEquipo") == "True";
 			// Each factor row fills the slot given by its own id, not by its position in the
 			// table. Ids outside 1 to 12, or ones that fail to parse and so become 0, are ignored,
 			// and a repeated id overwrites the earlier one.
@@ -103,53 +103,53 @@ namespace BudgetExport
 				switch (factorId)
 				{
 				case 1:
-					tablaC.PorcentajeInactivo1 = inactivo;
-					tablaC.PorcentajeEnEspera1 = enEspera;
+					tablaC.INAC_DEP = inactivo;
+					tablaC.ESPE_DEP = enEspera;
 					break;
 				case 2:
-					tablaC.PorcentajeInactivo2 = inactivo;
-					tablaC.PorcentajeEnEspera2 = enEspera;
+					tablaC.INAC_INV = inactivo;
+					tablaC.ESPE_INV = enEspera;
 					break;
 				case 3:
-					tablaC.PorcentajeInactivo3 = inactivo;
-					tablaC.PorcentajeEnEspera3 = enEspera;
+					tablaC.INAC_SEG = inactivo;
+					tablaC.ESPE_SEG = enEspera;
 					break;
 				case 4:
-					tablaC.PorcentajeInactivo4 = inactivo;
-					tablaC.PorcentajeEnEspera4 = enEspera;
+					tablaC.INAC_MAN = inactivo;
+					tablaC.ESPE_MAN = enEspera;
 					break;
 				case 5:
-					tablaC.PorcentajeInactivo5 = inactivo;
-					tablaC.PorcentajeEnEspera5 = enEspera;
+					tablaC.INAC_ALM = inactivo;
+					tablaC.ESPE_ALM = enEspera;
 					break;
 				case 6:
-					tablaC.PorcentajeInactivo6 = inactivo;
-					tablaC.PorcentajeEnEspera6 = enEspera;
+					tablaC.INAC_OTR = inactivo;
+					tablaC.ESPE_OTR = enEspera;
 					break;
 				case 7:
-					tablaC.PorcentajeInactivo7 = inactivo;
-					tablaC.PorcentajeEnEspera7 = enEspera;
+					tablaC.INAC_COM = inactivo;
+					tablaC.ESPE_COM = enEspera;
 					break;
 				case 8:
-					tablaC.PorcentajeInactivo8 = inactivo;
-					tablaC.PorcentajeEnEspera8 = enEspera;
+					tablaC.INAC_LUB = inactivo;
+					tablaC.ESPE_LUB = enEspera;
 					break;
 				case 9:
-					tablaC.PorcentajeInactivo9 = inactivo;
-					tablaC.PorcentajeEnEspera9 = enEspera;
+					tablaC.INAC_LLA = inactivo;
+					tablaC.ESPE_LLA = enEspera;
 					break;
 				// Slots 10 and 11 are written to TablaZ, while all the other slots go to TablaC.
 				case 10:
-					tablaZ.PorcentajeInactivo10 = inactivo;
-					tablaZ.PorcentajeEnEspera10 = enEspera;
+					tablaZ.INAC_PIEZ = inactivo;
+					tablaZ.ESPE_PIEZ = enEspera;
 					break;
 				case 11:
-					tablaZ.PorcentajeInactivo11 = inactivo;
-					tablaZ.PorcentajeEnEspera11 = enEspera;
+					tablaZ.INAC_CAPI = inactivo;
+					tablaZ.ESPE_CAPI = enEspera;
 					break;
 				case 12:
-					tablaC.PorcentajeInactivo12 = inactivo;
-					tablaC.PorcentajeEnEspera12 = enEspera;
+					tablaC.INAC_OTRIN = inactivo;
+					tablaC.ESPE_OTRIN = enEspera;
 					break;
 				}
 			}
@@ -162,17 +162,17 @@ namespace BudgetExport
 			// The currency table is expected to hold at least three rows: row 0 says which
 			// currency is primary, and rows 1 and 2 describe the first and second currencies.
 			// Fewer rows throw.
-			tablaC.MonedaPrincipalEsSegunda = (short)LoadCurrencyTable().Rows[0]["Indice"] == 2;
-			tablaC.AbreviacionMoneda1 = ToTextOrEmpty(LoadCurrencyTable().Rows[1]["Abreviacion"]);
-			tablaC.FraccionMoneda1 = ToTextOrEmpty(LoadCurrencyTable().Rows[1]["Fraccion"]);
-			tablaC.NombreMoneda1 = ToTextOrEmpty(LoadCurrencyTable().Rows[1]["Nombre"]);
-			tablaC.SimboloMoneda1 = ToTextOrEmpty(LoadCurrencyTable().Rows[1]["Simbolo"]);
-			tablaC.AbreviacionMoneda2 = ToTextOrEmpty(LoadCurrencyTable().Rows[2]["Abreviacion"]);
-			tablaC.FraccionMoneda2 = ToTextOrEmpty(LoadCurrencyTable().Rows[2]["Fraccion"]);
-			tablaC.NombreMoneda2 = ToTextOrEmpty(LoadCurrencyTable().Rows[2]["Nombre"]);
-			tablaC.SimboloMoneda2 = ToTextOrEmpty(LoadCurrencyTable().Rows[2]["Simbolo"]);
-			tablaC.ClaveMoneda1 = ToTextOrEmpty(LoadCurrencyTable().Rows[1]["Abreviacion"]);
-			tablaC.ClaveMoneda2 = ToTextOrEmpty(LoadCurrencyTable().Rows[2]["Abreviacion"]);
+			tablaC.ENMONEXT = Convert.ToInt16(LoadCurrencyTable().Rows[0]["Indice"]) == 2;
+			tablaC.LEYREMMN = ToTextOrEmpty(LoadCurrencyTable().Rows[1]["Abreviacion"]);
+			tablaC.LEYCVSMN = ToTextOrEmpty(LoadCurrencyTable().Rows[1]["Fraccion"]);
+			tablaC.LEYMONNAC = ToTextOrEmpty(LoadCurrencyTable().Rows[1]["Nombre"]);
+			tablaC.SIMMONNAC = ToTextOrEmpty(LoadCurrencyTable().Rows[1]["Simbolo"]);
+			tablaC.LEYREMME = ToTextOrEmpty(LoadCurrencyTable().Rows[2]["Abreviacion"]);
+			tablaC.LEYCVSME = ToTextOrEmpty(LoadCurrencyTable().Rows[2]["Fraccion"]);
+			tablaC.LEYMONEXT = ToTextOrEmpty(LoadCurrencyTable().Rows[2]["Nombre"]);
+			tablaC.SIMMONEXT = ToTextOrEmpty(LoadCurrencyTable().Rows[2]["Simbolo"]);
+			tablaC.ABREVMN = ToTextOrEmpty(LoadCurrencyTable().Rows[1]["Abreviacion"]);
+			tablaC.ABREVME = ToTextOrEmpty(LoadCurrencyTable().Rows[2]["Abreviacion"]);
 			tipoDeCambio = decimal.Zero;
 			// The exchange rate is read from the first currency's row only; text that does not
 			// parse leaves it at zero.
@@ -180,7 +180,7 @@ namespace BudgetExport
 			{
 				decimal.TryParse(LoadCurrencyTable().Rows[1]["TipoDeCambio"].ToString(), out tipoDeCambio);
 			}
-			tablaC.TipoDeCambio = tipoDeCambio;
+			tablaC.TIPCAM = tipoDeCambio;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -205,18 +205,18 @@ namespace BudgetExport
 			// only the exact text "True" sets it.
 			if (GetStringValue(LoadBudgetSheetTable(), "CantidadesEnAgrupadores") == "True")
 			{
-				tablaC.CantidadesEnAgrupadores = "S";
+				tablaC.CANAGRUPA = "S";
 				return;
 			}
-			tablaC.CantidadesEnAgrupadores = string.Empty;
+			tablaC.CANAGRUPA = string.Empty;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void LoadResources(DataTable table)
 		{
 			// Overhead totals are read once before the loop; every composite resource's overhead
-			// record copies these same values, and their exchange rate is stored on the exporter
-			// after the loop.
+			// record copies these same values, and their additional charges are stored on the
+			// exporter after the loop (the obra's OBRPOTR).
 			g.CostTotals totals = LoadGeneralOverheads();
 			foreach (DataRow row in table.Rows)
 			{
@@ -227,95 +227,95 @@ namespace BudgetExport
 					continue;
 				}
 				TablaP item = new TablaP();
-				item.RecursoId = Convert.ToInt32(row["RecursoId"]);
-				item.Tipo = GetTypeSize(Convert.ToInt32(row["TipoRecurso"]));
-				item.Clave = row["Clave"].ToString();
-				item.UnidadMedida = row["UnidadMedida"].ToString();
+				item.Oid = Convert.ToInt32(row["RecursoId"]);
+				item.Prefijo = GetTypeSize(Convert.ToInt32(row["TipoRecurso"]));
+				item.Nombre = row["Clave"].ToString();
+				item.Unidad = row["UnidadMedida"].ToString();
 				// Type 5 resources are always written as not composite, whatever their Composicion
 				// value.
 				if (Convert.ToInt32(row["TipoRecurso"]) == 5)
 				{
-					item.EsCompuesto = string.Empty;
+					item.Basico = string.Empty;
 				}
 				else
 				{
 					// Only Composicion 2 means not composite; any other value, including 0, marks
 					// the item with "S".
-					item.EsCompuesto = Convert.ToInt32(row["Composicion"]) == 2 ? string.Empty : "S";
+					item.Basico = Convert.ToInt32(row["Composicion"]) == 2 ? string.Empty : "S";
 				}
-				item.Marca = string.Empty;
-				item.CostoBase = Convert.ToDecimal(row["CostoBase"]);
-				item.FactorSalarioReal = row["FactorDeSalarioReal"].GetType() == Type.GetTypeFromHandle(GetTypeHandle(16777338)) ? Convert.ToDecimal(row["FactorDeSalarioReal"]) : decimal.Zero;
-				item.UltimaActualizacion = Convert.ToDateTime(row["UltimaActualizacion"]);
-				item.Desperdicio = decimal.Zero;
-				item.Rendimiento = decimal.Zero;
-				item.Cantidad = decimal.Zero;
-				item.Importe = decimal.Zero;
-				item.Modelo = string.Empty;
-				item.Proveedor = string.Empty;
-				item.Agrupador = string.Empty;
-				item.Familia = string.Empty;
-				item.Subfamilia = string.Empty;
-				item.Especificacion = string.Empty;
-				item.Descripcion = row["Descripcion"].ToString();
-				item.Comentarios = row["Comentarios"].ToString();
-				item.ClaveUsuario = row["ClaveUsuario"].ToString();
-				item.ClaveAlterna = string.Empty;
-				item.VidaEconomica = decimal.Zero;
-				item.SalarioBase = row["SalarioBase"].GetType() == Type.GetTypeFromHandle(GetTypeHandle(16777338)) ? Convert.ToDecimal(row["SalarioBase"]) : decimal.Zero;
-				item.CostoUnitario = Convert.ToDecimal(row["CostoUnitario"]);
-				item.CostoHorario = decimal.Zero;
-				// The short key keeps at most the first 20 characters, so a 25-character Clave
-				// loses its last 5.
-				item.ClaveCorta = item.Clave.Length <= 20 ? item.Clave : item.Clave.Substring(0, 20);
-				item.CostoMonedaNacional = Convert.ToDecimal(row["CostoMonedaNacional"]);
-				item.CostoMonedaExtranjera = Convert.ToDecimal(row["CostoMonedaExtranjera"]);
-				item.Clasificacion = "FSROTR";
-				item.Notas = string.Empty;
-				item.Referencia = string.Empty;
-				item.PorcentajeIndirecto = decimal.Zero;
-				item.CostoUnitarioMn = Convert.ToDecimal(row["CostoUnitarioMn"]);
-				item.CostoUnitarioMe = Convert.ToDecimal(row["CostoUnitarioMe"]);
-				item.SalarioNominal = row["SalarioBase"].GetType() == Type.GetTypeFromHandle(GetTypeHandle(16777338)) ? Convert.ToDecimal(row["SalarioBase"]) : decimal.Zero;
+				item.Fsr_minimo = string.Empty;
+				item.Precio = Convert.ToDecimal(row["CostoBase"]);
+				item.Fsr = row["FactorDeSalarioReal"].GetType() == typeof(decimal) ? Convert.ToDecimal(row["FactorDeSalarioReal"]) : decimal.Zero;
+				item.Fecha = Convert.ToDateTime(row["UltimaActualizacion"]);
+				item.Materiales = decimal.Zero;
+				item.Mano_deo = decimal.Zero;
+				item.Herramient = decimal.Zero;
+				item.Equipo = decimal.Zero;
+				item.Marca1 = string.Empty;
+				item.Marca2 = string.Empty;
+				item.Marca3 = string.Empty;
+				item.Marca4 = string.Empty;
+				item.Marca5 = string.Empty;
+				item.Marca6 = string.Empty;
+				item.Descripcio = row["Descripcion"].ToString();
+				item.Comentario = row["Comentarios"].ToString();
+				item.Claveusuar = row["ClaveUsuario"].ToString();
+				item.Archifoto = string.Empty;
+				item.Acumulador = decimal.Zero;
+				item.Sal_base = row["SalarioBase"].GetType() == typeof(decimal) ? Convert.ToDecimal(row["SalarioBase"]) : decimal.Zero;
+				item.Punit = Convert.ToDecimal(row["CostoUnitario"]);
+				item.Auxiliares = decimal.Zero;
+				// The short description keeps at most the first 20 characters of the description,
+				// so a 25-character description loses its last 5.
+				item.Desccorta = item.Descripcio.Length <= 20 ? item.Descripcio : item.Descripcio.Substring(0, 20);
+				item.Totalmn = Convert.ToDecimal(row["CostoMonedaNacional"]);
+				item.Totalme = Convert.ToDecimal(row["CostoMonedaExtranjera"]);
+				item.Catfsr = "FSROTR";
+				item.Ele_grupo = string.Empty;
+				item.Ele_refbas = string.Empty;
+				item.Ele_relbas = decimal.Zero;
+				item.Punitmn = Convert.ToDecimal(row["CostoUnitarioMn"]);
+				item.Punitme = Convert.ToDecimal(row["CostoUnitarioMe"]);
+				item.Sal_gra = row["SalarioBase"].GetType() == typeof(decimal) ? Convert.ToDecimal(row["SalarioBase"]) : decimal.Zero;
 				// Only items whose mapped type is 2 take their salaries from the base salary
 				// columns; every other type reuses its cost in each currency.
-				item.SalarioMonedaNacional = item.Tipo == 2 ? Convert.ToDecimal(row["SalarioBaseMonedaNacional"]) : item.CostoMonedaNacional;
+				item.Pbasemn = item.Prefijo == 2 ? Convert.ToDecimal(row["SalarioBaseMonedaNacional"]) : item.Totalmn;
 				// Index columns and Peso that are DBNull become zero instead of making
 				// Convert.ToDecimal throw.
-				item.Indice1 = !row.IsNull("Indice1") ? Convert.ToDecimal(row["Indice1"]) : decimal.Zero;
-				item.Indice2 = !row.IsNull("Indice2") ? Convert.ToDecimal(row["Indice2"]) : decimal.Zero;
-				item.Indice3 = !row.IsNull("Indice3") ? Convert.ToDecimal(row["Indice3"]) : decimal.Zero;
-				item.SalarioMonedaExtranjera = item.Tipo == 2 ? Convert.ToDecimal(row["SalarioBaseMonedaExtranjera"]) : item.CostoMonedaExtranjera;
-				item.Indice4 = !row.IsNull("Indice4") ? Convert.ToDecimal(row["Indice4"]) : decimal.Zero;
-				item.Indice5 = !row.IsNull("Indice5") ? Convert.ToDecimal(row["Indice5"]) : decimal.Zero;
-				item.Indice6 = !row.IsNull("Indice6") ? Convert.ToDecimal(row["Indice6"]) : decimal.Zero;
+				item.A = !row.IsNull("Indice1") ? Convert.ToDecimal(row["Indice1"]) : decimal.Zero;
+				item.B = !row.IsNull("Indice2") ? Convert.ToDecimal(row["Indice2"]) : decimal.Zero;
+				item.C = !row.IsNull("Indice3") ? Convert.ToDecimal(row["Indice3"]) : decimal.Zero;
+				item.Pbaseme = item.Prefijo == 2 ? Convert.ToDecimal(row["SalarioBaseMonedaExtranjera"]) : item.Totalme;
+				item.D = !row.IsNull("Indice4") ? Convert.ToDecimal(row["Indice4"]) : decimal.Zero;
+				item.E = !row.IsNull("Indice5") ? Convert.ToDecimal(row["Indice5"]) : decimal.Zero;
+				item.F = !row.IsNull("Indice6") ? Convert.ToDecimal(row["Indice6"]) : decimal.Zero;
 				item.Peso = !row.IsNull("Peso") ? Convert.ToDecimal(row["Peso"]) : decimal.Zero;
-				item.Volumen = decimal.Zero;
-				item.Norma = string.Empty;
-				item.Ubicacion = string.Empty;
-				item.CodigoBarras = string.Empty;
-				item.Observaciones = string.Empty;
-				item.Bloqueado = false;
-				item.Modificado = false;
-				SetStatusText("Recurso: " + item.Descripcion);
+				item.Ctd_mob = decimal.Zero;
+				item.Wbs = string.Empty;
+				item.Wbs1 = string.Empty;
+				item.Clv_bdopus = string.Empty;
+				item.Clv_provee = string.Empty;
+				item.Perse = false;
+				item.Porgen = false;
+				SetStatusText("Recurso: " + item.Descripcio);
 				resources.Add(item);
-				// Only composite items get an overhead record, keyed by the same Clave as the
+				// Only composite items get an overhead record, keyed by the same id and key as the
 				// resource.
-				if (item.EsCompuesto == "S")
+				if (item.Basico == "S")
 				{
 					TablaN record = new TablaN();
-					record.Clave = item.Clave;
-					record.Descripcion = item.Descripcion;
-					record.Indirectos = totals.Indirect;
-					record.Financiamiento = totals.Financing;
-					record.Utilidad = totals.Profit;
-					record.TipoDeCambio = totals.ExchangeRate;
-					record.CargosAdicionales = totals.AdditionalCharges;
+					record.Oid = item.Oid;
+					record.Nombre = item.Nombre;
+					record.Indirectos = totals.IndirectoOficina;
+					record.Financia = totals.Financiamiento;
+					record.Utilidad = totals.Utilidad;
+					record.Otros = totals.CargosAdicionales;
+					record.Indirecto2 = totals.IndirectoCampo;
 					nRecords.Add(record);
 				}
 				// A cost row is built only when the mapped type is 8 and the raw TipoRecurso is 5;
 				// both checks must pass.
-				if (item.Tipo != 8)
+				if (item.Prefijo != 8)
 				{
 					continue;
 				}
@@ -325,7 +325,7 @@ namespace BudgetExport
 				}
 				BuildCostRow(item);
 			}
-			exchangeRate = totals.ExchangeRate;
+			exchangeRate = totals.CargosAdicionales;
 		}
 	}
 }

@@ -37,48 +37,48 @@ namespace BudgetExport
                     if (onlyMatrixResources)
                     {
                         rowCounter++;
-                        qx(component, Convert.ToString(rowCounter));
+                        SetClaveNum(component, IntToDecimal(rowCounter));
                     }
                     else
                     {
                         // Items of kind 8 with an empty value are not exported as components in
                         // the full pass.
-                        if (qt(matrix) == 8 && vr(matrix) == string.Empty)
+                        if (GetPrefijo(matrix) == 8 && (string)GetBasic(matrix) == string.Empty)
                         {
                             continue;
                         }
-                        qx(component, Convert.ToString(Convert.ToInt32(row["Indice"])));
+                        SetClaveNum(component, IntToDecimal(Convert.ToInt32(row["Indice"])));
                     }
                     // The component's resource comes from RecursoId, and its parent from
                     // MatrizDeRecursosId.
                     TablaP resource = FindPriceItemById(Convert.ToInt32(row["RecursoId"]));
-                    qr(component, qt(matrix));
-                    qs(component, og(matrix));
-                    qu(component, qt(resource));
-                    qv(component, og(resource));
-                    qy(component, Convert.ToDecimal(row["NoElementos"]));
-                    ri(component, Convert.ToDecimal(row["Rendimiento"]));
-                    rh(component, Convert.ToDecimal(row["Cantidad"]));
-                    rj(component, row["ExpresionCantidad"].ToString());
-                    qz(component, om(resource));
-                    ra(component, pn(resource));
-                    rb(component, pp(resource));
-                    rc(component, string.Empty);
-                    rd(component, string.Empty);
-                    re(component, om(matrix));
-                    rf(component, pn(matrix));
-                    rg(component, pp(matrix));
-                    rk(component, string.Empty);
-                    rl(component, string.Empty);
-                    rm(component, string.Empty);
-                    rn(component, string.Empty);
-                    ro(component, string.Empty);
+                    SetPref(component, GetPrefijo(matrix));
+                    SetRowName(component, GetNombre(matrix));
+                    SetPrefComp(component, GetPrefijo(resource));
+                    SetComponente(component, GetNombre(resource));
+                    SetNoEle(component, Convert.ToDecimal(row["NoElementos"]));
+                    SetRendto(component, Convert.ToDecimal(row["Rendimiento"]));
+                    SetCantidad(component, Convert.ToDecimal(row["Cantidad"]));
+                    SetExpresion(component, row["ExpresionCantidad"].ToString());
+                    SetCosto(component, GetPrecio(resource));
+                    SetRowTotalMn(component, GetTotalMn(resource));
+                    SetRowTotalMe(component, GetTotalMe(resource));
+                    SetCampoRend(component, string.Empty);
+                    SetTipoCh(component, string.Empty);
+                    SetImporte(component, GetPrecio(matrix));
+                    SetImporteMn(component, GetTotalMn(matrix));
+                    SetImporteMe(component, GetTotalMe(matrix));
+                    SetExpresionM(component, string.Empty);
+                    SetExpresionO(component, string.Empty);
+                    SetTipoRend(component, string.Empty);
+                    SetCampoRendM(component, string.Empty);
+                    SetCampoRendO(component, string.Empty);
                     // These flags are stored as integers, so they go through Int32 before Boolean;
                     // 0 gives false and any other value gives true.
-                    rp(component, Convert.ToBoolean(Convert.ToInt32(row["DefineRendimientoActividad"])));
-                    rq(component, string.Empty);
-                    rr(component, Convert.ToBoolean(Convert.ToInt32(row["ExcluirDelCalculoDePorcentajes"])));
-                    SetStatusText("Componente: " + rs(component));
+                    SetDarendim(component, Convert.ToBoolean(Convert.ToInt32(row["DefineRendimientoActividad"])));
+                    SetMemoCad(component, string.Empty);
+                    SetMarcaAju(component, Convert.ToBoolean(Convert.ToInt32(row["ExcluirDelCalculoDePorcentajes"])));
+                    SetStatusText("Componente: " + GetComponente(component));
                     componentLines.Add(component);
                 }
             }
@@ -176,11 +176,11 @@ namespace BudgetExport
                     if (section != null)
                     {
                         CostTotals totals = LoadOverheadsForItem(Convert.ToInt32(row["RenglonDePresupuestoId"]));
-                        section.Indirectos = totals.ajl();
-                        section.Financia = totals.ajn();
+                        section.Indirectos = totals.IndirectoOficina;
+                        section.Financia = totals.Financiamiento;
                         section.Utilidad = totals.Utilidad;
-                        section.Otros = totals.ajr();
-                        section.Indirecto2 = totals.ajt();
+                        section.Otros = totals.CargosAdicionales;
+                        section.Indirecto2 = totals.IndirectoCampo;
                         section.Sinporce = " ";
                     }
                 }
@@ -325,7 +325,7 @@ namespace BudgetExport
                     }
                 }
             }
-            SetStatusText("Recurso: " + og(clone));
+            SetStatusText("Recurso: " + GetNombre(clone));
             return clone;
         }
 
@@ -336,34 +336,34 @@ namespace BudgetExport
             // with a "P" suffix.
             String connectionString = String.Format((string)connectionKey, connectionSettings);
             VfpRepository repository = new VfpRepository();
-            yt(repository, connectionString);
-            OleDbCommand command = (OleDbCommand)yu(repository);
+            ApplyHelperText(repository, connectionString);
+            OleDbCommand command = (OleDbCommand)ReadHelperValue(repository);
             // Values are passed as OLE DB positional parameters. Their order must match the two
             // "?" marks, because the names are ignored.
             command.CommandText = String.Format("UPDATE '{0}P' SET Descripcio = ? WHERE Nombre = ?", connectionSettings);
             command.Parameters.AddWithValue("@descripcio", description);
             command.Parameters.AddWithValue("@nombre", key);
-            yy(repository, command);
-            yz(repository);
+            ApplyHelperCommand(repository, command);
+            InvokeHelperStep(repository);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private TablaA CreatePriceAnalysis(DataRow row, Tabla1 line)
         {
             TablaA analysis = new TablaA();
-            zb(analysis, za(line));
-            zc(analysis, row["Familia"].ToString());
-            zd(analysis, 0m);
-            ze(analysis, Convert.ToDecimal(row["PrecioUnitario"]));
-            zf(analysis, string.Empty);
-            zh(analysis, zg(line));
-            zi(analysis, row["Descripcion"].ToString());
-            zj(analysis, string.Empty);
-            zk(analysis, Convert.ToDecimal(row["PrecioUnitarioMonedaNacional"]));
-            zl(analysis, Convert.ToDecimal(row["PrecioUnitarioMonedaExtranjera"]));
+            SetUnitId(analysis, GetPreUniqueId(line));
+            SetFamily(analysis, row["Familia"].ToString());
+            SetDirectCost(analysis, 0m);
+            SetPrice(analysis, Convert.ToDecimal(row["PrecioUnitario"]));
+            SetUnit(analysis, string.Empty);
+            SetName2(analysis, GetPreComment(line));
+            SetDescription(analysis, row["Descripcion"].ToString());
+            SetWbsCode(analysis, string.Empty);
+            SetNationalCurrencyPrice(analysis, Convert.ToDecimal(row["PrecioUnitarioMonedaNacional"]));
+            SetForeignCurrencyPrice(analysis, Convert.ToDecimal(row["PrecioUnitarioMonedaExtranjera"]));
             // This value is cut to its first 30 characters.
-            zn(analysis, zm(analysis).Length > 30 ? zm(analysis).Substring(0, 30) : zm(analysis));
-            SetStatusText("Agrupador: " + zg(line));
+            SetShortDescription2(analysis, GetLength(GetDescription2(analysis)) > 30 ? Substring2(GetDescription2(analysis), 0, 30) : GetDescription2(analysis));
+            SetStatusText("Agrupador: " + GetPreComment(line));
             areaRecords.Add(analysis);
             return analysis;
         }
@@ -378,9 +378,8 @@ namespace BudgetExport
                 TablaN section = FindSectionById(Convert.ToInt32(row["MatrizDeRecursosId"]));
                 if (section == null)
                 {
-                    // Stops at the first matrix row that has no section, so later rows are not
-                    // processed.
-                    return;
+                    // A matrix row that has no section is skipped; later rows are still processed.
+                    continue;
                 }
                 // A missing or DBNull yield defaults to 1.
                 decimal yield = 1;
@@ -388,7 +387,7 @@ namespace BudgetExport
                 {
                     yield = Convert.ToDecimal(row["Rendimiento"]);
                 }
-                zo(section, yield);
+                SetYield(section, yield);
             }
         }
 

@@ -19,113 +19,112 @@ namespace BudgetExport
         private void FillTaskRow(DataRow row, Tabla1 group, TablaP part, TablaA resource)
         {
             Tabla3 task = new Tabla3();
-            task.Code = group.Code;
-            task.GroupKey = group.Key;
-            task.Level = 0;
-            // A part's unit takes precedence over the resource's; with neither, Unit keeps
-            // whatever Tabla3 initialises it to.
+            task.Id = group.Pre_id;
+            task.Idunico = group.Pre_iduni;
+            task.Frente = 0;
+            // A part's description takes precedence over the group's; with neither, Descripcio
+            // keeps whatever Tabla3 initialises it to.
             if (part != null)
             {
-                task.Unit = part.Unit;
+                task.Descripcio = part.Descripcio;
             }
             else if (resource != null)
             {
-                task.Unit = resource.Unit;
+                task.Descripcio = resource.Desc;
             }
 
-            task.Visible = "S";
-            task.Number = group.Number.ToString(CultureInfo.InvariantCulture);
-            // StartDate and PlannedStart both come from FechaInicio; a DBNull in that column
-            // throws in Convert.ToDateTime and stops the row.
-            task.StartDate = Convert.ToDateTime(row["FechaInicio"]);
-            task.Description = group.Description;
-            task.ShortName = group.ShortName;
-            task.Notes = string.Empty;
-            task.Order = group.Order;
-            task.Cost = 0M;
-            task.PlannedStart = Convert.ToDateTime(row["FechaInicio"]);
-            task.PlannedEnd = Convert.ToDateTime(row["FechaFin"]);
-            task.HoursPerDay = 8;
-            task.Color = 17;
-            task.CalendarDays = ConvertValue(row["DiasCalendario"], "c");
+            task.Visto = "S";
+            task.Nivel = group.Pre_nivel.ToString(CultureInfo.InvariantCulture);
+            // FechAux and Fini both come from FechaInicio; a DBNull in that column throws in
+            // Convert.ToDateTime and stops the row.
+            task.FechAux = Convert.ToDateTime(row["FechaInicio"]);
+            task.Signo = group.Pre_signo;
+            task.Nombre = group.Pre_com;
+            task.Numcal = string.Empty;
+            task.Cantidad = group.Pre_vol;
+            task.Avanzado = 0M;
+            task.Fini = Convert.ToDateTime(row["FechaInicio"]);
+            task.Fter = Convert.ToDateTime(row["FechaFin"]);
+            task.Hini = 8;
+            task.Hter = 17;
+            task.Cadura = ConvertValue(row["DiasCalendario"], "c");
             // Only groups of type 0 carry a planned quantity; other types get zero, and the same
-            // type test sets Summary to "S" and Kind to "A" versus "G".
-            task.PlannedQuantity = group.Type == 0 ? Convert.ToDecimal(row["CantidadProgramada"]) : 0M;
-            task.RowKey = row["ClaveDeRenglon"].ToString();
-            task.PartCode = part != null ? part.Code : string.Empty;
-            task.Factor = 1M;
-            task.Progress = 0M;
-            task.Quantity = group.Quantity;
-            task.PlannedTotal = Convert.ToDecimal(row["TotalProgramado"]);
-            task.Duration = 0;
-            task.Predecessors = string.Empty;
-            task.Lag = 0;
-            task.LinkType = 0;
-            task.Constraint = 0;
-            task.Status = "0";
-            // ParentKey repeats the group's own key, the same value as GroupKey.
-            task.ParentKey = group.Key;
-            task.ResourceName = string.Empty;
-            task.Efficiency = 1M;
-            task.Comments = string.Empty;
-            task.ActualCost = 0M;
-            task.Summary = group.Type == 0 ? "S" : string.Empty;
-            task.ActualQuantity = 0M;
-            task.ActualTotal = 0M;
-            task.EarnedValue = 0M;
-            task.PlannedValue = 0M;
-            task.Variance = 0M;
-            task.PercentComplete = 0M;
-            // Actual dates use DateTime.MinValue as the "not started" marker since the fields take
-            // no null.
-            task.ActualStart = DateTime.MinValue;
-            task.ActualDuration = 0;
-            task.ActualEnd = DateTime.MinValue;
-            task.Slack = 0;
-            task.MaterialCost = 0M;
-            task.LaborCost = 0M;
-            task.EquipmentCost = 0M;
-            task.SubcontractCost = 0M;
-            task.IndirectCost = 0M;
-            task.OverheadCost = 0M;
-            task.ProfitCost = 0M;
-            task.OtherCost = 0M;
-            task.Crew = 0;
-            task.CrewSize = 0;
-            task.Shift = 0;
-            task.CalendarName = string.Empty;
-            task.Path = group.Path;
-            task.PartDescription = part != null ? part.Description : string.Empty;
-            task.Kind = group.Type == 0 ? "A" : "G";
-            task.Milestone = string.Empty;
-            task.Priority = 0;
-            task.Outline = 0;
-            task.Baseline = 0;
-            task.Critical = 0;
-            task.FreeSlack = 0;
-            task.TotalSlack = 0;
-            task.EarlyStart = 0;
-            task.EarlyFinish = 0;
-            task.LateStart = 0;
-            task.LateFinish = 0;
-            task.WorkingDays = Convert.ToDecimal(row["DiasTrabajables"]);
-            task.ResourceCode = string.Empty;
-            task.PeriodAmount = 0M;
-            task.PeriodQuantity = 0M;
-            task.AccumulatedAmount = 0M;
-            task.AccumulatedQuantity = 0M;
-            task.RemainingAmount = 0M;
-            task.RemainingQuantity = 0M;
-            task.ForecastAmount = 0M;
-            task.ForecastQuantity = 0M;
-            task.CommittedAmount = 0M;
-            task.CommittedQuantity = 0M;
-            task.InvoicedAmount = 0M;
-            task.Reference = string.Empty;
-            task.Account = string.Empty;
-            task.RetentionAmount = 0M;
-            task.AdvanceAmount = 0M;
-            SetStatusText("Programación: " + task.Description);
+            // type test sets Canoprop to "S" and Tiporen to "A" versus "G".
+            task.Asignado = group.Pre_tip == 0 ? Convert.ToDecimal(row["CantidadProgramada"]) : 0M;
+            task.Claveusuar = row["ClaveDeRenglon"].ToString();
+            task.Unidad = part != null ? part.Unidad : string.Empty;
+            task.Uniasig = 1M;
+            task.Rendi = 0M;
+            task.Comenta = group.Pre_car1;
+            task.Costo = Convert.ToDecimal(row["TotalProgramado"]);
+            task.Horaux = 0;
+            task.Hollibre = 0;
+            task.Holtotal = 0;
+            task.Marca1 = "0";
+            // Pre_idun repeats the group's own key, the same value as Idunico.
+            task.Pre_idun = group.Pre_iduni;
+            task.Archifoto = string.Empty;
+            task.Mulvol = 1M;
+            task.Selcont = string.Empty;
+            task.Remcontrat = 0M;
+            task.Canoprop = group.Pre_tip == 0 ? "S" : string.Empty;
+            task.Asigacum = 0M;
+            task.Asigacumon = 0M;
+            task.Avanestvol = 0M;
+            task.Avanestmon = 0M;
+            task.Avanconvol = 0M;
+            task.Avanconmon = 0M;
+            // Progress dates use DateTime.MinValue as the "not started" marker since the fields
+            // take no null.
+            task.Fechavaest = DateTime.MinValue;
+            task.Horavaest = 0;
+            task.Fechavacon = DateTime.MinValue;
+            task.Horavacon = 0;
+            task.Cantidadc = 0M;
+            task.Costopac = 0M;
+            task.Pagado = 0M;
+            task.Cextra = 0M;
+            task.Simporest = 0M;
+            task.Simporprog = 0M;
+            task.Asigacu2 = 0M;
+            task.Asigacumo2 = 0M;
+            task.Posx = 0;
+            task.Posy = 0;
+            task.Num_Suc = 0;
+            task.Posusu = string.Empty;
+            task.Wbs = group.Pre_wbs;
+            task.Desccorta = part != null ? part.Desccorta : string.Empty;
+            task.Tiporen = group.Pre_tip == 0 ? "A" : "G";
+            task.Wbspad = string.Empty;
+            task.Mini = 0;
+            task.Sini = 0;
+            task.Mter = 0;
+            task.Ster = 0;
+            task.Minaux = 0;
+            task.Segaux = 0;
+            task.Minavaest = 0;
+            task.Segavaest = 0;
+            task.Minavacon = 0;
+            task.Segavacon = 0;
+            task.Diastrab = Convert.ToDecimal(row["DiasTrabajables"]);
+            task.Ccostos = string.Empty;
+            task.Cola = 0M;
+            task.Colb = 0M;
+            task.Bac_c = 0M;
+            task.Progctrl_c = 0M;
+            task.Ev_c = 0M;
+            task.Ac2_c = 0M;
+            task.Spi2_c = 0M;
+            task.Cpi2_c = 0M;
+            task.Etc2_c = 0M;
+            task.Eac2_c = 0M;
+            task.Vac2_c = 0M;
+            task.Proyecto = string.Empty;
+            task.Tarea = string.Empty;
+            task.Totaladi = 0M;
+            task.Totalded = 0M;
+            LoadBudgetLine(task, row);
+            SetStatusText("Programación: " + task.Descripcio);
             // Rows only collect here; they reach the table later through ExportTaskRecords.
             budgetLines2.Add(task);
         }
@@ -165,18 +164,19 @@ namespace BudgetExport
             // prefix, so the prefix that names every exported table also picks the file path.
             string filePath = string.Format((string)connectionKey, connectionSettings);
             VfpRepository repository = new VfpRepository();
-            repository.Open(filePath);
+            repository.Connect(filePath);
             SaveProjectData(repository);
-            // Close is not in a finally, so an exception during saving leaves the repository open.
-            repository.Close();
+            // Disconnect is not in a finally, so an exception during saving leaves the repository
+            // open.
+            repository.Disconnect();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void ExportTableRows(string tableName, IEnumerable<object> list, VfpRepository openOpusOleDbConnection)
         {
-            TableRowWriter writer = new TableRowWriter();
+            ParameterizedUpdateWriter writer = new ParameterizedUpdateWriter();
             writer.tableName = tableName;
-            writer.owner = this;
+            writer.Accessor = this;
             writer.opusOleDbConnection = openOpusOleDbConnection;
             writer.noMatch = new Dictionary<string, string>();
             // The table name is quoted as a file name inside the SELECT, so a name containing a
@@ -185,8 +185,8 @@ namespace BudgetExport
             writer.dataTable = writer.opusOleDbConnection.LoadTable(sql, writer.tableName);
             writer.cmd = writer.opusOleDbConnection.CreateCommand2();
             // The list is copied with ToList before writing, so the source is enumerated once, and
-            // WriteRow handles one row at a time on the shared command.
-            list.ToList().ForEach(writer.WriteRow);
+            // BuildUpdateCommand handles one row at a time on the shared command.
+            list.ToList().ForEach(writer.BuildUpdateCommand);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -245,12 +245,12 @@ namespace BudgetExport
         {
             RowHelpers helper = new RowHelpers();
             helper.opusOleDbConnection = opusOleDbConnection;
-            helper.owner = this;
+            helper.Accessor = this;
             helper.tableName = tableName;
             helper.dataTable = helper.opusOleDbConnection.LoadTable(sql, helper.tableName);
             // Rows are added to the loaded DataTable in memory and only reach the database through
-            // RefreshTable afterwards; an exception inside AddRow writes nothing for that sheet.
-            list.ToList().ForEach(helper.AddRow);
+            // RefreshTable afterwards; an exception inside InsertRows writes nothing for that sheet.
+            list.ToList().ForEach(helper.InsertRows);
             helper.opusOleDbConnection.RefreshTable(helper.dataTable, helper.tableName);
         }
 

@@ -565,13 +565,12 @@ namespace BudgetExport
 
         /// <summary>
         /// The totals argument must be a CostTotals; another type throws InvalidCastException and
-        /// null throws NullReferenceException. ReadUtility reads the Utilidad property, while the
-        /// other Read helpers call a method on each use.
+        /// null throws NullReferenceException.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static decimal ReadAjl(object totals)
         {
-            return ((CostTotals)totals).ajl();
+            return ((CostTotals)totals).IndirectoOficina;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -583,7 +582,7 @@ namespace BudgetExport
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static decimal ReadAjn(object totals)
         {
-            return ((CostTotals)totals).ajn();
+            return ((CostTotals)totals).Financiamiento;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -607,7 +606,7 @@ namespace BudgetExport
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static decimal ReadAjr(object totals)
         {
-            return ((CostTotals)totals).ajr();
+            return ((CostTotals)totals).CargosAdicionales;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -619,7 +618,7 @@ namespace BudgetExport
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static decimal ReadAjt(object totals)
         {
-            return ((CostTotals)totals).ajt();
+            return ((CostTotals)totals).IndirectoCampo;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

@@ -280,7 +280,7 @@ namespace BudgetExport
         /// </summary>
         TablaP FindPriceItemById(int keyInsumo)
         {
-            return (from item in resources where item.GetCKInsumo() == keyInsumo select item).FirstOrDefault();
+            return (from item in resources where item.Oid == keyInsumo select item).FirstOrDefault();
         }
 
         /// <summary>
@@ -288,7 +288,7 @@ namespace BudgetExport
         /// </summary>
         IList<TablaP> FindPriceItemsById(int keyInsumo)
         {
-            return (from item in resources where item.GetCKInsumo() == keyInsumo select item).ToList();
+            return (from item in resources where item.Oid == keyInsumo select item).ToList();
         }
 
         /// <summary>
@@ -297,17 +297,17 @@ namespace BudgetExport
         /// </summary>
         TablaP FindPriceItemByKey(string cKEquipo)
         {
-            return (from item in resources where item.GetCKEquipo() == cKEquipo select item).FirstOrDefault();
+            return (from item in resources where item.Nombre == cKEquipo select item).FirstOrDefault();
         }
 
         Tabla1 FindResourceById(int keyTabla1)
         {
-            return (from item in budgetLines where item.GetCk() == keyTabla1 select item).FirstOrDefault();
+            return (from item in budgetLines where item.Oid == keyTabla1 select item).FirstOrDefault();
         }
 
         TablaN FindSectionById(int keyTablaN)
         {
-            return (from item in nRecords where item.GetCk() == keyTablaN select item).FirstOrDefault();
+            return (from item in nRecords where item.Oid == keyTablaN select item).FirstOrDefault();
         }
 
         /// <summary>
@@ -337,21 +337,21 @@ namespace BudgetExport
                      distribucionByFecha.Values.ToList().ForEach(it => distribuciones.Add((double) it));
                      var text = distributionSerializer.Serialize(distribuciones);
                      distributionSerializer.Deserialize(text);
-                     insertado.SetCantidadRegistrada(distributionSerializer.Serialize(distribuciones));
+                     SetDiscan(insertado, distributionSerializer.Serialize(distribuciones));
                      // The count is the number of days in the distribution, not their sum: three
                      // entries of 2.5 give 3.
-                     insertado.SetCantidad(distribuciones.Count());                 
+                     SetTamdis(insertado, distribuciones.Count());                 
                  }
                  else
                  {
-                     insertado.SetCantidad(0);               
-                     insertado.SetCantidadRegistrada(string.Empty);
+                     SetTamdis(insertado, 0);               
+                     SetDiscan(insertado, string.Empty);
                  }
             }
             else
             {
-                insertado.SetCantidad(0);               
-                insertado.SetCantidadRegistrada(string.Empty);
+                SetTamdis(insertado, 0);               
+                SetDiscan(insertado, string.Empty);
             }
         }
 

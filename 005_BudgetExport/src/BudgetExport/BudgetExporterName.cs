@@ -18,7 +18,7 @@ namespace BudgetExport
 
             // A null row means the item has no hourly-cost record; nothing is added for it, not
             // even its item rows or component lines.
-            drGenerales = LoadHourlyCostRow(hoja.Id);
+            drGenerales = LoadHourlyCostRow(hoja.Oid);
             if (drGenerales == null)
             {
                 return;
@@ -28,90 +28,90 @@ namespace BudgetExport
             BuildItemRows(hoja);
 
             recurso = new TablaJ();
-            recurso.Numero = hoja.Numero;
+            recurso.NOMBRE = hoja.Nombre;
 
             // Currency rule: no acquisition input means national currency with zero value;
             // otherwise a nonzero national value wins, and only a zero national value falls back
             // to the foreign one marked "E".
             if (string.IsNullOrEmpty(GetRowValue(drGenerales, "InsumoValorDeAdquisicionId").ToString()))
             {
-                recurso.Moneda = "N";
-                recurso.ValorDeAdquisicion = 0;
+                recurso.MONEDA = "N";
+                recurso.COSTO_BASE = 0;
             }
             else if (Convert.ToDecimal(GetRowValue(drGenerales, "ValorDeAdquisicionMn")) != 0)
             {
-                recurso.Moneda = "N";
-                recurso.ValorDeAdquisicion = Convert.ToDecimal(GetRowValue(drGenerales, "ValorDeAdquisicionMn"));
+                recurso.MONEDA = "N";
+                recurso.COSTO_BASE = Convert.ToDecimal(GetRowValue(drGenerales, "ValorDeAdquisicionMn"));
             }
             else
             {
-                recurso.Moneda = "E";
-                recurso.ValorDeAdquisicion = Convert.ToDecimal(GetRowValue(drGenerales, "ValorDeAdquisicionMe"));
+                recurso.MONEDA = "E";
+                recurso.COSTO_BASE = Convert.ToDecimal(GetRowValue(drGenerales, "ValorDeAdquisicionMe"));
             }
 
-            recurso.ConsumoDeLlantas = Convert.ToDecimal(GetRowValue(drGenerales, "ConsumoDeLLantas"));
-            recurso.VidaEconomica = Convert.ToDecimal(GetRowValue(drGenerales, "VidaEconomica"));
-            recurso.TiempoTrabajadoPorAnio = Convert.ToDecimal(GetRowValue(drGenerales, "TiempoTrabajadoPorAnio"));
+            recurso.COSTO_LLAN = Convert.ToDecimal(GetRowValue(drGenerales, "ConsumoDeLLantas"));
+            recurso.VIDA_UTIL = Convert.ToDecimal(GetRowValue(drGenerales, "VidaEconomica"));
+            recurso.HORAS_AN = Convert.ToDecimal(GetRowValue(drGenerales, "TiempoTrabajadoPorAnio"));
             // Percentages are stored as whole numbers and exported as fractions, so 16 becomes
             // 0.16.
-            recurso.PrimaDeSegurosAnual = Convert.ToDecimal(GetRowValue(drGenerales, "PrimaDeSegurosAnual")) / 100;
-            recurso.TasaDeInteresAnual = Convert.ToDecimal(GetRowValue(drGenerales, "TasaDeInteresAnual")) / 100;
-            recurso.FactorDeMantenimiento = Convert.ToDecimal(GetRowValue(drGenerales, "FactorDeMantenimiento"));
-            recurso.PorcentajeDeRescate = Convert.ToDecimal(GetRowValue(drGenerales, "PorcentajeDeRescate")) / 100;
-            recurso.CoeficienteDeAlmacenamiento = Convert.ToDecimal(GetRowValue(drGenerales, "CoeficienteDeAlmacenamiento"));
-            recurso.OtrosCargosFijos = Convert.ToDecimal(GetRowValue(drGenerales, "OtrosCargosFijos"));
-            recurso.TotalDeCargoFijo = Convert.ToDecimal(GetRowValue(drGenerales, "TotalDeCargoFijo"));
-            recurso.CargoPorDepreciacion = 0;
-            recurso.CargoPorInversion = 0;
-            recurso.CargoPorSeguros = 0;
-            recurso.CargoPorMantenimiento = 0;
-            recurso.CargoPorAlmacenamiento = 0;
-            recurso.CargoPorOtrosConceptos = 0;
-            recurso.TotalDeConsumos = 0;
+            recurso.SEGURO = Convert.ToDecimal(GetRowValue(drGenerales, "PrimaDeSegurosAnual")) / 100;
+            recurso.TASA_INTER = Convert.ToDecimal(GetRowValue(drGenerales, "TasaDeInteresAnual")) / 100;
+            recurso.MANTENIMIE = Convert.ToDecimal(GetRowValue(drGenerales, "FactorDeMantenimiento"));
+            recurso.RESCATE = Convert.ToDecimal(GetRowValue(drGenerales, "PorcentajeDeRescate")) / 100;
+            recurso.ALMACENAJE = Convert.ToDecimal(GetRowValue(drGenerales, "CoeficienteDeAlmacenamiento"));
+            recurso.OTROS = Convert.ToDecimal(GetRowValue(drGenerales, "OtrosCargosFijos"));
+            recurso.TOTAL = Convert.ToDecimal(GetRowValue(drGenerales, "TotalDeCargoFijo"));
+            recurso.RENTA_HORA = 0;
+            recurso.RINC = 0;
+            recurso.HAINC = 0;
+            recurso.VINC = 0;
+            recurso.IINC = 0;
+            recurso.SINC = 0;
+            recurso.QINC = 0;
             // Written with the invariant culture so the text is "0" whatever the machine's
             // regional settings.
-            recurso.FactorDeEquivalencia = 0m.ToString(CultureInfo.InvariantCulture);
-            recurso.TotalDeCargoFijoInactivo = Convert.ToDecimal(GetRowValue(drGenerales, "TotalDeCargoFijoInactivo"));
-            recurso.Categoria = MapCategoryCode(Convert.ToInt32(GetRowValue(drGenerales, "Motor")));
-            // Only category 3 carries a vehicle type name; every other category gets an empty
-            // string.
-            recurso.TipoDeVehiculo = recurso.Categoria == 3 ? GetVehicleTypeName(recurso.Categoria) : string.Empty;
-            recurso.VidaEconomicaDeLlantas = Convert.ToDecimal(GetRowValue(drGenerales, "VidaEconomicaDeLlantas"));
-            recurso.PotenciaNominalEnHp = Convert.ToDecimal(GetRowValue(drGenerales, "PotenciaNominalEnHp"));
-            recurso.FactorDeOperacion = Convert.ToDecimal(GetRowValue(drGenerales, "FactorDeOperacion"));
-            recurso.PotenciaDeOperacion = 0;
-            recurso.CoeficienteDeCombustible = Convert.ToDecimal(GetRowValue(drGenerales, "CoeficienteDeCombustible"));
-            recurso.CapacidadDeCarter = Convert.ToDecimal(GetRowValue(drGenerales, "CapacidadDeCarter"));
-            recurso.TiempoParaCambioDeAceite = Convert.ToDecimal(GetRowValue(drGenerales, "TiempoParaCambioDeAceite"));
-            recurso.FactorDeLubricante = Convert.ToDecimal(GetRowValue(drGenerales, "FactorDeLubricante"));
-            recurso.ConsumoDeCombustible = Convert.ToDecimal(GetRowValue(drGenerales, "ConsumoDeCombustible"));
-            recurso.ConsumoDeLubricante = Convert.ToDecimal(GetRowValue(drGenerales, "ConsumoDeLubricante"));
-            recurso.ConsumoDeOtrasFuentes = 0;
-            recurso.CostoInactivo = Convert.ToDecimal(GetRowValue(drGenerales, "CostoInactivo"));
-            recurso.Observaciones = string.Empty;
-            recurso.TotalDeOperacion = Convert.ToDecimal(GetRowValue(drGenerales, "TotalDeOperacion"));
-            recurso.TotalDeCargoFijoEnEspera = Convert.ToDecimal(GetRowValue(drGenerales, "TotalDeCargoFijoEnEspera"));
-            recurso.CostoEnEspera = Convert.ToDecimal(GetRowValue(drGenerales, "CostoEnEspera"));
-            recurso.NumeroDeLlantas = Convert.ToInt32(GetRowValue(drGenerales, "NumeroDeLLantas"));
-            recurso.HorasPorTurno = 8;
-            recurso.ValorDeLlantas = 0;
-            recurso.ValorDePiezasEspeciales = 0;
-            recurso.CostoDeCombustible = 0;
-            recurso.CostoDeLubricante = 0;
-            recurso.CostoDeOtrasFuentes = 0;
-            recurso.MesesTrabajadosPorAnio = Convert.ToDecimal(GetRowValue(drGenerales, "MesesTrabajadosPorAnio"));
-            recurso.SalarioDeOperacion = 0;
-            recurso.NumeroDeOperadores = 0;
-            recurso.TotalDeConsumosInactivo = 0;
-            recurso.TotalDeConsumosEnEspera = 0;
-            recurso.VidaEconomicaDePiezasEspeciales = Convert.ToDecimal(GetRowValue(drGenerales, "VidaEconomicaDePiezasEspeciales"));
-            recurso.TotalDeOperacionInactivo = 0;
+            recurso.VALOR = 0m.ToString(CultureInfo.InvariantCulture);
+            recurso.INAC_TOTAL = Convert.ToDecimal(GetRowValue(drGenerales, "TotalDeCargoFijoInactivo"));
+            recurso.MOTOR = MapCategoryCode(Convert.ToInt32(GetRowValue(drGenerales, "Motor")));
+            // Only category 3 carries a vehicle type name, named by the engine code (0, 3 or 4);
+            // every other category gets an empty string.
+            recurso.OTRO = recurso.MOTOR == 3 ? GetVehicleTypeName(Convert.ToInt32(GetRowValue(drGenerales, "Motor"))) : string.Empty;
+            recurso.VE_LLANTAS = Convert.ToDecimal(GetRowValue(drGenerales, "VidaEconomicaDeLlantas"));
+            recurso.POTENCIA = Convert.ToDecimal(GetRowValue(drGenerales, "PotenciaNominalEnHp"));
+            recurso.FAC_OPERA = Convert.ToDecimal(GetRowValue(drGenerales, "FactorDeOperacion"));
+            recurso.POTENCIAL = 0;
+            recurso.COEF_COMB = Convert.ToDecimal(GetRowValue(drGenerales, "CoeficienteDeCombustible"));
+            recurso.CAP_CARTER = Convert.ToDecimal(GetRowValue(drGenerales, "CapacidadDeCarter"));
+            recurso.T_CAMBIO = Convert.ToDecimal(GetRowValue(drGenerales, "TiempoParaCambioDeAceite"));
+            recurso.COEF_ACEIT = Convert.ToDecimal(GetRowValue(drGenerales, "FactorDeLubricante"));
+            recurso.C_COMBUSTI = Convert.ToDecimal(GetRowValue(drGenerales, "ConsumoDeCombustible"));
+            recurso.C_LUBRICAN = Convert.ToDecimal(GetRowValue(drGenerales, "ConsumoDeLubricante"));
+            recurso.C_LLANTAS = 0;
+            recurso.COSTOTOTIN = Convert.ToDecimal(GetRowValue(drGenerales, "CostoInactivo"));
+            recurso.VER96 = string.Empty;
+            recurso.SAL_GRA = Convert.ToDecimal(GetRowValue(drGenerales, "TotalDeOperacion"));
+            recurso.ESPE_TOTAL = Convert.ToDecimal(GetRowValue(drGenerales, "TotalDeCargoFijoEnEspera"));
+            recurso.COSTOTOTES = Convert.ToDecimal(GetRowValue(drGenerales, "CostoEnEspera"));
+            recurso.NUM_LLANTA = Convert.ToInt32(GetRowValue(drGenerales, "NumeroDeLLantas"));
+            recurso.HORAS_JOR = 8;
+            recurso.P_lub = 0;
+            recurso.P_comb = 0;
+            recurso.P_llan = 0;
+            recurso.Costo_baso = 0;
+            recurso.Costo_llao = 0;
+            recurso.Meses_ano = Convert.ToDecimal(GetRowValue(drGenerales, "MesesTrabajadosPorAnio"));
+            recurso.Capins = 0;
+            recurso.Grupo = 0;
+            recurso.Costo_piez = 0;
+            recurso.Costo_pieo = 0;
+            recurso.Ve_piez = Convert.ToDecimal(GetRowValue(drGenerales, "VidaEconomicaDePiezasEspeciales"));
+            recurso.C_piez = 0;
 
             costRows.Add(recurso);
 
             // Component lines are added after the cost row is queued, and each one looks up the
             // item again by id.
-            LoadHourlyCosts(hoja.Id);
+            LoadHourlyCosts(hoja.Oid);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -278,28 +278,28 @@ namespace BudgetExport
             hoja = FindPriceItemById(hojaId);
             recurso = FindPriceItemById(Convert.ToInt32(recursoId));
 
-            detalle.TipoDeLinea = 8;
-            detalle.NumeroDeHoja = hoja.Numero;
-            detalle.TipoDeRecurso = recurso.Tipo;
-            detalle.NumeroDeRecurso = recurso.Numero;
-            detalle.Secuencia = secuencia;
-            detalle.Factor = 1;
-            detalle.UnidadDeRecurso = recurso.Unidad;
-            detalle.ClaveDeRecurso = recurso.Clave;
-            detalle.DescripcionDeRecurso = recurso.Descripcion;
-            detalle.Clasificacion = string.Empty;
-            detalle.TipoDeComponente = tipo;
-            detalle.UnidadDeHoja = hoja.Unidad;
-            detalle.ClaveDeHoja = hoja.Clave;
-            detalle.DescripcionDeHoja = hoja.Descripcion;
+            detalle.Pref = 8;
+            detalle.Nombre = hoja.Nombre;
+            detalle.Prefcomp = recurso.Prefijo;
+            detalle.Componente = recurso.Nombre;
+            detalle.Clavenum = secuencia;
+            detalle.Noele = 1;
+            detalle.Costo = recurso.Precio;
+            detalle.Totalmn = recurso.Totalmn;
+            detalle.Totalme = recurso.Totalme;
+            detalle.Camporend = string.Empty;
+            detalle.Tipoch = tipo;
+            detalle.Importe = hoja.Precio;
+            detalle.Importemn = hoja.Totalmn;
+            detalle.Importeme = hoja.Totalme;
 
             // An empty quantity gives a zero quantity and zero yield with empty text, unlike a
             // parsed zero, whose text is "0".
             if (string.IsNullOrEmpty(cantidadTexto))
             {
                 detalle.Cantidad = 0;
-                detalle.Rendimiento = 0;
-                detalle.CantidadTexto = string.Empty;
+                detalle.Rendto = 0;
+                detalle.Expresion = string.Empty;
             }
             else
             {
@@ -308,20 +308,20 @@ namespace BudgetExport
                 detalle.Cantidad = cantidad;
                 // Yield is the inverse of quantity: 4 gives 0.25. A zero quantity keeps a zero
                 // yield rather than dividing by zero.
-                detalle.Rendimiento = cantidad != 0 ? 1 / cantidad : cantidad;
-                detalle.CantidadTexto = cantidad.ToString();
+                detalle.Rendto = cantidad != 0 ? 1 / cantidad : cantidad;
+                detalle.Expresion = cantidad.ToString();
             }
 
-            detalle.Observaciones = string.Empty;
-            detalle.Formula = string.Empty;
-            detalle.CodigoAlterno = string.Empty;
-            detalle.Nota = string.Empty;
-            detalle.Grupo = string.Empty;
-            detalle.EsDual = false;
-            detalle.Comentario = string.Empty;
-            detalle.Editado = false;
+            detalle.Expresionm = string.Empty;
+            detalle.Expresiono = string.Empty;
+            detalle.Tiporend = string.Empty;
+            detalle.Camporendm = string.Empty;
+            detalle.Camporendo = string.Empty;
+            detalle.Darendim = false;
+            detalle.Memocad = string.Empty;
+            detalle.Marcaaju = false;
 
-            SetStatusText("Componente: " + detalle.ClaveDeRecurso);
+            SetStatusText("Componente: " + detalle.Componente);
 
             componentLines.Add(detalle);
         }

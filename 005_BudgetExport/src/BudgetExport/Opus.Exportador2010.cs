@@ -663,19 +663,19 @@ namespace BudgetExport
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void AccumulateFirst(object totals, decimal amount)
         {
-            ((CostTotals)totals).ajm(amount);
+            ((CostTotals)totals).IndirectoOficina = amount;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void AccumulateSecond(object totals, decimal amount)
         {
-            ((CostTotals)totals).aju(amount);
+            ((CostTotals)totals).IndirectoCampo = amount;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void AccumulateThird(object totals, decimal amount)
         {
-            ((CostTotals)totals).ajo(amount);
+            ((CostTotals)totals).Financiamiento = amount;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -687,7 +687,7 @@ namespace BudgetExport
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void AccumulateFourth(object totals, decimal amount)
         {
-            ((CostTotals)totals).ajs(amount);
+            ((CostTotals)totals).CargosAdicionales = amount;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -705,13 +705,13 @@ namespace BudgetExport
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void WriteText(object writer, object text)
         {
-            ((DataAccess)writer).aka((string)text);
+            ((DataAccess)writer).Open((string)text);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void Flush(object writer)
         {
-            ((DataAccess)writer).akb();
+            ((DataAccess)writer).Close();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

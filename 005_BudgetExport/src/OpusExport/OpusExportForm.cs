@@ -134,9 +134,9 @@ namespace OpusExport
         private void ConfirmarCrearObra(string nameFile)
         {
             // Only the "P.dbf" file is checked, as a marker for the whole set copied by
-            // CopiarPlantillas. Answering No skips the copy but does not stop the export that
-            // follows in btnabrirCmp_Click.
-            if (File.Exists(txtDirectorio.Text.Trim() + @"\" + nameFile + "P.dbf"))
+            // CopiarPlantillas (which names it with the upper-cased name). Answering No skips the
+            // copy but does not stop the export that follows in btnabrirCmp_Click.
+            if (File.Exists(txtDirectorio.Text.Trim() + @"\" + nameFile.ToUpper() + "P.dbf"))
             {
                 if (XtraMessageBox.Show("La base de datos ya existe en el directorio, ¿Desea reemplazarla?",
                                         Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.No)
@@ -249,10 +249,10 @@ namespace OpusExport
                 var existeconstructora = false;
                 foreach (DataRow row in LoadProjectTable().Rows)
                 {
-                    // Rows are compared against the program's install path, not the work folder,
-                    // so this flag is true only when a catalog entry points at the install folder.
-                    // It only decides whether the DELETE runs before the INSERT.
-                    if (row["DIRECTORIO"].ToString().ToUpper().Trim() == directorioOpus.ToUpper().Trim())
+                    // Rows are compared against the work folder, so this flag is true when the
+                    // catalog already holds an entry for it. It only decides whether the DELETE
+                    // runs before the INSERT.
+                    if (row["DIRECTORIO"].ToString().ToUpper().Trim() == directorioObra.ToUpper().Trim())
                     {
                         existeconstructora = true;
                         break;

@@ -15,7 +15,7 @@ namespace App.Windows
 {
     public partial class ProjectSelectionDialog : XtraForm
     {
-		public object SelectedProject;
+		public ProjectSessionInfo SelectedProject;
 
 		private IContainer components;
 
