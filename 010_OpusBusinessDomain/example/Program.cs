@@ -1,5 +1,6 @@
-// Does the host's part for the business domain (010): registers the expression evaluator, opens the project
-// database made by 012 (Opus.DBSchemaExport <project>) on the server of the saved settings, and runs each job.
+// Does the host's part for the business domain (010) and its services (009): registers the expression evaluator,
+// opens the project database made by 012 (Opus.DBSchemaExport <project>) on the server of the saved settings, and
+// runs each job.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -10,6 +11,9 @@ using Jalrerex.Commons.Services.Utility.DataBaseManagement;
 using Jalrerex.Container;
 using JalreRex.Dao;
 using JalreRex.Windows.ProjectDataRepository;
+using JalreRex.Windows.ProjectSession;
+using Opus.BusinessComponents.Repositories;
+using Opus.BusinessComponents.Services.ExplosionDeInsumos;
 using Opus.BusinessDomain;
 using Opus.BusinessDomain.Escalatorias;
 using Opus.BusinessDomain.Presupuesto;
@@ -87,6 +91,15 @@ static class Program
             {
                 foreach (var naturaleza in configuracion.Naturalezas) session.Save(naturaleza);
                 foreach (var recurso in new[] { cemento, acero, peon, herramienta, revolvedora, concepto }) session.Save(recurso);
+                // A budget of one row: 8 m3 of the concept.
+                var hoja = new HojaDePresupuesto();
+                session.Save(hoja);
+                session.Save(new ProyectoPropuesta { Nombre = proyecto, CalculosDecimales = recalculo.DecimalesInfo, HojaDePresupuesto = hoja });
+                session.Save(new RenglonDePresupuesto
+                {
+                    HojaDePresupuestoId = hoja.Oid, Tipo = TipoDeRenglonPresupuesto.Concepto, ClaveDeRenglon = concepto.Clave,
+                    Descripcion = concepto.Descripcion, Concepto = concepto, Cantidad = 8m
+                });
                 tx.Commit();
             }
             using (var session = factory.OpenSession())
@@ -101,6 +114,23 @@ static class Program
                     Console.WriteLine("  {0,-7} {1,10:0.####}", componente.Recurso.Clave, componente.Cantidad);
             }
         }
+
+        // The services of 009 on the same database: the explosion of the budget's concept into its inputs (labour per
+        // unit of the matrix's yield), and whether a key is free.
+        var sesion = new ProjectSessionInfo
+        {
+            ProjectSessionId = "010:" + proyecto, DataBaseName = repositorio.DataBaseName, Path = repositorio.Path,
+            UserId = repositorio.UserId, Password = repositorio.Password, IntegratedSecurity = repositorio.IntegratedSecurity
+        };
+        var recursos = ControlConexionRepository.ObtenerRepositorio<NHRecursoRepository>(sesion);
+        var explosion = new ServicioExplosionPorConcepto(sesion.ProjectSessionId, new ParametrosDeExplosionArgs(NivelDeExplosion.RecursosBasicos))
+            .ExplotarConceptosParaAcumuladores(new List<int>(), false).Values.Single();
+        Console.WriteLine("Explosión de {0} por m3: {1}", concepto.Clave,
+            string.Join(", ", explosion.DetallesExplosionables.Select(d => string.Format("{0} {1:0.####}", d.Recurso.Clave, d.CantidadOriginal))));
+#pragma warning disable 612
+        var claveUnica = new RecursoClaveUnicaSpecification();
+        Console.WriteLine("Clave 'cem-01' libre: {0}; 'CEM-02' libre: {1}", claveUnica.EsSatisfechoPor("cem-01", recursos), claveUnica.EsSatisfechoPor("CEM-02", recursos));
+#pragma warning restore 612
 
         Console.WriteLine("Revolvedora: vida económica {0} h, {1} h/año, mantenimiento {2}", revolvedora.VidaEconomica, revolvedora.TiempoTrabajadoPorAnio, revolvedora.FactorDeMantenimiento);
         Console.WriteLine("Unidades: {0} predefinidas; 'M3' es {1}; '(%)mo' es {2}", UnidadMedidaFactory.CrearUnidadesPredefinidas().Count,

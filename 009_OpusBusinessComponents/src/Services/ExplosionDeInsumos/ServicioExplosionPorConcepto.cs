@@ -93,18 +93,25 @@ namespace Opus.BusinessComponents.Services.ExplosionDeInsumos
             return ids;
         }
 
-        /// <summary>The inputs of the resource's matrix, each with its quantity times the factor; compound ones taken apart when deep.</summary>
+        /// <summary>
+        /// The inputs of the resource's matrix, each with its quantity times the factor (labour and equipment per unit
+        /// of the matrix's yield, as the matrix costs them); compound ones taken apart when deep.
+        /// </summary>
         private static List<KeyValuePair<Recurso, decimal>> Explota(Recurso recurso, decimal factor, bool profunda, HashSet<int> enCamino)
         {
             var insumos = new List<KeyValuePair<Recurso, decimal>>();
             if (recurso.Matriz == null)
                 return insumos;
+            decimal rendimiento = recurso.Matriz.Rendimiento;
             foreach (var componente in recurso.Matriz.Componentes)
             {
                 var insumo = componente.Recurso;
                 if (insumo == null)
                     continue;
                 decimal cantidad = factor * componente.Cantidad;
+                if (rendimiento != 0 && (insumo.Tipo == TipoDeRecurso.ManoDeObra || insumo.Tipo == TipoDeRecurso.Equipo
+                    || insumo.Tipo == TipoDeRecurso.EquipoCostoHorario))
+                    cantidad /= rendimiento;
                 bool compuesto = insumo.Matriz != null && insumo.Matriz.Componentes.Count > 0;
                 if (profunda && compuesto && enCamino.Add(insumo.Oid))
                 {
