@@ -82,10 +82,10 @@ namespace Opus.Planet.AdministradorReportes.Tests
         /// <summary>The report's rows as it exports them to Excel: a line per row, its cells' values tab-separated.</summary>
         public static List<string> Renglones(XtraReport reporte)
         {
-            string archivo = Path.GetTempFileName() + ".xls";
+            string archivo = Path.GetTempFileName() + ".xlsx";
             try
             {
-                reporte.ExportToXls(archivo);
+                reporte.ExportToXlsx(archivo);
                 return Renglones(archivo);
             }
             finally
@@ -98,7 +98,7 @@ namespace Opus.Planet.AdministradorReportes.Tests
         {
             using (var flujo = File.OpenRead(xls))
             {
-                var hoja = new NPOI.HSSF.UserModel.HSSFWorkbook(flujo).GetSheetAt(0);
+                var hoja = new NPOI.XSSF.UserModel.XSSFWorkbook(flujo).GetSheetAt(0);
                 var renglones = new List<string>();
                 for (int i = hoja.FirstRowNum; i <= hoja.LastRowNum; i++)
                 {

@@ -29,7 +29,7 @@ namespace Opus.Planet.AdministradorReportes.Tests
         /// <summary>The rows of the report exported to Excel.</summary>
         private static List<string> Ejecuta(string reporte, Servicio servicio = null)
         {
-            string xls = Temporal(".xls");
+            string xls = Temporal(".xlsx");
             (servicio ?? new Servicio()).Ejecuta(Proyecto.Layout(reporte), AccionReporte.ExportarExcel, xls);
             var renglones = Servicio.Renglones(xls);
             File.Delete(xls);

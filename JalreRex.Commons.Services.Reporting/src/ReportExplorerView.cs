@@ -236,7 +236,6 @@ namespace JalreRex.Commons.Services.Reporting.Custom
         {
             if (e.Column != colName || e.Node == null || !(e.Node.Tag is string ruta))
                 return;
-            tlExplorer.OptionsBehavior.Editable = false;
             string nombre = Convert.ToString(e.Value);
             string actual = Directory.Exists(ruta) ? Path.GetFileName(ruta) : Path.GetFileNameWithoutExtension(ruta);
             if (nombre == actual)
@@ -349,6 +348,7 @@ namespace JalreRex.Commons.Services.Reporting.Custom
             tlExplorer.SelectImageList = imTree;
             tlExplorer.FocusedNodeChanged += (s, e) => RevisaEnabledButtons();
             tlExplorer.CellValueChanged += tlExplorer_CellValueChanged;
+            tlExplorer.HiddenEditor += (s, e) => tlExplorer.OptionsBehavior.Editable = false;
             tlExplorer.DoubleClick += (s, e) => Ejecuta(AccionReporte.VistaPrevia);
 
             imTree.ColorDepth = ColorDepth.Depth32Bit;

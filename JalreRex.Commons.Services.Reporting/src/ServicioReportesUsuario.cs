@@ -8,6 +8,7 @@ using System.Windows.Forms;
 using System.Xml.Linq;
 using DevExpress.XtraReports.Extensions;
 using DevExpress.XtraReports.UI;
+using DevExpress.XtraReports.UserDesigner;
 using JalreRex.Commons.Services.Reporting.Custom;
 using JalreRex.Commons.Services.Reporting.IU;
 
@@ -69,7 +70,7 @@ namespace JalreRex.Commons.Services.Reporting
                     Imprime(reporte);
                     break;
                 case AccionReporte.ExportarExcel:
-                    reporte.ExportToXls(destino);
+                    reporte.ExportToXlsx(destino);
                     break;
                 case AccionReporte.ExportarPdf:
                     reporte.ExportToPdf(destino);
@@ -83,7 +84,7 @@ namespace JalreRex.Commons.Services.Reporting
 
         /// <summary>
         /// Opens the layout for design with the given parameters (the connection the designer's data sources use):
-        /// the report gets them and is shown as the designer's preview shows it.
+        /// the report gets them and is opened in the report designer.
         /// </summary>
         public XtraReport Disena(string archivo, Dictionary<string, object> parametros)
         {
@@ -98,7 +99,9 @@ namespace JalreRex.Commons.Services.Reporting
             }
             if (!PreparaReporte(reporte))
                 return null;
-            reporte.ShowPreview();
+            var disenador = new XRDesignFormEx();
+            disenador.OpenReport(reporte);
+            disenador.Show();
             return reporte;
         }
 
@@ -111,21 +114,21 @@ namespace JalreRex.Commons.Services.Reporting
         {
             using (var dialogo = new OpcionesImpresionDialog("Parámetros de " + reporte.DisplayName))
             {
-                foreach (var parametro in reporte.Parameters)
+                foreach (var parametro in reporte.Parameters.Where(p => p.Visible))
                     dialogo.AgregaOpcion(parametro.Name, string.IsNullOrEmpty(parametro.Description) ? parametro.Name : parametro.Description,
                         parametro.Value ?? "");
                 if (dialogo.ShowDialog() != DialogResult.OK)
                     return false;
-                foreach (var parametro in reporte.Parameters)
+                foreach (var parametro in reporte.Parameters.Where(p => p.Visible))
                     parametro.Value = ((OpcionImpresion)dialogo.ObtenerRowPorId(parametro.Name)).Valor;
                 return true;
             }
         }
 
-        /// <summary>Shows the report in its print preview, which prints it on the printer the user picks.</summary>
+        /// <summary>Prints the report on the printer the user picks.</summary>
         protected virtual void Imprime(XtraReport reporte)
         {
-            reporte.ShowPreview();
+            reporte.PrintDialog();
         }
 
         /// <summary>A parameter's value as the layout writes it: its own type's text, or what a designer extension reads.</summary>

@@ -114,18 +114,9 @@ namespace JalreRex.Commons.Services.Reporting.Custom.Servicios
         {
             banda.BeforePrint += (s, e) =>
             {
-                var renglon = Renglon(reporte.GetCurrentRow());
-                if (renglon != null && PropiedadesWBS<TRow>.Agrupador(renglon, nivel) == null)
+                if (reporte.GetCurrentColumnValue(ruta + ServicioReportesWBSConstantes.AGRUPADORPREFIX + nivel) == null)
                     e.Cancel = true;
             };
-        }
-
-        /// <summary>The hierarchy row of a report's row (at the end of the path, when there is one).</summary>
-        private TRow Renglon(object fila)
-        {
-            foreach (string parte in ruta.Split(new[] { '.' }, StringSplitOptions.RemoveEmptyEntries))
-                fila = fila == null ? null : TypeDescriptor.GetProperties(fila).Find(parte, false)?.GetValue(fila);
-            return fila as TRow;
         }
 
         private XRControl Copia(XRControl original, string agrupador)

@@ -185,6 +185,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool AllowIncrementalSearch { get; set; }
         public bool AutoPopulateColumns { get; set; } = true;
         public bool ImmediateUpdateRowPosition { get; set; } = true;
+        public bool AutoSelectAllInEditor { get; set; } = true;
     }
 
     public class GridOptionsSelection : ViewOptions

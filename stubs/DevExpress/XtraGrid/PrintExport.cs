@@ -77,10 +77,10 @@ namespace DevExpress.XtraPrinting
             return sb.ToString();
         }
 
-        /// <summary>An .xls workbook with one sheet holding the table; numbers become numeric cells.</summary>
-        public static void Xls(PrintingDocument doc, string path)
+        /// <summary>An .xls (or .xlsx) workbook with one sheet holding the table; numbers become numeric cells.</summary>
+        public static void Xls(PrintingDocument doc, string path, bool xlsx = false)
         {
-            var book = new NPOI.HSSF.UserModel.HSSFWorkbook();
+            var book = xlsx ? new NPOI.XSSF.UserModel.XSSFWorkbook() : (NPOI.SS.UserModel.IWorkbook)new NPOI.HSSF.UserModel.HSSFWorkbook();
             var sheet = book.CreateSheet("Sheet1");
             int y = 0;
             foreach (var r in Table(doc))

@@ -76,8 +76,7 @@ namespace DevExpress.XtraReports.UI
             doc.Bricks.AddRange(bricks);
         }
 
-        IEnumerable<XRLabel> AllLabels() => report.Bands.OfType<Band>().SelectMany(b => b.AllControls<XRLabel>()).Where(l => l.HasSummary || HasSummaryHandlers(l));
-        static bool HasSummaryHandlers(XRLabel l) => l.Summary != null && (l.Summary.Func == SummaryFunc.Sum || l.Summary.Func == SummaryFunc.RunningSum) && l.DataBindings.Count > 0;
+        IEnumerable<XRLabel> AllLabels() => report.Bands.OfType<Band>().SelectMany(b => b.AllControls<XRLabel>()).Where(l => l.HasSummary);
 
         void CloseGroups(List<GroupHeaderBand> headers, List<GroupFooterBand> footers, int fromLevel, object lastRow, Dictionary<Band, int> entries)
         {
@@ -183,7 +182,6 @@ namespace DevExpress.XtraReports.UI
         {
             if (!summaryValues.TryGetValue(l, out var values)) return l.Text;
             if (l.RaiseSummaryGetResult(values, out var result)) return FormatValue(result, l.Summary.FormatString.Length > 0 ? l.Summary.FormatString : l.DataBindings["Text"]?.FormatString);
-            if (!l.HasSummary) return l.Text;
             var numbers = values.Where(v => v != null && !(v is DBNull)).Select(v => { try { return Convert.ToDecimal(v); } catch (Exception) { return 0m; } }).ToList();
             object r;
             switch (l.Summary.Func)
@@ -258,7 +256,7 @@ namespace DevExpress.XtraReports.UI
             return FieldValue(root, member);
         }
 
-        object FieldValue(object row, string path)
+        internal object FieldValue(object row, string path)
         {
             if (row == null || string.IsNullOrEmpty(path)) return null;
             string dm = report.DataMember ?? "";

@@ -417,12 +417,19 @@ namespace DevExpress.XtraReports.UI
         /// <summary>The row being printed (null outside printing).</summary>
         public object GetCurrentRow() => CurrentRow;
 
+        /// <summary>A field (or calculated field, or dotted path) of the row being printed.</summary>
+        public object GetCurrentColumnValue(string columnName) => new ReportRender(this).FieldValue(CurrentRow, columnName);
+
         /// <summary>Prints the report over its rows into its printing system.</summary>
         public void CreateDocument() => new ReportRender(this).Render(PrintingSystem);
 
         public void ShowPreview() { CreateDocument(); PrintingSystem.Preview(false); }
         public void ExportToPdf(string path) { CreateDocument(); PrintingSystem.ExportToPdf(path); }
         public void ExportToXls(string path) { CreateDocument(); PrintingSystem.ExportToXls(path); }
+        public void ExportToXlsx(string path) { CreateDocument(); PrintExport.Xls(PrintingSystem.Document, path, true); }
+
+        /// <summary>Asks for a printer and prints the report on it.</summary>
+        public void PrintDialog() { CreateDocument(); PrintingSystem.PrintDlg(); }
 
         /// <summary>Adds the report's own components to what a saved layout holds.</summary>
         protected virtual void CollectComponentsToSave(SaveComponentsEventArgs e) { }
@@ -450,6 +457,7 @@ namespace DevExpress.XtraReports.Parameters
         public string Description { get; set; } = "";
         public object Value { get; set; }
         public Type Type { get; set; } = typeof(string);
+        public bool Visible { get; set; } = true;
         internal void SetValue(object v) => Value = v;
     }
 
@@ -483,6 +491,16 @@ namespace DevExpress.XtraReports.Extensions
 
 namespace DevExpress.XtraReports.UserDesigner
 {
-    /// <summary>The end-user report designer window (the code only imports its namespace).</summary>
-    public class XRDesignFormEx : System.Windows.Forms.Form { }
+    /// <summary>The end-user report designer window: a plain stand-in that shows the report opened in it as the
+    /// designer's preview shows it (its layout can't be edited here).</summary>
+    public class XRDesignFormEx : System.Windows.Forms.Form
+    {
+        public void OpenReport(DevExpress.XtraReports.UI.XtraReport report)
+        {
+            report.CreateDocument();
+            Text = report.DisplayName;
+            Size = new System.Drawing.Size(800, 600);
+            Controls.Add(new System.Windows.Forms.PrintPreviewControl { Dock = System.Windows.Forms.DockStyle.Fill, Document = report.PrintingSystem.CreatePrintDocument() });
+        }
+    }
 }

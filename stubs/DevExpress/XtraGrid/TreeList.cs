@@ -96,6 +96,7 @@ namespace DevExpress.XtraTreeList
         public event GetPreviewTextEventHandler GetPreviewText;
 #pragma warning restore CS0067
         public event CancelEventHandler ShowingEditor;
+        public event EventHandler HiddenEditor;
         public event EventHandler StateChanged;
         public event BeforeDragNodeEventHandler BeforeDragNode;
         public event NodeEventHandler AfterDragNode;
@@ -572,8 +573,10 @@ namespace DevExpress.XtraTreeList
         void SetState(TreeListState value)
         {
             if (state == value) return;
+            bool hidden = state == TreeListState.Editing;
             state = value;
             StateChanged?.Invoke(this, EventArgs.Empty);
+            if (hidden) HiddenEditor?.Invoke(this, EventArgs.Empty);
         }
 
         // ---------- hit test ----------

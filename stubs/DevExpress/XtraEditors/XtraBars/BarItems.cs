@@ -165,11 +165,12 @@ namespace DevExpress.XtraBars
 
         internal bool IsShown => visibility == BarItemVisibility.Always || visibility == BarItemVisibility.OnlyInRuntime;
 
-        /// <summary>The image the item shows: Glyph or the manager's Images at ImageIndex.</summary>
+        /// <summary>The image the item shows: Glyph or the manager's Images at ImageIndex. An empty image (no pixel
+        /// shown) counts as none, so the bar shows the caption.</summary>
         protected internal Image SmallImage()
         {
             var img = glyph ?? ImageOptions.Image;
-            if (img != null) return img;
+            if (img != null && !Empty(img)) return img;
             int idx = imageIndex >= 0 ? imageIndex : ImageOptions.ImageIndex;
             return FromList(Manager?.Images, idx);
         }
@@ -177,9 +178,18 @@ namespace DevExpress.XtraBars
         protected internal Image BigImage()
         {
             var img = largeGlyph ?? ImageOptions.LargeImage;
-            if (img != null) return img;
+            if (img != null && !Empty(img)) return img;
             int idx = largeImageIndex >= 0 ? largeImageIndex : ImageOptions.LargeImageIndex;
             return FromList(Manager?.LargeImages, idx);
+        }
+
+        static bool Empty(Image img)
+        {
+            if (!(img is Bitmap b)) return false;
+            for (int y = 0; y < b.Height; y++)
+                for (int x = 0; x < b.Width; x++)
+                    if (b.GetPixel(x, y).A != 0) return false;
+            return true;
         }
 
         static Image FromList(object list, int index)

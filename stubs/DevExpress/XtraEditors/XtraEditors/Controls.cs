@@ -38,6 +38,8 @@ namespace DevExpress.XtraEditors
 
     public class LabelControl : Label
     {
+        /// <summary>Sizes itself to its text, as the label's default AutoSizeMode does.</summary>
+        public LabelControl() { AutoSize = true; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         protected override void OnCreateControl() { base.OnCreateControl(); Appearance.ApplyTo(this); if (Appearance.Options.UseTextOptions) TextAlign = Appearance.GetContentAlignment(); }
     }

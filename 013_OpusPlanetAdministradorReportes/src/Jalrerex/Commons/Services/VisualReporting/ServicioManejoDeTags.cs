@@ -188,8 +188,6 @@ namespace Jalrerex.Commons.Services.VisualReporting
             if (row.Font != null)
                 celda.Font = new Font(row.Font, negrita ? FontStyle.Bold : FontStyle.Regular);
             celda.DataBindings.Add(new XRBinding("Text", null, member));
-            // The amount in words is no summary of the member: the summary services leave it alone.
-            celda.Summary = new XRSummary { Func = SummaryFunc.Custom };
             celda.EvaluateBinding += (s, e) => e.Value = e.Value == null ? null : etiqueta + enLetra(Convert.ToDecimal(e.Value));
             row.Cells.Add(celda);
             return celda;
