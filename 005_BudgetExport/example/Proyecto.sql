@@ -1,8 +1,7 @@
 -- A small project for the export to OPUS 2010 (005), to load into a project database made by 012
 -- (Opus.DBSchemaExport <project>): its proposal, currencies, client, equipment settings, resources (materials,
 -- labour, equipment with hourly costs, two concepts with their matrices) and a budget of two groups and three
--- concepts. Budget lines name their family (Familia), a column the exporter reads that the mappings do not make.
-ALTER TABLE RenglonDePresupuesto ADD COLUMN IF NOT EXISTS Familia varchar(255);
+-- concepts.
 
 INSERT INTO MonedaPropuesta (MonedaPropuestaId, Indice, Nombre, Abreviacion, Simbolo, Fraccion, TipoDeCambio) VALUES
   (1, 1, 'Pesos', 'MN', '$', 'centavos', 1),
@@ -15,7 +14,8 @@ INSERT INTO ProyectoPropuesta (ProyectoPropuestaId, Nombre, Autor, Descripcion, 
   CalculosDecimalesEnCostos, CalculosDecimalesEnCantidadesMatrices, CalculosDecimalesEnCantidadesPresupuesto,
   CalculosDecimalesEnPorcentajes, CalculosDecimalesEnEscalatoria, MonedaBaseId, Moneda1Id, Moneda2Id, HojaDePresupuestoId)
   VALUES (1, 'Casa habitación', 'Ing. Laura Méndez', 'Casa habitación de dos niveles', '2024-02-01', '2024-09-30',
-  '2024-02-20', 'LO-009-2024', 'Av. Juárez 120', 'Puebla', 'IVA', 16, 12.5, 3, 1.2, 10, 0.5, 0, 2, 4, 3, 2, 2, 1, 2, 3, 1);
+  '2024-02-20', 'LO-009-2024', 'Av. Juárez 120', 'Puebla', 'IVA', 16, 'Indirectos de oficina', 'Indirectos de campo',
+  'Financiamiento', 'Utilidad', 'Cargos adicionales', 0, 2, 4, 3, 2, 2, 1, 2, 3, 1);
 INSERT INTO Cliente (ClienteId, Nombre, Division1, Division2, Division3, Division4) VALUES
   (1, 'Inmobiliaria del Centro', 'Dirección de Obras', 'Proyectos', 'Costos', 'Compras');
 INSERT INTO ResponsableCliente (ResponsableClienteId, Nombre, Cargo) VALUES
@@ -26,7 +26,8 @@ INSERT INTO ConfiguracionFactorEquipoCH (FactorEquipoCHId, ConfiguracionEquipoId
   (1, 1, 50, 30, '', ''), (7, 1, 10, 0, '', ''), (10, 1, 20, 10, '', ''), (12, 1, 5, 2, '', '');
 INSERT INTO Sobrecosto (SobrecostoId, HojaDePresupuestoId, RenglonDePresupuestoId, Indice, Tipo, Nombre, Descripcion, SeImprime, ValorMo, ValorMn, ValorMe) VALUES
   (1, 1, NULL, 1, 0, 'Indirectos de oficina', 'Indirectos de oficina central', true, 0, 12.5, 0),
-  (2, 1, NULL, 2, 0, 'Utilidad', 'Utilidad', true, 0, 10, 0);
+  (2, 1, NULL, 2, 0, 'Utilidad', 'Utilidad', true, 0, 10, 0),
+  (4, 1, NULL, 3, 0, 'Cargos adicionales', 'Cargos adicionales', true, 0, 0.5, 0);
 
 INSERT INTO Recurso (RecursoId, TipoRecurso, Clave, Descripcion, UnidadMedida, Composicion, CostoBase, CostoUnitario,
   CostoMonedaNacional, CostoMonedaExtranjera, CostoUnitarioMn, CostoUnitarioMe, UltimaActualizacion, Comentarios, ClaveUsuario, Peso, Indice1) VALUES

@@ -149,6 +149,17 @@ namespace BudgetExport.Tests
         }
 
         [Fact]
+        public void TheOverheadsNamedByTheProjectGoIntoNAndTheAdditionalChargesIntoC()
+        {
+            // The general overheads, matched by the names the project gives them; a line priced with its own
+            // overheads (the wall) takes those instead.
+            var n = Filas("N").ToDictionary(r => Texto(r, "NOMBRE"));
+            Assert.Equal(new[] { 12.5m, 10m, 0.5m, 0m }, new[] { "INDIRECTOS", "UTILIDAD", "OTROS", "FINANCIA" }.Select(c => (decimal)n["CIM-01"][c]));
+            Assert.Equal(new[] { 14m, 0m }, new[] { "INDIRECTOS", "UTILIDAD" }.Select(c => (decimal)n["MUR-01"][c]));
+            Assert.Equal(0.5m, Assert.Single(Filas("C"))["OBRPOTR"]);
+        }
+
+        [Fact]
         public void TheScheduleGoesInto3WithDatesDurationsAndDailyQuantities()
         {
             var programa = Filas("3");

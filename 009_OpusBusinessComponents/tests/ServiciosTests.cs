@@ -16,8 +16,8 @@ namespace Opus.BusinessComponents.Tests
 {
     /// <summary>
     /// A project database made by 012 on the local PostgreSQL (.ci/postgres, login opus) with one concept row: the
-    /// concept takes 0.1 m3 of concrete (an auxiliary: 0.35 ton of cement and half a day of labour yielding 2 m3) and a
-    /// day of labour yielding 4 units.
+    /// concept takes 0.1 m3 of concrete (an auxiliary: 0.35 ton of cement and half a day of labour yielding 2 m3), a
+    /// day of labour yielding 4 units, and tools at 3 % of its labour.
     /// </summary>
     public class Proyecto : IDisposable
     {
@@ -50,6 +50,9 @@ namespace Opus.BusinessComponents.Tests
             var peon = fabrica.CrearRecurso(TipoDeRecurso.ManoDeObra, configuracion);
             peon.Clave = "MO-01";
             peon.EstablecerCostoBaseMonedaNacional(500m, recalculo);
+            var herramienta = fabrica.CrearRecurso(TipoDeRecurso.Herramienta, configuracion);
+            herramienta.Clave = "HE-01";
+            herramienta.Unidad = new UnidadMedida("(%)mo");
             var concreto = fabrica.CrearRecurso(TipoDeRecurso.Auxiliar, configuracion);
             concreto.Clave = "AUX-01";
             concreto.Composicion = ComposicionDeRecurso.Compuesto;
@@ -61,6 +64,7 @@ namespace Opus.BusinessComponents.Tests
             Concepto.Clave = "LOS-01";
             Concepto.Matriz.Componentes.Add(new BusinessDomain.Recursos.Matrices.RecursoComponente(Concepto.Matriz, concreto, 0.1m) { Indice = 1 });
             Concepto.Matriz.Componentes.Add(new BusinessDomain.Recursos.Matrices.RecursoComponente(Concepto.Matriz, peon, 1m) { Indice = 2 });
+            Concepto.Matriz.Componentes.Add(new BusinessDomain.Recursos.Matrices.RecursoComponente(Concepto.Matriz, herramienta, 0.03m) { Indice = 3 });
             Concepto.EstablecerRendimiento(4m, recalculo);
 
             using (var sesiones = helper.GenerarEsquemaBD(BaseDeDatos).BuildSessionFactory())
@@ -69,7 +73,7 @@ namespace Opus.BusinessComponents.Tests
             {
                 foreach (var naturaleza in configuracion.Naturalezas)
                     sesion.Save(naturaleza);
-                foreach (var recurso in new[] { cemento, peon, concreto, Concepto })
+                foreach (var recurso in new[] { cemento, peon, herramienta, concreto, Concepto })
                     sesion.Save(recurso);
                 var hoja = new HojaDePresupuesto();
                 sesion.Save(hoja);
@@ -121,18 +125,22 @@ namespace Opus.BusinessComponents.Tests
             var basicos = Explota(NivelDeExplosion.RecursosBasicos);
 
             // Labour per unit of the yield of the matrix that holds it: 1 / 4 in the concept, 0.1 x 0.5 / 2 in the concrete.
-            Assert.Equal(new[] { ("AUX-01", 0.1m), ("MO-01", 0.25m) },
+            Assert.Equal(new[] { ("AUX-01", 0.1m), ("MO-01", 0.25m), ("HE-01", 0.03m) },
                 primerNivel[proyecto.Renglon.Oid].DetallesExplosionables.Select(d => (d.Recurso.Clave, d.CantidadOriginal)));
-            Assert.Equal(new[] { ("CEM-01", 0.035m), ("MO-01", 0.025m), ("MO-01", 0.25m) },
+            Assert.Equal(new[] { ("CEM-01", 0.035m), ("MO-01", 0.025m), ("MO-01", 0.25m), ("HE-01", 0.03m) },
                 basicos[proyecto.Renglon.Oid].DetallesExplosionables.Select(d => (d.Recurso.Clave, d.CantidadOriginal)));
 
             var renglon = new NHHojaDePresupuestoRepository(proyecto.Info.ProjectSessionId).ObtenerRenglones().Single(r => r.Oid == proyecto.Renglon.Oid);
             new ServicioDeCalculoAcumuladores(proyecto.Info.ProjectSessionId).CalculaAcumuladoresDeRenglon(primerNivel, basicos, renglon, false);
-            Assert.Equal(235.5m, proyecto.Concepto.CostoUnitario);
+            // The tools cost 3 % of the concept's own labour per unit (125).
+            Assert.Equal(239.25m, proyecto.Concepto.CostoUnitario);
             Assert.Equal(110.5m, renglon.CostoAuxiliares);
             Assert.Equal(125m, renglon.CostoManoDeObra);
+            Assert.Equal(3.75m, renglon.CostoHerramienta);
+            Assert.Equal(proyecto.Concepto.CostoUnitario, renglon.CostoAuxiliares + renglon.CostoManoDeObra + renglon.CostoHerramienta);
             Assert.Equal(98m, renglon.CostoMaterialExplotado);
             Assert.Equal(137.5m, renglon.CostoManoDeObraExplotado);
+            Assert.Equal(3.75m, renglon.CostoHerramientaExplotado);
             Assert.Equal(1375m, renglon.TotalManoDeObraExplotado);
             Assert.Equal(0.275m, renglon.CantidadUnitManoDeObraJor);
         }

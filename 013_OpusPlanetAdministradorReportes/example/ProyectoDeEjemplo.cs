@@ -170,7 +170,7 @@ namespace Opus.Planet.AdministradorReportes.Example
                     Calle = "Av. Constitución 100", Ciudad = "Monterrey, N.L.", ConcursoNumero = "LPN-013-2025",
                     ConcursoFechaDeConcurso = new DateTime(2024, 12, 2), FechaCreacion = new DateTime(2024, 11, 18),
                     FechaFinProyecto = new DateTime(2025, 3, 31), CalculosDecimales = decimales, CalculosNombreImpuesto = "IVA",
-                    CalculosPorcentajeImpuesto = 16m, IndirectoOficina = 15m, Utilidad = 10m, HojaDePresupuesto = hoja,
+                    CalculosPorcentajeImpuesto = 16m, IndirectoOficina = "Indirectos", Utilidad = "Utilidad", HojaDePresupuesto = hoja,
                     ConfiguracionDeMoneda = new ConfiguracionMoneda { MonedaBase = pesos, Moneda1 = pesos, Moneda2 = dolares }
                 };
                 sesion.Save(proyecto);

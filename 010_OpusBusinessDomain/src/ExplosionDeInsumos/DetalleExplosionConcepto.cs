@@ -6,7 +6,6 @@ namespace Opus.BusinessDomain.ExplosionDeInsumos
     /// <summary>An input (Recurso) found in the explosion of a budget concept, with its quantity per unit of the concept.</summary>
     public class DetalleExplosionConcepto : DetalleExplosionBase
     {
-        public virtual Recurso Recurso { get; set; }
     }
 }
 

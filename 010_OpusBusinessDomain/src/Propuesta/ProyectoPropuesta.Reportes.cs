@@ -29,7 +29,7 @@ namespace Opus.BusinessDomain.Propuesta
             }
         }
 
-        /// <summary>The percentages of the project's indirect costs, financing, profit and additional charges.</summary>
+        /// <summary>The names of the overheads that are the project's indirect costs, financing, profit and additional charges.</summary>
         public virtual ConfiguracionGastosIndirectos ConfiguracionDeGastosIndirectos
         {
             get
@@ -60,10 +60,10 @@ namespace Opus.BusinessDomain.Propuesta
 
     public class ConfiguracionGastosIndirectos
     {
-        public decimal IndirectoOficina { get; set; }
-        public decimal IndirectoCampo { get; set; }
-        public decimal Financiamiento { get; set; }
-        public decimal Utilidad { get; set; }
-        public decimal CargosAdicionales { get; set; }
+        public string IndirectoOficina { get; set; }
+        public string IndirectoCampo { get; set; }
+        public string Financiamiento { get; set; }
+        public string Utilidad { get; set; }
+        public string CargosAdicionales { get; set; }
     }
 }

@@ -26,11 +26,12 @@ namespace Opus.BusinessDomain.Propuesta
         public virtual CalculosDecimalesInfo CalculosDecimales { get; set; }
         public virtual string CalculosNombreImpuesto { get; set; }
         public virtual decimal CalculosPorcentajeImpuesto { get; set; }
-        public virtual decimal IndirectoOficina { get; set; }
-        public virtual decimal IndirectoCampo { get; set; }
-        public virtual decimal Financiamiento { get; set; }
-        public virtual decimal Utilidad { get; set; }
-        public virtual decimal CargosAdicionales { get; set; }
+        /// <summary>The names of the overheads (Sobrecosto.Nombre) that are the office and field indirect costs, the financing, the profit and the additional charges.</summary>
+        public virtual string IndirectoOficina { get; set; }
+        public virtual string IndirectoCampo { get; set; }
+        public virtual string Financiamiento { get; set; }
+        public virtual string Utilidad { get; set; }
+        public virtual string CargosAdicionales { get; set; }
         public virtual decimal OtrosPorcentajes { get; set; }
     }
 

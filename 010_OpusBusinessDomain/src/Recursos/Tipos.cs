@@ -18,9 +18,10 @@ namespace Opus.BusinessDomain.Recursos
         Imp_ISR = 12
     }
 
+    /// <summary>Whether a resource has a matrix; the value is kept in Recurso.Composicion (2 is simple, as 005 reads it).</summary>
     public enum ComposicionDeRecurso
     {
-        Simple = 0,
+        Simple = 2,
         Compuesto = 1
     }
 

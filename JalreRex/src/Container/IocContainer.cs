@@ -7,7 +7,7 @@ namespace Jalrerex.Container
     public sealed class IocContainer
     {
         private static readonly IocContainer instance = new IocContainer();
-        private readonly IWindsorContainer container = new WindsorContainer();
+        private readonly IWindsorContainer container = new Contenedor();
 
         private IocContainer()
         {
@@ -21,6 +21,15 @@ namespace Jalrerex.Container
         public IWindsorContainer GetContainer()
         {
             return container;
+        }
+
+        /// <summary>Windsor's container, except that a service nothing registered resolves to null, as its callers expect.</summary>
+        private sealed class Contenedor : WindsorContainer, IWindsorContainer
+        {
+            T IWindsorContainer.Resolve<T>()
+            {
+                return Kernel.HasComponent(typeof(T)) ? Resolve<T>() : default(T);
+            }
         }
     }
 

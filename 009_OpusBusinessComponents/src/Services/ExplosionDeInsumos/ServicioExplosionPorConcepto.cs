@@ -51,6 +51,7 @@ namespace Opus.BusinessComponents.Services.ExplosionDeInsumos
         {
             RecursosParaExplosion.Clear();
             bool profunda = parametros.Nivel == NivelDeExplosion.RecursosBasicos || parametros.Nivel == NivelDeExplosion.RecursosCompuestos;
+            var decimales = new NHProyectoPropuestaRepository(projectSessionId).ObtenerInformacionDeDecimales() ?? new CalculosDecimalesInfo();
             var resultado = new Dictionary<int, ConceptoParaExplosion>();
             foreach (var renglon in new NHHojaDePresupuestoRepository(projectSessionId).ObtenerRenglones())
             {
@@ -59,13 +60,13 @@ namespace Opus.BusinessComponents.Services.ExplosionDeInsumos
                 var explosion = new ConceptoParaExplosion { RenglonOid = renglon.Oid, ConceptoOid = renglon.Concepto?.Oid ?? 0 };
                 if (renglon.Concepto != null)
                 {
-                    var insumos = Explota(renglon.Concepto, 1m, profunda, new HashSet<int> { renglon.Concepto.Oid });
-                    explosion.DetallesExplosionables.AddRange(insumos.Select(i => new DetalleExplosionConcepto { Recurso = i.Key, CantidadOriginal = i.Value }));
+                    var insumos = Explota(renglon.Concepto, 1m, profunda, new HashSet<int> { renglon.Concepto.Oid }, decimales);
+                    explosion.DetallesExplosionables.AddRange(insumos);
                     if (!RecursosParaExplosion.ContainsKey(renglon.Concepto.Oid))
                     {
                         renglon.Concepto.DetallesExplosionables.Clear();
                         renglon.Concepto.DetallesExplosionables.AddRange(insumos.Select(i =>
-                            new DetalleExplosionRecurso { Recurso = i.Key, RecursoExplosionable = renglon.Concepto, CantidadOriginal = i.Value }));
+                            new DetalleExplosionRecurso { Recurso = i.Recurso, RecursoExplosionable = renglon.Concepto, CantidadOriginal = i.CantidadOriginal, Importes = i.Importes }));
                         RecursosParaExplosion[renglon.Concepto.Oid] = renglon.Concepto;
                     }
                 }
@@ -95,31 +96,39 @@ namespace Opus.BusinessComponents.Services.ExplosionDeInsumos
 
         /// <summary>
         /// The inputs of the resource's matrix, each with its quantity times the factor (labour and equipment per unit
-        /// of the matrix's yield, as the matrix costs them); compound ones taken apart when deep.
+        /// of the matrix's yield, as the matrix costs them; inputs measured as a percentage with the amount the matrix
+        /// works out for them, times the same factor); compound ones taken apart when deep.
         /// </summary>
-        private static List<KeyValuePair<Recurso, decimal>> Explota(Recurso recurso, decimal factor, bool profunda, HashSet<int> enCamino)
+        private static List<DetalleExplosionConcepto> Explota(Recurso recurso, decimal factor, bool profunda, HashSet<int> enCamino,
+            CalculosDecimalesInfo decimales)
         {
-            var insumos = new List<KeyValuePair<Recurso, decimal>>();
+            var insumos = new List<DetalleExplosionConcepto>();
             if (recurso.Matriz == null)
                 return insumos;
             decimal rendimiento = recurso.Matriz.Rendimiento;
+            var porcentajes = recurso.Matriz.ImportesDePorcentajes(decimales);
             foreach (var componente in recurso.Matriz.Componentes)
             {
                 var insumo = componente.Recurso;
                 if (insumo == null)
                     continue;
-                decimal cantidad = factor * componente.Cantidad;
+                decimal escala = factor;
                 if (rendimiento != 0 && (insumo.Tipo == TipoDeRecurso.ManoDeObra || insumo.Tipo == TipoDeRecurso.Equipo
                     || insumo.Tipo == TipoDeRecurso.EquipoCostoHorario))
-                    cantidad /= rendimiento;
+                    escala /= rendimiento;
+                decimal cantidad = escala * componente.Cantidad;
                 bool compuesto = insumo.Matriz != null && insumo.Matriz.Componentes.Count > 0;
                 if (profunda && compuesto && enCamino.Add(insumo.Oid))
                 {
-                    insumos.AddRange(Explota(insumo, cantidad, true, enCamino));
+                    insumos.AddRange(Explota(insumo, cantidad, true, enCamino, decimales));
                     enCamino.Remove(insumo.Oid);
                 }
                 else
-                    insumos.Add(new KeyValuePair<Recurso, decimal>(insumo, cantidad));
+                {
+                    decimal[] importes;
+                    insumos.Add(new DetalleExplosionConcepto { Recurso = insumo, CantidadOriginal = cantidad,
+                        Importes = porcentajes.TryGetValue(componente, out importes) ? importes.Select(i => escala * i).ToArray() : null });
+                }
             }
             return insumos;
         }
@@ -151,28 +160,26 @@ namespace Opus.BusinessComponents.Services.ExplosionDeInsumos
         public void CalculaAcumuladoresDeRenglonUnitarias(IEnumerable<DetalleExplosionRecurso> primerNivel, IEnumerable<DetalleExplosionRecurso> profunda,
             RenglonDePresupuesto renglon, bool calcularConCantidadExtra)
         {
-            Asigna(renglon, primerNivel.Select(d => new KeyValuePair<Recurso, decimal>(d.Recurso, d.CantidadOriginal)),
-                profunda.Select(d => new KeyValuePair<Recurso, decimal>(d.Recurso, d.CantidadOriginal)), calcularConCantidadExtra);
+            Asigna(renglon, primerNivel, profunda, calcularConCantidadExtra);
         }
 
         /// <summary>The amounts of a unit grouper from the inputs of the concepts below it.</summary>
         public void CalculaAcumuladoresDeRenglonConcepto(IEnumerable<DetalleExplosionConcepto> primerNivel, IEnumerable<DetalleExplosionConcepto> profunda,
             RenglonDePresupuesto renglon, bool calcularConCantidadExtra)
         {
-            Asigna(renglon, primerNivel.Select(d => new KeyValuePair<Recurso, decimal>(d.Recurso, d.CantidadOriginal)),
-                profunda.Select(d => new KeyValuePair<Recurso, decimal>(d.Recurso, d.CantidadOriginal)), calcularConCantidadExtra);
+            Asigna(renglon, primerNivel, profunda, calcularConCantidadExtra);
         }
 
-        private static IEnumerable<KeyValuePair<Recurso, decimal>> Insumos(Dictionary<int, ConceptoParaExplosion> explosion, RenglonDePresupuesto renglon)
+        private static IEnumerable<DetalleExplosionBase> Insumos(Dictionary<int, ConceptoParaExplosion> explosion, RenglonDePresupuesto renglon)
         {
             ConceptoParaExplosion concepto;
             return explosion != null && explosion.TryGetValue(renglon.Oid, out concepto)
-                ? concepto.DetallesExplosionables.Select(d => new KeyValuePair<Recurso, decimal>(d.Recurso, d.CantidadOriginal))
-                : Enumerable.Empty<KeyValuePair<Recurso, decimal>>();
+                ? concepto.DetallesExplosionables
+                : Enumerable.Empty<DetalleExplosionBase>();
         }
 
-        private void Asigna(RenglonDePresupuesto r, IEnumerable<KeyValuePair<Recurso, decimal>> primerNivel,
-            IEnumerable<KeyValuePair<Recurso, decimal>> profunda, bool conCantidadExtra)
+        private void Asigna(RenglonDePresupuesto r, IEnumerable<DetalleExplosionBase> primerNivel,
+            IEnumerable<DetalleExplosionBase> profunda, bool conCantidadExtra)
         {
             var c = CostosPorTipo(primerNivel);
             var e = CostosPorTipo(profunda);
@@ -211,28 +218,32 @@ namespace Opus.BusinessComponents.Services.ExplosionDeInsumos
             r.TotalFleteExplotado = total(r.CostoFleteExplotado); r.TotalFleteExplotadoMn = total(r.CostoFleteExplotadoMn); r.TotalFleteExplotadoMe = total(r.CostoFleteExplotadoMe);
             r.TotalContratoExplotado = total(r.CostoContratoExplotado); r.TotalContratoExplotadoMn = total(r.CostoContratoExplotadoMn); r.TotalContratoExplotadoMe = total(r.CostoContratoExplotadoMe);
 
-            var manoDeObra = profunda.Where(i => Tipo(i.Key) == TipoDeRecurso.ManoDeObra).ToList();
-            r.CantidadUnitManoDeObraJor = manoDeObra.Sum(i => i.Value).Precision(decimales.CantidadesEnMatrices);
+            var manoDeObra = profunda.Where(i => Tipo(i.Recurso) == TipoDeRecurso.ManoDeObra).ToList();
+            r.CantidadUnitManoDeObraJor = manoDeObra.Sum(i => i.CantidadOriginal).Precision(decimales.CantidadesEnMatrices);
             r.CantidadUnitManoDeObraHh = (r.CantidadUnitManoDeObraJor * HorasPorJornada).Precision(decimales.CantidadesEnMatrices);
             r.CantidadManoDeObraJor = (r.CantidadUnitManoDeObraJor * cantidad).Precision(decimales.CantidadesEnMatrices);
             r.CantidadManoDeObraHh = (r.CantidadUnitManoDeObraHh * cantidad).Precision(decimales.CantidadesEnMatrices);
-            r.ManoDeObraSalarioBase = manoDeObra.Sum(i => (i.Value * ((i.Key as RecursoManoDeObra)?.SalarioBase ?? 0m)).Precision(decimales.Costos));
+            r.ManoDeObraSalarioBase = manoDeObra.Sum(i => (i.CantidadOriginal * ((i.Recurso as RecursoManoDeObra)?.SalarioBase ?? 0m)).Precision(decimales.Costos));
             r.TotalManoDeObraSalarioBase = total(r.ManoDeObraSalarioBase);
         }
 
-        /// <summary>The cost per unit of each kind (rows in the order of Asigna) in the three currencies.</summary>
-        private decimal[,] CostosPorTipo(IEnumerable<KeyValuePair<Recurso, decimal>> insumos)
+        /// <summary>
+        /// The cost per unit of each kind (rows in the order of Asigna) in the three currencies: an input's quantity
+        /// times its unit cost, or the amount the explosion carries for an input measured as a percentage.
+        /// </summary>
+        private decimal[,] CostosPorTipo(IEnumerable<DetalleExplosionBase> insumos)
         {
             var costos = new decimal[8, 3];
             foreach (var insumo in insumos)
             {
-                int fila = Fila(Tipo(insumo.Key));
+                int fila = Fila(Tipo(insumo.Recurso));
                 if (fila < 0)
                     continue;
-                decimal cantidad = insumo.Value.Precision(decimales.CantidadesEnMatrices);
-                costos[fila, 0] += (cantidad * insumo.Key.CostoUnitario).Precision(decimales.Costos);
-                costos[fila, 1] += (cantidad * insumo.Key.CostoUnitarioMn).Precision(decimales.Costos);
-                costos[fila, 2] += (cantidad * insumo.Key.CostoUnitarioMe).Precision(decimales.Costos);
+                decimal cantidad = insumo.CantidadOriginal.Precision(decimales.CantidadesEnMatrices);
+                var importes = insumo.Importes ?? new[] { cantidad * insumo.Recurso.CostoUnitario, cantidad * insumo.Recurso.CostoUnitarioMn,
+                    cantidad * insumo.Recurso.CostoUnitarioMe };
+                for (int moneda = 0; moneda < 3; moneda++)
+                    costos[fila, moneda] += importes[moneda].Precision(decimales.Costos);
             }
             return costos;
         }

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using JalreRex.Commons.Rounding;
+using Opus.BusinessDomain.Propuesta;
 
 namespace Opus.BusinessDomain.Recursos.Matrices
 {
@@ -65,10 +66,29 @@ namespace Opus.BusinessDomain.Recursos.Matrices
         /// </summary>
         public virtual void CalculaTotales(RecalculoInfo recalculoInfo, bool recalcularHijos)
         {
-            var decimales = recalculoInfo.DecimalesInfo;
+            Recurso.RecalculaAntesDeCalcularMatriz(recalculoInfo);
+            if (recalcularHijos)
+                foreach (var componente in Componentes)
+                    componente.Recurso?.RecalculaCostos(recalculoInfo, true);
+            AsignaTotales(Suma(recalculoInfo.DecimalesInfo, null));
+            Recurso.RecalculaDespuesDeCalcularMatriz(recalculoInfo);
+        }
+
+        /// <summary>
+        /// The amount of each component measured in a percentage unit, in base, national and foreign currency, as
+        /// CalculaTotales adds it to the total of its kind (before labour and equipment are divided by the yield).
+        /// </summary>
+        public virtual IDictionary<RecursoComponente, decimal[]> ImportesDePorcentajes(CalculosDecimalesInfo decimales)
+        {
+            var importes = new Dictionary<RecursoComponente, decimal[]>();
+            Suma(decimales, importes);
+            return importes;
+        }
+
+        private Dictionary<TipoDeRecurso, decimal[]> Suma(CalculosDecimalesInfo decimales, IDictionary<RecursoComponente, decimal[]> importes)
+        {
             int dCant = decimales.CantidadesEnMatrices;
             int dCosto = decimales.Costos;
-            Recurso.RecalculaAntesDeCalcularMatriz(recalculoInfo);
             var totales = new Dictionary<TipoDeRecurso, decimal[]>();
             foreach (TipoDeRecurso tipo in Enum.GetValues(typeof(TipoDeRecurso)))
                 totales[tipo] = new decimal[3];
@@ -79,8 +99,6 @@ namespace Opus.BusinessDomain.Recursos.Matrices
                 var recurso = componente.Recurso;
                 if (recurso == null)
                     continue;
-                if (recalcularHijos)
-                    recurso.RecalculaCostos(recalculoInfo, true);
                 if (recurso.EsPorcentaje)
                 {
                     porcentajes.Add(componente);
@@ -98,12 +116,13 @@ namespace Opus.BusinessDomain.Recursos.Matrices
                     Rendimiento.Precision(dCant), dCosto);
                 decimal cantidad = componente.Cantidad.Precision(dCant);
                 var total = totales[componente.Recurso.Tipo];
+                var importe = new decimal[3];
                 for (int moneda = 0; moneda < 3; moneda++)
-                    total[moneda] += (cantidad * baseDelPorcentaje[moneda]).Precision(dCosto);
+                    total[moneda] += importe[moneda] = (cantidad * baseDelPorcentaje[moneda]).Precision(dCosto);
+                if (importes != null)
+                    importes[componente] = importe;
             }
-
-            AsignaTotales(totales);
-            Recurso.RecalculaDespuesDeCalcularMatriz(recalculoInfo);
+            return totales;
         }
 
         /// <summary>Sets the yield (units of the resource per unit of time) and recalculates the totals.</summary>
