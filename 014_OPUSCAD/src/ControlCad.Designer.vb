@@ -31,7 +31,7 @@ Partial Class ControlCad
         Me.hideContainerRight = New DevExpress.XtraBars.Docking.AutoHideContainer()
         Me.DockPanel1 = New DevExpress.XtraBars.Docking.DockPanel()
         Me.DockPanel1_Container = New DevExpress.XtraBars.Docking.ControlContainer()
-        Me.ParametrosCAD1 = New OPUSCAD.ParametrosCAD()
+        Me.ParametrosCAD1 = New Global.OPUSCAD.ParametrosCAD()
         CType(Me.BarAndDockingController1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.DockManager1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.hideContainerRight.SuspendLayout()
@@ -142,7 +142,7 @@ Partial Class ControlCad
     Friend WithEvents DockManager1 As DevExpress.XtraBars.Docking.DockManager
     Friend WithEvents DockPanel1 As DevExpress.XtraBars.Docking.DockPanel
     Friend WithEvents DockPanel1_Container As DevExpress.XtraBars.Docking.ControlContainer
-    Friend WithEvents ParametrosCAD1 As OPUSCAD.ParametrosCAD
+    Friend WithEvents ParametrosCAD1 As Global.OPUSCAD.ParametrosCAD
     Friend WithEvents hideContainerRight As DevExpress.XtraBars.Docking.AutoHideContainer
 
 End Class

@@ -158,12 +158,13 @@ Public Class ControlCad
 
             Case "opendialog"
                 ' The current drawing is replaced by a new one before the dialog. This case only
-                ' records the chosen path and opens nothing. On cancel, fileNameAbrirPlano keeps
-                ' its previous value.
+                ' records the chosen path and opens nothing. On cancel, fileNameAbrirPlano is
+                ' cleared.
                 VdFramedControl1.BaseControl.ActiveDocument.[New]()
                 Dim fname As Object = VdFramedControl1.BaseControl.ActiveDocument.GetOpenFileNameDlg(0S, "", 0S)
 
                 If fname Is Nothing Then
+                    fileNameAbrirPlano = Nothing
                     Exit Sub
                 End If
                 fileNameAbrirPlano = CType(fname, String)
@@ -652,7 +653,7 @@ Public Class ControlCad
 
     Public Function AbrirDialogoPlano()
         ExecuteCommand("opendialog")
-        ' If the dialog is cancelled, this returns the previously chosen path.
+        ' If the dialog is cancelled, this returns Nothing.
         Return fileNameAbrirPlano
     End Function
 
@@ -853,7 +854,7 @@ Public Class ControlCad
     ''' </summary>
     ''' <param name="tipoMedicion">ControlCad.TipoMedicion.Distancia o ControlCad.TipoMedicion.Area</param>
     ''' <returns></returns>
-    Public Function MedirLinea(ByVal tipoMedicion As OPUSCAD.ControlCad.TipoMedicion) As Double
+    Public Function MedirLinea(ByVal tipoMedicion As Global.OPUSCAD.ControlCad.TipoMedicion) As Double
         ExecuteCommand("line")
         Dim linea As vdFigures.vdLine = VdFramedControl1.BaseControl.ActiveDocument.FindFromHandle(handler, GetType(vdFigures.vdLine))
         If Not IsNothing(linea) Then
@@ -874,7 +875,7 @@ Public Class ControlCad
     ''' </summary>
     ''' <param name="tipoMedicion">ControlCad.TipoMedicion.Distancia o ControlCad.TipoMedicion.Area</param>
     ''' <returns></returns>
-    Public Function MedirPoliLinea(ByVal tipoMedicion As OPUSCAD.ControlCad.TipoMedicion) As Double
+    Public Function MedirPoliLinea(ByVal tipoMedicion As Global.OPUSCAD.ControlCad.TipoMedicion) As Double
         ExecuteCommand("polyline")
         Dim linea As vdFigures.vdPolyline = VdFramedControl1.BaseControl.ActiveDocument.FindFromHandle(handler, GetType(vdFigures.vdPolyline))
         If Not IsNothing(linea) Then

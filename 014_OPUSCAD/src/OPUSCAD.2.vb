@@ -31,8 +31,8 @@ Partial Public Class OPUSCad
     ''' These paths are built from the executable's folder when the control is created, so the files
     ''' must sit beside the executable whatever the working directory.
     ''' </summary>
-    Dim soldaTiaSQL As String = Application.StartupPath & "\SoldaTia.sdf"
-    Dim soldaTiaXLS As String = Application.StartupPath & "\SoldaTia.xls"
+    Dim ecoCadSQL As String = Application.StartupPath & "\SoldaTia.sdf"
+    Dim ecoCadXLS As String = Application.StartupPath & "\SoldaTia.xls"
     Dim conexionProyecto As New SqlCeConnection
     Dim proyectoAbierto As Boolean = False
     Dim planoAbierto As Boolean = False

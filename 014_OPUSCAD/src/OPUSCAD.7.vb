@@ -21,6 +21,9 @@ Partial Public Class OPUSCad
 
         DsoFramer
         SpreadSheetGear
+        SpreadGear
+        Otro
+        consinExcel
 
     End Enum
 
@@ -108,9 +111,9 @@ Partial Public Class OPUSCad
     ''' The topic is looked up by its topic ID in the help file. Any failure to show it is reported
     ''' as a missing help file.
     ''' </summary>
-    Public Sub MuestraAyuda(ByVal ctrl As Windows.Forms.Control, ByVal topico As String)
+    Public Sub MuestraAyuda(ByVal ctrl As System.Windows.Forms.Control, ByVal topico As String)
         Try
-            Windows.Forms.Help.ShowHelp(ctrl, archivoHelp, Windows.Forms.HelpNavigator.TopicId, topico)
+            System.Windows.Forms.Help.ShowHelp(ctrl, archivoHelp, System.Windows.Forms.HelpNavigator.TopicId, topico)
         Catch ex As Exception
             MessageBox.Show("No se encontro el archivo de ayuda.", "OPUS", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try

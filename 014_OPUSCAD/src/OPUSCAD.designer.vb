@@ -919,6 +919,7 @@ Partial Class OPUSCad
         Me.btnBarAbrirExcel.ActAsDropDown = True
         Me.btnBarAbrirExcel.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.DropDown
         Me.btnBarAbrirExcel.Caption = "Opciones de hoja de cálculo"
+        Me.btnBarAbrirExcel.DropDownControl = Me.PopupOpcionesExcel
         Me.btnBarAbrirExcel.Glyph = My.Resources.Resource.excel_16
         Me.btnBarAbrirExcel.Id = 39
         Me.btnBarAbrirExcel.Name = "btnBarAbrirExcel"

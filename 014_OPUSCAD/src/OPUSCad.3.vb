@@ -133,10 +133,12 @@ Partial Public Class OPUSCad
             ' Marking the component as SpreadsheetGear lets AbrirExcel close and reopen workbooks
             ' in this control later.
             componente = ComponenteExcel.SpreadSheetGear
-            ' Each call makes a new control and adds it to the panel. Reassigning the WithEvents
+            ' Each call replaces the panel's sheet control with a new one. Reassigning the WithEvents
             ' field moves its handlers to the new instance.
+            SplitContainerControl1.Panel1.Controls.Remove(SpreadSheet)
             SpreadSheet = New SpreadSheet()
             SplitContainerControl1.Panel1.Controls.Add(SpreadSheet)
+            SpreadSheet.Dock = DockStyle.Fill
             SpreadSheet.Location = New System.Drawing.Point(0, 17)
             SpreadSheet.LookAndFeel.SkinName = "Money Twins"
             SpreadSheet.LookAndFeel.UseDefaultLookAndFeel = False
@@ -171,7 +173,7 @@ Partial Public Class OPUSCad
         eco.Filter = "Hojas de cálculo|*.xls;*.xlsx"
         eco.Title = "Seleccione una hoja de números generadores"
 
-        If eco.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If eco.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
             AbrirExcel(eco.FileName)
             ' Set only after the user confirms the dialog. Cancelling leaves the current workbook

@@ -164,7 +164,7 @@ Partial Public Class OPUSCad
         ' indice is a digit, Mid(Celda, 1, indice) is exactly the letters before it. For "AB15",
         ' index 1 is 'B' and index 2 is '1', giving "AB" and 15. An empty string skips the loop
         ' and leaves both outputs unchanged.
-        For indice = 1 To Celda.Length
+        For indice = 1 To Celda.Length - 1
             If IsNumeric(Celda(indice)) Then
                 CeldaLtr = Mid(Celda, 1, indice)
                 CeldaNum = Celda.Replace(CeldaLtr, "")
@@ -595,10 +595,11 @@ Partial Public Class OPUSCad
 
     Private Sub GuardarUltimoPlanoAbierto(ByVal rutaPlano As String)
         Dim sql As String
-        ' When tblProyecto has no rows, this call only inserts a blank row and rutaPlano is not
-        ' written.
+        ' When tblProyecto has no rows (a new project), the row is inserted with rutaPlano and is
+        ' kept in tblProyecto, so later calls update it.
         If tblProyecto.Rows.Count = 0 Then
-            sql = String.Format("INSERT INTO PROYECTO (ULTIMAHOJACALCULO, ULTIMOPLANO) VALUES ('','')")
+            sql = String.Format("INSERT INTO PROYECTO (ULTIMAHOJACALCULO, ULTIMOPLANO) VALUES ('',@rutaPlano)")
+            tblProyecto.Rows.Add()
         Else
             sql = "UPDATE PROYECTO SET ULTIMOPLANO = @rutaPlano "
         End If

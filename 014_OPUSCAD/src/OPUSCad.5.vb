@@ -34,7 +34,7 @@ Partial Public Class OPUSCad
 
     Private Sub btnBarFactorEscala_EditValueChanged(sender As Object, e As EventArgs) Handles btnBarFactorEscala.EditValueChanged
         ' CDbl throws if the editor value is empty or not numeric.
-        factorEscala = CDbl(btnFactorEscala.EditValue)
+        factorEscala = CDbl(btnBarFactorEscala.EditValue)
 
     End Sub
 
@@ -349,15 +349,20 @@ Partial Public Class OPUSCad
                 da.Fill(tblEtiquetas)
             End Try
             ControlCad1.tblEtiquetas = tblEtiquetas
-            ControlCad1.InicializaEtiquetas(tblEtiquetas)
             GridControlPlanos.DataSource = tblAsociacionesPlanos
             proyectoAbierto = True
             SeteaBotonesEnabled()
 
-            AddHandler ControlCad1.ParametrosCAD1.Etiqueta, AddressOf AgregaEtiqueta
-            AddHandler ControlCad1.ParametrosCAD1.CambioPrefijo, AddressOf ActualizaConfiguracionParametros
+            ' The handlers are attached on the first project opened only, before its first prefix is selected.
+            Static conManejadores As Boolean
+            If Not conManejadores Then
+                AddHandler ControlCad1.ParametrosCAD1.Etiqueta, AddressOf AgregaEtiqueta
+                AddHandler ControlCad1.ParametrosCAD1.CambioPrefijo, AddressOf ActualizaConfiguracionParametros
 
-            AddHandler ControlCad1.eventoParametros, AddressOf EventoParametrosCad
+                AddHandler ControlCad1.eventoParametros, AddressOf EventoParametrosCad
+                conManejadores = True
+            End If
+            ControlCad1.InicializaEtiquetas(tblEtiquetas)
 
             ' A project with no PROYECTO row stops here, so no last drawing or spreadsheet is
             ' reopened and GuardarUltimoProyectoAbierto is not called.
@@ -431,8 +436,8 @@ Partial Public Class OPUSCad
     End Sub
 
     ''' <summary>
-    ''' Splits the command line at commas into ArgArray(1) onward, upper-cased and trimmed. Example:
-    ''' "a, b ,c" gives A, B, C and returns 3. An empty command line returns 1. ArgArray must be
+    ''' Splits the command line at commas into ArgArray(1) onward, trimmed. Example:
+    ''' "a, b ,c" gives a, b, c and returns 3. An empty command line returns 1. ArgArray must be
     ''' sized to at least MaxArgs + 1 before the call, and characters are appended to whatever each
     ''' slot already holds.
     ''' </summary>
@@ -448,7 +453,7 @@ Partial Public Class OPUSCad
 
         'Fill our argument array
         For I = 1 To Len(CmdStr)
-            K = UCase$(Mid$(CmdStr, I, 1))
+            K = Mid$(CmdStr, I, 1)
             If Not K = "," Then
                 ArgArray(ArgCntr) = ArgArray(ArgCntr) & K
             Else
@@ -463,7 +468,7 @@ Partial Public Class OPUSCad
 
         'remove any extra spaces
         For I = 1 To ArgCntr
-            ArgArray(I) = UCase$(Trim$(ArgArray(I)))
+            ArgArray(I) = Trim$(ArgArray(I))
         Next I
         'return # of args
         Obtener_Linea_Comando = ArgCntr

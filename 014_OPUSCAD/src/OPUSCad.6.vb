@@ -190,6 +190,7 @@ Partial Public Class OPUSCad
         ' The tree keeps its own DataTable reference, so the connection object can be disposed
         ' once loading ends.
         conex.Dispose()
+        panelOPUS.Visibility = DevExpress.XtraBars.Docking.DockVisibility.Visible
     End Sub
 
     Private Sub btnEnviaraCelda_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnEnviaraCelda.ItemClick
@@ -236,7 +237,7 @@ Partial Public Class OPUSCad
     End Sub
 
     Private Sub AgregarHoja()
-        ObtenerHojaActiva()
+        SpreadSheet.NuevaHoja()
     End Sub
 
     Private Sub btnCeldaCantidades_Click(sender As Object, e As EventArgs) Handles btnCeldaCantidades.Click
@@ -466,7 +467,7 @@ Partial Public Class OPUSCad
 
         Try
             Dim paramCAD As ParametrosCAD = ControlCad1.ParametrosCAD1
-            Dim fila() As DataRow = tblEtiquetas.Select("prefijo =  '" & EscaparTextoSql(paramCAD.comboPrefijos.SelectedText) & "'")
+            Dim fila() As DataRow = tblEtiquetas.Select("prefijo =  '" & EscaparTextoSql(paramCAD.comboPrefijos.SelectedItem) & "'")
             If fila.GetUpperBound(0) < 0 Then
                 Exit Sub
             End If
@@ -492,7 +493,7 @@ Partial Public Class OPUSCad
     Private Sub EventoParametrosCad()
         Dim paramCAD As ParametrosCAD = ControlCad1.ParametrosCAD1
 
-        Dim prefijo As String = paramCAD.comboPrefijos.SelectedText
+        Dim prefijo As String = paramCAD.comboPrefijos.SelectedItem
         Dim capa As String = paramCAD.TxtCapa.Text
         ' Stored as "R,G,B" without spaces, the form ActualizaConfiguracionParametros splits. It
         ' holds only digits and commas, so it needs no escaping.
@@ -514,7 +515,7 @@ Partial Public Class OPUSCad
                         EscaparTextoSql(letra),
                         EscaparTextoSql(prefijo)), conexionProyecto)
 
-        Dim fila() As DataRow = tblEtiquetas.Select("prefijo =  '" & EscaparTextoSql(paramCAD.comboPrefijos.SelectedText) & "'")
+        Dim fila() As DataRow = tblEtiquetas.Select("prefijo =  '" & EscaparTextoSql(paramCAD.comboPrefijos.SelectedItem) & "'")
         If fila.GetUpperBound(0) < 0 Then
             Exit Sub
         End If

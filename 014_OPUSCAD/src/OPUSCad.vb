@@ -74,10 +74,6 @@ Partial Public Class OPUSCad
     'Tabla que contiene las entidades que serán plasmadas en el plano que pueden contener etiquetas con nro. de fila y bloques
     'El tipoMedicion establece si se realizara un seguimiento de imagen automatico (applycommand) o un seguimiento completo (vdFramedControls1.vdCad1)
     Private tipoMedicion As ControlCad.TipoMedicion
-    ''' <summary>
-    ''' The single As String clause applies to both names.
-    ''' </summary>
-    Private ecoCadSQL, ecoCadXLS As String
 
 
     Private Const MaxArgs As Integer = 10

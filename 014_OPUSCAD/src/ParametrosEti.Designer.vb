@@ -21,7 +21,7 @@ Partial Class ParametrosEti
     Private Sub InitializeComponent()
         Me.BtnAceptar = New DevExpress.XtraEditors.SimpleButton()
         Me.BtnCancelar = New DevExpress.XtraEditors.SimpleButton()
-        Me.ParametrosCAD1 = New OPUSCAD.ParametrosCAD()
+        Me.ParametrosCAD1 = New Global.OPUSCAD.ParametrosCAD()
         Me.SuspendLayout()
         '
         'BtnAceptar

@@ -1,0 +1,72 @@
+Imports NPOI.HSSF.UserModel
+Imports VectorDraw.Professional.vdFigures
+Imports VectorDraw.Professional.vdPrimaries
+
+''' <summary>The sheet: open a workbook, the base sheet (copy, set), the drawing's picture in the sheet.</summary>
+Public Class HojaTests
+
+    <Fact>
+    Public Sub AbrirHojaDeCalculoDesdeSusOpciones()
+        Using s As New Sesion
+            s.CrearProyecto("Obra")
+            Dim libro = Path.Combine(s.Carpeta, "medidas.xls")
+            File.Copy(Path.Combine(s.Carpeta, "SoldaTia.xls"), libro)
+
+            s.Responder(Sesion.Archivo(libro))
+            s.Opus.btnAbrirGeneradora.PerformClick()
+
+            Assert.Equal(libro, s.Opus.ObtenerRutaExcel())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CopiarGeneradoraBaseAbreLaCopiaYEstablecerlaLaReemplaza()
+        Using s As New Sesion
+            s.CrearProyecto("Obra")
+            Dim copia = Path.Combine(s.Carpeta, "copia.xls")
+            s.Responder(Sesion.Si, Sesion.Archivo(copia))
+            s.Opus.btnCopiarGeneradoraBase.PerformClick()
+            Assert.Equal(copia, s.Opus.ObtenerRutaExcel())
+
+            ' A workbook opened, then set as the base.
+            s.Opus.SeteaValorCelda("A1", "nueva base")
+            s.Opus.SpreadSheet.Guardar()
+            s.Responder(Sesion.Archivo(copia))
+            s.Opus.btnAbrirGeneradora.PerformClick()
+            s.Responder(Sesion.Si, Sesion.Archivo(copia), Sesion.Aceptar)
+            s.Opus.btnEstablecerGeneradoraBase.PerformClick()
+
+            Dim base = Path.Combine(s.Carpeta, "SoldaTia.xls")
+            Assert.Equal(base, s.Opus.ObtenerRutaExcel())
+            Assert.Equal("nueva base", s.Celda("A1"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImagenDelPlanoSePegaEnLaHoja()
+        Using s As New Sesion
+            s.CrearProyecto("Obra")
+            Sesion.Llamar(s.Opus, "AbrePlanoCad", s.HacerPlano("planta.dxf"))
+            Dim libro = s.AbrirHoja("generadora.xls")
+            s.Opus.cmdPlanoCompleto.PerformClick()
+            s.Opus.SpreadSheet.Guardar()
+
+            Using f = File.OpenRead(libro)
+                Assert.Equal(1, New HSSFWorkbook(f).GetAllPictures().Count)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GrisesPesanRojoVerdeYAzul()
+        Using s As New Sesion
+            Dim color As New Bitmap(2, 1)
+            color.SetPixel(0, 0, System.Drawing.Color.FromArgb(100, 200, 0))
+            color.SetPixel(1, 0, System.Drawing.Color.FromArgb(100, 100, 100))
+            Dim gris = s.Opus.ConvertToGrayscale(color)
+            Assert.Equal(148, gris.GetPixel(0, 0).R)
+            Assert.Equal(100, gris.GetPixel(1, 0).G)
+        End Using
+    End Sub
+
+End Class

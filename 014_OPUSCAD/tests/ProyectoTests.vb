@@ -1,0 +1,79 @@
+''' <summary>The project file (.poc): create, open, drawings of the project.</summary>
+Public Class ProyectoTests
+
+    <Fact>
+    Public Sub CrearProyectoHaceLaBaseConSusTablasYLaAbre()
+        Using s As New Sesion
+            Dim poc = s.CrearProyecto("Obra")
+
+            Assert.True(File.Exists(poc))
+            Assert.True(s.Opus.btnBarAbrirPlano.Enabled)
+            Assert.Equal(0, s.Consulta("SELECT * FROM REFERENCIAS").Rows.Count)
+            Dim eti = s.Consulta("SELECT * FROM ETIQUETAS")
+            Assert.Equal("ETI-1", eti.Rows(0)("Prefijo"))
+            Assert.Equal("ETI-1", s.Opus.ControlCad1.ParametrosCAD1.comboPrefijos.SelectedItem)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AbrirProyectoReabreElUltimoPlano()
+        Dim carpeta As String
+        Using s As New Sesion
+            Dim poc = s.CrearProyecto("Obra")
+            Dim plano = s.HacerPlano("planta.dxf")
+            Sesion.Llamar(s.Opus, "AbrePlanoCad", plano)
+            Assert.Equal(plano, s.Opus.ControlCad1.RutaPlano())
+
+            Using otra As New Sesion
+                Sesion.Llamar(otra.Opus, "AbrirProyectoOPUSCAD", poc)
+                Assert.Equal(plano, otra.Opus.ControlCad1.RutaPlano())
+                Assert.Equal(5, otra.Doc.Model.Entities.Count)
+                Assert.True(otra.Opus.btnBarLinea.Enabled)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ListaDePlanosAgregaAbreYQuita()
+        Using s As New Sesion
+            s.CrearProyecto("Obra")
+            Dim plano = s.HacerPlano("planta.dxf")
+            ' Agregar (answering its open dialog), then Abrir the row added.
+            s.Responder(Sub(f)
+                            Dim d = DirectCast(f, DlgSeleccionPlanos)
+                            d.btnAgregarPlano.PerformClick()
+                            d.btnAbrirPlano.PerformClick()
+                        End Sub, Sesion.Archivo(plano))
+            s.Opus.btnBarAbrirPlano.PerformClick()
+
+            Assert.Equal(plano, s.Opus.ControlCad1.RutaPlano())
+            Assert.Equal(1, s.Consulta("SELECT * FROM ASOCIACIONES WHERE TIPO = 0").Rows.Count)
+
+            ' Quitar the row, confirming.
+            s.Responder(Sub(f)
+                            Dim d = DirectCast(f, DlgSeleccionPlanos)
+                            d.gridviewPlanos.FocusedRowHandle = 0
+                            d.btnQuitarPlano.PerformClick()
+                            d.Close()
+                        End Sub, Sesion.Si)
+            s.Opus.btnBarAbrirPlano.PerformClick()
+            Assert.Equal(0, s.Consulta("SELECT * FROM ASOCIACIONES").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GuardarPlanoComoEscribeElDibujo()
+        Using s As New Sesion
+            s.CrearProyecto("Obra")
+            Sesion.Llamar(s.Opus, "AbrePlanoCad", s.HacerPlano("planta.dxf"))
+            Dim copia = Path.Combine(s.Carpeta, "copia.dxf")
+
+            s.Responder(Sesion.Archivo(copia))
+            s.Opus.btnBarGuardarPlano.PerformClick()
+
+            Assert.True(File.Exists(copia))
+            Assert.Equal(copia, s.Opus.ControlCad1.RutaPlano())
+        End Using
+    End Sub
+
+End Class
