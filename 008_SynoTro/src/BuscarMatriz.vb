@@ -7,7 +7,9 @@ Public Class BuscarMatriz
 	Private Permitir_Usar As Boolean
 	Private Ordenamiento As SortOrder = SortOrder.Ascending
 
-	Public Declare Function GetDriveType Lib "kernel32" Alias "GetDriveTypeA" (ByVal nDrive As String) As Integer
+	Public Function GetDriveType(ByVal nDrive As String) As Integer
+	    Return New IO.DriveInfo(nDrive).DriveType
+	End Function
 
     ''' <summary>
     ''' Design/use mode. A type letter outside the Case list leaves Extencion as Nothing, which

@@ -17,7 +17,9 @@ Public Class BuscarMatrizLink
 
 #Region "Variables"
 
-    Public Declare Function GetDriveType Lib "kernel32" Alias "GetDriveTypeA" (ByVal nDrive As String) As Integer
+    Public Function GetDriveType(ByVal nDrive As String) As Integer
+        Return New IO.DriveInfo(nDrive).DriveType
+    End Function
     ''' <summary>
     ''' This array has slots 0 to 20, and Agregar_Nivel only fills 0 to 19.
     ''' </summary>

@@ -470,7 +470,7 @@ L0:
         End Try
         Cm.Dispose()
     End Sub
-    Public Sub LLenar_DataSet_DTControles(ByRef Ds As DataSet, ByVal Tabla As String, ByVal Sqlstmt As String, ByVal Cn As System.Data.OleDb.OleDbConnection, ByRef TBL As DataTable, ByVal Existe As Boolean, ByVal NombreDisco As String, Optional ByRef Estado As Boolean = True)
+    Public Sub LLenar_DataSet_DTControles(ByRef Ds As DataSet, ByVal Tabla As String, ByVal Sqlstmt As String, ByVal Cn As OleDb.OleDbConnection, ByRef TBL As DataTable, ByVal Existe As Boolean, ByVal NombreDisco As String, Optional ByRef Estado As Boolean = True)
         On Error GoTo L0
 
         If Not Existe Then Ds = New DataSet

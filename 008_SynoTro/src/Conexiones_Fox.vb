@@ -680,6 +680,7 @@ L0:
     End Sub
 
     Public Sub CopiarVacio(directorioDestino As String)
+        If Not System.IO.File.Exists(System.Windows.Forms.Application.StartupPath & "\Vacio.SDF") Then CrearVacio(System.Windows.Forms.Application.StartupPath & "\Vacio.SDF")
         ' Any existing database file at the destination is overwritten by the empty template.
         System.IO.File.Copy(System.Windows.Forms.Application.StartupPath & "\Vacio.SDF", directorioDestino & "\" & sqlFileName, True)
     End Sub
@@ -923,6 +924,36 @@ L0:
         columnas.Add("Piezas nvarchar(20) ")
         SqlCrearTabla(conexion, "HP", columnas)
     End Sub
+
+    ''' <summary>
+    ''' Makes the empty template database from Vacio.sql, shipped beside the program.
+    ''' </summary>
+    Private Sub CrearVacio(archivo As String)
+        Dim cn As SqlCeConnection
+        Dim motor As New SqlCeEngine("Data Source=" & archivo)
+        motor.CreateDatabase()
+        SqlConexionNueva(archivo, cn, True)
+        For Each sentencia As String In System.IO.File.ReadAllText(System.Windows.Forms.Application.StartupPath & "\Vacio.sql").Split(";"c)
+            Dim lineas = sentencia.Split(vbLf).Where(Function(l) Not l.TrimStart().StartsWith("--"))
+            If String.Join(vbLf, lineas).Trim() <> "" Then
+                Dim cmd As New SqlCeCommand(String.Join(vbLf, lineas), cn)
+                cmd.ExecuteNonQuery()
+                cmd.Dispose()
+            End If
+        Next
+        SqlCerrarConexion(cn)
+    End Sub
+
+    ''' <summary>
+    ''' The OPUS install folder, as OPUS records it in the registry: "Ruta" of OPUSCMS, else of OPUSAEC10; "" when
+    ''' neither is there.
+    ''' </summary>
+    Public Function Obtener_Directorio_Opus() As String
+        Dim clave As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\JalreRex\OPUSCMS")
+        If clave Is Nothing Then clave = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\JalreRex\OPUSAEC10")
+        If clave Is Nothing Then Return ""
+        Return clave.GetValue("Ruta").ToString()
+    End Function
 
     Public Sub SqlCrearTabla(conexion As SqlCeConnection, tableName As String, listFields As List(Of String))
         Try

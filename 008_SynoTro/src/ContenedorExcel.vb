@@ -49,7 +49,6 @@ Public Class ContenedorExcel
 
 
 	Public Sub Sub1(ByVal Target As Microsoft.Office.Interop.Excel.Range, ByRef Cancel As Boolean)
-		MsgBox("por fin")
 	End Sub
 
 

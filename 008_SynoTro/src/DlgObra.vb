@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports FoxPro
 
 Public Class DlgObra
 

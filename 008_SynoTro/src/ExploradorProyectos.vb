@@ -62,7 +62,9 @@ Public Class ExploradorProyectos
     ''' <summary>
     ''' Takes a root path such as "C:\" and returns the Win32 drive type code, 0 to 6.
     ''' </summary>
-    Declare Function GetDriveType Lib "kernel32" Alias "GetDriveTypeA" (ByVal nDrive As String) As Integer
+    Function GetDriveType(ByVal nDrive As String) As Integer
+        Return New IO.DriveInfo(nDrive).DriveType
+    End Function
 #End Region
 
 #Region "Carga_Form"

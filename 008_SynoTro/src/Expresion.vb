@@ -1107,7 +1107,6 @@ Error_Verificar_Case_Nuevo:
 
     Private Sub RepositorHojas_SelectedValueChanged(sender As Object, e As EventArgs) Handles RepositorHojas.SelectedValueChanged
         Try
-            MsgBox("RepositorHojas_SelectedValueChanged")
         Catch ex As Exception
             Titulo(1) = "RepositorHojas_SelectedValueChanged"
             Titulo(2) = ex.ToString

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.Data.SqlServerCe
 Imports System.Runtime.InteropServices
 Imports SpreadsheetGear
@@ -174,7 +174,6 @@ Module GeneradorMatrices
                     If enviadoEBook Then
                         EnviarEBook()
                     Else
-                        MsgBox("Enviar desde EBook a OPUS")
                         EnviarOpusDesdeEBook()
                     End If
                 End If

@@ -1,5 +1,5 @@
 Imports System.Data
-Imports System.Data.Oledb
+Imports FoxPro
 Imports DevExpress.Data
 Imports DevExpress.Utils
 Imports DevExpress.XtraEditors.Repository

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports FoxPro
 
 Partial Public Class GeneradorProyectos
     Inherits System.Windows.Forms.Form

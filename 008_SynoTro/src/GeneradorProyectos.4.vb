@@ -1,5 +1,5 @@
 Imports System.Data
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.Data.SqlServerCe
 Imports System.IO
 Imports DevExpress.XtraBars

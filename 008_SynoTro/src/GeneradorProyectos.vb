@@ -1,5 +1,5 @@
 Imports DevExpress.XtraGrid.Views.Grid.ViewInfo
-Imports System.Data.OleDb
+Imports FoxPro
 Partial Public Class GeneradorProyectos
     Inherits System.Windows.Forms.Form
 

@@ -1246,7 +1246,7 @@ Module HP
             tbl.Rows(arbol.FocusedNode.Id).Item("PathMatriz") = pathMatriz
             tbl.Rows(arbol.FocusedNode.Id).Item("EsMatriz") = "1"
 
-            matrizSub = Path.Combine(rutaInicioMatricesEbook, pathMatriz)
+            matrizSub = IO.Path.Combine(rutaInicioMatricesEbook, pathMatriz)
             RaiseEvent AbreMatriz(matrizSub, eArgs)
         Else
             MsgBox("No se puede asociar una matriz a un agrupador.", MsgBoxStyle.Critical, "SynoTro")
@@ -1319,9 +1319,9 @@ Module HP
 
         Try
             If Ensamblado Then
-                tabla = Path.Combine(DirectorioMatrices, "Genio.ptj")
+                tabla = IO.Path.Combine(DirectorioMatrices, "Genio.ptj")
             Else
-                tabla = Path.Combine(Application.StartupPath, "Genio.ptj")
+                tabla = IO.Path.Combine(Application.StartupPath, "Genio.ptj")
             End If
 
             Dim fs As Stream = File.OpenRead(tabla)

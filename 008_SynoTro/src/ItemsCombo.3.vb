@@ -282,7 +282,6 @@ VerError:
 
     Private Sub Arma_Referencias(ByRef GV As GridView)
         Try
-            MsgBox("Arma_Referencias")
             Dim i As Integer
             Dim Ref As String
             Dim Valor As String

@@ -7,7 +7,7 @@ Public Class Matrices
         OpenFileDialog1.Title = "Seleccione un archivo para eliminar..."
 
         Dim Nombre_Archivo As String
-        Dim Conexion As System.Data.OleDb.OleDbConnection = Nothing
+        Dim Conexion As OleDb.OleDbConnection = Nothing
 
         If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             If OpenFileDialog1.FileName <> "" Then

@@ -205,7 +205,7 @@ manejaerror:
 
             MenuCHPExcel.Checked = hpExcel
             MatrizActual = NombreMatriz
-            LeerColoresPersonalizador(Path & "\Config.ini", color)
+            LeerColoresPersonalizador(Path & "\Config.Ini", colorDlg)
             OrdenarTabPages(Panel1)
 
             If Ensamblado = False Then
@@ -277,8 +277,8 @@ manejaerror:
     Private Sub BarraColorLetra_ItemClick(sender As System.Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BarraColorLetra.ItemClick
         Try
             If ColeccionControles.Count > 0 Then
-                color.ShowDialog()
-                Dim colorN As Color = color.Color
+                colorDlg.ShowDialog()
+                Dim colorN As Color = colorDlg.Color
                 For ix As Integer = 1 To ColeccionControles.Count
                     CType(ColeccionControles.Item(ix), Control).ForeColor = colorN
                     If CType(ColeccionControles.Item(ix), Control).Tag = "Tree" Then
@@ -298,8 +298,8 @@ manejaerror:
 
     Private Sub BarraColor_ItemClick(sender As System.Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BarraColor.ItemClick
         If ColeccionControles.Count > 0 Then
-            color.ShowDialog()
-            Dim colorN As Color = color.Color
+            colorDlg.ShowDialog()
+            Dim colorN As Color = colorDlg.Color
             For ix As Integer = 1 To ColeccionControles.Count
                 CType(ColeccionControles.Item(ix), Control).BackColor = colorN
                 If CType(ColeccionControles.Item(ix), Control).Tag = "Tree" Then

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.Data.SqlClient
 Imports DevExpress.XtraPrinting
 Imports DevExpress.XtraEditors

@@ -8,7 +8,7 @@ Partial Public Class Matriz
     Inherits DevExpress.XtraEditors.XtraForm
 
     Public control As Control : Public IndiceNombre As Integer
-    Public lista As ListView : Public DX As Integer : Public DY As Integer
+    Public lista As New ListView : Public DX As Integer : Public DY As Integer
     Public PDX As Integer : Public PDY As Integer : Private Estado As Integer
 
     Public Sub AsignarFormula()

@@ -20,13 +20,11 @@ Partial Public Class Matriz
     ''' One dialog for the form's lifetime; a ColorDialog keeps its Color between ShowDialog calls
     ''' on the same instance.
     ''' </summary>
-    Dim color As New ColorDialog
+    Dim colorDlg As New ColorDialog
     Public NombreArchivoBin As String = ""
 
-    Private lista As New ListView
-    Private Controles As New ClaseSerializable
+    Friend Controles As New ClaseSerializable
     Private IndiceItem As Integer = 0
-    Private Estado As Integer = -1
     ''' <summary>
     ''' Starts at construction time rather than DateTime.MinValue, so the first click's elapsed time
     ''' is measured from form creation.

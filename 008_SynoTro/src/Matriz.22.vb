@@ -1,6 +1,6 @@
 Imports DevExpress.XtraBars
 Imports System.IO
-Imports System.Data.OleDb
+Imports FoxPro
 
 
 Partial Public Class Matriz

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports DevExpress.XtraEditors
 Imports System.Data.SqlClient
-Imports System.Data.OleDb
+Imports FoxPro
 Imports DevExpress.Utils.Drawing
 Imports System.Collections.Generic
 
@@ -429,7 +429,7 @@ Err:
         ' Each disposal runs even if an earlier field is Nothing or was already released.
         On Error Resume Next
 
-        color.Dispose()
+        colorDlg.Dispose()
 
         control.Dispose()
         lista.Dispose()

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.Drawing.Drawing2D
 Imports DevExpress.XtraEditors
 Imports DevExpress.Utils.Menu

@@ -1,6 +1,6 @@
 Imports System.Collections.Generic
 Imports System.ComponentModel
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.Data.SqlServerCe
 Imports System.Data.SqlClient
 Imports System.Drawing

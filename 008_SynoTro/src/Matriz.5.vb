@@ -160,7 +160,7 @@ err_:
     ''' </summary>
     Public Sub ActualizarConstantes(ByVal origen As GridView)
         Conceptos1.Control = CType(control.Name, Integer)
-        For Fila = 0 To origen.RowCount - 1
+        For Fila As Integer = 0 To origen.RowCount - 1
             Conceptos1.Item = Fila
             Conceptos1.Filtrar()
             If Not IsNothing(Conceptos1.gridView1.GetDataRow(0)) Then
@@ -190,7 +190,7 @@ err_:
     ''' </summary>
     Private Sub BuscarItem(ByVal grid As GridView, ByVal clave As String, ByRef item As Integer, ByRef Formula As String, ByRef comentario As String, ByRef DescCorta As String, ByRef encontre As Boolean, ByRef UnidItems As String)
         encontre = False
-        For fila = 0 To grid.RowCount - 1
+        For fila As Integer = 0 To grid.RowCount - 1
             If Not IsDBNull(grid.GetDataRow(fila).Item(4)) Then
                 If grid.GetDataRow(fila).Item(4) = clave Then
                     item = fila
@@ -209,7 +209,7 @@ err_:
     ''' match DescCorta is always returned empty.
     ''' </summary>
     Private Sub BuscarItemEnTblInsumos(ByVal Tbl As DataTable, ByVal clave As String, ByRef item As Integer, ByRef Formula As String, ByRef comentario As String, ByRef DescCorta As String, ByRef UnidadFor As String, ByRef UnidItems As String)
-        For fila = 0 To Tbl.Rows.Count - 1
+        For fila As Integer = 0 To Tbl.Rows.Count - 1
             If Not IsDBNull(Tbl.Rows(fila).Item("concepto")) Then
                 If Tbl.Rows(fila).Item("concepto") = clave Then
                     item = Tbl.Rows(fila).Item("Item")

@@ -430,7 +430,7 @@ Partial Public Class Matriz
         Try
             ' The colors are saved before the matrix. If writing Config.ini throws, the matrix is
             ' not saved.
-            GuardarColoresPersonalizador(Path & "\Config.ini", color)
+            GuardarColoresPersonalizador(Path & "\Config.Ini", colorDlg)
             GuardarMatriz()
         Catch ex As Exception
             Titulo(1) = "Guardar_ItemClick"

@@ -1,4 +1,4 @@
-Imports System.Data.Oledb
+Imports FoxPro
 ''' <summary>
 ''' Lists the estimating projects from table cucb and up to five recent projects from configg.
 ''' </summary>

@@ -17,8 +17,9 @@ Imports System.Data.SqlServerCe
 Partial Public Class Principal
     Inherits System.Windows.Forms.Form
 
-    <DllImport("kernel32", EntryPoint:="GetDriveTypeA", CallingConvention:=CallingConvention.Winapi, CharSet:=CharSet.Ansi, SetLastError:=True, ExactSpelling:=True)> _
-    Public Shared Function GetDriveType(<MarshalAs(UnmanagedType.VBByRefStr)> ByRef nDrive As String) As Integer
+    ''' <summary>The Win32 drive type code (0 unknown … 6 RAM disk), which DriveInfo.DriveType gives with the same numbers.</summary>
+    Public Shared Function GetDriveType(ByRef nDrive As String) As Integer
+        Return New IO.DriveInfo(nDrive).DriveType
     End Function
 
     Private Sub SetDefaultCursor()
@@ -51,7 +52,7 @@ Partial Public Class Principal
     Private Sub init()
 
         Dim directorio As String = Path & "\Componentes\Matrices"
-        Dim ini As New iniFile(Application.StartupPath & "\config.ini")
+        Dim ini As New iniFile(Application.StartupPath & "\Config.Ini")
 
         directorio = ini.GetString("INICIO", "Path", "")
 
@@ -68,9 +69,6 @@ Partial Public Class Principal
 
         While i < directorio.Length - 1
 
-            If i > 89 Then
-                Stop
-            End If
             While Not directorio.Chars(i).ToString = "\"
                 carpeta = carpeta & directorio.Chars(i).ToString
                 i = i + 1
@@ -128,9 +126,8 @@ Partial Public Class Principal
     End Sub
 
     Private Sub InitPlayer()
-        MsgBox("InitPlayer")
         Dim directorio As String = Path & "\EBook"
-        Dim ini As New iniFile(Application.StartupPath & "\config.ini")
+        Dim ini As New iniFile(Application.StartupPath & "\Config.Ini")
 
         directorio = ini.GetString("INICIO", "Path", "")
         If directorio = "" Then
@@ -225,7 +222,7 @@ Partial Public Class Principal
         Dim nodo, nuevo_nodo As TreeListNode
         nuevo_nodo = Nothing
         Try
-            Dim DriveArray() As String = Directory.GetLogicalDrives()
+            Dim DriveArray() As String = Directory.GetLogicalDrives().Select(Function(d) d.Replace("/", "\")).ToArray()
             Dim Drive As String
             For Each Drive In DriveArray
                 ' Row columns are FullName, Nombre, Type, two empty cells and a check state. The
@@ -262,7 +259,7 @@ Partial Public Class Principal
 
             Dim dInfo As DirectoryInfo
             Dim folder, folderP, ext As String
-            Dim Paths() As String = System.IO.Directory.GetDirectories(path)
+            Dim Paths() As String = System.IO.Directory.GetDirectories(path).Select(Function(d) d.Replace("/", "\").Replace("\\", "\")).ToArray()
             For Each folderP In Paths
                 Try
                     dInfo = New DirectoryInfo(folderP)
@@ -353,7 +350,7 @@ Partial Public Class Principal
         Shell("msiexec /i """ + rutaDalmeLorMsi + """ /passive")
     End Sub
 
-    Private Sub VerificaExcel2007InstaladoOLD()
+    Private Sub VerificaExcel2007Instalado()
         Dim excel As Object
         Dim FechaHora As DateTime = Now()
         Dim procesos() As Process

@@ -165,7 +165,7 @@ Partial Public Class Principal
                 Else
                     ' Right takes the last four characters, e.g. "Casa.ens" gives ".ens"; shorter
                     ' names are returned whole.
-                    Select Case Right(e.Node.GetDisplayText("FullName2"), 4)
+                    Select Case Strings.Right(e.Node.GetDisplayText("FullName2"), 4)
                         Case ".mat"
                             'la carpeta es una matriz, averiguar si esta bloqueada
                             e.NodeImageIndex = VerificaSiEsProtegida(e.Node.GetDisplayText("FullName2"), "mat")
@@ -179,7 +179,7 @@ Partial Public Class Principal
                 End If
             ElseIf e.Node.GetDisplayText("Type2") = "File" Then
                 'archivo
-                Select Case Right(e.Node.GetDisplayText("FullName2"), 4)
+                Select Case Strings.Right(e.Node.GetDisplayText("FullName2"), 4)
                     Case ".mat"
                         'la carpeta es una matriz, averiguar si esta bloqueada
                         e.NodeImageIndex = VerificaSiEsProtegida(e.Node.GetDisplayText("FullName2"), "mat")

@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.Data.SqlClient
 Imports System.Data.SqlServerCe
 Imports System.Diagnostics.Process
@@ -59,7 +59,7 @@ Partial Public Class Principal
             Limpiar_Coleccion(DatosHabilitados)
 
             Dim Matriz As New Matriz
-            Dim Sqlcn As System.Data.OleDb.OleDbConnection
+            Dim Sqlcn As OleDb.OleDbConnection
             Dim ClaseSerializable As New ClaseSerializable
             Dim Nombre As String
             Dim NombreDirectorio As String

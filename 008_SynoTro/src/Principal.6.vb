@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.Data.SqlServerCe
 Imports System.IO
 Imports DevExpress.Utils

@@ -1,6 +1,6 @@
 Imports System.Text
 Imports System.Deployment.Application
-Imports System.Data.OleDb
+Imports FoxPro
 Imports Microsoft.Win32
 Imports System.Xml.Serialization
 Imports System.IO
@@ -447,6 +447,7 @@ Err:
     Private Sub RespaldarYEnviar_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles RespaldarYEnviar.ItemClick
         Dim View As DevExpress.XtraGrid.Views.Grid.GridView
         View = Respaldar_Obras()
+        If View Is Nothing Then Exit Sub
         ' True sends the backup after making it; Respaldar_ItemClick passes False to only back up.
         Respaldar_Seleccion(True, View)
     End Sub
@@ -454,6 +455,7 @@ Err:
     Private Sub Respaldar_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles Respaldar.ItemClick
         Dim View As DevExpress.XtraGrid.Views.Grid.GridView
         View = Respaldar_Obras()
+        If View Is Nothing Then Exit Sub
         Respaldar_Seleccion(False, View)
     End Sub
 
@@ -579,7 +581,7 @@ Err:
         filenew = filename.Replace(Variables_Globales.ObtenerNombreMatriz(filename), "")
         Fox_Conexion_Nueva(filenew, Conn1)
         sql = "SELECT " & campo & " FROM `" & TablaCtl & "`WHERE tag = 'PictureBox'"
-        LLenar_DataSet(ds, "Control", sql, Conn1, dt)
+        LLenar_DataSet(ds, "Control", sql, Conn1, dt, False)
 
         ' Each PictureBox row keeps its image file name in Items. Null entries are skipped, and
         ' images already present in Destino are not overwritten.

@@ -2,7 +2,7 @@ Imports DevExpress.XtraTreeList.Nodes
 Imports System.IO
 Imports DevExpress.XtraGrid.Views.BandedGrid
 Imports DevExpress.XtraEditors
-Imports System.Data.OleDb
+Imports FoxPro
 
 Imports DevExpress.XtraTreeList
 Imports System.Math
@@ -81,7 +81,7 @@ Partial Public Class Principal
                 NombreTree = NombreTree.Replace(".wiz", "")
                 NombreTree = NombreTree.Replace(".ens", "")
                 NombreTree = NombreTree.Replace("pry", "")
-                Nueva = treeList2.AppendNode(New Object() {fullname, NombreTree, "File", ext, 0}, Nothing)
+                Nueva = treeList2.AppendNode(New Object() {fullname, NombreTree, "File", ext, 0}, CType(Nothing, TreeListNode))
                 Nueva.HasChildren = False
             End If
         End If
@@ -159,10 +159,9 @@ Partial Public Class Principal
                 Tipo = "carpeta"
                 If ValidoTodo = False Then Exit For
             Next
-            ' The temp file is written at a fixed path in the root of drive C:, so that location
-            ' must be writable. Each backed-up row adds two lines: the Obra name, then its
-            ' Directorio.
-            Dim RutaArchivoTemp As String = "C:\Obras.txt"
+            ' The temp file is written to the temporary folder. Each backed-up row adds two lines: the
+            ' Obra name, then its Directorio.
+            Dim RutaArchivoTemp As String = IO.Path.GetTempPath() & "Obras.txt"
             Dim myStream As IO.Stream
             myStream = System.IO.File.OpenWrite(RutaArchivoTemp)
             Dim SW1 As New System.IO.StreamWriter(myStream, System.Text.ASCIIEncoding.ASCII)
@@ -189,7 +188,7 @@ Partial Public Class Principal
                 ' in the archive.
                 DirSel = treeList2.Selection(0).GetDisplayText("FullName2")
                 If Obtener_directorio(DirSel, RootDir) Then
-                    Dim RutaArchivoTemp As String = "C:\RootDir.txt"
+                    Dim RutaArchivoTemp As String = IO.Path.GetTempPath() & "RootDir.txt"
                     Dim myStream As IO.Stream
                     myStream = System.IO.File.OpenWrite(RutaArchivoTemp)
                     Dim SW1 As New System.IO.StreamWriter(myStream, System.Text.ASCIIEncoding.ASCII)
@@ -237,7 +236,7 @@ Partial Public Class Principal
         Destino = Destino.Replace(".zip", "")
         ZipearDirectorio(Directorio, Destino, True)
         'Guardo en el archivo el directorio del Directorio.Ese directorio no se mapea desde el Zip
-        RutaArchivoTemp = "C:\RootDir.txt"
+        RutaArchivoTemp = IO.Path.GetTempPath() & "RootDir.txt"
         myStream = System.IO.File.OpenWrite(RutaArchivoTemp)
         SW1 = New System.IO.StreamWriter(myStream, System.Text.ASCIIEncoding.ASCII)
         SW1.WriteLine(Directorio)
@@ -303,7 +302,7 @@ ErrorMatriz:
     Private Sub Comprimir_Imagenes(Matriz As String, ArchivoZip As String)
         Dim SQL As String
         Dim conn2 As OleDbConnection
-        Dim conn As New System.Data.OleDb.OleDbConnection
+        Dim conn As New OleDb.OleDbConnection
         Dim ds As DataSet
         Dim dt As DataTable
         Dim i As Int32

@@ -11,12 +11,6 @@ Imports Microsoft.Win32
 Partial Public Class Principal
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' The ANSI entry point matches how a Declare without Unicode or Auto passes strings, which is
-    ''' as ANSI. The result is the Win32 drive type code for a root path such as "C:\".
-    ''' </summary>
-    Public Declare Function GetDriveType Lib "kernel32" Alias "GetDriveTypeA" _
-    (ByVal nDrive As String) As Integer
     Private IsKeyboardActivation As Boolean
     Dim FullPath As String
     Dim Nueva As TreeListNode
@@ -50,11 +44,11 @@ Partial Public Class Principal
     ''' <summary>
     ''' This is resolved once, from the folder the executable started in.
     ''' </summary>
-    Dim rutaDalmeLorMsiDll As String = Path.Combine(Application.StartupPath, "DalmeLorI.dll")
+    Dim rutaDalmeLorMsiDll As String = IO.Path.Combine(Application.StartupPath, "DalmeLorI.dll")
     ''' <summary>
     ''' This points to the current user's local application data folder, not the install folder.
     ''' </summary>
-    Dim rutaDalmeLorMsi As String = Path.Combine(System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "DalmeLor.msi")
+    Dim rutaDalmeLorMsi As String = IO.Path.Combine(System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "DalmeLor.msi")
     Dim cambioCultureInfo As Boolean = False
     Dim oldCultureInfo As System.Globalization.CultureInfo
 
@@ -65,6 +59,7 @@ Partial Public Class Principal
     ''' </summary>
     Public Sub New(ByVal esPlanet As Boolean)
         MyBase.New()
+        InitializeComponent()
 
         Variables_Globales.planet = esPlanet
     End Sub

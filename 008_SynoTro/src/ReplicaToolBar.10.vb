@@ -5,7 +5,7 @@ Imports DevExpress.XtraPrintingLinks
 Imports DevExpress.XtraEditors
 Imports System.Drawing.Printing
 Imports System.IO
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.Data.SqlServerCe
 Imports DevExpress.Utils.Menu
 Imports DevExpress.XtraEditors.Controls

@@ -510,7 +510,7 @@ L0:
 
                 If matrizPadre = TipoMatriz.Ensamblado Then
 
-                    Variables_Globales.PathINI = Path.Combine(directorioEnsamblado, "INI")
+                    Variables_Globales.PathINI = IO.Path.Combine(directorioEnsamblado, "INI")
 
                     If Not Directory.Exists(PathINI) Then
                         Directory.CreateDirectory(PathINI)
@@ -520,7 +520,7 @@ L0:
                     ' directory.
                     Dim fileIni As String = String.Format("Ini{0}.ini", idMatriz)
 
-                    Variables_Globales.PathINI = Path.Combine(PathINI, fileIni)
+                    Variables_Globales.PathINI = IO.Path.Combine(PathINI, fileIni)
                 End If
             End If
 

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.Windows
 Imports DevExpress
 Imports DevExpress.XtraEditors

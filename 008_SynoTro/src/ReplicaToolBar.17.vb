@@ -339,7 +339,7 @@ L0:
         If Ejecucion_full Then
             Fox_Conexion_Nueva(Recibido_Directorio, c, Estado)
             Sql = "select * from `" & Recibido_Obra & "P`"
-            LLenar_DataSet(DsObra, TablaP, Sql, c, ObraP)
+            LLenar_DataSet(DsObra, TablaP, Sql, c, ObraP, False)
 
             Sql = "select * from `" & TablaF & "` "
             Cargar_Coleccion_Inicial(coleccionInicial, ObraP)
@@ -357,7 +357,7 @@ L0:
 
         sqlString = "SELECT NOMBRE FROM GENIOP WHERE NOMBRE <> ''"
         Call SqlConexionNueva(nombreTabla, sqlConnect)
-        SqlLLenarDataSet(dsServidor, "GenioP", sqlString, sqlConnect, dtServidor)
+        SqlLLenarDataSet(dsServidor, "GenioP", sqlString, sqlConnect, dtServidor, False)
         ' With no rows this makes an empty array (upper bound -1), so the loop below does not run.
         ReDim nombre(dtServidor.Rows.Count - 1)
         Dim i As Integer
@@ -371,7 +371,7 @@ L0:
     End Sub
     Private Sub ActualizaPreciosWebEnsamblados()
 
-        Dim directorio As String = Path.Combine(DirectorioMatrices, "SUB")
+        Dim directorio As String = IO.Path.Combine(DirectorioMatrices, "SUB")
         Dim conexion As OleDb.OleDbConnection
         Call Fox_Conexion_Nueva(directorio, conexion)
         PreciosArbolResumen(arbolHP, "MSC", conexion)
@@ -433,11 +433,11 @@ L0:
 
         ' With the FoxPro provider the connection's data source is a folder and each table is a
         ' .dbf file in it, so a missing file means there is nothing to update.
-        If Not File.Exists(Path.Combine(conexion.DataSource, tabla & ".dbf")) Then
+        If Not File.Exists(IO.Path.Combine(conexion.DataSource, tabla & ".dbf")) Then
             Exit Sub
         End If
         sqlString = String.Format("SELECT NOMBRE FROM '{0}' WHERE NOMBRE <> ''", tabla)
-        LLenar_DataSet(dsServidor, "GenioP", sqlString, conexion, dtServidor)
+        LLenar_DataSet(dsServidor, "GenioP", sqlString, conexion, dtServidor, False)
         ' A table with no named rows is left untouched.
         If dtServidor.Rows.Count = 0 Then
             Exit Sub

@@ -1,5 +1,5 @@
 Imports DevExpress.Utils
-Imports System.Data.OleDb
+Imports FoxPro
 
 Partial Public Class ReplicaToolBar
     Inherits DevExpress.XtraEditors.XtraForm
@@ -75,7 +75,7 @@ ErrFunc:
         ChgDir.Columns.Add("FormatoCo", GetType(System.String))
 
     End Sub
-    Private Sub Asigna_ChgDir(ByRef ChgDir As DataTable, ByVal Dr As System.Data.OleDb.OleDbDataReader)
+    Private Sub Asigna_ChgDir(ByRef ChgDir As DataTable, ByVal Dr As OleDb.OleDbDataReader)
 
         Dim R As DataRow
         R = ChgDir.NewRow

@@ -1,7 +1,7 @@
 Imports DevExpress.Utils.Menu
 Imports DevExpress.XtraBars
 Imports System.Windows.Forms.Control
-Imports System.Data.OleDb
+Imports FoxPro
 Imports DevExpress.XtraGrid.Views.Grid
 Imports DevExpress.Utils
 Imports DevExpress.XtraEditors

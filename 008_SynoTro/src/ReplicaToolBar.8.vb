@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports FoxPro
 Imports DevExpress.XtraTreeList.Nodes
 Imports DevExpress.XtraEditors.Controls
 Imports DevExpress.XtraGrid.Views.BandedGrid

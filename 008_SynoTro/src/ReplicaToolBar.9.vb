@@ -3,7 +3,7 @@ Imports System.Drawing
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports Microsoft.Office.Interop
-Imports System.Data.OleDb
+Imports FoxPro
 Partial Public Class ReplicaToolBar
     Inherits DevExpress.XtraEditors.XtraForm
 
@@ -641,7 +641,7 @@ etq:
         End If
         ' Path.Combine returns nombre_Matriz unchanged when it is already rooted, for example when
         ' it was built from DirectorioMatrices.
-        nombre_Matriz = Path.Combine(rutaInicioMatricesEbook, nombre_Matriz)
+        nombre_Matriz = IO.Path.Combine(rutaInicioMatricesEbook, nombre_Matriz)
         ' A matrix is a directory, so only the path is checked and not a file extension.
         If Directory.Exists(nombre_Matriz) Then
             AbrirMatriz(nombre_Matriz)

@@ -1,5 +1,5 @@
 Imports DevExpress.XtraEditors
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.IO
 Imports System.Data.SqlServerCe
 

@@ -27,7 +27,7 @@ Public Class RespaldarObras
 
         Sql = "SELECT Obra ,Directorio FROM `" & NombreMatriz & "`"
 
-        LLenar_DataSet(DsCtl, "Control", Sql, CnCtl, TblCtl)
+        LLenar_DataSet(DsCtl, "Control", Sql, CnCtl, TblCtl, False)
 
         Cerrar_DataSet(DsCtl)
         Conexion_Cerrar(CnCtl)

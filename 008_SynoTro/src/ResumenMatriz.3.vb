@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports FoxPro
 Imports DevExpress.XtraEditors
 Imports DevExpress.XtraEditors.Repository
 Imports DevExpress.XtraGrid.Columns

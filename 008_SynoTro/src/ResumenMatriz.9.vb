@@ -1,6 +1,6 @@
 Imports DevExpress.XtraBars
 Imports DevExpress.XtraGrid.Views.Base
-Imports System.Data.OleDb
+Imports FoxPro
 Partial Public Class ResumenMatriz
     Inherits DevExpress.XtraEditors.XtraForm
 

@@ -1,10 +1,7 @@
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.Data.SqlServerCe
 Imports Microsoft.VisualBasic.Strings
 Module Seguridad
-    Public Declare Ansi Sub AsignaHandleChip Lib "Gen200608.dll" (ByVal HANDLEEXE As IntPtr, ByVal iModulo As Integer, ByVal iChecaCaducidad As Integer)
-    Public Declare Ansi Function ExisteChip Lib "Gen200608.dll" (ByVal iVeces As Integer, ByVal iModulo As Integer) As Integer
-    Public Declare Ansi Function CierraChip Lib "Gen200608.dll" () As Integer
 
     Public mensajeDefault = "DALMELOR"
     Public keyDefault As String = "<ENCRYPTION_KEY>"

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports FoxPro
 Imports DevExpress.XtraGrid.Views.Grid
 Imports DevExpress.XtraEditors
 

@@ -333,7 +333,8 @@ Public Class UtilXls
             End If
         Next
 
-        Return procExcel.Id
+        ' Excel may run inside this process (no process of its own to find): then there is no id to keep.
+        Return If(procExcel Is Nothing, 0, procExcel.Id)
     End Function
 
     Public Sub KillXls()
@@ -429,9 +430,9 @@ Public Class UtilXls
 
     Private Sub NAR(ByVal objeto As Object)
         Try
-            If objeto IsNot Nothing Then
-                ' ReleaseComObject returns the remaining reference count. Looping until zero
-                ' releases every reference held on the object.
+            If objeto IsNot Nothing AndAlso Marshal.IsComObject(objeto) Then
+                ' Only a COM object holds references to release (Excel may run inside this process). ReleaseComObject
+                ' returns the remaining reference count; looping until zero releases every one.
                 While Marshal.ReleaseComObject(objeto) > 0
                 End While
             End If
@@ -488,12 +489,9 @@ Public Class UtilXls
 
             xlApp.Visible = False
 
-            MsgBox(fileName2003)
-            MsgBox("Antes de open")
 
             xlApp.Workbooks.Open(fileName2003)
 
-            MsgBox("despues de open")
 
             xlBook = xlApp.ActiveWorkbook
 

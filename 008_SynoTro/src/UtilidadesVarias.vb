@@ -30,7 +30,7 @@ Procesar_Error:
             End If
 
             ' copiamos los archivos y carpetas 
-            Dim Archivos() As String = IO.Directory.GetFiles(Fuente)
+            Dim Archivos() As String = IO.Directory.GetFiles(Fuente).Select(Function(d) d.Replace("/", "\").Replace("\\", "\")).ToArray()
             Dim Carpetas() As String
             Dim Archivo, ArchivoDestino, CarpetaFuente, CarpetaDestino As String
 
@@ -48,7 +48,7 @@ Procesar_Error:
             Next
 
             ' luego, todo el contenido de la carpeta
-            Carpetas = IO.Directory.GetDirectories(Fuente)
+            Carpetas = IO.Directory.GetDirectories(Fuente).Select(Function(d) d.Replace("/", "\").Replace("\\", "\")).ToArray()
             For Each CarpetaFuente In Carpetas
                 ' This uses the same slicing as for files, so "C:\src\sub" yields "\sub" and the
                 ' recursive call copies into Destino & "\sub".

@@ -7,7 +7,7 @@ Imports DevExpress.XtraSplashScreen
 Imports DevExpress.XtraTreeList
 Imports DevExpress.XtraTreeList.Columns
 Imports DevExpress.XtraTreeList.Nodes
-Imports System.Data.OleDb
+Imports FoxPro
 Imports FileAVI
 Imports System.Drawing.Design
 Imports System.Drawing.Imaging

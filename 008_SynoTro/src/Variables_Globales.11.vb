@@ -16,7 +16,7 @@ Imports DevExpress.XtraSpreadsheet
 Imports DevExpress.Spreadsheet
 Imports DevExpress.XtraGrid.Views.Grid
 Imports DevExpress.XtraNavBar
-Imports System.Data.OleDb
+Imports FoxPro
 Imports Microsoft.VisualBasic.FileIO
 Partial Public Module Variables_Globales
 

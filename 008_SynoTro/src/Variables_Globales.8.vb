@@ -5,7 +5,7 @@ Imports System.Drawing.Drawing2D
 Imports System.Math
 Imports System.Security.Cryptography
 Imports System.IO
-Imports System.Data.OleDb
+Imports FoxPro
 Imports System.Runtime.CompilerServices
 
 Partial Public Module Variables_Globales

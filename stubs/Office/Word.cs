@@ -65,7 +65,8 @@ namespace Microsoft.Office.Interop.Word
             string path = Convert.ToString(FileName);
             var doc = new Document(this, path);
             string text = File.ReadAllText(path);
-            doc.text = text.StartsWith(@"{\rtf") ? Rtf.PlainText(text) : text;
+            if (text.StartsWith(@"{\rtf")) doc.rtf = text;
+            doc.text = doc.rtf != null ? Rtf.PlainText(text) : text;
             return Added(doc);
         }
 
@@ -103,6 +104,8 @@ namespace Microsoft.Office.Interop.Word
         readonly Documents documents;
         readonly string path;
         internal string text = "";
+        /// <summary>The file's rich text, kept as read (plus the pictures added) for an .rtf document.</summary>
+        internal string rtf;
 
         internal Document(Documents documents, string path)
         {
@@ -126,8 +129,14 @@ namespace Microsoft.Office.Interop.Word
 
         public void Close(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null)
         {
-            if (SaveChanges is bool save && save && path != null) File.WriteAllText(path, text);
+            if (SaveChanges is bool save && save && path != null) Save();
             documents.Remove(this);
+        }
+
+        public void Save()
+        {
+            File.WriteAllText(path, rtf ?? text);
+            Saved = true;
         }
     }
 
@@ -156,6 +165,8 @@ namespace Microsoft.Office.Interop.Word
 
         public string Text => document == null ? "" : whole ? document.Content.Text : "";
 
+        public InlineShapes InlineShapes => new InlineShapes(document);
+
         public void TypeText(string Text) => Insert(Text);
 
         public void Paste() => Insert(Clip.Text());
@@ -167,6 +178,32 @@ namespace Microsoft.Office.Interop.Word
             if (whole) document.text = s;
             else document.text += s;
             whole = false;
+            document.Saved = false;
+        }
+    }
+
+    public class InlineShapes
+    {
+        readonly Document document;
+
+        internal InlineShapes(Document document) { this.document = document; }
+
+        /// <summary>Puts the picture at the end of the document as an RTF picture (a plain-text document becomes rich text).</summary>
+        public void AddPicture(string FileName)
+        {
+            string rtf = document.rtf ?? Rtf.FromText(document.text);
+            string png;
+            int width, height;
+            using (var image = System.Drawing.Image.FromFile(FileName))
+            using (var stream = new MemoryStream())
+            {
+                image.Save(stream, System.Drawing.Imaging.ImageFormat.Png);
+                png = BitConverter.ToString(stream.ToArray()).Replace("-", "");
+                width = image.Width;
+                height = image.Height;
+            }
+            int end = rtf.LastIndexOf('}');
+            document.rtf = rtf.Substring(0, end) + @"{\pict\pngblip\picw" + width + @"\pich" + height + " " + png + "}" + rtf.Substring(end);
             document.Saved = false;
         }
     }
@@ -198,6 +235,15 @@ namespace Microsoft.Office.Interop.Word
             {
                 box.Rtf = rtf;
                 return box.Text;
+            }
+        }
+
+        internal static string FromText(string text)
+        {
+            using (var box = new RichTextBox())
+            {
+                box.Text = text;
+                return box.Rtf;
             }
         }
     }

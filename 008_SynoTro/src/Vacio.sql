@@ -1,0 +1,80 @@
+-- Vacio.SDF: the empty template database that every new template copies as its Genio.sdf (Conexiones_Fox.CopiarVacio
+-- makes Vacio.SDF from this script the first time it is needed). SQL Server Compact dialect, statements end with a semicolon.
+-- Columns as the code reads and writes them: GenioCTL (ClaseSerializable.main), Genio (Principal.ModificarMatriz),
+-- GenioP/F/J (OpusLocalData.CrearTablaP/F/J), CONFIG (CrearTablaConfig, with its one default row), HP (CrearTablaHp),
+-- VALORESINI/VALORESDEFAULT (ReplicaToolBar.CrearTablaINI/CrearTablaDefault).
+CREATE TABLE GenioCTL (
+    [Text] ntext,
+    [Name] int,
+    [Left] int,
+    [Top] int,
+    [Tag] nvarchar(50),
+    [Padre] nvarchar(255),
+    [Items] ntext,
+    [Alto] int,
+    [Ancho] int,
+    [AccName] ntext,
+    [TabIndex] int,
+    [ColorA] int,
+    [ColorR] int,
+    [ColorG] int,
+    [ColorB] int,
+    [FamilyName] nvarchar(100),
+    [EmSize] real,
+    [ForeColorA] int,
+    [ForeColorR] int,
+    [ForeColorG] int,
+    [ForeColorB] int,
+    [Formula] ntext,
+    [Bold] int,
+    [Italic] int,
+    [Regular] int,
+    [StrikeOut] int,
+    [Underline] int,
+    [Maximo] float,
+    [Minimo] float,
+    [Reserv1] ntext,
+    [Reserv2] ntext,
+    [Reserv3] ntext,
+    [Reserv4] ntext,
+    [Reserv5] ntext,
+    [Comentario] ntext,
+    [NombreUser] nvarchar(255),
+    [Visible] bit,
+    [Variables] ntext,
+    [FormExp] ntext,
+    [ToolTip] ntext,
+    [ImgCtrl] int,
+    [ImgItems] ntext,
+    [Habilitado] ntext,
+    [Unidad] nvarchar(255),
+    [FormatoCo] ntext,
+    [UnidItems] ntext,
+    [SalidaXLS] ntext);
+CREATE TABLE Genio (
+    [Obra] nvarchar(255),
+    [Concepto] nvarchar(255),
+    [Descripcio] ntext,
+    [Control] int,
+    [Item] int,
+    [Prefijo] int,
+    [Directorio] nvarchar(4000),
+    [Formula] ntext,
+    [Formula1] ntext,
+    [Unidad] nvarchar(255),
+    [Comentario] ntext,
+    [Constantes] ntext,
+    [DescCorta] ntext,
+    [UnidadFor] ntext,
+    [FormatoCo] ntext,
+    [UnidItems] ntext,
+    [CeldaXLS] ntext,
+    [TextoXLS] ntext);
+CREATE TABLE GenioP ([Control] nvarchar(255), [Item] nvarchar(255), [Nombre] nvarchar(255), [Descripcion] ntext, [Precio] nvarchar(255), [GenDescCorta] ntext, [Prefijo] nvarchar(255), [Unidad] nvarchar(255), [Basico] nvarchar(255), [Fsr_Minimo] nvarchar(255), [FSR] nvarchar(255), [Fecha] nvarchar(255), [Materiales] nvarchar(255), [Mano_Deo] nvarchar(255), [Herramient] nvarchar(255), [Equipo] nvarchar(255), [ClaveUsuar] nvarchar(255), [Archifoto] nvarchar(255), [Acumulador] nvarchar(255), [Sal_Base] nvarchar(255), [Punit] nvarchar(255), [Auxiliares] nvarchar(255), [DescCorta] ntext, [TotalMN] nvarchar(255), [TotalME] nvarchar(255), [CatFsr] nvarchar(255), [Ele_Grupo] nvarchar(255), [Ele_Refbas] nvarchar(255), [Ele_Relbas] nvarchar(255), [PunitMN] nvarchar(255), [PunitME] nvarchar(255), [Sal_Gra] nvarchar(255), [PbaseMN] nvarchar(255), [PbaseME] nvarchar(255), [Comentario] ntext, [Descripcio] ntext, [Marca1] nvarchar(255), [Marca2] nvarchar(255), [Marca3] nvarchar(255), [Marca4] nvarchar(255), [Marca5] nvarchar(255), [Marca6] nvarchar(255), [A] nvarchar(255), [B] nvarchar(255), [C] nvarchar(255), [D] nvarchar(255), [E] nvarchar(255), [F] nvarchar(255), [Peso] nvarchar(255), [Ctd_Mob] nvarchar(255), [Wbs] nvarchar(255), [Wbs1] nvarchar(255), [Clv_Bdopus] nvarchar(255), [Clv_Provee] nvarchar(255));
+CREATE TABLE GenioF ([Pref] nvarchar(255), [Nombre] nvarchar(255), [PrefComp] nvarchar(255), [Componente] nvarchar(255), [ClaveNum] nvarchar(255), [NoEle] nvarchar(255), [Rendto] nvarchar(255), [Cantidad] nvarchar(255), [Expresion] ntext, [Costo] nvarchar(255), [TotalMN] nvarchar(255), [TotalME] nvarchar(255), [CampoRend] nvarchar(255), [TipoCH] nvarchar(255), [Importe] nvarchar(255), [ImporteMN] nvarchar(255), [ImporteME] nvarchar(255), [ExpresionM] ntext, [ExpresionO] ntext, [TipoRend] nvarchar(255), [CampoRendM] nvarchar(255), [CampoRendO] nvarchar(255), [DaRendim] nvarchar(255), [MarcaAju] nvarchar(255));
+CREATE TABLE GenioJ ([Nombre] nvarchar(255), [Costo_Base] nvarchar(255), [Costo_Llan] nvarchar(255), [Vida_Util] nvarchar(255), [Horas_An] nvarchar(255), [Seguro] nvarchar(255), [Tasa_Inter] nvarchar(255), [Mantenimie] nvarchar(255), [Rescate] nvarchar(255), [Almacenaje] nvarchar(255), [Otros] nvarchar(255), [Total] nvarchar(255), [Renta_Hora] nvarchar(255), [RMax] nvarchar(255), [RMin] nvarchar(255), [RInc] nvarchar(255), [HaMax] nvarchar(255), [HaMin] nvarchar(255), [HaINc] nvarchar(255), [VMax] nvarchar(255), [VMin] nvarchar(255), [VInc] nvarchar(255), [IMax] nvarchar(255), [IMin] nvarchar(255), [IInc] nvarchar(255), [SMax] nvarchar(255), [SMin] nvarchar(255), [SInc] nvarchar(255), [QMax] nvarchar(255), [QMin] nvarchar(255), [QInc] nvarchar(255), [Valor] nvarchar(255), [Inac_Total] nvarchar(255), [Motor] nvarchar(255), [Otro] nvarchar(255), [Ve_Llantas] nvarchar(255), [Potencia] nvarchar(255), [Fac_OPera] nvarchar(255), [Potencial] nvarchar(255), [Coef_Comb] nvarchar(255), [Cap_Carter] nvarchar(255), [T_Cambio] nvarchar(255), [Coef_Aceit] nvarchar(255), [C_Combusti] nvarchar(255), [C_Lubrican] nvarchar(255), [C_Llantas] nvarchar(255), [Costototin] nvarchar(255), [Moneda] nvarchar(255), [Ver96] nvarchar(255), [Sal_Gra] nvarchar(255), [Espe_Total] nvarchar(255), [Costototes] nvarchar(255), [Num_Llanta] nvarchar(255), [Horas_Jor] nvarchar(255), [P_Lub] nvarchar(255), [P_Comb] nvarchar(255), [P_Llan] nvarchar(255), [Costo_Baso] nvarchar(255), [Costo_Llao] nvarchar(255), [Meses_Ano] nvarchar(255), [Capins] nvarchar(255), [Grupo] nvarchar(255), [Costo_Piez] nvarchar(255), [Costo_Pieo] nvarchar(255), [Ve_Piez] nvarchar(255), [C_Piez] nvarchar(255), [P_Piez] nvarchar(255), [PotenciaKW] nvarchar(255), [FacOperaKW] nvarchar(255));
+CREATE TABLE CONFIG (Id int identity(1,1) PRIMARY KEY, Hoja image, RutaHoja nvarchar(4000), Tipo nvarchar(100), CostoDirecto float, ImportePorUnidad float, PrecioVenta float, Length bigint, Calculo nvarchar(1), FechaActualizacion datetime);
+INSERT INTO CONFIG (RUTAHOJA, TIPO, COSTODIRECTO, IMPORTEPORUNIDAD, PRECIOVENTA, LENGTH, CALCULO) VALUES ('', '', 0, 0, 0, 0, 'N');
+CREATE TABLE HP (Descripcion nvarchar(4000), Precio float, Cantidad float, Formula nvarchar(4000), Matriz nvarchar(100), PathMatriz nvarchar(4000), Id int PRIMARY KEY, IdPadre int, EsMatriz int, Nombre nvarchar(100), Total float, Tipo int, Unidad nvarchar(20), Nivel int, Posicion int, Largo nvarchar(20), Alto nvarchar(20), Ancho nvarchar(20), Piezas nvarchar(20));
+CREATE TABLE VALORESINI (Id int identity(1,1), Control nvarchar(100), Valor nvarchar(100));
+CREATE TABLE VALORESDEFAULT (Id int identity(1,1), Control nvarchar(100), Valor nvarchar(100));
