@@ -58,10 +58,21 @@ namespace VectorDraw.Professional.vdObjects
     {
         internal vdDocument doc;
         internal readonly Stack<Tuple<gPoint, double>> previousViews = new Stack<Tuple<gPoint, double>>();
-        internal vdLayout(vdDocument d) { doc = d; Entities = new vdEntities(d); Name = "Model"; BkColorEx = Color.Black; ViewCenter = new gPoint(); ViewSize = 10; }
+        internal vdLayout(vdDocument d) { doc = d; Entities = new vdEntities(d); Name = "Model"; bkColor = Color.Black; ViewCenter = new gPoint(); ViewSize = 10; }
         public string Name { get; set; }
         public vdEntities Entities { get; private set; }
-        public Color BkColorEx { get; set; }
+        Color bkColor;
+        /// <summary>The background colour; a change is an undo step, as every property change of the document.</summary>
+        public Color BkColorEx
+        {
+            get { return bkColor; }
+            set
+            {
+                Color before = bkColor;
+                bkColor = value;
+                if (doc != null && before != value) doc.UndoHistory.Push(() => bkColor = before, () => bkColor = value);
+            }
+        }
         /// <summary>World point at the middle of the view.</summary>
         internal gPoint ViewCenter { get; set; }
         /// <summary>World height shown by the view.</summary>
