@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The "Acerca de" box of the main window and the designer: the program's name, version, description and
-''' copyright, taken from the assembly.
+''' copyright, taken from the program's assembly (also when a host started it).
 ''' </summary>
 Public Class AcercaDe
     Inherits System.Windows.Forms.Form
@@ -13,7 +13,7 @@ Public Class AcercaDe
 
     Public Sub New()
         InitializeComponent()
-        With My.Application.Info
+        With New ApplicationServices.AssemblyInfo(GetType(AcercaDe).Assembly)
             Me.Text = "Acerca de " & .Title
             lblTitulo.Text = .ProductName
             lblVersion.Text = "Versión " & .Version.ToString()

@@ -8,7 +8,7 @@ Public Class BuscarMatriz
 	Private Ordenamiento As SortOrder = SortOrder.Ascending
 
 	Public Function GetDriveType(ByVal nDrive As String) As Integer
-	    Return New IO.DriveInfo(nDrive).DriveType
+	    Return Principal.GetDriveType(nDrive)
 	End Function
 
     ''' <summary>
@@ -110,7 +110,7 @@ Public Class BuscarMatriz
             Dim lvi As ListViewItem
             Dim Directorios() As String
 
-            Directorios = System.IO.Directory.GetDirectories(Unidad)
+            Directorios = System.IO.Directory.GetDirectories(Unidad).Select(Function(d) d.Replace("/", "\")).ToArray()
 			' DoEvents lets a Stop click run here. detener is tested once per folder, right after
 			' it, so a folder's entries already being read are never cut short.
 			Info.Text = "Buscando en " & Unidad : Info.Refresh() : Application.DoEvents()

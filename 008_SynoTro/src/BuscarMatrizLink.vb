@@ -410,7 +410,7 @@ fSalir:
 
         If Lista_Resultado.SelectedItems.Count > 0 Then
             Item = Lista_Resultado.SelectedItems(0)
-            rutaMatriz = Item.SubItems(1).Text & "\" & Item.Text
+            rutaMatriz = IO.Path.Combine(Item.SubItems(1).Text, Item.Text)
             rutaMatriz &= Item.SubItems(2).Text
 
             ' The link is recorded only for controls tagged "Button"; for any other control the
@@ -552,7 +552,7 @@ fError:
             Else
                 ' Folder rows carry their full name in Nombre, so folder plus name is the path to
                 ' open.
-                fullpath = elem.SubItems.Item(1).Text & "\" & elem.Text
+                fullpath = IO.Path.Combine(elem.SubItems.Item(1).Text, elem.Text)
                 PathActual = fullpath
                 ComboUnidades.ToolTip = PathActual
                 Lista_Resultado.Items.Clear()

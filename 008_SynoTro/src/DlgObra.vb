@@ -80,9 +80,9 @@ Public Class DlgObra
 
     Private Sub TxtDirectorio_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtDirectorio.KeyUp
         ' Tab's KeyUp reaches the box that just got focus, so tabbing in proposes the base folder
-        ' plus the name, all upper-cased, selected so typing replaces it.
+        ' plus the name upper-cased, selected so typing replaces it.
         If e.KeyCode = Keys.Tab Then
-            TxtDirectorio.Text = UCase(DirObrasOpus & "\" & TxtObraNueva.Text)
+            TxtDirectorio.Text = DirObrasOpus & "\" & UCase(TxtObraNueva.Text)
             TxtDirectorio.SelectAll()
         End If
     End Sub
@@ -131,8 +131,9 @@ Public Class DlgObra
                 Exit Sub
             End If
 
-            ' Name and folder are stored upper-cased, which the case-insensitive lookup relies on.
-            Copiar_Obra(OGV, DirOGV, TxtDirectorio.Text.ToUpper, TxtObraNueva.Text.ToUpper, Estado, True, True)
+            ' The name is stored upper-cased, which the case-insensitive lookup relies on; the folder keeps its case
+            ' (the folders of this machine tell case apart).
+            Copiar_Obra(OGV, DirOGV, TxtDirectorio.Text, TxtObraNueva.Text.ToUpper, Estado, True, True)
 
             Lista_Obras = Nothing
             Dim r As OleDbDataReader = CargarObras()

@@ -44,18 +44,11 @@ Module Examinardirectorio
             .ulFlags = BIF_RETURNONLYFSDIRS
         End With
 
-        lpIDList = SHBrowseForFolder(BInfo)
-
-        ' Zero means the user cancelled, and Nothing is returned.
-        If (lpIDList) Then
-            ' Sized to MAX_PATH (260) characters so the path has room.
-            sPath = Space$(MAX_PATH)
-            SHGetPathFromIDList(lpIDList, sPath)
-            ' Frees the list SHBrowseForFolder allocated, so it must run only after the path is
-            ' read.
-            CoTaskMemFree(lpIDList)
-            BrowseForFolder = StripTerminator(sPath)
-        End If
+        ' shell32's folder picker is Windows' own: WinForms' FolderBrowserDialog makes the same pick here.
+        ' A cancelled pick returns Nothing.
+        Using dialogo As New FolderBrowserDialog With {.Description = BInfo.lpszTitle}
+            If dialogo.ShowDialog() = DialogResult.OK Then BrowseForFolder = dialogo.SelectedPath
+        End Using
 
     End Function
 

@@ -28,7 +28,7 @@ Public Class ExploradorMatrices
     Private Sub InitFolders(ByVal path As String, ByVal pNode As TreeListNode, ByVal check As CheckState)
         treeMatrices.BeginUnboundLoad()
         Try
-            Dim directories As String() = Directory.GetDirectories(path)
+            Dim directories As String() = Directory.GetDirectories(path).Select(Function(d) d.Replace("/", "\")).ToArray()
             For Each directory As String In directories
                 Try
                     Dim directoryInfo As DirectoryInfo = New DirectoryInfo(directory)

@@ -141,7 +141,7 @@ ErrManejador:
         Dim i As Integer
         Dim cont As Integer
 
-        Directorios = Directory.GetDirectories(Unidad)
+        Directorios = Directory.GetDirectories(Unidad).Select(Function(d) d.Replace("/", "\").Replace("\\", "\")).ToArray()
         Application.DoEvents()
         ' detener is checked only once, after the folder list is read. Once rows start being
         ' added, the call runs to the end.
@@ -246,7 +246,7 @@ ErrManejador:
         Dim Descripcion As String
         Dim dato As Long
 
-        item.Value = Path & "\componentes\matrices"
+        item.Value = Path & "\Componentes\Matrices"
         item.Description = "SynoTro"
         ' Index 5 is the last of the six images in Imagenes_Unidades. Drives use 0 to 3.
         item.ImageIndex = 5
@@ -432,7 +432,7 @@ ErrManejador:
                 Dim Path1 As String = Items.SubItems(1).Text + "\" + nombre + Extension
                 Matriz_a_Grid(nombre, Path1)
             Else
-                Path = Items.SubItems(1).Text + "\" + Items.Text
+                Path = IO.Path.Combine(Items.SubItems(1).Text, Items.Text)
                 PathActual = Path
                 ComboUnidades.ToolTip = PathActual
                 Lista_Resultado.Items.Clear()

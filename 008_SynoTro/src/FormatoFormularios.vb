@@ -270,7 +270,8 @@ Module FormatoFormularios
                 End If
 
             Case "ResumenMatriz"
-                CType(DirectCast(form, ResumenMatriz), ResumenMatriz).gridViewResumen.Columns.Item("Descripcion").Width = archivoIni.GetString("RESUMENMATRIZ", "Descripcion", "")
+                ' A template whose summary was never closed has no stored width: the column keeps its own.
+                CType(DirectCast(form, ResumenMatriz), ResumenMatriz).gridViewResumen.Columns.Item("Descripcion").Width = archivoIni.GetString("RESUMENMATRIZ", "Descripcion", CStr(CType(DirectCast(form, ResumenMatriz), ResumenMatriz).gridViewResumen.Columns.Item("Descripcion").Width))
 
 
             Case "Principal"

@@ -94,8 +94,8 @@ err_restaurar:
     End Sub
 
     Private Sub FrmRestaurar_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Keeps the first three characters, so "C:\Datos\X" becomes "C:\".
-        Me.ColocarEn.Text = Strings.Mid(Path, 1, 3)
+        ' The root of the program's folder, so "C:\Datos\X" gives "C:\".
+        Me.ColocarEn.Text = IO.Path.GetPathRoot(Path)
     End Sub
 
     Private Sub ColocarEn_EditValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColocarEn.EditValueChanged

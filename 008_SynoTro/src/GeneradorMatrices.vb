@@ -10,20 +10,6 @@ Module GeneradorMatrices
 
     Public charSep As Char = Chr(230)
 
-    Public Declare Function Inicia Lib "OG.dll" Alias "Inicia" (tblPath() As Char, stbl() As Char, ch As Char) As Integer
-    Public Declare Sub ActualizaDatos Lib "OG.dll" Alias "ActualizaDatos" (comando() As Char)
-    Public Declare Sub ActualizaDatosWideString Lib "OG.dll" Alias "ActualizaDatosWideString" (comando() As Char)
-    Public Declare Function Finaliza Lib "OG.dll" Alias "Finaliza" () As Integer
-    Public Declare Function Existe1 Lib "OG.dll" Alias "Existe1" (field() As Char, valor() As Char, tabla() As Char) As Integer
-    Public Declare Function Existe2 Lib "OG.dll" Alias "Existe2" (field1() As Char, field2() As Char, valor1() As Char, valor2() As Char, tabla() As Char) As Integer
-    Public Declare Function Crea Lib "OG.dll" Alias "Crea" (ruta() As Char, tblName() As Char, ch As Char, obra() As Char, checaTablas As Integer) As Integer
-    Public Declare Sub Destruye Lib "OG.dll" Alias "Destruye" ()
-    Public Declare Sub Insert Lib "OG.dll" Alias "Insert" ()
-    Public Declare Sub InsertEnTabla Lib "OG.dll" Alias "InsertEnTabla" (c As Char)
-    Public Declare Sub Asigna Lib "OG.dll" Alias "Asigna" (campo() As Char, valor() As Char)
-    Public Declare Sub AsignaEnTabla Lib "OG.dll" Alias "AsignaEnTabla" (campo() As Char, valor() As Char, c As Char)
-    Public Declare Sub Post Lib "OG.dll" Alias "Post" ()
-    Public Declare Sub PostEnTabla Lib "OG.dll" Alias "PostEnTabla" (c As Char)
 
     Private resumenMatriz As New ResumenMatriz
     Private tblDataSource As New DataTable
@@ -165,7 +151,11 @@ Module GeneradorMatrices
 
         resumenMatriz.imagenResumen = imagenResumen
         resumenMatriz.txtUnidad.Text = unidad
+        Dim habilitadas As List(Of Form) = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Enabled).ToList()
         resumenMatriz.ShowDialog()
+        ' The summary ends hidden (its FormClosing hides it): Mono then leaves the windows it disabled for the dialog
+        ' disabled, where Windows enables them again.
+        habilitadas.ForEach(Sub(f) f.Enabled = True)
 
         If resumenMatriz.resultado = Windows.Forms.DialogResult.Yes Then
             If eBook Then
@@ -857,6 +847,36 @@ L0:
 
     End Function
 
+
+    ''' <summary>
+    ''' Sends the generated concept to the EBook catalogue (EBook.sdf beside the program, made from EBook.sql the first
+    ''' time): the concept under the summary's key into EBOOKP, its resources (and subsidiaries' analysis) into EBOOKF.
+    ''' </summary>
+    Public Sub EnviarEBook()
+        Dim archivo As String = Application.StartupPath & "\" & fileEBookName
+        Dim conexion As SqlCeConnection
+
+        If Not System.IO.File.Exists(archivo) Then
+            Dim motor As New SqlCeEngine("Data Source=" & archivo)
+            motor.CreateDatabase()
+            SqlConexionNueva(archivo, conexion, True)
+            For Each sentencia As String In System.IO.File.ReadAllText(Application.StartupPath & "\EBook.sql").Split(";"c)
+                If sentencia.Trim() <> "" Then
+                    Dim crear As New SqlCeCommand(sentencia, conexion)
+                    crear.ExecuteNonQuery()
+                    crear.Dispose()
+                End If
+            Next
+        Else
+            SqlConexionNueva(archivo, conexion, True)
+        End If
+
+        Dim nombre As String = resumenMatriz.txtClave.Text.Trim
+        InsertaEnEBookP(conexion, nombre, resumenMatriz.txtUnidad.Text, resumenMatriz.ObtienePrecioMatriz(), "'" & Now.ToString("yyyy-MM-dd") & "'", resumenMatriz.txtDescripcion.Text)
+        InsertaEnEBookF(conexion, nombre)
+
+        SqlCerrarConexion(conexion)
+    End Sub
 
     Private Sub EnviarOpusDesdeEBook()
 

@@ -1229,6 +1229,24 @@ Module HP
         Next
         Return existe
     End Function
+    ''' <summary>
+    ''' Asks for the matrix to associate to the focused row (the matrices explorer, rooted where the assembly's own
+    ''' explorer is: the user's matrices, or the folder that holds the assembly when none is set) and associates it.
+    ''' </summary>
+    Public Sub AbrirMatriz(ByVal arbol As TreeList)
+        If rutaInicioMatricesEbook = "" Then rutaInicioMatricesEbook = Mid(DirectorioMatrices, 1, DirectorioMatrices.LastIndexOf("\"))
+        Dim seleccion As String = ""
+        Dim dialogo As New Form With {.Text = "Asociar matriz", .ClientSize = New Size(672, 639), .StartPosition = FormStartPosition.CenterParent}
+        Dim explorador As New ExploradorMatrices With {.Dock = DockStyle.Fill}
+        dialogo.Controls.Add(explorador)
+        explorador.InitRoot(rutaInicioMatricesEbook)
+        AddHandler explorador.ExploradorDobleClick, Sub(sender As Object, e As EventArgs)
+                                                         seleccion = CStr(sender)
+                                                         dialogo.Close()
+                                                     End Sub
+        dialogo.ShowDialog()
+        If seleccion <> "" Then AsociarMatriz(arbol, seleccion)
+    End Sub
     Public Sub AsociarMatriz(arbol As TreeList, pathMatriz As String)
         Dim dirMatrices As String = rutaInicioMatricesEbook & "\"
         pathMatriz = pathMatriz.Replace(dirMatrices, "")

@@ -447,7 +447,7 @@ ErrHandler:
             If Indice > 0 Then
                 ' The node must be detached before it can be inserted again, because a TreeNode
                 ' can belong to only one collection.
-                Me.TreeView1.Nodes.Remove(nodo)
+                nodo.Remove()
                 nodoPadre.Nodes.Insert(Indice - 1, nodo)
                 Me.TreeView1.SelectedNode = nodo
                 Me.TreeView1.Select()
@@ -486,7 +486,7 @@ ErrHandler:
             Indice = nodoPadre.Nodes.IndexOf(nodo)
             Ultimo_indice = nodoPadre.GetNodeCount(False)
             If Indice < Ultimo_indice Then
-                Me.TreeView1.Nodes.Remove(nodo)
+                nodo.Remove()
                 nodoPadre.Nodes.Insert(Indice + 1, nodo)
                 Me.TreeView1.SelectedNode = nodo
             End If

@@ -692,7 +692,7 @@ Partial Public Class Matriz
                     End If
                     ' Loaded from the application folder. If the file is missing, error 53 is
                     ' resumed and the group shows no background.
-                    GB.BackgroundImage = System.Drawing.Image.FromFile(Application.StartupPath & "\Puntos.jpg")
+                    GB.BackgroundImage = System.Drawing.Image.FromFile(IO.Path.Combine(Application.StartupPath, "Puntos.jpg"))
                     AsignarEventos(GB)
                     AddHandler GB.DragDrop, AddressOf GroupBoxsDragDropEventCatcher
 
@@ -832,7 +832,7 @@ Partial Public Class Matriz
                     End If
                     AsignarEventos(TB)
 
-                    TB.BackgroundImage = System.Drawing.Image.FromFile(Application.StartupPath & "\Puntos.jpg")
+                    TB.BackgroundImage = System.Drawing.Image.FromFile(IO.Path.Combine(Application.StartupPath, "Puntos.jpg"))
                     ComboBox1.Items.Add(TB)
                     Dim LI As ListViewItem = lista.Items.Add(TB.Name)
                     LI.Tag = New PropiedadesTabControl

@@ -461,7 +461,7 @@ Partial Public Class Matriz
                 groups.AllowDrop = True
                 ' Puntos.jpg must sit in the application's startup folder. If it is missing,
                 ' error 53 is resumed and the group simply has no background.
-                groups.BackgroundImage = Image.FromFile(Application.StartupPath & "\Puntos.jpg")
+                groups.BackgroundImage = Image.FromFile(IO.Path.Combine(Application.StartupPath, "Puntos.jpg"))
 
 
                 ' Reports the generated container name back to the caller.

@@ -64,7 +64,7 @@ manejaerror:
         Try
             ' Scrolls the panel back to the origin before saving, because child Locations in an
             ' auto-scrolling panel are relative to the scrolled view.
-            Panel1.AutoScrollPosition = New Point(1, 1)
+            Panel1.AutoScrollPosition = New Point(0, 0)
             Controles.main()
             ' Set before Me.Close below, so Matriz_Closing does not ask to save a second time.
             GuardarClic = True

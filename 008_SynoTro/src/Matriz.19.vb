@@ -197,7 +197,7 @@ L0:
         TabPage.AllowDrop = True : TabPage.AutoScroll = True
         ' Image.FromFile throws if Puntos.jpg is missing from the startup folder, and it keeps the
         ' file open for the life of the image.
-        TabPage.BackgroundImage = Image.FromFile(Application.StartupPath & "\Puntos.jpg")
+        TabPage.BackgroundImage = Image.FromFile(IO.Path.Combine(Application.StartupPath, "Puntos.jpg"))
         ' When tab is a page rather than the control, the new page is added to its parent
         ' TabControl.
         If tab.Tag = "TabControl" Then

@@ -299,7 +299,7 @@ Err:
         g = control.CreateGraphics
         ' Reassigning the background image invalidates the panel, so the rectangle drawn on the
         ' previous move is cleared on repaint.
-        Panel1.BackgroundImage = Image.FromFile(Application.StartupPath + "\Puntos.jpg")
+        Panel1.BackgroundImage = Image.FromFile(IO.Path.Combine(Application.StartupPath, "Puntos.jpg"))
         myPen = New Pen(Drawing.Color.Black, 1)
         myPen.DashStyle = Drawing2D.DashStyle.Dash
         ' The inside is filled with the panel's back colour before the dashed border is drawn.
@@ -333,7 +333,7 @@ Err:
     Private Sub Deshabilitar_Dibujar()
         dibujar = False
         dibujando = False
-        Panel1.BackgroundImage = Image.FromFile(Application.StartupPath + "\Puntos.jpg")
+        Panel1.BackgroundImage = Image.FromFile(IO.Path.Combine(Application.StartupPath, "Puntos.jpg"))
 
         Limpiar_Coleccion(ColeccionControles)
 

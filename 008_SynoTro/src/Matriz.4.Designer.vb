@@ -1985,6 +1985,8 @@ Partial Class Matriz
 		'Matriz
 		'
 		Me.AutoScaleBaseSize = New System.Drawing.Size(5, 14)
+		' The template's controls keep the places saved for them: no scaling to a font measured otherwise than here (Mono's).
+		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
 		Me.ClientSize = New System.Drawing.Size(1250, 517)
 		Me.Controls.Add(Me.Panel1)
 		Me.Controls.Add(Me.hideContainerLeft)

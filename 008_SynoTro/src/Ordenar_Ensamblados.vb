@@ -209,7 +209,7 @@ Public Class Ordenar_Ensamblados
             If pos > 0 Then 'primer nodo no subir
                 ' Remove detaches the node from whatever parent holds it, and the node moves with
                 ' its whole subtree.
-                TreeEns.Nodes.Remove(selecnodo) 'elimina nodo seleccionado
+                selecnodo.Remove() 'elimina nodo seleccionado
                 padre.Nodes.Insert(pos - 1, selecnodo) 'nodo creado en posi -1
                 TreeEns.SelectedNode = selecnodo
                 TreeEns.Select()
@@ -238,7 +238,7 @@ Public Class Ordenar_Ensamblados
             pos = padre.Nodes.IndexOf(selecnodo) 'Posicion del nodo en el padre
             numhijo = padre.GetNodeCount(False)
             If pos < numhijo - 1 Then 'ultimo nodo no bajar
-                TreeEns.Nodes.Remove(selecnodo) 'elimina nodo seleccionado
+                selecnodo.Remove() 'elimina nodo seleccionado
                 padre.Nodes.Insert(pos + 1, selecnodo) 'nodo creado en posi + 1
                 TreeEns.SelectedNode = selecnodo
             End If

@@ -257,7 +257,7 @@ Errores:
             Dim x As Integer
             x = ParentNode.Nodes.IndexOf(SelectedNode)
             If x > 0 Then
-                TreeEns.Nodes.Remove(SelectedNode)
+                SelectedNode.Remove()
                 ParentNode.Nodes.Insert(x - 1, SelectedNode)
                 TreeEns.SelectedNode = SelectedNode
                 TreeEns.Select()
@@ -286,7 +286,7 @@ Errores:
             x = ParentNode.Nodes.IndexOf(SelectedNode)
             count = ParentNode.GetNodeCount(False)
             If x < count Then
-                TreeEns.Nodes.Remove(SelectedNode)
+                SelectedNode.Remove()
                 ParentNode.Nodes.Insert(x + 1, SelectedNode)
                 TreeEns.SelectedNode = SelectedNode
             End If

@@ -261,7 +261,7 @@ L1:     If Err.Number = 91 Then
             ' templates. Duplicates are skipped, and every row starts unchecked.
             For Counter = 0 To .Selection.Count - 1
                 PathComp = .Selection(Counter).GetDisplayText("FullName2")
-                iNomArc = "Genio.DBF"
+                iNomArc = sqlFileName
                 If EsMatriz(PathComp) Then
                     RespaldarO.Cargar_Obras(PathComp, iNomArc, RowObras)
                     For y = 0 To RowObras.Rows.Count - 1

@@ -17,9 +17,12 @@ Imports System.Data.SqlServerCe
 Partial Public Class Principal
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>The Win32 drive type code (0 unknown … 6 RAM disk), which DriveInfo.DriveType gives with the same numbers.</summary>
+    ''' <summary>The Win32 drive type code (0 unknown … 6 RAM disk), which DriveInfo.DriveType gives with the same numbers;
+    ''' a root that is no drive gives 1 (no root directory), as kernel32 does.</summary>
     Public Shared Function GetDriveType(ByRef nDrive As String) As Integer
-        Return New IO.DriveInfo(nDrive).DriveType
+        Dim raiz As String = nDrive.Replace("\", IO.Path.DirectorySeparatorChar)
+        Dim unidad As IO.DriveInfo = IO.DriveInfo.GetDrives().FirstOrDefault(Function(d) d.Name = raiz)
+        Return If(unidad Is Nothing, 1, unidad.DriveType)
     End Function
 
     Private Sub SetDefaultCursor()
@@ -57,7 +60,7 @@ Partial Public Class Principal
         directorio = ini.GetString("INICIO", "Path", "")
 
         If directorio = "" Then
-            directorio = Path & "\Componentes\Matrices"
+            directorio = Path.Replace("/", "\") & "\Componentes\Matrices"
         End If
 
         ' The trailing backslash ends the last segment so the inner scans stop on it.
@@ -116,11 +119,12 @@ Partial Public Class Principal
 
         End While
 
-        FullPath = directorio
+        ' The start folder as its node names it, without the backslash added to end the scan.
+        FullPath = directorio.Substring(0, directorio.Length - 1)
         treeList2.Columns(3).SortOrder = System.Windows.Forms.SortOrder.Ascending
 
         ' Slot 0 of the back/forward history holds the start folder.
-        Estados(0) = directorio
+        Estados(0) = FullPath
         EstadoActual = 0
 
     End Sub

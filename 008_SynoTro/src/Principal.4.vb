@@ -42,7 +42,7 @@ Partial Public Class Principal
             If Not treeList2.Selection(0).GetDisplayText("Type2") = "File" Then
                 imgpath = treeList2.Selection(0).GetDisplayText("FullName2") & "\IM.sys"   'ruta de las imagenes
                 If File.Exists(imgpath) Then
-                    PictureBox2.Image = Image.FromFile(imgpath)
+                    PictureBox2.Image = Image.FromFile(imgpath.Replace("\", IO.Path.DirectorySeparatorChar))
                     PictureBox2.SizeMode = PictureBoxSizeMode.StretchImage
                     PictureBox2.Visible = True
                 End If
@@ -78,7 +78,7 @@ Partial Public Class Principal
             Imagen.SizeMode = PictureBoxSizeMode.StretchImage
             Imagen.Visible = True
         Catch ex As Exception
-            imgpath = Application.StartupPath + "\Gen.sys"
+            imgpath = IO.Path.Combine(Application.StartupPath, "Gen.sys")
             Imagen.Image = System.Drawing.Image.FromFile(imgpath)
             Imagen.SizeMode = PictureBoxSizeMode.StretchImage
             Imagen.Visible = True
@@ -241,7 +241,7 @@ Partial Public Class Principal
         If IsNothing(treeList2.Selection(0)) = False Then
             imgpath = treeList2.Selection(0).GetDisplayText("FullName2") & "\IM.sys"   'ruta de las imagenes
             If File.Exists(imgpath) Then
-                PictureBox2.Image = Image.FromFile(imgpath)
+                PictureBox2.Image = Image.FromFile(imgpath.Replace("\", IO.Path.DirectorySeparatorChar))
                 PictureBox2.SizeMode = PictureBoxSizeMode.StretchImage
                 PictureBox2.Visible = True
             ElseIf File.Exists(treeList2.Selection(0).GetDisplayText("FullName2") & "\Genio.img") = True Then

@@ -807,7 +807,7 @@ Partial Public Class Principal
                         ' The dotted background comes from Puntos.jpg in the application folder.
                         ' If the file is missing, error 53 is resumed and the group is left
                         ' without it.
-                        groupbox1.BackgroundImage = System.Drawing.Image.FromFile(Application.StartupPath & "\Puntos.jpg")
+                        groupbox1.BackgroundImage = System.Drawing.Image.FromFile(IO.Path.Combine(Application.StartupPath, "Puntos.jpg"))
 
                     Case "Tree"
                         Dim Tree1 As New Tree
@@ -1254,7 +1254,7 @@ Partial Public Class Principal
                         CType(listitem1.Tag, PropiedadesTabPage).colorLetra = TabPage3.ForeColor
                         CType(listitem1.Tag, PropiedadesTabPage).Texto = TabPage3.Text
                         CType(listitem1.Tag, PropiedadesTabPage).Fórmula = TabPage3.AccessibleDescription
-                        TabPage3.BackgroundImage = System.Drawing.Image.FromFile(Application.StartupPath & "\Puntos.jpg")
+                        TabPage3.BackgroundImage = System.Drawing.Image.FromFile(IO.Path.Combine(Application.StartupPath, "Puntos.jpg"))
 
                     Case "Button"
                         ' Cargar_Propiedades builds the control and supplies both it and its
@@ -1482,7 +1482,7 @@ Partial Public Class Principal
                         CType(listitem1.Tag, PropiedadesGroup).colorLetra = groupbox1.ForeColor
                         CType(listitem1.Tag, PropiedadesGroup).Texto = groupbox1.Text
                         CType(listitem1.Tag, PropiedadesGroup).Fórmula = groupbox1.AccessibleDescription
-                        groupbox1.BackgroundImage = System.Drawing.Image.FromFile(Application.StartupPath & "\Puntos.jpg")
+                        groupbox1.BackgroundImage = System.Drawing.Image.FromFile(IO.Path.Combine(Application.StartupPath, "Puntos.jpg"))
 
                 End Select
 

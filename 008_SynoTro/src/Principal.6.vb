@@ -105,7 +105,7 @@ Partial Public Class Principal
 			End If
 			GC.Collect()
 			GC.WaitForPendingFinalizers()
-			PictureBox2.Image = Image.FromFile(Application.StartupPath & "\Gen.sys")
+			PictureBox2.Image = Image.FromFile(IO.Path.Combine(Application.StartupPath, "Gen.sys"))
 			Directory.Delete(filename, True)
 			treeList2.Nodes.Remove(treeList2.Selection(i))
 			treeList2.Columns.Item(3).SortOrder = System.Windows.Forms.SortOrder.Ascending

@@ -140,7 +140,7 @@ Partial Public Class Principal
                             ' The old name is cut out of the full path and the new name plus
                             ' ".mat" is put in its place, so only a sibling with the same new name
                             ' counts as a clash.
-                            If Not File.Exists(full.Replace(Nombre & ".mat", "") & Nueva.GetDisplayText("Nombre2") & ".mat") Then
+                            If Not Directory.Exists(full.Replace(Nombre & ".mat", "") & Nueva.GetDisplayText("Nombre2") & ".mat") Then
                                 DirectorioMatrices = full.Replace(Nombre, Nueva.GetDisplayText("Nombre2"))
                                 Nueva.SetValue("FullName2", DirectorioMatrices)
                                 ' The suffixes are added in this order (.wiz, then .ens, then

@@ -21,6 +21,7 @@ Partial Public Class Principal
         SaveFileDialog1.Filter = "Archivos de Matriz (*.mat;*.ens)|*.mat;*.ens"
         SaveFileDialog1.FileName = ""
         If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+            SaveFileDialog1.FileName = SaveFileDialog1.FileName.Replace("/", "\")
             Dim nombreMatrizD As String
             Dim dfuente As String
             Dim ddestino As String
@@ -99,6 +100,8 @@ Partial Public Class Principal
                 Return WizardExt
             ElseIf nombre.Substring(nombre.Length - 4) = ".ens" Then
                 Return EnsambladoExt
+            ElseIf nombre.Substring(nombre.Length - 4) = ".pry" Then
+                Return ProyectoExt
             Else
                 Return CarpetaExt
             End If
@@ -499,7 +502,7 @@ ErrorFuncion:
         Dim tempDropNode As TreeListNode
         Dim hitInf As TreeListNode
         On Error GoTo ErroresIn
-        If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose()
+        If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose() : PictureBox2.Image = Nothing
 
         ' When tree holds "Treelist2", the dragged item is the first selection of treeList2 rather
         ' than the drag data.

@@ -64,8 +64,7 @@ Partial Public Class ReplicaToolBar
 
                     ' Matriz.gif is loaded from the executable's folder on every paint of a matrix
                     ' cell, so the file must be present there.
-                    Dim imgPath As String = Application.StartupPath()
-                    imgPath += "\Matriz.gif"
+                    Dim imgPath As String = IO.Path.Combine(Application.StartupPath(), "Matriz.gif")
 
                     Dim img As Image
                     img = Image.FromFile(imgPath)

@@ -367,6 +367,7 @@ L0:
 
         Next
         Call SqlCerrarConexion(sqlConnect)
+        PreciosWeb.ActualizaPreciosWeb(nombre)
 
     End Sub
     Private Sub ActualizaPreciosWebEnsamblados()
@@ -402,11 +403,11 @@ L0:
         muestraAvance.Refresh()
 
 
-        ' Matrix nodes refresh their own subsidiary table, named "MSC" plus the node Id (Id 15
-        ' gives "MSC15"); other nodes are priced only when they are leaves. Children are walked in
-        ' both cases.
+        ' Matrix nodes refresh the resources of their own subsidiary, the table "MSC" plus the node
+        ' Id plus "P" (Id 15 gives "MSC15P"); other nodes are priced only when they are leaves.
+        ' Children are walked in both cases.
         If nodo.Item("EsMatriz") & "" = "1" Then
-            Call ActualizaPreciosSubsidarios("MSC" & nodo.Item("Id"), conexion)
+            Call ActualizaPreciosSubsidarios("MSC" & nodo.Item("Id") & "P", conexion)
         Else
 
             If nodo.Nodes.Count = 0 Then
@@ -452,6 +453,12 @@ L0:
 
         End If
 
+        Dim precios As DataTable = PreciosWeb.ObtenerPreciosWeb(nombre)
+        If IsNothing(precios) Then Exit Sub
+        For Each r As DataRow In precios.Rows
+            ActualizaSubsidiariaP(conexion, tabla, CStr(r(0)), CDbl(r(2)), CStr(r(1)))
+        Next
+
     End Sub
 
     Private Sub ActualizaPrecioRecurso(nombre As String, tabla As String, conexion As OleDb.OleDbConnection)
@@ -493,6 +500,14 @@ L0:
     End Sub
 
     ''' <summary>
+    ''' Opens OPUS CAD (014) in its own window, beside the template in use.
+    ''' </summary>
+    Private Sub AbrirOPUSCAD()
+        Dim opusCad As New Global.OPUSCAD.Form2
+        opusCad.Show()
+    End Sub
+
+    ''' <summary>
     ''' Both MouseMove handlers run on the same event; each hides any open hint and ignores errors
     ''' from doing so.
     ''' </summary>
@@ -515,7 +530,8 @@ L0:
     End Sub
 
     Private Sub DockPanelDescripcion_DockChanged(sender As Object, e As EventArgs) Handles DockPanelDescripcion.DockChanged
-        If Not Ensamblado Then Exit Sub
+        ' controlAnchor is the assembly's tab control; an assembly without one has nothing to anchor.
+        If Not Ensamblado OrElse IsNothing(controlAnchor) Then Exit Sub
         ' While the description panel is shown, the anchored control keeps its size (top-left
         ' only); when hidden it stretches with the form on all sides.
         If DockPanelDescripcion.Visibility = DevExpress.XtraBars.Docking.DockVisibility.Visible Then

@@ -281,7 +281,6 @@ Partial Class ReplicaToolBar
         Me.BtnCad.Id = 21
         Me.BtnCad.ImageIndex = 8
         Me.BtnCad.Name = "BtnCad"
-        Me.BtnCad.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
         '
         'btnActualizarPrecios
         '

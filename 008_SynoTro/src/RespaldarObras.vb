@@ -19,19 +19,19 @@ Public Class RespaldarObras
 
         On Error GoTo err_
 
-        Dim CnCtl As New OleDb.OleDbConnection
+        Dim CnCtl As System.Data.SqlServerCe.SqlCeConnection
         Dim DsCtl As DataSet
         Dim Sql As String
 
-        Fox_Conexion_Nueva(Directorio, CnCtl)
+        ' The template's resources, with the obras they come from, are in its Genio table, kept in its database.
+        SqlConexionNueva(Directorio & "\" & NombreMatriz, CnCtl)
 
-        Sql = "SELECT Obra ,Directorio FROM `" & NombreMatriz & "`"
+        Sql = "SELECT Obra ,Directorio FROM Genio"
 
-        LLenar_DataSet(DsCtl, "Control", Sql, CnCtl, TblCtl, False)
+        SqlLLenarDataSet(DsCtl, "Control", Sql, CnCtl, TblCtl, False)
 
         Cerrar_DataSet(DsCtl)
-        Conexion_Cerrar(CnCtl)
-        Conexion_Cerrar(CnCtl)
+        SqlCerrarConexion(CnCtl)
 
         Exit Sub
 err_:

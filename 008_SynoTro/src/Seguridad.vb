@@ -96,7 +96,7 @@ Module Seguridad
         'Unless, if passwordEncriptado is an empty string --> CreaPassword al inicio
 
         If passwordEncriptado & "" = "" Then
-            CreaPassword(mensajeDefault, keyDefault, stringProtected)
+            CreaPassword(mensajeDefault, keyDefault, stringUnprotected)
         End If
 
         If EstaProtegida() Then
@@ -168,7 +168,7 @@ Module Seguridad
             passwordConTipoAnterior = UnEncryptStr(datareadorSQL("Tipo") & "", keyDefault)
             Return ((passwordConTipoAnterior.StartsWith(stringProtected)) And ((datareadorSQL("Calculo") & "") = "S"))
         Else
-            CreaPassword(mensajeDefault, keyDefault, stringProtected)
+            CreaPassword(mensajeDefault, keyDefault, stringUnprotected)
             Return False
         End If
     End Function

@@ -2,7 +2,20 @@ Imports System.Runtime.InteropServices
 
 Module UtilidadesOpus
     ' Registra una obra en el sistema para que sea visible en menú Opus
-    Public Declare Function RegistraObra Lib "EcoConvertidor.dll" Alias "RegistraObra" (ByVal pathOpus As String, ByVal nombreObra As String, ByVal dirObra As String) As Boolean
+    ' (In place of EcoConvertidor.dll, the maker's own native library, which is not here: the obra goes into the
+    ' catalogue of obras, cucb.dbf in the OPUS folder, unless it is there already.)
+    Public Function RegistraObra(ByVal pathOpus As String, ByVal nombreObra As String, ByVal dirObra As String) As Boolean
+        Using cn As New OleDb.OleDbConnection("Provider=VFPOLEDB.1;Data Source=" & pathOpus)
+            cn.Open()
+            Dim existe As New OleDb.OleDbCommand("SELECT COUNT(*) FROM cucb WHERE nombre = ?", cn)
+            existe.Parameters.AddWithValue("@nombre", nombreObra)
+            If Convert.ToInt32(existe.ExecuteScalar()) > 0 Then Return True
+            Dim alta As New OleDb.OleDbCommand("INSERT INTO cucb (nombre, directorio) VALUES (?, ?)", cn)
+            alta.Parameters.AddWithValue("@nombre", nombreObra)
+            alta.Parameters.AddWithValue("@directorio", dirObra)
+            Return alta.ExecuteNonQuery() = 1
+        End Using
+    End Function
 
 
     Public Sub Copiar_Obra(Obra_Origen As String, Directorio_Origen As String, Directorio_Nuevo As String, Obra_Nueva As String, ByRef Estado As Boolean, Optional Msg As Boolean = True, Optional Registrar As Boolean = True)
@@ -67,7 +80,8 @@ Module UtilidadesOpus
             Drive_Disco = Drive_Disco & "\"
         End If
         'Me Situo en el Directorio Indicado
-        ChDrive(Drive_Disco)
+        ' Only a path that names a drive changes the drive; a path of this machine names none.
+        If Drive_Disco Like "[A-Za-z]:*" Then ChDrive(Drive_Disco)
         ChDir(Drive_Disco)
 
         'verifico si el directorio existe, si no existe debo crearlo

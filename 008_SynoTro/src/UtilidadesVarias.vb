@@ -65,8 +65,8 @@ Procesar_Error:
             '   Solicita el proceso actual
             Dim proceso As Process = Process.GetCurrentProcess()
 
-            '   Resetea el contador de memoria
-            SetProcessWorkingSetSize(proceso.Handle, -1, -1)
+            '   Resetea el contador de memoria (kernel32 only exists on Windows)
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then SetProcessWorkingSetSize(proceso.Handle, -1, -1)
 
         Catch ex As Exception
             Titulo(1) = "Clear Memory"

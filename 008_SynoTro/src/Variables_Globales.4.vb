@@ -345,7 +345,8 @@ Err:
 			picture.AccessibleDescription = ObtenerNombreMatriz(ruta)
 			picture.SizeMode = PictureBoxSizeMode.StretchImage
 		ElseIf TipoArchivo = "Imagen" Then
-			picture.Image = System.Drawing.Image.FromFile(ruta)
+			' GDI+ off Windows takes only "/" in a path.
+			picture.Image = System.Drawing.Image.FromFile(ruta.Replace("\", IO.Path.DirectorySeparatorChar))
 			picture.AccessibleDescription = ObtenerNombreMatriz(ruta)
 			picture.SizeMode = PictureBoxSizeMode.StretchImage
         Else
@@ -382,14 +383,14 @@ Err:
             sr.Close()
             Dim NombreImage As String = ObtenerNombreMatriz(Path)
             valor = Path.Replace(NombreImage, valor)
-            Imagen.Image = System.Drawing.Image.FromFile(valor)
+            Imagen.Image = System.Drawing.Image.FromFile(valor.Replace("\", IO.Path.DirectorySeparatorChar))
             Imagen.SizeMode = PictureBoxSizeMode.StretchImage
             Imagen.Visible = True
         Catch ex As Exception
             ' Any failure falls back to Gen.sys in the startup folder. If that file cannot be
             ' loaded either, the exception leaves this method.
             valor = Application.StartupPath + "\Gen.sys"
-            Imagen.Image = System.Drawing.Image.FromFile(valor)
+            Imagen.Image = System.Drawing.Image.FromFile(valor.Replace("\", IO.Path.DirectorySeparatorChar))
             Imagen.SizeMode = PictureBoxSizeMode.StretchImage
             Imagen.Visible = True
         End Try

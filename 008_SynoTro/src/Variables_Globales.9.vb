@@ -451,7 +451,8 @@ ErrP:
     Public Sub Obtener_Ayuda()
         On Error GoTo L1
         If ArchivoAyuda <> "" Then
-            Process.Start(ArchivoAyuda)
+            ' The desktop's opener shows the manual: Mono's Process.Start of a document runs it as a program.
+            Process.Start("xdg-open", """" & ArchivoAyuda.Replace("\", "/") & """")
         End If
         Exit Sub
 L1:

@@ -55,7 +55,7 @@ Module ZipUnzip
                 If Nombre = "" Then Exit While
                 'Leo el directorio de la Obra Descargada
                 Directorio = streamReader.ReadLine
-                Directorio_Final = Fuente & Mid(Directorio, Len(IO.Path.GetPathRoot(Directorio)), Directorio.Length)
+                Directorio_Final = Fuente & Mid(Directorio, Len(IO.Path.GetPathRoot(Directorio.Replace("\", "/"))), Directorio.Length)
                 If Existe_Obra(Nombre, Nombre_Matrix) = False Then
                     'Copio la Obra
                     Copiar_Carpeta(Directorio_Final, (destino & Nombre), True)
@@ -115,7 +115,7 @@ Tratar_ERROR:
         CopiarDe = streamReader.ReadLine
         streamReader.Close()
 
-        CopiarDe = Dir_TMP + Mid(CopiarDe, Len(IO.Path.GetPathRoot(CopiarDe)), CopiarDe.Length)
+        CopiarDe = Dir_TMP + Mid(CopiarDe, Len(IO.Path.GetPathRoot(CopiarDe.Replace("\", "/"))), CopiarDe.Length)
 
         If Sobreescribe = 0 Then
             Sob = False
@@ -161,7 +161,7 @@ Tratar_ERROR:
                 If Nombre = "" Then Exit While
                 'Leo el directorio de la Obra Descargada
                 Directorio = streamReader.ReadLine
-                Directorio = Dir_TMP & Mid(Directorio, Len(IO.Path.GetPathRoot(Directorio)), Directorio.Length)
+                Directorio = Dir_TMP & Mid(Directorio, Len(IO.Path.GetPathRoot(Directorio.Replace("\", "/"))), Directorio.Length)
                 If Existe_Obra(Nombre, Nombre_Matrix) = False Then
                     'Copio la Obra
                     Copiar_Carpeta(Directorio, Destino & Nombre, True)

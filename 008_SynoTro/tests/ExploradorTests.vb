@@ -1,58 +1,96 @@
 Imports System.Data.SqlServerCe
+Imports System.IO.Compression
 Imports System.Reflection
-Imports System.Diagnostics
 Imports DevExpress.XtraTreeList.Nodes
 Imports System.Windows.Forms
 Imports Xunit
+Imports SynoTro.Tests.Escenarios
 
-' The main window's jobs, run through Principal and the modules it calls, on a start folder made for each test.
-' The program reads and writes its files beside its start (Application.StartupPath: Config.Ini, Vacio.SDF, Eval.xls,
-' Formato.ini, TMP), so each job runs in a process of its own started from this folder (Escenarios.Main), where it
-' is the program's start folder; the test passes when that run ends without a failed assertion.
+' The main window's jobs (issue 6), run through Principal and the modules it calls as a user's clicks run them, on a
+' start folder made for each test (Escenarios.CarpetaDeInicio: "Obras" and the template "Caja"); each runs in a
+' process of its own (Escenarios).
 Public Class ExploradorTests
 
-    ' A start folder "Plantillas" with a plain folder "Obras" and a template "Caja.mat" (made as the program makes
-    ' one: the empty template database copied in); Config.Ini beside the program points the start at it.
-    Private Shared Function Preparar() As String
-        Dim raiz As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"), "Plantillas")
-        IO.Directory.CreateDirectory(IO.Path.Combine(raiz, "Obras"))
-        IO.Directory.CreateDirectory(IO.Path.Combine(raiz, "Caja.mat"))
-        CopiarVacio(IO.Path.Combine(raiz, "Caja.mat"))
-        Dim inicio As String = raiz.Replace("/", "\")
-        IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "Config.Ini"), "[INICIO]" & vbCrLf & "Path=" & inicio & vbCrLf)
-        Return inicio
-    End Function
+    <Theory>
+    <InlineData("Arranca_y_abre_la_carpeta_de_inicio_sin_llave")>
+    <InlineData("Sin_carpeta_en_Config_Ini_arranca_en_Componentes_Matrices")>
+    <InlineData("Atras_y_adelante_recorren_las_carpetas_abiertas")>
+    <InlineData("Abrir_otra_carpeta_tras_volver_corta_el_historial")>
+    <InlineData("Una_plantilla_nueva_lleva_las_tablas_de_Vacio")>
+    <InlineData("Matriz_nueva")>
+    <InlineData("Wizard_nuevo")>
+    <InlineData("Ensamblado_nuevo")>
+    <InlineData("Carpeta_nueva")>
+    <InlineData("Proyecto_nuevo")>
+    <InlineData("Un_nombre_repetido_o_con_caracteres_prohibidos_se_pide_de_nuevo")>
+    <InlineData("Copiar_plantilla")>
+    <InlineData("Copiar_sobre_un_nombre_que_existe_antepone_Copiade")>
+    <InlineData("Eliminar_plantilla_y_carpeta")>
+    <InlineData("Renombrar_plantilla")>
+    <InlineData("Asignar_y_eliminar_la_imagen_de_una_carpeta")>
+    <InlineData("Buscar_plantillas_y_eliminar_desde_los_resultados")>
+    <InlineData("Respaldar_en_un_zip")>
+    <InlineData("Respaldar_y_enviar_por_correo")>
+    <InlineData("Cancelar_el_respaldo_no_respalda")>
+    <InlineData("Restaurar_un_respaldo")>
+    <InlineData("Arrastrar_una_plantilla_a_una_carpeta_la_mueve_y_con_Ctrl_la_copia")>
+    <InlineData("Arrastrar_una_carpeta_del_arbol_a_otra")>
+    <InlineData("Ayuda_abre_el_manual")>
+    <InlineData("Acerca_de")>
+    <InlineData("Disenar_y_Utilizar_abren_sus_ventanas")>
+    Public Sub Trabajo(ByVal escenario As String)
+        Correr("ExploradorTests." & escenario)
+    End Sub
+
+#Region "What a user does in the main window"
 
     Private Shared Function Nombres(ByVal arbol As DevExpress.XtraTreeList.TreeList, ByVal columna As String) As List(Of String)
         Return arbol.Nodes.Cast(Of TreeListNode)().Select(Function(n) n.GetDisplayText(columna)).ToList()
     End Function
 
-    Private Shared Sub Clic(ByVal f As Principal, ByVal manejador As String)
-        GetType(Principal).GetMethod(manejador, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {f, EventArgs.Empty})
+    ''' <summary>Runs one of the window's own handlers (a click on a tree, a drop).</summary>
+    Private Shared Sub Manejar(ByVal f As Principal, ByVal manejador As String, ByVal ParamArray argumentos() As Object)
+        GetType(Principal).GetMethod(manejador, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, argumentos)
     End Sub
 
-    <Theory>
-    <InlineData("Arranca_y_abre_la_carpeta_de_inicio_sin_llave")>
-    <InlineData("Atras_y_adelante_recorren_las_carpetas_abiertas")>
-    <InlineData("Una_plantilla_nueva_lleva_las_tablas_de_Vacio")>
-    <InlineData("Respaldo_y_restauracion_devuelven_la_plantilla")>
-    Public Sub Trabajo(ByVal escenario As String)
-        Dim exe As String = New Uri(GetType(ExploradorTests).Assembly.CodeBase).LocalPath
-        Dim inicio As New ProcessStartInfo("mono", """" & exe & """ " & escenario) With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True,
-            .WorkingDirectory = IO.Path.GetDirectoryName(exe)}
-        Using p As Process = Process.Start(inicio)
-            Dim salida As String = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
-            Assert.True(p.WaitForExit(120000), escenario & ": sin terminar")
-            Assert.True(p.ExitCode = 0, escenario & ": " & salida)
-        End Using
+    ''' <summary>Focuses a folder of the left tree (under the focused one) and clicks it.</summary>
+    Private Shared Sub AbrirCarpeta(ByVal f As Principal, ByVal nombre As String)
+        f.treeList1.FocusedNode = f.treeList1.FocusedNode.Nodes.Cast(Of TreeListNode)().First(Function(n) n.GetDisplayText("Nombre") = nombre)
+        Manejar(f, "treeList1_Click", f.treeList1, EventArgs.Empty)
     End Sub
+
+    ''' <summary>Types a name into the list's open editor and ends the edit, as Enter does.</summary>
+    Private Shared Sub Escribir(ByVal f As Principal, ByVal texto As String)
+        Esperar()
+        Dim rejilla As DataGridView = Controles(f.treeList2).OfType(Of DataGridView)().First()
+        Assert.True(rejilla.IsCurrentCellInEditMode, "no se abrió el editor del nombre")
+        rejilla.EditingControl.Text = texto
+        f.treeList2.EndCurrentEdit()
+        Esperar()
+    End Sub
+
+    Private Shared Function Local(ByVal ruta As String) As String
+        Return ruta.Replace("\", IO.Path.DirectorySeparatorChar)
+    End Function
+
+    ''' <summary>The tables of a template's database (as a new one gets them from Vacio) and their row counts.</summary>
+    Private Shared Function Filas(ByVal plantilla As String, ByVal tabla As String) As Integer
+        Dim cn As SqlCeConnection
+        SqlConexionNueva(Local(plantilla & "\" & sqlFileName), cn, True)
+        Try
+            Return Convert.ToInt32(New SqlCeCommand("SELECT COUNT(*) FROM " & tabla, cn).ExecuteScalar())
+        Finally
+            SqlCerrarConexion(cn)
+        End Try
+    End Function
+
+#End Region
+
+#Region "Start and browsing"
 
     Public Sub Arranca_y_abre_la_carpeta_de_inicio_sin_llave()
-        Dim inicio As String = Preparar()
-        Using f As New Principal()
-            f.Show()
-            Application.DoEvents()
+        Dim inicio As String = CarpetaDeInicio()
+        Using f As Principal = Abrir()
             Assert.Equal("\", f.treeList1.Nodes(0).GetDisplayText("FullName"))
             Assert.Equal(inicio, f.treeList1.FocusedNode.GetDisplayText("FullName"))
             Dim lista As List(Of String) = Nombres(f.treeList2, "Nombre2")
@@ -64,20 +102,31 @@ Public Class ExploradorTests
         End Using
     End Sub
 
+    Public Sub Sin_carpeta_en_Config_Ini_arranca_en_Componentes_Matrices()
+        CarpetaDeInicio()
+        Dim ini As New INIFile(Application.StartupPath & "\Config.Ini")
+        ini.WriteString("INICIO", "Path", "")
+        IO.Directory.CreateDirectory(IO.Path.Combine(Application.StartupPath, "Componentes", "Matrices"))
+        Using f As Principal = Abrir()
+            Assert.Equal(IO.Path.Combine(Application.StartupPath, "Componentes", "Matrices").Replace("/", "\"), f.treeList1.FocusedNode.GetDisplayText("FullName"))
+            f.Close()
+        End Using
+    End Sub
+
     Public Sub Atras_y_adelante_recorren_las_carpetas_abiertas()
-        Dim inicio As String = Preparar()
-        Using f As New Principal()
-            f.Show()
-            Application.DoEvents()
-            Dim obras As TreeListNode = f.treeList1.FocusedNode.Nodes.Cast(Of TreeListNode)().First(Function(n) n.GetDisplayText("Nombre") = "Obras")
-            f.treeList1.FocusedNode = obras
-            Clic(f, "treeList1_Click")
+        Dim inicio As String = CarpetaDeInicio()
+        Using f As Principal = Abrir()
+            Assert.False(f.Atras.Enabled)
+            AbrirCarpeta(f, "Obras")
             Assert.Equal(inicio & "\Obras", f.treeList1.FocusedNode.GetDisplayText("FullName"))
+            Assert.Empty(Nombres(f.treeList2, "Nombre2"))
             Assert.True(f.Atras.Enabled)
 
             f.Atras.PerformClick()
             Assert.Equal(inicio, f.treeList1.FocusedNode.GetDisplayText("FullName"))
             Assert.Contains("Caja", Nombres(f.treeList2, "Nombre2"))
+            Assert.False(f.Atras.Enabled)
+            Assert.True(f.Adelante.Enabled)
 
             f.Adelante.PerformClick()
             Assert.Equal(inicio & "\Obras", f.treeList1.FocusedNode.GetDisplayText("FullName"))
@@ -85,6 +134,26 @@ Public Class ExploradorTests
             f.Close()
         End Using
     End Sub
+
+    Public Sub Abrir_otra_carpeta_tras_volver_corta_el_historial()
+        Dim inicio As String = CarpetaDeInicio()
+        IO.Directory.CreateDirectory(Local(inicio & "\Casas"))
+        Using f As Principal = Abrir()
+            AbrirCarpeta(f, "Obras")
+            f.Atras.PerformClick()
+            AbrirCarpeta(f, "Casas")
+            Assert.False(f.Adelante.Enabled)
+            f.Atras.PerformClick()
+            Assert.Equal(inicio, f.treeList1.FocusedNode.GetDisplayText("FullName"))
+            f.Adelante.PerformClick()
+            Assert.Equal(inicio & "\Casas", f.treeList1.FocusedNode.GetDisplayText("FullName"))
+            f.Close()
+        End Using
+    End Sub
+
+#End Region
+
+#Region "New templates and folders"
 
     Public Sub Una_plantilla_nueva_lleva_las_tablas_de_Vacio()
         Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
@@ -104,19 +173,430 @@ Public Class ExploradorTests
         End Try
     End Sub
 
-    Public Sub Respaldo_y_restauracion_devuelven_la_plantilla()
-        Dim inicio As String = Preparar()
-        Dim zip As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
-        ' As Respaldar_Carpeta does: the folder, then RootDir.txt naming it, into the archive (named without ".zip").
-        ZipearDirectorio(inicio, zip, True)
-        Dim rootDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "RootDir.txt")
-        IO.File.WriteAllText(rootDir, inicio & vbCrLf)
-        ZipearArchivo(rootDir, zip)
-        Assert.True(IO.File.Exists(zip & ".zip"))
+    ''' <summary>Nuevo > the item, the name typed in place: the template's folder with its database and the row that shows it.</summary>
+    Private Shared Function Crear(ByVal f As Principal, ByVal item As DevExpress.XtraBars.BarItem, ByVal nombre As String) As String
+        item.PerformClick()
+        Escribir(f, nombre)
+        Return FilaDeLaLista(f, nombre).GetDisplayText("FullName2")
+    End Function
 
-        Dim destino As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
-        DesZipear_ConRootDir(zip & ".zip", destino, 0)
-        Assert.True(IO.File.Exists(IO.Path.Combine(destino, "Caja.mat", sqlFileName)))
-        Assert.True(IO.Directory.Exists(IO.Path.Combine(destino, "Obras")))
+    Public Sub Matriz_nueva()
+        Dim inicio As String = CarpetaDeInicio()
+        Using f As Principal = Abrir()
+            Assert.Equal(inicio & "\Muro.mat", Crear(f, f.MatrizNueva, "Muro"))
+            Assert.True(IO.File.Exists(Local(inicio & "\Muro.mat\" & MatrizName)))
+            Assert.Equal(0, Filas(inicio & "\Muro.mat", "Genio"))
+            f.Close()
+        End Using
     End Sub
+
+    Public Sub Wizard_nuevo()
+        Dim inicio As String = CarpetaDeInicio()
+        Using f As Principal = Abrir()
+            ' A wizard's template asks whether to keep resources (it has none yet).
+            Responder(Contestar(DialogResult.No))
+            Assert.Equal(inicio & "\Asistente.wiz", Crear(f, f.BtnWizard, "Asistente"))
+            ' A wizard starts with its tab control and welcome page.
+            Assert.Equal(3, Filas(inicio & "\Asistente.wiz", "GenioCTL"))
+            f.Close()
+        End Using
+    End Sub
+
+    Public Sub Ensamblado_nuevo()
+        Dim inicio As String = CarpetaDeInicio()
+        Using f As Principal = Abrir()
+            Assert.Equal(inicio & "\Losa.ens", Crear(f, f.BtnEnsamblado, "Losa"))
+            Assert.Equal(0, Filas(inicio & "\Losa.ens", "HP"))
+            f.Close()
+        End Using
+    End Sub
+
+    Public Sub Proyecto_nuevo()
+        Dim inicio As String = CarpetaDeInicio()
+        Using f As Principal = Abrir()
+            Responder(Contestar(DialogResult.No))
+            Assert.Equal(inicio & "\Casa.pry", Crear(f, f.BtnProyecto, "Casa"))
+            Assert.True(IO.File.Exists(Local(inicio & "\Casa.pry\" & sqlFileName)))
+            f.Close()
+        End Using
+    End Sub
+
+    Public Sub Carpeta_nueva()
+        Dim inicio As String = CarpetaDeInicio()
+        Using f As Principal = Abrir()
+            Assert.Equal(inicio & "\Casas", Crear(f, f.CarpetaNueva, "Casas"))
+            Assert.True(IO.Directory.Exists(Local(inicio & "\Casas")))
+            ' The folder shows in the tree too.
+            Assert.Contains(inicio & "\Casas", f.treeList1.FocusedNode.Nodes.Cast(Of TreeListNode)().Select(Function(n) n.GetDisplayText("FullName")))
+            f.Close()
+        End Using
+    End Sub
+
+    Public Sub Un_nombre_repetido_o_con_caracteres_prohibidos_se_pide_de_nuevo()
+        Dim inicio As String = CarpetaDeInicio()
+        Using f As Principal = Abrir()
+            f.MatrizNueva.PerformClick()
+            Responder(Contestar(DialogResult.OK))
+            Escribir(f, "Caja")
+            Assert.Equal(0, RespuestasPendientes)
+            Responder(Contestar(DialogResult.OK))
+            Escribir(f, "Mu/ro")
+            Assert.Equal(0, RespuestasPendientes)
+            Escribir(f, "Muro")
+            Assert.True(IO.Directory.Exists(Local(inicio & "\Muro.mat")))
+            Assert.Equal(2, IO.Directory.GetDirectories(Local(inicio), "*.mat").Length)
+            f.Close()
+        End Using
+    End Sub
+
+#End Region
+
+#Region "Copy, delete, rename, picture"
+
+    Public Sub Copiar_plantilla()
+        Dim inicio As String = CarpetaDeInicio()
+        IO.File.WriteAllText(Local(inicio & "\Caja.mat\Caja.xls"), "hoja")
+        Using f As Principal = Abrir()
+            SeleccionarEnLaLista(f, "Caja")
+            Responder(ElegirArchivo(inicio & "\Cajon.mat"))
+            f.Copiar.PerformClick()
+            Assert.Equal(0, RespuestasPendientes)
+            Assert.True(IO.File.Exists(Local(inicio & "\Cajon.mat\" & sqlFileName)))
+            Assert.True(IO.File.Exists(Local(inicio & "\Cajon.mat\Caja.xls")))
+            Assert.Equal(inicio & "\Cajon.mat", FilaDeLaLista(f, "Cajon").GetDisplayText("FullName2"))
+            f.Close()
+        End Using
+    End Sub
+
+    Public Sub Copiar_sobre_un_nombre_que_existe_antepone_Copiade()
+        Dim inicio As String = CarpetaDeInicio()
+        Using f As Principal = Abrir()
+            For Each copia As String In {"CopiadeCaja", "Copia2deCaja"}
+                SeleccionarEnLaLista(f, "Caja")
+                Responder(ElegirArchivo(inicio & "\Caja"))
+                f.Copiar.PerformClick()
+                Assert.True(IO.File.Exists(Local(inicio & "\" & copia & ".mat\" & sqlFileName)), copia)
+            Next
+            f.Close()
+        End Using
+    End Sub
+
+    Public Sub Eliminar_plantilla_y_carpeta()
+        Dim inicio As String = CarpetaDeInicio()
+        Using f As Principal = Abrir()
+            SeleccionarEnLaLista(f, "Caja")
+            f.treeList2.Selection.Add(FilaDeLaLista(f, "Obras"))
+            ' Answering No keeps them.
+            Responder(Contestar(DialogResult.No))
+            f.Eliminar.PerformClick()
+            Assert.True(IO.Directory.Exists(Local(inicio & "\Caja.mat")))
+
+            Responder(Contestar(DialogResult.Yes))
+            Responder(Contestar(DialogResult.OK))
+            f.Eliminar.PerformClick()
+            Assert.Equal(0, RespuestasPendientes)
+            Assert.False(IO.Directory.Exists(Local(inicio & "\Caja.mat")))
+            Assert.False(IO.Directory.Exists(Local(inicio & "\Obras")))
+            Assert.Empty(Nombres(f.treeList2, "Nombre2"))
+            f.Close()
+        End Using
+    End Sub
+
+    Public Sub Renombrar_plantilla()
+        Dim inicio As String = CarpetaDeInicio()
+        IO.File.WriteAllText(Local(inicio & "\Caja.mat\Caja.xls"), "hoja")
+        Using f As Principal = Abrir()
+            SeleccionarEnLaLista(f, "Caja")
+            f.CambiarNombre.PerformClick()
+            Escribir(f, "Cajon")
+            Assert.False(IO.Directory.Exists(Local(inicio & "\Caja.mat")))
+            Assert.True(IO.File.Exists(Local(inicio & "\Cajon.mat\" & sqlFileName)))
+            ' Its spreadsheet follows the new name.
+            Assert.True(IO.File.Exists(Local(inicio & "\Cajon.mat\Cajon.xls")))
+            Assert.Equal(inicio & "\Cajon.mat", FilaDeLaLista(f, "Cajon").GetDisplayText("FullName2"))
+            f.Close()
+        End Using
+    End Sub
+
+    Public Sub Asignar_y_eliminar_la_imagen_de_una_carpeta()
+        Dim inicio As String = CarpetaDeInicio()
+        Dim foto As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N") & ".bmp")
+        Using b As New Drawing.Bitmap(8, 6)
+            b.Save(foto, Drawing.Imaging.ImageFormat.Bmp)
+        End Using
+        Using f As Principal = Abrir()
+            SeleccionarEnLaLista(f, "Obras")
+            Responder(ElegirArchivo(foto))
+            f.AsignarImagen.PerformClick()
+            Assert.Equal(0, RespuestasPendientes)
+            Assert.True(IO.File.Exists(Local(inicio & "\Obras\IM.sys")))
+            Assert.True(f.PictureBox2.Visible)
+            Assert.Equal(8, f.PictureBox2.Image.Width)
+
+            f.EliminarImagen.PerformClick()
+            Assert.False(IO.File.Exists(Local(inicio & "\Obras\IM.sys")))
+            Assert.False(f.PictureBox2.Visible)
+            f.Close()
+        End Using
+    End Sub
+
+#End Region
+
+#Region "Search"
+
+    Public Sub Buscar_plantillas_y_eliminar_desde_los_resultados()
+        CarpetaDeInicio()
+        ' Templates under the program's folder (the first place the search offers, subfolders included).
+        Dim marca As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim carpeta As String = IO.Path.Combine(Application.StartupPath, "Componentes", "Matrices", marca)
+        IO.Directory.CreateDirectory(IO.Path.Combine(carpeta, marca & "Caja.mat"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(carpeta, "Obras", marca & "Cajon.ens"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(carpeta, marca & "Muro.mat"))
+        Dim hallados As New List(Of String)
+        Using f As Principal = Abrir()
+            Responder(Sub(v)
+                          Dim b As BuscarMatriz = CType(v, BuscarMatriz)
+                          Assert.Equal(Application.StartupPath, CStr(b.ComboUnidades.Value))
+                          Assert.True(b.IncluirSubDirectorios.Checked)
+                          b.TextoABuscar.Text = marca & "caj"
+                          b.BotonBuscar.PerformClick()
+                          hallados.AddRange(b.Lista_Resultado.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text & " en " & i.SubItems(1).Text).OrderBy(Function(t) t))
+                          ' Eliminar from the results' menu, confirmed.
+                          b.Lista_Resultado.Items.Cast(Of ListViewItem)().First(Function(i) i.Text.EndsWith(".mat")).Selected = True
+                          Responder(Contestar(DialogResult.Yes))
+                          Responder(Contestar(DialogResult.OK))
+                          b.MenuEliminar.PerformClick()
+                          hallados.Add(b.Lista_Resultado.Items.Count & " tras eliminar")
+                          b.Close()
+                      End Sub)
+            f.Buscar.PerformClick()
+            Assert.Equal(0, RespuestasPendientes)
+            f.Close()
+        End Using
+        Assert.Equal({marca & "Caja.mat en " & carpeta, marca & "Cajon.ens en " & IO.Path.Combine(carpeta, "Obras"), "1 tras eliminar"}, hallados)
+        Assert.False(IO.Directory.Exists(IO.Path.Combine(carpeta, marca & "Caja.mat")))
+    End Sub
+
+#End Region
+
+#Region "Backup and restore"
+
+    ''' <summary>Herramientas > Respaldar on the selected rows: the list of obras to take (none here), then the archive's name.</summary>
+    Private Shared Sub Respaldar(ByVal f As Principal, ByVal boton As DevExpress.XtraBars.BarItem, ByVal zip As String)
+        Responder(Pulsar("Respaldar"))
+        Responder(ElegirArchivo(zip))
+        If boton Is f.Respaldar Then Responder(Contestar(DialogResult.OK))
+        boton.PerformClick()
+        Assert.Equal(0, RespuestasPendientes)
+    End Sub
+
+    Private Shared Function Entradas(ByVal zip As String) As List(Of String)
+        Using z As ZipArchive = ZipFile.OpenRead(zip)
+            Return z.Entries.Select(Function(e) e.FullName).ToList()
+        End Using
+    End Function
+
+    Public Sub Respaldar_en_un_zip()
+        Dim inicio As String = CarpetaDeInicio()
+        Dim zip As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N") & ".zip")
+        Using f As Principal = Abrir()
+            SeleccionarEnLaLista(f, "Caja")
+            Respaldar(f, f.Respaldar, zip)
+            f.Close()
+        End Using
+        Dim e As List(Of String) = Entradas(zip)
+        Assert.Contains(Local(inicio).TrimStart("/"c) & "/Caja.mat/" & sqlFileName, e)
+        Assert.Contains("RootDir.txt", e)
+        Assert.Contains("Obras.txt", e)
+    End Sub
+
+    Public Sub Respaldar_y_enviar_por_correo()
+        Dim inicio As String = CarpetaDeInicio()
+        Dim salida As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
+        Environment.SetEnvironmentVariable("SYNOTRO_OUTBOX", salida)
+        Dim zip As String = IO.Path.Combine(salida, "Caja.zip")
+        IO.Directory.CreateDirectory(salida)
+        Using f As Principal = Abrir()
+            SeleccionarEnLaLista(f, "Caja")
+            Respaldar(f, f.RespaldarYEnviar, zip)
+            f.Close()
+        End Using
+        Dim correo As String = IO.File.ReadAllText(IO.Directory.GetFiles(salida, "*.eml").Single())
+        Assert.Contains("filename=""Caja.zip""", correo)
+        Assert.Contains(Convert.ToBase64String(IO.File.ReadAllBytes(zip)).Substring(0, 60), correo.Replace(vbCrLf, ""))
+    End Sub
+
+    Public Sub Cancelar_el_respaldo_no_respalda()
+        CarpetaDeInicio()
+        Using f As Principal = Abrir()
+            SeleccionarEnLaLista(f, "Caja")
+            Responder(Pulsar("Cancelar"))
+            f.Respaldar.PerformClick()
+            ' No file dialog follows.
+            Esperar()
+            Assert.Equal(1, Application.OpenForms.Count)
+            f.Close()
+        End Using
+    End Sub
+
+    Public Sub Restaurar_un_respaldo()
+        Dim inicio As String = CarpetaDeInicio()
+        Dim zip As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N") & ".zip")
+        Using f As Principal = Abrir()
+            SeleccionarEnLaLista(f, "Caja")
+            Respaldar(f, f.Respaldar, zip)
+            IO.Directory.Delete(Local(inicio & "\Caja.mat"), True)
+
+            AbrirCarpeta(f, "Obras")
+            Responder(Sub(v)
+                          Dim r As FrmRestaurar = CType(v, FrmRestaurar)
+                          Responder(ElegirArchivo(zip))
+                          r.Archivo.PerformClick(r.Archivo.Properties.Buttons(0))
+                          Responder(ElegirCarpeta(inicio & "\Obras"))
+                          r.ColocarEn.PerformClick(r.ColocarEn.Properties.Buttons(0))
+                          Responder(Contestar(DialogResult.OK))
+                          r.CmdAceptar.PerformClick()
+                          r.cmdCancelar.PerformClick()
+                      End Sub)
+            f.Restaurar.PerformClick()
+            Assert.Equal(0, RespuestasPendientes)
+            Assert.True(IO.File.Exists(Local(inicio & "\Obras\Caja.mat\" & sqlFileName)))
+            ' The list shows what was restored.
+            Assert.Contains("Caja", Nombres(f.treeList2, "Nombre2"))
+            f.Close()
+        End Using
+    End Sub
+
+#End Region
+
+#Region "Drag and drop"
+
+    ''' <summary>Drops what was dragged on the left tree's node, at the node's place on the screen (scrolled into view).</summary>
+    Private Shared Sub Soltar(ByVal f As Principal, ByVal destino As TreeListNode, ByVal datos As Object, ByVal teclas As Integer)
+        Dim rejilla As DataGridView = Controles(f.treeList1).OfType(Of DataGridView)().First()
+        For fila As Integer = 0 To rejilla.RowCount - 1
+            rejilla.FirstDisplayedScrollingRowIndex = fila
+            Dim r As Drawing.Rectangle = rejilla.GetRowDisplayRectangle(fila, True)
+            Dim p As Drawing.Point = rejilla.PointToScreen(New Drawing.Point(r.Left + r.Width \ 2, r.Top + r.Height \ 2))
+            If f.treeList1.GetHitInfo(f.treeList1.PointToClient(p)).Node Is destino Then
+                Dim e As New DragEventArgs(New DataObject(datos), teclas, p.X, p.Y, DragDropEffects.All, DragDropEffects.Move)
+                Manejar(f, "treeList1_DragDrop", f.treeList1, e)
+                Exit Sub
+            End If
+        Next
+        Assert.True(False, "sin fila para " & destino.GetDisplayText("FullName"))
+    End Sub
+
+    Public Sub Arrastrar_una_plantilla_a_una_carpeta_la_mueve_y_con_Ctrl_la_copia()
+        Dim inicio As String = CarpetaDeInicio()
+        IO.Directory.CreateDirectory(Local(inicio & "\Muro.mat"))
+        CopiarVacio(Local(inicio & "\Muro.mat"))
+        Using f As Principal = Abrir()
+            Dim inicial As TreeListNode = f.treeList1.FocusedNode
+            ' From the list (the mouse left it last) onto the folder Obras of the tree, Ctrl held: a copy.
+            SeleccionarEnLaLista(f, "Muro")
+            Manejar(f, "treeList2_MouseLeave", f.treeList2, EventArgs.Empty)
+            Soltar(f, Hijo(inicial, "Obras"), FilaDeLaLista(f, "Muro"), 8)
+            Assert.True(IO.File.Exists(Local(inicio & "\Muro.mat\" & sqlFileName)))
+            Assert.True(IO.File.Exists(Local(inicio & "\Obras\Muro.mat\" & sqlFileName)))
+            ' The list shows the folder dropped on.
+            Assert.Equal({"Muro"}, Nombres(f.treeList2, "Nombre2"))
+
+            ' Back in the start folder, without Ctrl: a move.
+            f.treeList1.FocusedNode = Hijo(inicial, "Obras")
+            f.treeList1.FocusedNode = inicial
+            SeleccionarEnLaLista(f, "Caja")
+            Soltar(f, Hijo(inicial, "Obras"), FilaDeLaLista(f, "Caja"), 0)
+            Assert.False(IO.Directory.Exists(Local(inicio & "\Caja.mat")))
+            Assert.True(IO.File.Exists(Local(inicio & "\Obras\Caja.mat\" & sqlFileName)))
+            f.Close()
+        End Using
+    End Sub
+
+    Private Shared Function Hijo(ByVal nodo As TreeListNode, ByVal nombre As String) As TreeListNode
+        Return nodo.Nodes.Cast(Of TreeListNode)().First(Function(n) n.GetDisplayText("Nombre") = nombre)
+    End Function
+
+    Public Sub Arrastrar_una_carpeta_del_arbol_a_otra()
+        Dim inicio As String = CarpetaDeInicio()
+        IO.Directory.CreateDirectory(Local(inicio & "\Casas\Norte"))
+        Using f As Principal = Abrir()
+            Dim inicial As TreeListNode = f.treeList1.FocusedNode
+            Dim casas As TreeListNode = inicial.Nodes.Cast(Of TreeListNode)().First(Function(n) n.GetDisplayText("Nombre") = "Casas")
+            Dim obras As TreeListNode = inicial.Nodes.Cast(Of TreeListNode)().First(Function(n) n.GetDisplayText("Nombre") = "Obras")
+            Manejar(f, "treeList1_MouseLeave", f.treeList1, EventArgs.Empty)
+            Soltar(f, obras, casas, 0)
+            Assert.True(IO.Directory.Exists(Local(inicio & "\Obras\Casas\Norte")))
+            Assert.False(IO.Directory.Exists(Local(inicio & "\Casas")))
+            Assert.Equal(inicio & "\Obras\Casas", casas.GetDisplayText("FullName"))
+            f.Close()
+        End Using
+    End Sub
+
+#End Region
+
+#Region "Help, about, and the forms of Design and Use"
+
+    Public Sub Ayuda_abre_el_manual()
+        CarpetaDeInicio()
+        ' The desktop's opener (xdg-open) is where the system hands a document; here one that notes what it was given.
+        Dim bin As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(bin)
+        Dim nota As String = IO.Path.Combine(bin, "abierto.txt")
+        IO.File.WriteAllText(IO.Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > '" & nota & "'" & vbLf)
+        Process.Start("chmod", "+x """ & IO.Path.Combine(bin, "xdg-open") & """").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Using f As Principal = Abrir()
+            f.BarButtonAyuda.PerformClick()
+            For i As Integer = 1 To 50
+                If IO.File.Exists(nota) Then Exit For
+                Esperar(100)
+            Next
+            f.Close()
+        End Using
+        Dim manual As String = IO.File.ReadAllText(nota).Trim()
+        Assert.Equal(IO.Path.Combine(Application.StartupPath, "SynoTro.pdf"), Local(manual))
+        Assert.True(IO.File.Exists(Local(manual)))
+    End Sub
+
+    Public Sub Acerca_de()
+        CarpetaDeInicio()
+        Dim textos As New List(Of String)
+        Using f As Principal = Abrir()
+            Responder(Sub(v)
+                          textos.AddRange(Controles(v).OfType(Of Label)().Select(Function(l) l.Text))
+                          Pulsar("Aceptar")(v)
+                      End Sub)
+            f.BarButtonAcerca.PerformClick()
+            Assert.Equal(0, RespuestasPendientes)
+            f.Close()
+        End Using
+        Assert.Equal("SynoTro", textos(0))
+        Assert.Equal("Versión 1.0.0.0", textos(1))
+    End Sub
+
+    Public Sub Disenar_y_Utilizar_abren_sus_ventanas()
+        CarpetaDeInicio()
+        Dim abiertas As New List(Of String)
+        Using f As Principal = Abrir()
+            SeleccionarEnLaLista(f, "Caja")
+            Responder(Sub(v)
+                          abiertas.Add(v.GetType().Name)
+                          Responder(Contestar(DialogResult.No))
+                          v.Close()
+                      End Sub)
+            f.Modificar.PerformClick()
+            SeleccionarEnLaLista(f, "Caja")
+            Responder(Sub(v)
+                          abiertas.Add(v.GetType().Name)
+                          v.Close()
+                      End Sub)
+            f.Usar.PerformClick()
+            f.Close()
+        End Using
+        Assert.Equal({"Matriz", "ReplicaToolBar"}, abiertas)
+    End Sub
+
+#End Region
+
 End Class

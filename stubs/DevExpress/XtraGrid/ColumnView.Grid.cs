@@ -39,6 +39,7 @@ namespace DevExpress.XtraGrid.Views.Base
             g.DoubleClick += OnGridDoubleClick;
             g.KeyDown += OnGridKeyDown;
             g.MouseDown += OnGridMouseDown;
+            g.MouseMove += OnGridMouseMove;
         }
 
         internal void UnhookGrid(InnerGrid g)
@@ -62,6 +63,7 @@ namespace DevExpress.XtraGrid.Views.Base
             g.DoubleClick -= OnGridDoubleClick;
             g.KeyDown -= OnGridKeyDown;
             g.MouseDown -= OnGridMouseDown;
+            g.MouseMove -= OnGridMouseMove;
         }
 
         static GridColumn ColumnOf(DataGridView g, int index) => index >= 0 && index < g.ColumnCount ? g.Columns[index].Tag as GridColumn : null;
@@ -239,6 +241,7 @@ namespace DevExpress.XtraGrid.Views.Base
         void OnGridClick(object sender, EventArgs e) => RaiseClick(e);
         void OnGridDoubleClick(object sender, EventArgs e) => RaiseDoubleClick(e);
         void OnGridKeyDown(object sender, KeyEventArgs e) => RaiseKeyDown(e);
+        void OnGridMouseMove(object sender, MouseEventArgs e) => RaiseMouseMove(e);
 
         void OnGridMouseDown(object sender, MouseEventArgs e)
         {
@@ -253,9 +256,9 @@ namespace DevExpress.XtraGrid.Views.Base
         internal virtual void ShowMenu(DataGridView g, DataGridView.HitTestInfo hit, Point p) { }
 
         /// <summary>What lies under a point of the grid control.</summary>
-        internal DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo CalcHitInfo(Point point)
+        public DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo CalcHitInfo(Point point)
         {
-            var info = new DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo();
+            var info = new DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo { HitPoint = point };
             var g = Grid;
             if (g == null) return info;
             var hit = g.HitTest(point.X, point.Y);

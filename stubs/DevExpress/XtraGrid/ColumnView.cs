@@ -67,11 +67,13 @@ namespace DevExpress.XtraGrid.Views.Base
         public event EventHandler DoubleClick;
         public event KeyEventHandler KeyDown;
         public event MouseEventHandler MouseDown;
+        public event MouseEventHandler MouseMove;
 
         internal void RaiseClick(EventArgs e) => Click?.Invoke(this, e);
         internal void RaiseDoubleClick(EventArgs e) => DoubleClick?.Invoke(this, e);
         internal void RaiseKeyDown(KeyEventArgs e) => KeyDown?.Invoke(this, e);
         internal void RaiseMouseDown(MouseEventArgs e) => MouseDown?.Invoke(this, e);
+        internal void RaiseMouseMove(MouseEventArgs e) => MouseMove?.Invoke(this, e);
     }
 
     public abstract partial class ColumnView : BaseView
@@ -397,7 +399,7 @@ namespace DevExpress.XtraGrid.Views.Base
             EnsureRows();
         }
 
-        public List<GridColumn> SortedColumns => Columns.Where(c => c.SortOrder != ColumnSortOrder.None).OrderBy(c => c.SortIndex).ToList();
+        public SortedColumnList SortedColumns => new SortedColumnList(Columns.Where(c => c.SortOrder != ColumnSortOrder.None).OrderBy(c => c.SortIndex));
 
         public void ClearSorting()
         {
@@ -675,5 +677,15 @@ namespace DevExpress.XtraGrid.Views.Base
         internal virtual bool CellEditable(GridColumn c) => Editable && c.OptionsColumn.AllowEdit && !c.OptionsColumn.ReadOnly && !(source?.IsReadOnly(c.FieldName, c.IsUnbound) ?? false);
         internal virtual bool AllowSortOn(GridColumn c) => c.OptionsColumn.AllowSort != DefaultBoolean.False;
         internal virtual void ApplyViewOptions(DataGridView g) { }
+    }
+}
+
+namespace DevExpress.XtraGrid.Views.Base
+{
+    /// <summary>The sorted columns; as DevExpress's read-only column lists, an index past the end gives null.</summary>
+    public class SortedColumnList : List<GridColumn>
+    {
+        public SortedColumnList(IEnumerable<GridColumn> columns) : base(columns) { }
+        public new GridColumn this[int index] { get { return index >= 0 && index < Count ? base[index] : null; } }
     }
 }

@@ -42,6 +42,13 @@ namespace DevExpress.XtraGrid
             Grid.DragDrop += (s, e) => OnDragDrop(e);
         }
 
+        /// <summary>Drops land on the grid inside.</summary>
+        public override bool AllowDrop
+        {
+            get => base.AllowDrop;
+            set { base.AllowDrop = value; Grid.AllowDrop = value; }
+        }
+
         public object DataSource
         {
             get => dataSource;

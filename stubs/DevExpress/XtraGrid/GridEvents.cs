@@ -122,7 +122,10 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
     public class GridHitInfo
     {
         internal GridHitTest HitTest { get; set; }
-        internal int RowHandle { get; set; } = GridControl.InvalidRowHandle;
-        internal GridColumn Column { get; set; }
+        public int RowHandle { get; internal set; } = GridControl.InvalidRowHandle;
+        public GridColumn Column { get; internal set; }
+        public Point HitPoint { get; internal set; }
+        public bool InRow => HitTest == GridHitTest.RowCell || HitTest == GridHitTest.RowIndicator;
+        public bool InRowCell => HitTest == GridHitTest.RowCell;
     }
 }

@@ -333,6 +333,8 @@ namespace DevExpress.XtraTreeList
                 parentNode.Nodes.AddQuiet(node);
             }
             OnStructureChanged();
+            // As unbound: the first node of a list with no focused node takes the focus.
+            if (focusedNode == null && node != null && unboundLoad == 0 && updateCount == 0) FocusedNode = node;
             return node;
         }
 

@@ -169,6 +169,7 @@ namespace DevExpress.XtraBars
     public class Bar : IBarLinksOwner
     {
         ToolStrip strip;
+        static readonly System.Runtime.CompilerServices.ConditionalWeakTable<ToolStrip, Bar> barsOfStrips = new System.Runtime.CompilerServices.ConditionalWeakTable<ToolStrip, Bar>();
         bool visible = true;
         string text = "";
 
@@ -211,7 +212,8 @@ namespace DevExpress.XtraBars
             {
                 strip = IsMainMenu ? new MenuStrip() : IsStatusBar || DockStyle == BarDockStyle.Bottom ? new StatusStrip { SizingGrip = OptionsBar.DrawSizeGrip } : new ToolStrip();
                 strip.GripStyle = ToolStripGripStyle.Hidden;
-                strip.Tag = this;
+                // The bar is found from its strip without the strip's Tag, which the program reads as its own.
+                barsOfStrips.Add(strip, this);
             }
             strip.Text = text;
             Appearance.ApplyTo(strip);
@@ -237,7 +239,7 @@ namespace DevExpress.XtraBars
         static void SizeTarget(Control target)
         {
             if (!(target is BarDockControl dc)) return;
-            var strips = dc.Controls.OfType<ToolStrip>().Where(s => s.Tag is Bar b && b.visible).ToList();
+            var strips = dc.Controls.OfType<ToolStrip>().Where(s => barsOfStrips.TryGetValue(s, out var b) && b.visible).ToList();
             if (dc.Dock == System.Windows.Forms.DockStyle.Top || dc.Dock == System.Windows.Forms.DockStyle.Bottom || dc is StandaloneBarDockControl)
                 dc.Height = strips.Sum(s => s.PreferredSize.Height);
             else if (dc.Dock == System.Windows.Forms.DockStyle.Left || dc.Dock == System.Windows.Forms.DockStyle.Right)

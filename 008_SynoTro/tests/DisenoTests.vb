@@ -1,0 +1,801 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports DevExpress.XtraNavBar
+Imports Microsoft.Win32
+Imports Xunit
+
+' The designer of a template (Matriz), opened as Diseñar opens it (Principal.ModificarMatriz), and its dialogs, run
+' through the program's own classes in a scenario process each (Escenarios). The OPUS install and the obra whose
+' resources the template uses are made for each scenario (Entorno).
+Public Class DisenoTests
+
+    <Fact>
+    Public Sub Una_plantilla_se_disena_de_punta_a_punta()
+        Correr("DisenoTests.DisenarDePuntaAPunta")
+    End Sub
+
+    <Fact>
+    Public Sub Cada_componente_se_suelta_en_la_superficie_un_marco_o_una_pagina()
+        Correr("DisenoTests.SoltarCadaComponente")
+    End Sub
+
+    <Fact>
+    Public Sub Un_control_se_selecciona_se_mueve_y_se_redimensiona()
+        Correr("DisenoTests.MoverYRedimensionar")
+    End Sub
+
+    <Fact>
+    Public Sub Las_propiedades_y_el_nombre_de_un_control_se_cambian()
+        Correr("DisenoTests.CambiarPropiedades")
+    End Sub
+
+    <Fact>
+    Public Sub Los_items_de_una_estructura_se_editan()
+        Correr("DisenoTests.EditarItemsDeUnArbol")
+    End Sub
+
+    <Fact>
+    Public Sub El_editor_de_formulas_verifica_con_la_hoja_de_calculo()
+        Correr("DisenoTests.VerificarFormulas")
+    End Sub
+
+    <Fact>
+    Public Sub Los_valores_tope_se_validan_y_se_guardan()
+        Correr("DisenoTests.ValoresTope")
+    End Sub
+
+    <Fact>
+    Public Sub La_condicion_de_habilitacion_se_escribe_y_se_guarda()
+        Correr("DisenoTests.CondicionDeHabilitacion")
+    End Sub
+
+    <Fact>
+    Public Sub Proteger_y_desproteger_piden_la_llave_de_diseno()
+        Correr("DisenoTests.ProtegerSinLlave")
+    End Sub
+
+    <Fact>
+    Public Sub Un_SELECT_y_las_variables_de_una_lista_se_escriben()
+        Correr("DisenoTests.SelectYVariablesDeUnaLista")
+    End Sub
+
+    <Fact>
+    Public Sub Los_porcentajes_se_guardan_al_aplicarlos()
+        Correr("DisenoTests.PorcentajesDeLaPlantilla")
+    End Sub
+
+    <Fact>
+    Public Sub El_orden_de_generacion_se_cambia()
+        Correr("DisenoTests.OrdenDeGeneracion")
+    End Sub
+
+    <Fact>
+    Public Sub Un_boton_se_enlaza_a_una_submatriz()
+        Correr("DisenoTests.EnlazarSubMatriz")
+    End Sub
+
+#Region "Scenarios"
+
+    ''' <summary>
+    ''' The whole design of a template as a user does it: quantities, a list and a frame dropped from the toolbox, the
+    ''' list's items imported from the resources of the obra (the picker), a formula written and checked, the template
+    ''' saved with its resources, and reopened with the same controls and resources.
+    ''' </summary>
+    Public Sub DisenarDePuntaAPunta()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim disenados As New List(Of String)
+            Dim verificacion As String = ""
+            Disenar(f, plantilla, True, Sub(m)
+                          Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
+                          Soltar(m, m.Panel1, m.NavBarTexBox, 20, 60)
+                          Soltar(m, m.Panel1, m.NavBarTexBox, 20, 100)
+                          Soltar(m, m.Panel1, m.NavBarComboBox, 200, 20)
+                          Soltar(m, m.Panel1, m.NavBarGroupBox, 200, 60)
+                          Dim cantidades As List(Of Control) = Hijos(m.Panel1).Where(Function(c) c.Tag = "TextBox").ToList()
+                          Escribir(m, cantidades(0), "LARGO")
+                          Escribir(m, cantidades(1), "ANCHO")
+                          Escribir(m, cantidades(2), "AREA")
+                          Dim lista As Control = Hijos(m.Panel1).First(Function(c) c.Tag = "ComboBox")
+
+                          ' The list's items, typed in its item editor.
+                          Seleccionar(m, lista)
+                          Responder(En(Of ItemsCombo)(Sub(editorItems)
+                                        editorItems.MenuCNuevo.PerformClick()
+                                        editorItems.gridView1.GetDataRow(0)("Item") = "Tabique"
+                                        editorItems.MenuCNuevo.PerformClick()
+                                        editorItems.gridView1.GetDataRow(1)("Item") = "Muro"
+                                        editorItems.btnAceptar.PerformClick()
+                                    End Sub))
+                          m.MenuCEditarItems.PerformClick()
+
+                          ' The first item's resource: a row added to the resources of the item, its obra chosen and
+                          ' the resource picked from the obra's (the picker, searching by key).
+                          Asignar(m, CType(lista, ComboBox), 0, "TAB")
+
+                          ' The area's formula, checked by the formula editor.
+                          Seleccionar(m, cantidades(2))
+                          Responder(En(Of Expresion)(Sub(editor)
+                                        editor.txtExpresion.Text = "LARGO*ANCHO"
+                                        Responder(Sub(aviso)
+                                                      verificacion = TextoDelMensaje(aviso)
+                                                      aviso.DialogResult = DialogResult.OK
+                                                  End Sub)
+                                        editor.btnVerificar.PerformClick()
+                                        editor.btnAceptar.PerformClick()
+                                    End Sub))
+                          m.MenuCAsignarFormula.PerformClick()
+
+                          disenados.AddRange(Descripcion(m.Panel1))
+                      End Sub)
+            Assert.Equal("La Formula es Correcta", verificacion)
+
+            Dim reabiertos As New List(Of String)
+            Dim items As New List(Of String)
+            Dim recursos As New List(Of String)
+            Dim formula As String = ""
+            Disenar(f, plantilla, False, Sub(m)
+                          reabiertos.AddRange(Descripcion(m.Panel1))
+                          Dim lista As ComboBox = Hijos(m.Panel1).OfType(Of ComboBox)().First()
+                          items.AddRange(lista.Items.Cast(Of Object)().Select(Function(o) CStr(o)))
+                          formula = Hijos(m.Panel1).First(Function(c) c.Text = "AREA").AccessibleDescription
+                          m.Conceptos1.gridView1.ClearColumnsFilter()
+                          For k As Integer = 0 To m.Conceptos1.gridView1.RowCount - 1
+                              Dim r As DataRow = m.Conceptos1.gridView1.GetDataRow(k)
+                              If r("Concepto") & "" <> "" Then recursos.Add(r("Obra") & " " & r("Concepto") & " " & r("Control") & "/" & r("Item"))
+                          Next
+                      End Sub)
+            Assert.Equal(disenados, reabiertos)
+            Assert.Equal({"Tabique", "Muro"}, items)
+            Assert.Equal("LARGO*ANCHO", formula)
+            Assert.Equal({"CASA TAB01 8/0"}, recursos)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Every kind of the toolbox dropped: on the surface, in a frame and on a wizard's page; saved and reopened, each
+    ''' comes back of its kind, in its container, where it was dropped.
+    ''' </summary>
+    Public Sub SoltarCadaComponente()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim disenados As New List(Of String)
+            Disenar(f, plantilla, True, Sub(m)
+                                            Soltar(m, m.Panel1, m.NavBarTexBox, 10, 10)
+                                            Soltar(m, m.Panel1, m.NavBarLabel, 10, 40)
+                                            Soltar(m, m.Panel1, m.NavBarComboBox, 10, 70)
+                                            Soltar(m, m.Panel1, m.NavBartree, 10, 100)
+                                            Soltar(m, m.Panel1, m.NavBarPorentajes, 10, 130)
+                                            Soltar(m, m.Panel1, m.NavBarItemTexto, 10, 160)
+                                            Soltar(m, m.Panel1, m.NavBarMatriz, 10, 210)
+                                            Soltar(m, m.Panel1, m.NavBarCheck, 10, 250)
+                                            Soltar(m, m.Panel1, m.NavBarPictureBox, 150, 10)
+                                            Soltar(m, m.Panel1, m.NavBarGroupBox, 300, 10)
+                                            Soltar(m, m.Panel1, m.NavBarWizard, 300, 160)
+                                            Soltar(m, Hijos(m.Panel1).First(Function(c) c.Tag = "GroupBox"), m.NavBarLabel, 10, 20)
+                                            Soltar(m, Hijos(m.Panel1).First(Function(c) c.Tag = "TabPage"), m.NavBarTexBox, 10, 20)
+                                            disenados.AddRange(Descripcion(m.Panel1))
+                                        End Sub)
+            Dim reabiertos As New List(Of String)
+            Disenar(f, plantilla, False, Sub(m) reabiertos.AddRange(Descripcion(m.Panel1)))
+            Assert.Equal({"TextBox", "Label", "ComboBox", "Tree", "Porcentaje", "Texto", "Button", "Check", "PictureBox", "GroupBox", "TabControl", "TabPage", "Label", "TextBox"},
+                         disenados.Select(Function(d) d.Split(" "c)(0)))
+            Assert.Equal({"10,10", "10,40", "10,70", "10,100"}, disenados.Take(4).Select(Function(d) d.Split(" "c)(4)))
+            Assert.Equal(disenados, reabiertos)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Pressing a control selects it (its handles and its properties); dragging its handles moves it and widens it,
+    ''' and its properties follow.
+    ''' </summary>
+    Public Sub MoverYRedimensionar()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim antes, despues As Rectangle
+            Dim propiedades As PropiedadesTexto = Nothing
+            Disenar(f, plantilla, False, Sub(m)
+                                             Soltar(m, m.Panel1, m.NavBarItemTexto, 40, 40)
+                                             Dim texto As Control = Hijos(m.Panel1).First()
+                                             antes = texto.Bounds
+                                             Seleccionar(m, texto)
+                                             Assert.Same(texto, m.control)
+                                             propiedades = CType(m.propertyGrid1.SelectedObject, PropiedadesTexto)
+                                             Dim asas As Puntos = CType(ColeccionPuntos(texto.Name), Puntos)
+                                             Assert.True(asas.P1.Visible)
+                                             ' The frame of handles dragged 30 right and 20 down, then its right handle 50 right.
+                                             Raton(asas, "OnMouseDown", MouseButtons.Left, 10, 10)
+                                             Raton(asas, "OnMouseMove", MouseButtons.Left, 40, 30)
+                                             Raton(asas.P5, "OnMouseDown", MouseButtons.Left, 2, 2)
+                                             Raton(asas.P5, "OnMouseMove", MouseButtons.Left, 52, 2)
+                                             despues = texto.Bounds
+                                         End Sub)
+            Assert.Equal(New Rectangle(antes.X + 30, antes.Y + 20, antes.Width + 50, antes.Height), despues)
+            Assert.Equal(despues.Location, propiedades.Ubicación)
+            Assert.Equal(despues.Size, propiedades.Tamaño)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A property changed in the property grid reaches the control when the user moves to another property; the
+    ''' user name changed with Cambiar nombre is the one saved.
+    ''' </summary>
+    Public Sub CambiarPropiedades()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Disenar(f, plantilla, True, Sub(m)
+                                            Soltar(m, m.Panel1, m.NavBarLabel, 40, 40)
+                                            Dim titulo As Control = Hijos(m.Panel1).First()
+                                            Seleccionar(m, titulo)
+                                            Dim p As Propiedades = CType(m.propertyGrid1.SelectedObject, Propiedades)
+                                            p.Texto = "Datos del muro"
+                                            p.Ubicación = New Point(60, 70)
+                                            p.Color = Color.Yellow
+                                            OtraPropiedad(m.propertyGrid1)
+                                            Assert.Equal("Datos del muro", titulo.Text)
+                                            Assert.Equal(New Point(60, 70), titulo.Location)
+                                            Assert.Equal(Color.Yellow.ToArgb(), titulo.BackColor.ToArgb())
+                                            Responder(Sub(d)
+                                                          CType(d, DialogGroupBox).txtNombre.Text = "Encabezado"
+                                                          Pulsar("Aceptar")(d)
+                                                      End Sub)
+                                            m.MenuCCambiarNombre.PerformClick()
+                                        End Sub)
+            Dim nombres As New List(Of String)
+            Disenar(f, plantilla, False, Sub(m)
+                                             Dim titulo As Control = Hijos(m.Panel1).First()
+                                             nombres.Add(titulo.Text & " " & titulo.Left & "," & titulo.Top & " " & CType(DatosControles(titulo.Name), DatosControlesItems).NombreUser)
+                                         End Sub)
+            Assert.Equal({"Datos del muro 60,70 Encabezado"}, nombres)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>The items of a selection structure: two items added under its root in its item editor, kept by the save.</summary>
+    Public Sub EditarItemsDeUnArbol()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Disenar(f, plantilla, True, Sub(m)
+                                            Soltar(m, m.Panel1, m.NavBartree, 40, 40)
+                                            Seleccionar(m, Hijos(m.Panel1).First())
+                                            Responder(En(Of ItemsTree)(Sub(editor)
+                                                          ' The root pressed, then Agregar item, twice.
+                                                          For k As Integer = 1 To 2
+                                                              Dim raiz As Rectangle = editor.TreeView1.Nodes(0).Bounds
+                                                              Raton(editor.TreeView1, "OnMouseDown", MouseButtons.Left, raiz.X + 2, raiz.Y + 2)
+                                                              editor.MenuCAgregarItem.PerformClick()
+                                                          Next
+                                                          editor.btnAceptar.PerformClick()
+                                                      End Sub))
+                                            m.MenuCEditarItemsTree.PerformClick()
+                                        End Sub)
+            Dim nodos As New List(Of String)
+            Disenar(f, plantilla, False, Sub(m)
+                                             Dim arbol As Tree = Hijos(m.Panel1).OfType(Of Tree)().First()
+                                             For Each n As TreeNode In arbol.TreeView1.Nodes(0).Nodes
+                                                 nodos.Add(n.Text)
+                                             Next
+                                         End Sub)
+            Assert.Equal({"SubItem1", "SubItem2"}, nodos)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The formula editor checks a formula through the spreadsheet: a formula of known quantities is right, an
+    ''' unbalanced one is wrong; a name that is no quantity is offered as a new variable (Variables); a SELECT is
+    ''' written with the SELECT editor.
+    ''' </summary>
+    Public Sub VerificarFormulas()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim avisos As New List(Of String)
+            Dim variablesNuevas As New List(Of String)
+            Disenar(f, plantilla, False, Sub(m)
+                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
+                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 60)
+                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 100)
+                                             Dim cantidades As List(Of Control) = Hijos(m.Panel1).ToList()
+                                             Escribir(m, cantidades(0), "LARGO")
+                                             Escribir(m, cantidades(1), "ANCHO")
+                                             Escribir(m, cantidades(2), "AREA")
+                                             Seleccionar(m, cantidades(2))
+                                             Responder(En(Of Expresion)(Sub(editor)
+                                                           For Each formula As String In {"LARGO*ANCHO", "(LARGO+ANCHO", "REDONDEAR(LARGO*2;0)"}
+                                                               editor.txtExpresion.Text = formula
+                                                               Responder(Sub(aviso)
+                                                                             avisos.Add(formula & ": " & TextoDelMensaje(aviso))
+                                                                             aviso.DialogResult = DialogResult.OK
+                                                                         End Sub)
+                                                               editor.btnVerificar.PerformClick()
+                                                           Next
+                                                           ' ALTO is no quantity of the template: the check offers it as a variable.
+                                                           editor.txtExpresion.Text = "LARGO*ALTO"
+                                                           Responder(En(Of Variables)(Sub(variables)
+                                                                         For k As Integer = 0 To variables.GridView1.RowCount - 1
+                                                                             variablesNuevas.Add(CStr(variables.GridView1.GetDataRow(k)(0)))
+                                                                         Next
+                                                                         Pulsar("Cancelar")(variables)
+                                                                     End Sub))
+                                                           Responder(Contestar(DialogResult.OK))
+                                                           editor.btnVerificar.PerformClick()
+                                                           editor.btnCancelar.PerformClick()
+                                                       End Sub))
+                                             m.MenuCAsignarFormula.PerformClick()
+                                         End Sub)
+            Assert.Equal({"LARGO*ANCHO: La Formula es Correcta", "(LARGO+ANCHO: La Formula es Incorrecta", "REDONDEAR(LARGO*2;0): La Formula es Correcta"}, avisos)
+            Assert.Equal({"ALTO"}, variablesNuevas)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The limits of a quantity: a lower limit above the upper one is refused; accepted limits are the control's and
+    ''' are saved with it.
+    ''' </summary>
+    Public Sub ValoresTope()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim aviso As String = ""
+            Disenar(f, plantilla, True, Sub(m)
+                                            Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
+                                            Seleccionar(m, Hijos(m.Panel1).First())
+                                            Responder(En(Of Valores_Tope)(Sub(topes)
+                                                          topes.Libre.Checked = False
+                                                          topes.TxtMax.Text = "5"
+                                                          topes.TxtMin.Text = "10"
+                                                          Responder(Sub(a)
+                                                                        aviso = TextoDelMensaje(a)
+                                                                        a.DialogResult = DialogResult.OK
+                                                                    End Sub)
+                                                          topes.BtnAceptar.PerformClick()
+                                                          topes.TxtMax.Text = "100"
+                                                          topes.TxtMin.Text = "2.5"
+                                                          topes.BtnAceptar.PerformClick()
+                                                      End Sub))
+                                            m.MenuCTopes.PerformClick()
+                                        End Sub)
+            Assert.Equal("Tope Inferior mayor que Tope Superior", aviso)
+            Dim cn As System.Data.SqlServerCe.SqlCeConnection
+            SqlConexionNueva(plantilla & "\" & sqlFileName, cn, True)
+            Dim cmd As New System.Data.SqlServerCe.SqlCeCommand("SELECT Maximo, Minimo FROM GenioCTL WHERE Tag = 'TextBox'", cn)
+            Dim r As System.Data.SqlServerCe.SqlCeDataReader = cmd.ExecuteReader()
+            Assert.True(r.Read())
+            Assert.Equal(100.0, CDbl(r("Maximo")))
+            Assert.Equal(2.5, CDbl(r("Minimo")))
+            SqlCerrarConexion(cn)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>The enabling condition of a list, written in Habilitar from another list's item, is the control's and is saved.</summary>
+    Public Sub CondicionDeHabilitacion()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Disenar(f, plantilla, True, Sub(m)
+                                            Soltar(m, m.Panel1, m.NavBarCheck, 20, 20)
+                                            Soltar(m, m.Panel1, m.NavBarComboBox, 20, 60)
+                                            Dim casilla As Control = Hijos(m.Panel1).First(Function(c) c.Tag = "Check")
+                                            Dim lista As Control = Hijos(m.Panel1).First(Function(c) c.Tag = "ComboBox")
+                                            Seleccionar(m, lista)
+                                            Responder(En(Of Habilitar)(Sub(h)
+                                                          Assert.True(h.CheckHabilitacion.Checked)
+                                                          h.ListaControles.SelectedIndex = 0
+                                                          h.ListaValores.SelectedItem = "VERDADERO"
+                                                          h.BtnAgregar.PerformClick()
+                                                          h.BtnAceptar.PerformClick()
+                                                      End Sub))
+                                            m.MenuCHabilitar.PerformClick()
+                                        End Sub)
+            Dim regla As String = ""
+            Disenar(f, plantilla, False, Sub(m)
+                                             Dim lista As Control = Hijos(m.Panel1).First(Function(c) c.Tag = "ComboBox")
+                                             regla = CType(DatosControles(lista.Name), DatosControlesItems).Habilitado
+                                         End Sub)
+            Assert.Matches("^\d+:VERDADERO$", regla)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>Protecting or unprotecting a template needs the design key; without it the designer says so and nothing changes.</summary>
+    Public Sub ProtegerSinLlave()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim avisos As New List(Of String)
+            Disenar(f, plantilla, True, Sub(m)
+                                            Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
+                                            For Each menu As DevExpress.XtraBars.BarItem In {m.MenuCProtegerMatriz, m.MenuCDesprotegerMatriz}
+                                                Responder(Sub(a)
+                                                              avisos.Add(TextoDelMensaje(a))
+                                                              a.DialogResult = DialogResult.OK
+                                                          End Sub)
+                                                menu.PerformClick()
+                                            Next
+                                        End Sub)
+            Assert.Equal({"No se encuentra la llave de diseño", "No se encuentra la llave de diseño"}, avisos)
+            ' Not protected: it opens again for design without the key.
+            Dim abierta As Boolean
+            Disenar(f, plantilla, False, Sub(m) abierta = Hijos(m.Panel1).Count() = 1)
+            Assert.True(abierta)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A SELECT written with the SELECT editor joins the formula and checks right; the variables of a list, written
+    ''' in its variables dialog (Constantes), are the list's.
+    ''' </summary>
+    Public Sub SelectYVariablesDeUnaLista()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim formula As String = "", aviso As String = "", variables As String = ""
+            Disenar(f, plantilla, False, Sub(m)
+                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
+                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 60)
+                                             Soltar(m, m.Panel1, m.NavBarComboBox, 20, 100)
+                                             Dim cantidades As List(Of Control) = Hijos(m.Panel1).Where(Function(c) c.Tag = "TextBox").ToList()
+                                             Escribir(m, cantidades(0), "TIPO")
+                                             Escribir(m, cantidades(1), "AREA")
+                                             Seleccionar(m, cantidades(1))
+                                             Responder(En(Of Expresion)(Sub(editor)
+                                                           editor.txtExpresion.Text = "2*"
+                                                           Responder(En(Of EditorSelect)(Sub(sel)
+                                                                         sel.txtCondicion.Text = "TIPO"
+                                                                         sel.btnAgregarOpcion.PerformClick()
+                                                                         Dim opcion As DataRow = sel.gridView1.GetDataRow(0)
+                                                                         opcion("Primera") = "1"
+                                                                         opcion("Tercera") = "TIPO+1"
+                                                                         sel.txtElse.Text = "0"
+                                                                         sel.btnAceptar.PerformClick()
+                                                                     End Sub))
+                                                           editor.btnSELECT.PerformClick()
+                                                           formula = editor.txtExpresion.Text
+                                                           Responder(Sub(a)
+                                                                         aviso = TextoDelMensaje(a)
+                                                                         a.DialogResult = DialogResult.OK
+                                                                     End Sub)
+                                                           editor.btnVerificar.PerformClick()
+                                                           editor.btnCancelar.PerformClick()
+                                                       End Sub))
+                                             m.MenuCAsignarFormula.PerformClick()
+
+                                             Dim lista As Control = Hijos(m.Panel1).First(Function(c) c.Tag = "ComboBox")
+                                             Seleccionar(m, lista)
+                                             Responder(En(Of Constantes)(Sub(constantes)
+                                                           constantes.Tbl.Rows.Add("ESPESOR", "0.14", "", "")
+                                                           constantes.BtnAceptar.PerformClick()
+                                                       End Sub))
+                                             m.MenuCAsignarVariables.PerformClick()
+                                             variables = CType(DatosControles(lista.Name), DatosControlesItems).Variables
+                                         End Sub)
+            Assert.Equal("2*SELECT(TIPO:( ( 1) ; TIPO+1 ); ( (ELSE); 0 ) )", formula)
+            Assert.Equal("La Formula es Correcta", aviso)
+            Assert.StartsWith("ESPESOR=0.14", variables)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>The overhead percentages of a template, written in Porcentajes, are kept in Genio.ptj when applied.</summary>
+    Public Sub PorcentajesDeLaPlantilla()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Disenar(f, plantilla, False, Sub(m)
+                                             Responder(En(Of Porcentajes)(Sub(p)
+                                                           p.GridViewPorcentajes.SetRowCellValue(0, "ColLeyenda", "Indirectos")
+                                                           p.GridViewPorcentajes.SetRowCellValue(0, "ColPtj", "12")
+                                                           p.GridViewPorcentajes.AddNewRow()
+                                                           Responder(Contestar(DialogResult.Yes))
+                                                           p.BtnAceptar.PerformClick()
+                                                       End Sub))
+                                             m.BtnPtj.PerformClick()
+                                         End Sub)
+            Dim ptj As String = IO.Path.Combine(Application.StartupPath, "Genio.ptj")
+            Assert.Contains("Indirectos", IO.File.ReadAllText(ptj))
+            Assert.Contains("12", IO.File.ReadAllText(ptj))
+            IO.File.Delete(ptj)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>The generation order: a list moved up in Ordenamiento is generated (and saved) before the other.</summary>
+    Public Sub OrdenDeGeneracion()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim antes, despues As Integer()
+            Disenar(f, plantilla, False, Sub(m)
+                                             Soltar(m, m.Panel1, m.NavBarComboBox, 20, 20)
+                                             Soltar(m, m.Panel1, m.NavBarComboBox, 20, 60)
+                                             Dim cantidades As List(Of Control) = Hijos(m.Panel1).ToList()
+                                             antes = cantidades.Select(Function(c) CType(DatosControles(c.Name), DatosControlesItems).Orden).ToArray()
+                                             Responder(En(Of Ordenar_Matrices)(Sub(orden)
+                                                           Dim raiz As TreeNode = orden.TreeEns.Nodes(0)
+                                                           orden.TreeEns.SelectedNode = raiz.Nodes(1)
+                                                           orden.btnSubir.PerformClick()
+                                                           orden.BtnAceptar.PerformClick()
+                                                       End Sub))
+                                             m.MenuCOrdenamiento.PerformClick()
+                                             despues = cantidades.Select(Function(c) CType(DatosControles(c.Name), DatosControlesItems).Orden).ToArray()
+                                         End Sub)
+            Assert.True(despues(1) < despues(0), String.Join(",", antes) & " -> " & String.Join(",", despues))
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>A button of the template linked to another template (a sub-matrix), found from the root down.</summary>
+    Public Sub EnlazarSubMatriz()
+        Dim plantilla As String = Entorno.Preparar()
+        Dim otra As String = IO.Path.Combine(IO.Path.GetDirectoryName(plantilla.Replace("\", "/")), "Tabique.mat")
+        IO.Directory.CreateDirectory(otra)
+        CopiarVacio(otra)
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim enlace As String = ""
+            Disenar(f, plantilla, False, Sub(m)
+                                             Soltar(m, m.Panel1, m.NavBarMatriz, 20, 20)
+                                             Dim boton As Control = Hijos(m.Panel1).First()
+                                             Seleccionar(m, boton)
+                                             Responder(En(Of BuscarMatrizLink)(Sub(buscar)
+                                                           buscar.ComboUnidades.EditValue = "/"
+                                                           For Each carpeta As String In IO.Path.GetDirectoryName(otra).Split("/"c).Where(Function(c) c <> "")
+                                                               Dim elemento As ListViewItem = buscar.Lista_Resultado.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = carpeta)
+                                                               elemento.Selected = True
+                                                               GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(buscar.Lista_Resultado, New Object() {EventArgs.Empty})
+                                                           Next
+                                                           buscar.Lista_Resultado.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "Tabique").Selected = True
+                                                           buscar.TextoABuscar.Text = "Tabique"
+                                                           Responder(Contestar(DialogResult.No))
+                                                           buscar.btnAceptar.PerformClick()
+                                                       End Sub))
+                                             m.MenuCAsignarMatriz.PerformClick()
+                                             enlace = CType(DatosControles(boton.Name), DatosControlesItems).LinkMatriz
+                                         End Sub)
+            Assert.EndsWith("Tabique.mat", enlace.Replace("/", "\"))
+            f.Close()
+        End Using
+    End Sub
+
+#End Region
+
+#Region "What a user does on the design surface"
+
+    ''' <summary>Failures of the user's steps inside the program's windows (an answer runs outside the scenario).</summary>
+    Friend Shared ReadOnly Fallos As New List(Of Exception)
+
+    ''' <summary>
+    ''' The answer to a window of type T: the steps run on it; a failure is kept in Fallos and closes the window, so
+    ''' the scenario goes on to report it.
+    ''' </summary>
+    Friend Shared Function En(Of T As Form)(ByVal pasos As Action(Of T)) As Action(Of Form)
+        Return Sub(f)
+                   Try
+                       pasos(CType(f, T))
+                   Catch ex As Exception
+                       Fallos.Add(ex)
+                       If f.Visible Then f.Close()
+                   End Try
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Opens the template in the designer as Diseñar does and runs the user's steps on it; then saves it (answering Yes
+    ''' to keeping its resources) or closes it without saving.
+    ''' </summary>
+    Friend Shared Sub Disenar(ByVal f As Principal, ByVal plantilla As String, ByVal guardar As Boolean, ByVal pasos As Action(Of Matriz))
+        Responder(Sub(v)
+                      Dim m As Matriz = CType(v, Matriz)
+                      ' A failed step ends the design without saving.
+                      En(Of Matriz)(pasos)(m)
+                      If guardar And Fallos.Count = 0 Then
+                          Responder(Contestar(DialogResult.Yes))
+                          m.MenuPGuardarMatriz.PerformClick()
+                      ElseIf m.Visible Then
+                          Responder(Contestar(DialogResult.No))
+                          m.Close()
+                      End If
+                  End Sub)
+        ' The template chosen in the explorer's list, then Diseñar.
+        f.treeList2.FocusedNode = f.treeList2.Nodes.Cast(Of DevExpress.XtraTreeList.Nodes.TreeListNode)().First(Function(n) n.GetDisplayText("FullName2") = plantilla)
+        f.SetearBotonesBarra()
+        f.Modificar.PerformClick()
+        If Fallos.Count > 0 Then Throw New AggregateException("Un paso del diseño falló", Fallos)
+        Assert.Equal(0, RespuestasPendientes)
+    End Sub
+
+    ''' <summary>Drags the toolbox item and drops it on the container at (x, y) of its client area.</summary>
+    Friend Shared Sub Soltar(ByVal m As Matriz, ByVal destino As Control, ByVal item As NavBarItem, ByVal x As Integer, ByVal y As Integer)
+        Dim link As NavBarItemLink = m.navBarGroup1.ItemLinks.Cast(Of NavBarItemLink)().First(Function(l) l.Item Is item)
+        link.PerformClick()
+        Dim p As Point = destino.PointToScreen(New Point(x, y))
+        Dim e As New DragEventArgs(New DataObject(link), 0, p.X, p.Y, DragDropEffects.Copy, DragDropEffects.Copy)
+        GetType(Control).GetMethod("OnDragEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(destino, New Object() {e})
+        If e.Effect = DragDropEffects.Copy Then GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(destino, New Object() {e})
+    End Sub
+
+    ''' <summary>Presses the control on the design surface: it becomes the control selected.</summary>
+    Friend Shared Sub Seleccionar(ByVal m As Matriz, ByVal c As Control)
+        ' Two presses on a list within the double-click time open its items (ComboBoxs_MouseDown).
+        If TypeOf c Is ComboBox Then Threading.Thread.Sleep(SystemInformation.DoubleClickTime + 100)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Chooses the item of the list, adds a resource to it (the resources' menu, Agregar), sets its obra to CASA and
+    ''' picks resources with the picker: for each key, the first resource whose key starts with it.
+    ''' </summary>
+    Friend Shared Sub Asignar(ByVal m As Matriz, ByVal lista As ComboBox, ByVal item As Integer, ByVal ParamArray claves() As String)
+        lista.SelectedIndex = item
+        m.Conceptos1.MenuCAgregar.PerformClick()
+        m.Conceptos1.gridView1.FocusedRowHandle = m.Conceptos1.gridView1.RowCount - 1
+        m.Conceptos1.gridView1.SetRowCellValue(m.Conceptos1.gridView1.FocusedRowHandle, "Obra", Entorno.Obra)
+        Responder(En(Of Seleccion_Conceptos)(Sub(picker)
+                      ' Each key searched for, then the rows found selected together (as with Ctrl and a click).
+                      Dim halladas As New List(Of Integer)
+                      For Each clave As String In claves
+                          picker.txtBusqueda.Text = clave
+                          picker.btnBuscar.PerformClick()
+                          halladas.Add(picker.VistaTodos.FocusedRowHandle)
+                      Next
+                      For Each h As Integer In halladas
+                          picker.VistaTodos.SelectRow(h)
+                      Next
+                      picker.SimpleButton1.PerformClick()
+                  End Sub))
+        Dim v = m.Conceptos1.gridView1
+        GetType(Conceptos).GetMethod("repositoryItemButtonEdit1_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m.Conceptos1, New Object() {Nothing, Nothing})
+    End Sub
+
+    ''' <summary>Clicks in the quantity and types its name.</summary>
+    Friend Shared Sub Escribir(ByVal m As Matriz, ByVal c As Control, ByVal texto As String)
+        Seleccionar(m, c)
+        c.Text = texto
+    End Sub
+
+    ''' <summary>Raises a mouse event of the control (as the mouse over it would) at (x, y) with the button down.</summary>
+    Friend Shared Sub Raton(ByVal c As Control, ByVal evento As String, ByVal boton As MouseButtons, ByVal x As Integer, ByVal y As Integer)
+        GetType(Control).GetMethod(evento, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New MouseEventArgs(boton, 1, x, y, 0)})
+    End Sub
+
+    ''' <summary>Moves the property grid's selection to another property (what applies an edited one).</summary>
+    Friend Shared Sub OtraPropiedad(ByVal grid As PropertyGrid)
+        Dim actual As GridItem = grid.SelectedGridItem
+        Dim raiz As GridItem = actual
+        Do While raiz.Parent IsNot Nothing
+            raiz = raiz.Parent
+        Loop
+        Dim todos As New List(Of GridItem)
+        Dim juntar As Action(Of GridItem) = Nothing
+        juntar = Sub(g)
+                     For Each h As GridItem In g.GridItems
+                         If h.GridItemType = GridItemType.Property Then todos.Add(h)
+                         juntar(h)
+                     Next
+                 End Sub
+        juntar(raiz)
+        grid.SelectedGridItem = todos.First(Function(g) g IsNot actual AndAlso g.Label <> "Fórmula" AndAlso g.Label <> "Items")
+    End Sub
+
+    ''' <summary>The text of a message box.</summary>
+    Friend Shared Function TextoDelMensaje(ByVal aviso As Form) As String
+        Return CStr(aviso.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(aviso))
+    End Function
+
+    ''' <summary>The controls of the template inside the container (not the selection handles), at any depth, in the order of their names (of their making).</summary>
+    Friend Shared Function Hijos(ByVal contenedor As Control) As IEnumerable(Of Control)
+        Dim contenedores() As String = {"GroupBox", "TabControl", "TabPage", "Precios"}
+        Return contenedor.Controls.Cast(Of Control)().Where(Function(c) Not TypeOf c Is Puntos AndAlso TypeOf c.Tag Is String).OrderBy(Function(c) CInt(c.Name)).SelectMany(Function(c) {c}.Concat(If(contenedores.Contains(CStr(c.Tag)), Hijos(c), {})))
+    End Function
+
+    ''' <summary>Each control as "Tag Name in Parent at Left,Top size Width x Height", in name order.</summary>
+    Friend Shared Function Descripcion(ByVal panel As Control) As List(Of String)
+        Return Hijos(panel).OrderBy(Function(c) CInt(c.Name)).Select(Function(c) CStr(c.Tag) & " " & c.Name & " en " & If(c.Parent Is panel, "panel", c.Parent.Name) & " " & c.Left & "," & c.Top & " " & c.Width & "x" & c.Height).ToList()
+    End Function
+
+#End Region
+
+End Class
+
+''' <summary>
+''' What the designer finds around it: an OPUS install (registered where Obtener_Directorio_Opus reads it, in a registry
+''' of the scenario) with its catalogue of obras (cucb) and typical measures (MedTip), an obra "CASA" with resources of
+''' every kind (CASAP) and the composition of an auxiliary (CASAF), and a start folder with an empty template "Muro".
+''' </summary>
+Friend Module Entorno
+
+    Public Carpeta As String
+    Public Opus As String
+    Public DirObra As String
+    Public Const Obra As String = "CASA"
+
+    ''' <summary>Makes the install, the obra and the template; returns the template's folder as the program names it.</summary>
+    Public Function Preparar() As String
+        Dim vistos As New HashSet(Of Form)
+        Dim reloj As New Timer With {.Interval = 200}
+        AddHandler reloj.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm" AndAlso x.Visible AndAlso Not vistos.Contains(x)).ToList()
+                                       vistos.Add(f)
+                                       Console.Error.WriteLine("MENSAJE [" & f.Text & "] " & f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                                   Next
+                               End Sub
+        reloj.Start()
+        Carpeta = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", IO.Path.Combine(Carpeta, "registro"))
+        Opus = IO.Path.Combine(Carpeta, "OPUS")
+        DirObra = IO.Path.Combine(Opus, "Obras", Obra)
+        IO.Directory.CreateDirectory(DirObra)
+        Dim clave As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\JalreRex\OPUSCMS")
+        clave.SetValue("Ruta", Opus.Replace("/", "\"))
+        clave.Close()
+
+        Ejecutar(Opus, "CREATE TABLE cucb (nombre C(30), directorio C(254))",
+                 "INSERT INTO cucb (nombre, directorio) VALUES ('" & Obra & "', '" & DirObra.Replace("/", "\") & "')",
+                 "CREATE TABLE MedTip (nombre C(20), unidad C(10), comentario M, formula M)",
+                 "INSERT INTO MedTip (nombre, unidad, comentario, formula) VALUES ('AREA', 'm2', 'Area de un rectangulo', 'LARGO*ANCHO')")
+        Ejecutar(DirObra,
+                 "CREATE TABLE " & Obra & "P (NOMBRE C(20), DESCRIPCIO M, UNIDAD C(10), PRECIO N(14,4), PREFIJO N(5,0), BASICO N(14,4), FSR_MINIMO N(10,4), FSR N(10,4), FECHA D, " &
+                 "MATERIALES N(14,4), MANO_DEO N(14,4), HERRAMIENT N(14,4), EQUIPO N(14,4), COMENTARIO M, CLAVEUSUAR C(20), ARCHIFOTO C(100), ACUMULADOR N(14,4), " &
+                 "SAL_BASE N(14,4), PUNIT N(14,4), AUXILIARES N(14,4), DESCCORTA M, TOTALMN N(14,4), TOTALME N(14,4), CATFSR C(10), ELE_GRUPO C(10), ELE_REFBAS C(10), " &
+                 "ELE_RELBAS N(10,4), PUNITMN N(14,4), PUNITME N(14,4), SAL_GRA N(14,4), PBASEMN N(14,4), PBASEME N(14,4), MARCA1 L, MARCA2 L, MARCA3 L, MARCA4 L, " &
+                 "MARCA5 L, MARCA6 L, A N(14,4), B N(14,4), C N(14,4), D N(14,4), E N(14,4), F N(14,4), PESO N(14,4), CTD_MOB N(14,4), WBS C(20), WBS1 C(20), " &
+                 "CLV_BDOPUS C(20), CLV_PROVEE C(20))",
+                 "CREATE TABLE " & Obra & "F (PREF N(5,0), NOMBRE C(20), PREFCOMP N(5,0), COMPONENTE C(20), CLAVENUM N(10,0), NOELE N(5,0), RENDTO N(14,6), " &
+                 "CANTIDAD N(14,6), EXPRESION M, COSTO N(14,4), TOTALMN N(14,4), TOTALME N(14,4), CAMPOREND C(10), TIPOCH C(5), IMPORTE N(14,4), IMPORTEMN N(14,4), " &
+                 "IMPORTEME N(14,4), EXPRESIONM M, EXPRESIONO M, TIPOREND N(5,0), CAMPORENDM C(10), CAMPORENDO C(10), DARENDIM L, MARCAAJU L)")
+        For Each r As String() In {({"CEM01", "Cemento gris", "ton", "2800", "1"}), ({"ARE01", "Arena de rio", "m3", "350", "1"}), ({"TAB01", "Tabique rojo", "mil", "3200", "1"}),
+                                   ({"PEON", "Peon", "jor", "450", "2"}), ({"ALB", "Albanil", "jor", "650", "2"}), ({"HERR", "Herramienta menor", "%mo", "3", "4"}),
+                                   ({"REV01", "Revolvedora de concreto", "hr", "120", "8"}), ({"MORT", "Mortero cemento arena", "m3", "1500", "16"}),
+                                   ({"MURO01", "Muro de tabique rojo", "m2", "380", "32"})}
+            Ejecutar(DirObra, "INSERT INTO " & Obra & "P (NOMBRE, DESCRIPCIO, UNIDAD, PRECIO, PREFIJO) VALUES ('" & r(0) & "', '" & r(1) & "', '" & r(2) & "', " & r(3) & ", " & r(4) & ")")
+        Next
+        Ejecutar(DirObra, "INSERT INTO " & Obra & "F (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (16, 'MORT', 1, 'CEM01', 0.3)",
+                 "INSERT INTO " & Obra & "F (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (16, 'MORT', 1, 'ARE01', 1.1)")
+
+        ' The start folder with the template as the program makes a new one: the empty template database copied in.
+        Dim plantilla As String = IO.Path.Combine(Carpeta, "Plantillas", "Muro.mat")
+        IO.Directory.CreateDirectory(plantilla)
+        CopiarVacio(plantilla)
+        IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "Config.Ini"), "[INICIO]" & vbCrLf & "Path=" & IO.Path.GetDirectoryName(plantilla).Replace("/", "\") & vbCrLf)
+        Return plantilla.Replace("/", "\")
+    End Function
+
+    Private Sub Ejecutar(ByVal carpeta As String, ByVal ParamArray sentencias() As String)
+        Using cn As New FoxPro.OleDbConnection("Provider=VFPOLEDB.1;Data Source=" & carpeta)
+            cn.Open()
+            For Each s As String In sentencias
+                Using cmd As New FoxPro.OleDbCommand(s, cn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+End Module

@@ -1,0 +1,294 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports DevExpress.XtraTreeList.Nodes
+Imports FoxPro
+Imports Xunit
+
+' The project jobs, from the main window as the program joins them: Diseñar on a .pry (Principal.ModificarProyecto,
+' ExploradorProyectos) and Utilizar on it (Principal.UsarProyecto, GeneradorProyectos, which builds an OPUS obra from
+' the project's items). Each runs as a scenario in a process of its own (Escenarios).
+Public Class ProyectosTests
+
+    <Fact> Public Sub Un_proyecto_se_edita_y_se_guarda()
+        Correr("ProyectosTests.Editar_y_guardar")
+    End Sub
+
+    <Fact> Public Sub Un_proyecto_genera_una_obra_nueva_de_OPUS()
+        Correr("ProyectosTests.Generar_obra_nueva")
+    End Sub
+
+    <Fact> Public Sub Un_concepto_repetido_suma_su_cantidad_o_va_aparte()
+        Correr("ProyectosTests.Conceptos_repetidos")
+    End Sub
+
+    <Fact> Public Sub Una_obra_abierta_trae_su_presupuesto_y_se_escribe_sin_lo_eliminado()
+        Correr("ProyectosTests.Obra_abierta")
+    End Sub
+
+#Region "Preparation"
+
+    Private raiz, opus, proyecto As String
+
+    ' A start folder "Plantillas" with the project "Casa.pry" and the two items it takes, the template "Muro.mat" and
+    ' the assembly "Losa.ens"; an OPUS folder (its obras' list, cucb, and "Obras") that the registry names as OPUS
+    ' does; Config.Ini beside the program points the start at Plantillas.
+    Private Sub Preparar()
+        Dim base As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
+        For Each carpeta As String In {"Plantillas/Casa.pry", "Plantillas/Muro.mat", "Plantillas/Losa.ens", "OPUS/Obras"}
+            IO.Directory.CreateDirectory(IO.Path.Combine(base, carpeta))
+        Next
+        raiz = IO.Path.Combine(base, "Plantillas").Replace("/", "\")
+        opus = IO.Path.Combine(base, "OPUS").Replace("/", "\")
+        proyecto = raiz & "\Casa.pry"
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", IO.Path.Combine(base, "registro"))
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\JalreRex\OPUSCMS").SetValue("Ruta", opus)
+        Sql(opus, "CREATE TABLE cucb (NOMBRE CHAR(30), DIRECTORIO CHAR(254))")
+        IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "Config.Ini"), "[INICIO]" & vbCrLf & "Path=" & raiz & vbCrLf)
+        ' The program's own templates folder, made beside it by its build.
+        IO.Directory.CreateDirectory(IO.Path.Combine(Application.StartupPath, "Componentes", "Matrices"))
+    End Sub
+
+    ' The project as ExploradorProyectos saves it (ENSEMP and a folder of OG tables per item), and what using its
+    ' items left there: the template Muro its concept SYNOTRO, a wall of 12.5 blocks; the assembly Losa its budget,
+    ' the chapter LOSAS with 12 m2 of the slab LOSA01 (0.02 t of cement each).
+    Private Sub Proyecto_con_items()
+        IO.File.Copy(IO.Path.Combine(Application.StartupPath, "ENSEMP.dbf"), proyecto & "\ENSEMP.dbf")
+        IO.File.Copy(IO.Path.Combine(Application.StartupPath, "ENSEMP.fpt"), proyecto & "\ENSEMP.fpt")
+        Sql(proyecto, "INSERT INTO ENSEMP (ID, IDUNI, NIVEL, IDPAD, TIPO, ENSAMBLADO, CLAVE, DIRECTORIO) VALUES (10, 10, 1, 0, 0, 'Muro', 'Muro', '" & raiz & "\Muro.mat')",
+                      "INSERT INTO ENSEMP (ID, IDUNI, NIVEL, IDPAD, TIPO, ENSAMBLADO, CLAVE, DIRECTORIO) VALUES (20, 20, 1, 0, 0, 'Losa', 'Losa', '" & raiz & "\Losa.ens')")
+        For Each item As String In {"10", "20"}
+            IO.Directory.CreateDirectory(proyecto & "\" & item)
+            For Each archivo As String In IO.Directory.GetFiles(IO.Path.Combine(Application.StartupPath, "OGV"))
+                IO.File.Copy(archivo, proyecto & "\" & item & "\OG" & IO.Path.GetFileName(archivo).Substring(3), True)
+            Next
+        Next
+        Sql(proyecto & "\10",
+            "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (32, 'SYNOTRO', 'M2', 150, 'Muro de block')",
+            "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (1, 'BLOCK', 'PZA', 10, 'Block de concreto')",
+            "INSERT INTO OGF (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (32, 'SYNOTRO', 1, 'BLOCK', 12.5)")
+        Sql(proyecto & "\20",
+            "INSERT INTO OG1 (PRE_ID, PRE_IDUNI, PRE_TIP, PRE_NIVEL, PRE_IDPAD, PRE_VIS, PRE_COM, PRE_VOL) VALUES (1000, 1, 1, 1, 0, 'S', 'LOSAS', 0)",
+            "INSERT INTO OG1 (PRE_ID, PRE_IDUNI, PRE_TIP, PRE_NIVEL, PRE_IDPAD, PRE_VIS, PRE_COM, PRE_VOL) VALUES (2000, 2, 0, 2, 1, 'S', 'LOSA01', 12)",
+            "INSERT INTO OGA (IDUNI, NOMBRE, DESC) VALUES (1, 'LOSAS', 'Losas de concreto')",
+            "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (32, 'LOSA01', 'M2', 300, 'Losa maciza')",
+            "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (1, 'CEMENTO', 'TON', 2500, 'Cemento gris')",
+            "INSERT INTO OGF (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (32, 'LOSA01', 1, 'CEMENTO', 0.02)")
+    End Sub
+
+    Private Shared Sub Sql(ByVal carpeta As String, ByVal ParamArray ordenes() As String)
+        Using cn As New OleDbConnection("Provider=VFPOLEDB.1;Data Source=" & carpeta)
+            cn.Open()
+            For Each orden As String In ordenes
+                Using cmd As New OleDbCommand(orden, cn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    Private Shared Function Leer(ByVal carpeta As String, ByVal consulta As String) As DataTable
+        Dim tabla As New DataTable
+        Using cn As New OleDbConnection("Provider=VFPOLEDB.1;Data Source=" & carpeta)
+            cn.Open()
+            Using da As New OleDbDataAdapter(consulta, cn)
+                da.Fill(tabla)
+            End Using
+        End Using
+        Return tabla
+    End Function
+
+    Private Shared Function Llamar(ByVal objeto As Object, ByVal metodo As String, ByVal ParamArray argumentos() As Object) As Object
+        Return objeto.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(objeto, argumentos)
+    End Function
+
+    ' The main window, shown as at the start with the project chosen in its list; the job (its button) opens the
+    ' project's dialog and the answer queued works on it. A failure inside the dialog closes it and fails the scenario.
+    Private Sub Desde_Principal(ByVal trabajo As Action(Of Principal), ByVal enElDialogo As Action(Of Form))
+        Dim falla As Exception = Nothing
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim casa As TreeListNode = f.treeList2.Nodes.Cast(Of TreeListNode)().First(Function(n) n.GetDisplayText("FullName2") = proyecto)
+            f.treeList2.FocusedNode = casa
+            f.treeList2.Selection.Clear()
+            f.treeList2.Selection.Add(casa)
+            f.SetearBotonesBarra()
+            Responder(Sub(v)
+                          Try
+                              enElDialogo(v)
+                          Catch ex As Exception
+                              falla = ex
+                              v.Close()
+                          End Try
+                      End Sub)
+            trabajo(f)
+            If falla IsNot Nothing Then Throw New Exception("En " & trabajo.Method.Name, falla)
+            Assert.Equal(0, RespuestasPendientes)
+            f.Close()
+        End Using
+    End Sub
+
+    ' The obra's name typed and its folder proposed (Tab into the folder box), then "Crear Obra".
+    Private Shared Sub Crear_obra(ByVal g As GeneradorProyectos, ByVal nombre As String)
+        g.TxtObraNueva.Text = nombre
+        Llamar(g, "TxtDirectorio_KeyUp", g.TxtDirectorio, New KeyEventArgs(Keys.Tab))
+        g.BtnCrearObra.PerformClick()
+    End Sub
+
+    ' The item named dragged from the project's grid and dropped on row fila of the budget.
+    Private Shared Sub Soltar(ByVal g As GeneradorProyectos, ByVal item As String, ByVal fila As Integer)
+        Dim filas As DataTable = DirectCast(g.GridEnsamblados.DataSource, DataTable)
+        g.GetType().GetField("FilSel", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(g, filas.Rows.IndexOf(filas.Select("ColClave = '" & item & "'")(0)))
+        Llamar(g, "Soltar_En_Presupuesto", fila)
+    End Sub
+
+    Private Shared Function Presupuesto(ByVal g As GeneradorProyectos) As DataRow()
+        Return DirectCast(g.GridAgrupadores.DataSource, DataTable).Select("", "PRE_ID")
+    End Function
+
+#End Region
+
+    Public Sub Editar_y_guardar()
+        Preparar()
+        Desde_Principal(
+            Sub(f) f.Modificar.PerformClick(),
+            Sub(v)
+                Dim e As ExploradorProyectos = DirectCast(v, ExploradorProyectos)
+                ' From the machine's root down to the start folder, then each item twice-clicked into the grid.
+                e.ComboUnidades.SelectedIndex = e.ComboUnidades.Properties.Items.Cast(Of Object)().ToList().FindIndex(Function(i) CStr(i.Value) = "/")
+                For Each carpeta As String In raiz.Split("\"c).Where(Function(c) c <> "").Concat({"Muro", "Losa"})
+                    e.Lista_Resultado.SelectedItems.Clear()
+                    e.Lista_Resultado.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = carpeta).Selected = True
+                    GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(e.Lista_Resultado, {EventArgs.Empty})
+                Next
+                Assert.Equal(2, e.GridViewEns.RowCount)
+                e.BtnGuardar.PerformClick()
+            End Sub)
+
+        Dim items As DataTable = Leer(proyecto, "SELECT * FROM ENSEMP ORDER BY ID")
+        Assert.Equal({10, 20}, items.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("ID"))).ToArray())
+        Assert.Equal({"Muro", "Losa"}, items.Rows.Cast(Of DataRow)().Select(Function(r) Trim(r("CLAVE"))).ToArray())
+        Assert.Equal({raiz & "\Muro.mat", raiz & "\Losa.ens"}, items.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("DIRECTORIO")).Replace("/", "\").Replace("\\", "\")).ToArray())
+        Assert.True(items.Rows.Cast(Of DataRow)().All(Function(r) r("NIVEL") = 1 AndAlso r("IDPAD") = 0 AndAlso r("TIPO") = 0))
+        ' Each item has its folder with the empty OG obra of the templates.
+        For Each item As String In {"10", "20"}
+            For Each tabla As String In {"OGP", "OGF", "OGJ", "OG1", "OGA", "OGC"}
+                Assert.True(IO.File.Exists(proyecto & "\" & item & "\" & tabla & ".dbf"), item & "\" & tabla)
+            Next
+            Assert.Equal(0, Leer(proyecto & "\" & item, "SELECT * FROM OGP").Rows.Count)
+        Next
+    End Sub
+
+    Public Sub Generar_obra_nueva()
+        Preparar()
+        Proyecto_con_items()
+        Desde_Principal(
+            Sub(f) f.Usar.PerformClick(),
+            Sub(v)
+                Dim g As GeneradorProyectos = DirectCast(v, GeneradorProyectos)
+                Assert.Equal({"Muro", "Losa"}, DirectCast(g.GridEnsamblados.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("ColClave")).ToArray())
+                Crear_obra(g, "Prueba")
+                Assert.True(g.GridAgrupadores.Enabled)
+                ' The assembly with its chapters, and the template, dropped on the budget's level 0.
+                g.CheckPartidas.Checked = True
+                Soltar(g, "Losa", 0)
+                Soltar(g, "Muro", 0)
+                Responder(Contestar(DialogResult.Yes))
+                Responder(Contestar(DialogResult.OK))
+                g.BtnGenerar.PerformClick()
+            End Sub)
+
+        Dim obra As String = opus & "\Obras\PRUEBA"
+        Assert.Equal({"PRUEBA"}, Leer(opus, "SELECT NOMBRE FROM cucb").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))).ToArray())
+        ' The budget, each drop right after the row it fell on: the template's concept, under its item's name, at
+        ' level 1; the chapter LOSAS (a grouper, described in A) holding 12 of LOSA01.
+        Dim budget As DataTable = Leer(obra, "SELECT * FROM PRUEBA1 ORDER BY PRE_ID")
+        Assert.Equal({"Muro", "LOSAS", "LOSA01"}, budget.Rows.Cast(Of DataRow)().Select(Function(r) Trim(r("PRE_COM"))).ToArray())
+        Assert.Equal({0, 1, 0}, budget.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("PRE_TIP"))).ToArray())
+        Assert.Equal({1, 1, 2}, budget.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("PRE_NIVEL"))).ToArray())
+        Assert.Equal({"-", "+", "-"}, budget.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("PRE_SIGNO"))).ToArray())
+        Assert.Equal(CInt(budget.Rows(1)("PRE_IDUNI")), CInt(budget.Rows(2)("PRE_IDPAD")))
+        Assert.Equal({12D, 300D}, {CDec(budget.Rows(2)("PRE_VOL")), CDec(budget.Rows(2)("PRE_PRE"))})
+        Dim capitulos As DataTable = Leer(obra, "SELECT * FROM PRUEBAA")
+        Assert.Equal(1, capitulos.Rows.Count)
+        Assert.Equal(CInt(budget.Rows(1)("PRE_IDUNI")), CInt(capitulos.Rows(0)("IDUNI")))
+        Assert.Equal("Losas de concreto", Trim(capitulos.Rows(0)("DESC")))
+        ' The items' resources and analyses, each once, numbered 10 apart in the items' order.
+        Assert.Equal({"BLOCK", "CEMENTO", "LOSA01", "Muro"}, Leer(obra, "SELECT NOMBRE FROM PRUEBAP").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))).OrderBy(Function(c) c, StringComparer.Ordinal).ToArray())
+        Dim analisis As DataTable = Leer(obra, "SELECT * FROM PRUEBAF ORDER BY CLAVENUM")
+        Assert.Equal({"Muro", "LOSA01"}, analisis.Rows.Cast(Of DataRow)().Select(Function(r) Trim(r("NOMBRE"))).ToArray())
+        Assert.Equal({10D, 20D}, analisis.Rows.Cast(Of DataRow)().Select(Function(r) CDec(r("CLAVENUM"))).ToArray())
+        Assert.Equal(2000D, CDec(Leer(obra, "SELECT VERSION FROM PRUEBAC").Rows(0)(0)))
+    End Sub
+
+    Public Sub Conceptos_repetidos()
+        Preparar()
+        Proyecto_con_items()
+        Desde_Principal(
+            Sub(f) f.Usar.PerformClick(),
+            Sub(v)
+                Dim g As GeneradorProyectos = DirectCast(v, GeneradorProyectos)
+                Crear_obra(g, "Prueba")
+                Soltar(g, "Losa", 0)
+                Assert.Equal({12.0}, Cantidades(g, "LOSA01"))
+                ' The same concept again under the same parent: "Si" adds its quantity, "No" puts it apart.
+                Responder(Pulsar("Si"))
+                Soltar(g, "Losa", 0)
+                Assert.Equal({24.0}, Cantidades(g, "LOSA01"))
+                Responder(Pulsar("No"))
+                Soltar(g, "Losa", 0)
+                Assert.Equal({12.0, 24.0}, Cantidades(g, "LOSA01"))
+                g.BtnCancelar.PerformClick()
+            End Sub)
+    End Sub
+
+    Private Shared Function Cantidades(ByVal g As GeneradorProyectos, ByVal concepto As String) As Double()
+        Return Presupuesto(g).Where(Function(r) Trim(r("PRE_COM")) = concepto).Select(Function(r) CDbl(r("PRE_VOL"))).OrderBy(Function(c) c).ToArray()
+    End Function
+
+    ' An obra of OPUS already holding a budget: the chapter LOSAS with 12 of LOSA01, and the concept Muro.
+    Private Sub Obra_con_presupuesto()
+        Dim obra As String = opus & "\Obras\PRUEBA"
+        IO.Directory.CreateDirectory(obra)
+        For Each archivo As String In IO.Directory.GetFiles(IO.Path.Combine(Application.StartupPath, "OGV"))
+            IO.File.Copy(archivo, obra & "\PRUEBA" & IO.Path.GetFileName(archivo).Substring(3))
+        Next
+        Sql(opus, "INSERT INTO cucb (NOMBRE, DIRECTORIO) VALUES ('PRUEBA', '" & obra & "')")
+        Sql(obra,
+            "INSERT INTO PRUEBA1 (PRE_ID, PRE_IDUNI, PRE_TIP, PRE_NIVEL, PRE_IDPAD, PRE_VIS, PRE_SIGNO, PRE_COM, PRE_VOL, PRE_PRE) VALUES (1000, 1, 1, 1, 0, 'S', '+', 'LOSAS', 0, 0)",
+            "INSERT INTO PRUEBA1 (PRE_ID, PRE_IDUNI, PRE_TIP, PRE_NIVEL, PRE_IDPAD, PRE_VIS, PRE_SIGNO, PRE_COM, PRE_VOL, PRE_PRE) VALUES (2000, 2, 0, 2, 1, 'S', '-', 'LOSA01', 12, 300)",
+            "INSERT INTO PRUEBA1 (PRE_ID, PRE_IDUNI, PRE_TIP, PRE_NIVEL, PRE_IDPAD, PRE_VIS, PRE_SIGNO, PRE_COM, PRE_VOL, PRE_PRE) VALUES (3000, 3, 0, 1, 0, 'S', '-', 'MURO', 2, 150)",
+            "INSERT INTO PRUEBAA (IDUNI, NOMBRE, DESC) VALUES (1, 'LOSAS', 'Losas de concreto')",
+            "INSERT INTO PRUEBAP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (32, 'LOSA01', 'M2', 300, 'Losa maciza')",
+            "INSERT INTO PRUEBAP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (32, 'MURO', 'M2', 150, 'Muro de block')")
+    End Sub
+
+    Public Sub Obra_abierta()
+        Preparar()
+        Proyecto_con_items()
+        Obra_con_presupuesto()
+        Desde_Principal(
+            Sub(f) f.Usar.PerformClick(),
+            Sub(v)
+                Dim g As GeneradorProyectos = DirectCast(v, GeneradorProyectos)
+                ' Chosen from OPUS's list and opened: the budget comes back under level 0, with its descriptions.
+                g.ListaObras.Items(0).Selected = True
+                Assert.Equal("PRUEBA", g.TxtObraNueva.Text)
+                g.BtnAbrir.PerformClick()
+                Dim filas As DataRow() = Presupuesto(g)
+                Assert.Equal({"", "LOSAS", "LOSA01", "MURO"}, filas.Select(Function(r) Trim(r("PRE_COM"))).ToArray())
+                Assert.Equal({"", "Losas de concreto", "Losa maciza", "Muro de block"}, filas.Select(Function(r) Trim(r("DESCRIPCIO"))).ToArray())
+                ' The chapter removed takes its slab with it; what is written again is the rest.
+                g.GridViewAgrupa.FocusedRowHandle = Enumerable.Range(0, g.GridViewAgrupa.RowCount).First(Function(i) g.GridViewAgrupa.GetDataRow(i) Is filas(1))
+                g.BtnAgruEliminar.PerformClick()
+                Assert.Equal({"", "MURO"}, Presupuesto(g).Select(Function(r) Trim(r("PRE_COM"))).ToArray())
+                Responder(Contestar(DialogResult.Yes))
+                Responder(Contestar(DialogResult.OK))
+                g.BtnGenerar.PerformClick()
+            End Sub)
+        Dim obra As String = opus & "\Obras\PRUEBA"
+        Assert.Equal({"MURO"}, Leer(obra, "SELECT PRE_COM FROM PRUEBA1").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))).ToArray())
+        Assert.Equal(0, Leer(obra, "SELECT * FROM PRUEBAA").Rows.Count)
+    End Sub
+
+End Class

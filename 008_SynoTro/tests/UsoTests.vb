@@ -1,0 +1,445 @@
+Imports System.Data.SqlServerCe
+Imports System.IO
+Imports System.Windows.Forms
+Imports FoxPro
+Imports Xunit
+Imports SynoTro.Tests.Escenarios
+
+' Using a template (issue 8): Utilizar opens its window (ReplicaToolBar), the user fills it in and generates; the summary
+' (ResumenMatriz) sends the concept to OPUS, to EBook or to the Planet host, prints and exports it. Each job runs through
+' the program's own classes in a scenario process of its own (Escenarios), on an OPUS obra and a template made for it
+' (Uso): the obra CASA with its resources, and the template "Muro" whose lists, tree, checks, options and multiple
+' selection bring those resources in with formulas of its quantities.
+Public Class UsoTests
+
+    <Fact>
+    Public Sub Generar_calcula_las_cantidades_de_lo_elegido()
+        Correr("UsoTests.GenerarCalculaLasCantidades")
+    End Sub
+
+    <Fact>
+    Public Sub Enviar_a_OPUS_escribe_el_concepto_en_las_tablas_OG()
+        Correr("UsoTests.EnviarAOpus")
+    End Sub
+
+    <Fact>
+    Public Sub Enviar_a_EBook_escribe_el_concepto_en_su_catalogo()
+        Correr("UsoTests.EnviarAEBook")
+    End Sub
+
+    <Fact>
+    Public Sub Planet_recibe_el_DataSet_del_concepto()
+        Correr("UsoTests.EnviarAPlanet")
+    End Sub
+
+    <Fact>
+    Public Sub El_resumen_se_previsualiza_imprime_y_exporta()
+        Correr("UsoTests.PrevisualizarImprimirYExportar", 150)
+    End Sub
+
+#Region "Scenarios"
+
+    ''' <summary>
+    ''' The form filled in: sizes typed on the first page, a list item and the mortar check; on the second page the
+    ''' labour list, a node of the tree, an option and two items of the multiple selection. Generar shows the summary
+    ''' with the quantities of the chosen resources as their formulas give them, and only those.
+    ''' </summary>
+    Public Sub GenerarCalculaLasCantidades()
+        Dim plantilla As String = Uso.Preparar()
+        Dim cantidades As New Dictionary(Of String, Double)
+        Using f As Principal = Abrir()
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 10, 2.5, 1, True)
+                                            Uso.Elegir(r, "6", "2")
+                                            CType(Uso.Buscar(r, "8"), RadioButton).Checked = True
+                                            Uso.Marcar(r, "9", 0, 1)
+                                            Responder(Sub(s)
+                                                          cantidades = Uso.Cantidades(CType(s, ResumenMatriz))
+                                                          s.Close()
+                                                      End Sub)
+                                            r.btnGenerar.PerformClick()
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Assert.Equal(New Dictionary(Of String, Double) From {
+            {"LADRILLO", 1500}, {"MORTERO", 0.5}, {"OFICIAL", 2.5}, {"REVOLVEDORA", 1.25},
+            {"PINTURA", 12.5}, {"ANDAMIO", 2}, {"PEON", 0.5}}, cantidades)
+    End Sub
+
+    ''' <summary>
+    ''' Started by OPUS for the obra CASA (its key and description for the concept in GenDesc.txt): the concept, under
+    ''' the key typed in the summary, is written to the OG tables beside the program with its analysis; the obra's
+    ''' resources are not repeated, the new ones (and an auxiliary's composition, a machine's costs) are.
+    ''' </summary>
+    Public Sub EnviarAOpus()
+        Dim plantilla As String = Uso.Preparar()
+        Using f As Principal = Abrir()
+            Uso.ComoLoIniciaOpus("MURO-01", "Muro")
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 10, 2.5, 0, True)
+                                            Responder(Sub(s)
+                                                          Dim resumen As ResumenMatriz = CType(s, ResumenMatriz)
+                                                          resumen.txtClave.Text = "MURO-01"
+                                                          resumen.btnOPUS.PerformClick()
+                                                      End Sub)
+                                            r.btnGenerar.PerformClick()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Dim p As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGP")
+        Assert.Equal({"MURO-01"}, p.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim()))
+        Assert.Equal(32, CInt(p.Rows(0)("prefijo")))
+        Assert.Equal("M2", CStr(p.Rows(0)("unidad")).Trim())
+        Dim f2 As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGF ORDER BY clavenum")
+        Assert.Equal({"MURO-01 BLOCK15 312.5", "MURO-01 MORTERO 0.5", "MURO-01 OFICIAL 2.5", "MURO-01 REVOLVEDORA 1.25", "MURO-01 ARENA 0.75"},
+                     f2.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim() & " " & CStr(x("componente")).Trim() & " " & CDec(x("cantidad")).ToString("0.####", Globalization.CultureInfo.InvariantCulture)))
+    End Sub
+
+    ''' <summary>
+    ''' Started by EBook: the summary's Enviar a EBook puts the concept (price, unit, description) and its resources
+    ''' into the EBook catalogue.
+    ''' </summary>
+    Public Sub EnviarAEBook()
+        Dim plantilla As String = Uso.Preparar()
+        Dim catalogo As String = IO.Path.Combine(Application.StartupPath, "EBook.sdf")
+        If File.Exists(catalogo) Then File.Delete(catalogo)
+        Using f As Principal = Abrir()
+            eBook = True
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 4, 2, 1, False)
+                                            Responder(Sub(s)
+                                                          Dim resumen As ResumenMatriz = CType(s, ResumenMatriz)
+                                                          resumen.txtClave.Text = "MURO-LAD"
+                                                          resumen.btnEnviarEBook.PerformClick()
+                                                      End Sub)
+                                            r.btnGenerar.PerformClick()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Dim p As DataTable = Uso.Ce(catalogo, "SELECT * FROM EBOOKP")
+        Assert.Equal("MURO-LAD", CStr(p.Rows(0)("NOMBRE")))
+        Assert.Equal(1486.0, CDbl(p.Rows(0)("PRECIO")), 6)
+        Assert.Equal("Muro de ladrillo de 4 m", CStr(p.Rows(0)("DESCRIPCIO")))
+        Dim f2 As DataTable = Uso.Ce(catalogo, "SELECT * FROM EBOOKF ORDER BY CLAVENUM")
+        Assert.Equal({"LADRILLO 480 2.1", "OFICIAL 0.8 450", "REVOLVEDORA 0.4 85", "ARENA 0.24 350"},
+                     f2.Rows.Cast(Of DataRow).Select(Function(x) x("COMPONENTE") & " " & CDbl(x("CANTIDAD")).ToString(Globalization.CultureInfo.InvariantCulture) & " " & CDbl(x("COSTO")).ToString(Globalization.CultureInfo.InvariantCulture)))
+    End Sub
+
+    ''' <summary>
+    ''' The Planet host's call: New Principal(True).AbreMatrizPlanet opens the template; its summary's Enviar a Planet
+    ''' returns the concept as a DataSet (the concept and its resources in TablaP, its analysis in TablaF, a machine's
+    ''' costs in TablaJ) with the key given.
+    ''' </summary>
+    Public Sub EnviarAPlanet()
+        Dim plantilla As String = Uso.Preparar()
+        Responder(Uso.EnLaPlantilla(Sub(r)
+                                        Uso.Llenar(r, 5, 3, 0, False)
+                                        Responder(Sub(s)
+                                                      Responder(Contestar(DialogResult.Yes))
+                                                      CType(s, ResumenMatriz).btnEnviarPlanet.PerformClick()
+                                                  End Sub)
+                                        r.btnGenerar.PerformClick()
+                                    End Sub))
+        Dim clave As String = "MURO-P"
+        Dim ds As DataSet = New Principal(True).AbreMatrizPlanet(plantilla, clave)
+        Assert.Equal("MURO-P", clave)
+        Assert.Equal({"MURO-P", "BLOCK15", "OFICIAL", "REVOLVEDORA", "ARENA"}, ds.Tables("TablaP").Rows.Cast(Of DataRow).Select(Function(x) CStr(x("Nombre")).Trim()))
+        Assert.Equal({"BLOCK15 187.5", "OFICIAL 1.5", "REVOLVEDORA 0.75", "ARENA 0.45"},
+                     ds.Tables("TablaF").Rows.Cast(Of DataRow).Select(Function(x) CStr(x("Componente")).Trim() & " " & CDbl(x("Cantidad")).ToString(Globalization.CultureInfo.InvariantCulture)))
+        Assert.Equal({"REVOLVEDORA"}, ds.Tables("TablaJ").Rows.Cast(Of DataRow).Select(Function(x) CStr(x("Nombre")).Trim()))
+    End Sub
+
+    ''' <summary>
+    ''' The summary's preview shows the document; Imprimir asks for the printer; each export writes its file with the
+    ''' concept's key and resources (Excel, Word, HTML, PDF; text through the grid).
+    ''' </summary>
+    Public Sub PrevisualizarImprimirYExportar()
+        Dim plantilla As String = Uso.Preparar()
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(carpeta)
+        Dim vista As Boolean, impresora As Boolean
+        Using f As Principal = Abrir()
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 10, 2.5, 0, False)
+                                            Responder(Sub(s)
+                                                          Dim resumen As ResumenMatriz = CType(s, ResumenMatriz)
+                                                          resumen.txtClave.Text = "MURO-01"
+                                                          resumen.btnVistaPrevia.PerformClick()
+                                                          Dim previa As PrintPreviewDialog = Application.OpenForms.OfType(Of PrintPreviewDialog)().FirstOrDefault()
+                                                          vista = previa IsNot Nothing AndAlso previa.Visible
+                                                          previa?.Close()
+                                                          Responder(Sub(d)
+                                                                        impresora = True
+                                                                        d.DialogResult = DialogResult.Cancel
+                                                                    End Sub)
+                                                          resumen.btnImprimir.PerformClick()
+                                                          For Each formato As String() In {({"btnExcel", "xls"}), ({"btnWord", "rtf"}), ({"btnHTML", "htm"}), ({"btnPDF", "pdf"}), ({"btnTXT", "txt"})}
+                                                              Responder(ElegirArchivo(IO.Path.Combine(carpeta, "Matriz." & formato(1))))
+                                                              Responder(Contestar(DialogResult.No))
+                                                              CType(CallByName(resumen, formato(0), CallType.Get), DevExpress.XtraBars.BarItem).PerformClick()
+                                                          Next
+                                                          s.Close()
+                                                      End Sub)
+                                            r.btnGenerar.PerformClick()
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Assert.True(vista, "la vista previa")
+        Assert.True(impresora, "el diálogo de impresión")
+        For Each ext As String In {"xls", "rtf", "htm", "pdf", "txt"}
+            Dim archivo As String = IO.Path.Combine(carpeta, "Matriz." & ext)
+            Assert.True(IO.File.Exists(archivo), archivo)
+        Next
+        For Each ext As String In {"rtf", "htm", "txt"}
+            Assert.Contains("BLOCK15", IO.File.ReadAllText(IO.Path.Combine(carpeta, "Matriz." & ext)))
+        Next
+    End Sub
+
+#End Region
+
+End Class
+
+''' <summary>
+''' What using a template needs around it: the OPUS install beside the program (Escenarios.OpusDePrueba) with the obra
+''' CASA registered in it (its P, F and J made from the program's empty obra tables, OGV; its C with the decimals), and
+''' in the start folder the template "Muro.mat" made as the designer leaves one: its controls (GenioCTL), the resources
+''' of its items with their formulas (Genio), the copies of those resources from the obra (GenioP/F/J), unprotected.
+''' </summary>
+Friend Module Uso
+
+    Public Const Obra As String = "CASA"
+    Public DirObra As String
+
+    ''' <summary>Makes the start folder, the OPUS install, the obra and the template; returns the template's folder.</summary>
+    Public Function Preparar() As String
+        Dim inicio As String = CarpetaDeInicio()
+        Dim opus As String = IO.Path.Combine(IO.Path.GetDirectoryName(inicio.Replace("\", "/")), "OPUS")
+        DirObra = IO.Path.Combine(opus, "Obras", Obra)
+        HacerObra(opus)
+        Return HacerPlantilla(IO.Path.Combine(inicio.Replace("\", "/"), "Muro.mat"))
+    End Function
+
+    Private Sub HacerObra(ByVal opus As String)
+        Directory.CreateDirectory(DirObra)
+        For Each t As String In {"P", "F", "J"}
+            For Each ext As String In {".dbf", ".fpt", ".cdx"}
+                Dim origen As String = IO.Path.Combine(Application.StartupPath, "OGV", "OGV" & t & ext)
+                If File.Exists(origen) Then File.Copy(origen, IO.Path.Combine(DirObra, Obra & t & ext))
+            Next
+        Next
+        Sql(DirObra, "CREATE TABLE CASAC (DECCAND I, DECPRE I, VERSION N(18,6))")
+        Sql(DirObra, "INSERT INTO CASAC (DECCAND, DECPRE, VERSION) VALUES (4, 2, 0)")
+        Dim p As String = "INSERT INTO CASAP (PREFIJO, NOMBRE, UNIDAD, BASICO, PRECIO, FECHA, DESCRIPCIO, DESCCORTA, TOTALMN) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?)"
+        For Each r As Object() In {
+            New Object() {1, "BLOCK15", "PZA", "S", 8.5D, "Block de concreto 15x20x40"},
+            New Object() {1, "LADRILLO", "PZA", "S", 2.1D, "Ladrillo rojo recocido"},
+            New Object() {1, "CEMENTO", "TON", "S", 3200D, "Cemento gris"},
+            New Object() {1, "ARENA", "M3", "S", 350D, "Arena de río"},
+            New Object() {1, "PINTURA", "LT", "S", 95D, "Pintura vinílica"},
+            New Object() {2, "OFICIAL", "JOR", "S", 450D, "Oficial albañil"},
+            New Object() {2, "PEON", "JOR", "S", 350D, "Peón"},
+            New Object() {8, "REVOLVEDORA", "HR", "S", 85D, "Revolvedora de 1 saco"},
+            New Object() {8, "ANDAMIO", "DIA", "S", 150D, "Andamio tubular"},
+            New Object() {16, "MORTERO", "M3", "N", 1310D, "Mortero cemento-arena 1:4"}}
+            Sql(DirObra, p, r(0), r(1), r(2), r(3), r(4), New DateTime(2020, 3, 5), r(5), CStr(r(5)).Split(" "c)(0), r(4))
+        Next
+        Dim f As String = "INSERT INTO CASAF (PREF, NOMBRE, PREFCOMP, COMPONENTE, CLAVENUM, NOELE, RENDTO, CANTIDAD, EXPRESION, COSTO, IMPORTE) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
+        Sql(DirObra, f, 16, "MORTERO", 1, "CEMENTO", 100, 1, 1, 0.3D, "0.3", 3200D, 960D)
+        Sql(DirObra, f, 16, "MORTERO", 1, "ARENA", 200, 1, 1, 1D, "1", 350D, 350D)
+        Sql(DirObra, "INSERT INTO CASAJ (NOMBRE, COSTO_BASE, VIDA_UTIL, HORAS_AN, RENTA_HORA) VALUES (?, ?, ?, ?, ?)", "REVOLVEDORA", 25000D, 8000D, 1200D, 85D)
+        Sql(DirObra, "INSERT INTO CASAJ (NOMBRE, COSTO_BASE, VIDA_UTIL, HORAS_AN, RENTA_HORA) VALUES (?, ?, ?, ?, ?)", "ANDAMIO", 9000D, 2000D, 300D, 150D)
+        ' As OPUS lists its obras (EcoConvertidor's RegistraObra).
+        RegistraObra(opus, Obra, DirObra.Replace("/", "\"))
+    End Sub
+
+    ''' <summary>
+    ''' Muro.mat: two pages of a tab control; on "Muro" the sizes (Largo, Alto), the material list and the mortar check; on
+    ''' "Acabado" the labour list, the finishes tree, the coats options and the multiple selection of extras.
+    ''' </summary>
+    Private Function HacerPlantilla(ByVal carpeta As String) As String
+        Directory.CreateDirectory(carpeta)
+        CopiarVacio(carpeta)
+        Dim cn As SqlCeConnection
+        SqlConexionNueva(IO.Path.Combine(carpeta, sqlFileName), cn, True)
+        Poner(cn, "Panel1", 0, -1, "0", 0, {{"Alto", 320}, {"Ancho", 470}, {"Formula", "Muro de [Material] de [Largo] m"}, {"Padre", "M2"}})
+        Poner(cn, "TabControl", 10, 0, "0", 5, {{"Alto", 260}, {"Ancho", 440}})
+        Poner(cn, "TabPage", 11, 1, "10", 0, {{"Text", "Muro"}, {"Alto", 230}, {"Ancho", 430}})
+        Poner(cn, "TabPage", 12, 2, "10", 0, {{"Text", "Acabado"}, {"Alto", 230}, {"Ancho", 430}})
+        Poner(cn, "TextBox", 1, 3, "11", 10, {{"AccName", "Largo"}, {"NombreUser", "Largo"}, {"Text", "Largo"}})
+        Poner(cn, "TextBox", 2, 4, "11", 40, {{"AccName", "Alto"}, {"NombreUser", "Alto"}, {"Text", "Alto"}})
+        Poner(cn, "ComboBox", 3, 5, "11", 70, {{"NombreUser", "Material"}, {"Items", Items("Block", "Ladrillo")}})
+        Poner(cn, "Check", 4, 6, "11", 100, {{"NombreUser", "ConMortero"}, {"Text", "Con mortero"}})
+        Poner(cn, "ComboBox", 5, 7, "12", 10, {{"NombreUser", "Mano"}, {"Items", Items("Oficial")}})
+        Poner(cn, "Tree", 6, 8, "12", 40, {{"NombreUser", "Acabado"}, {"Alto", 80},
+            {"Items", "Acabados" & Chr(202) & "0" & Chr(202) & Nodo("Aplanado", "0", "1") & Nodo("Pintura", "0", "2")}})
+        Poner(cn, "Radio", 7, 9, "12", 130, {{"NombreUser", "UnaMano"}, {"Text", "Una mano"}})
+        Poner(cn, "Radio", 8, 10, "12", 155, {{"NombreUser", "DosManos"}, {"Text", "Dos manos"}})
+        Poner(cn, "ComboBox", 9, 11, "12", 180, {{"NombreUser", "Extras"}, {"Items", Items("Andamio", "Limpieza")}, {"Reserv5", "True"}})
+        For Each m As Object() In {
+            New Object() {"BLOCK15", 3, 0, 1, "Largo*Alto*12.5", "PZA", "block"},
+            New Object() {"LADRILLO", 3, 1, 1, "Largo*Alto*60", "PZA", "ladrillo"},
+            New Object() {"MORTERO", 3, 0, 16, "Largo*Alto*0.02*ConMortero", "M3", ""},
+            New Object() {"MORTERO", 3, 1, 16, "Largo*Alto*0.02*ConMortero", "M3", ""},
+            New Object() {"OFICIAL", 5, 0, 2, "Largo*Alto/10", "JOR", ""},
+            New Object() {"REVOLVEDORA", 5, 0, 8, "Largo*Alto*0.05", "HR", ""},
+            New Object() {"ARENA", 6, 1, 1, "Largo*Alto*0.03", "M3", "aplanado"},
+            New Object() {"PINTURA", 6, 2, 1, "Largo*Alto*0.25*(UnaMano+2*DosManos)", "LT", "pintura"},
+            New Object() {"ANDAMIO", 9, 0, 8, "Largo/5", "DIA", ""},
+            New Object() {"PEON", 9, 1, 2, "0.5", "JOR", ""}}
+            Dim cmd As New SqlCeCommand("INSERT INTO Genio (Obra, Concepto, Descripcio, Control, Item, Prefijo, Directorio, Formula, Unidad, Constantes, DescCorta) " &
+                                        "VALUES (@o, @c, '', @ctl, @it, @p, @dir, @f, @u, '', @dc)", cn)
+            cmd.Parameters.AddWithValue("@o", Obra)
+            cmd.Parameters.AddWithValue("@c", m(0))
+            cmd.Parameters.AddWithValue("@ctl", m(1))
+            cmd.Parameters.AddWithValue("@it", m(2))
+            cmd.Parameters.AddWithValue("@p", m(3))
+            cmd.Parameters.AddWithValue("@dir", DirObra.Replace("/", "\"))
+            cmd.Parameters.AddWithValue("@f", m(4))
+            cmd.Parameters.AddWithValue("@u", m(5))
+            cmd.Parameters.AddWithValue("@dc", m(6))
+            cmd.ExecuteNonQuery()
+        Next
+        Dim mapeo As New DataTable
+        Call New SqlCeDataAdapter("SELECT * FROM Genio", cn).Fill(mapeo)
+        SqlCerrarConexion(cn)
+        ' As the designer leaves a template on saving it: unprotected, and the resources of its items copied from the obra.
+        DirectorioMatrices = carpeta.Replace("/", "\")
+        CreaPassword(mensajeDefault, keyDefault, stringUnprotected)
+        OpusLocalData.GuardarLocalPyF(mapeo)
+        Return carpeta.Replace("/", "\")
+    End Function
+
+    Private Sub Poner(ByVal cn As SqlCeConnection, ByVal tipo As String, ByVal nombre As Integer, ByVal orden As Integer, ByVal padre As String, ByVal arriba As Integer, ByVal valores(,) As Object)
+        Dim fila As New Dictionary(Of String, Object) From {
+            {"Text", ""}, {"Name", nombre}, {"Left", 10}, {"Top", arriba}, {"Tag", tipo}, {"Padre", padre}, {"Items", ""}, {"Alto", 21},
+            {"Ancho", 150}, {"AccName", DBNull.Value}, {"TabIndex", orden}, {"ColorA", 255}, {"ColorR", 255}, {"ColorG", 255}, {"ColorB", 255},
+            {"FamilyName", "Microsoft Sans Serif"}, {"EmSize", 8.25F}, {"ForeColorA", 255}, {"ForeColorR", 0}, {"ForeColorG", 0},
+            {"ForeColorB", 0}, {"Formula", ""}, {"Bold", 0}, {"Italic", 0}, {"Regular", 0}, {"StrikeOut", 0}, {"Underline", 0},
+            {"Maximo", 0.0}, {"Minimo", 0.0}, {"Reserv1", "Point"}, {"Reserv2", "0"}, {"Reserv3", "False"}, {"Reserv4", ""},
+            {"Reserv5", ""}, {"Comentario", ""}, {"NombreUser", ""}, {"Visible", True}, {"Variables", ""}, {"FormExp", ""},
+            {"ToolTip", ""}, {"ImgCtrl", 0}, {"ImgItems", ""}, {"Habilitado", ""}, {"Unidad", ""}, {"FormatoCo", ""},
+            {"UnidItems", ""}, {"SalidaXLS", ""}}
+        For i As Integer = 0 To valores.GetLength(0) - 1
+            fila(CStr(valores(i, 0))) = valores(i, 1)
+        Next
+        Dim cmd As New SqlCeCommand("INSERT INTO GenioCTL ([" & String.Join("], [", fila.Keys) & "]) VALUES (" & String.Join(", ", fila.Keys.Select(Function(k) "@" & k)) & ")", cn)
+        For Each v As KeyValuePair(Of String, Object) In fila
+            cmd.Parameters.AddWithValue("@" & v.Key, v.Value)
+        Next
+        cmd.ExecuteNonQuery()
+    End Sub
+
+    ''' <summary>A list's items as the template stores them: each ends with Chr(206).</summary>
+    Private Function Items(ByVal ParamArray textos() As String) As String
+        Return String.Concat(textos.Select(Function(t) t & Chr(206)))
+    End Function
+
+    ''' <summary>A node of a tree as the template stores it: its text, its parent's key, its own key.</summary>
+    Private Function Nodo(ByVal texto As String, ByVal padre As String, ByVal clave As String) As String
+        Return Chr(200) & texto & Chr(205) & padre & Chr(206) & clave & Chr(201)
+    End Function
+
+    ''' <summary>As OPUS starts the program for the obra (the command line "CASA,folder") after leaving GenDesc.txt.</summary>
+    Public Sub ComoLoIniciaOpus(ByVal clave As String, ByVal descripcion As String)
+        File.WriteAllText(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"), clave & vbCrLf & "0" & vbCrLf & descripcion & vbCrLf)
+        Recibido_Obra = Obra
+        Recibido_Directorio = DirObra.Replace("/", "\")
+        Ejecucion_full = True
+        desdeOpus = True
+    End Sub
+
+    ' ---- what a user does in the template's window ----
+
+    ''' <summary>
+    ''' Runs the action on the template's window once its Load has ended: Load lets messages through while it fills the
+    ''' window (the window shows before it is ready); the window's timer starts when it is.
+    ''' </summary>
+    Public Function EnLaPlantilla(ByVal accion As Action(Of ReplicaToolBar)) As Action(Of Form)
+        Return Sub(f)
+                   Dim r As ReplicaToolBar = CType(f, ReplicaToolBar)
+                   Dim espera As New Timer With {.Interval = 100}
+                   AddHandler espera.Tick, Sub()
+                                               If Not r.Timer1.Enabled Then Exit Sub
+                                               espera.Stop()
+                                               r.BeginInvoke(accion, r)
+                                           End Sub
+                   espera.Start()
+               End Sub
+    End Function
+
+    ''' <summary>The first page: sizes, material (list item) and the mortar check.</summary>
+    Public Sub Llenar(ByVal r As ReplicaToolBar, ByVal largo As Double, ByVal alto As Double, ByVal material As Integer, ByVal conMortero As Boolean)
+        Buscar(r, "1").Text = largo.ToString(Globalization.CultureInfo.InvariantCulture)
+        Buscar(r, "2").Text = alto.ToString(Globalization.CultureInfo.InvariantCulture)
+        CType(Buscar(r, "3"), ComboBox).SelectedIndex = material
+        CType(Buscar(r, "4"), CheckBox).Checked = conMortero
+    End Sub
+
+    ''' <summary>Selects the node of a tree control by its key, as a click on it does.</summary>
+    Public Sub Elegir(ByVal r As ReplicaToolBar, ByVal arbol As String, ByVal clave As String)
+        Dim t As Tree = CType(Buscar(r, arbol), Tree)
+        Dim n As TreeNode = t.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(x) CStr(x.Tag) = clave)
+        t.TreeView1.SelectedNode = n
+        t.popupContainerEdit1.Text = n.Text
+    End Sub
+
+    ''' <summary>Checks items of a multiple selection list (the check list the window puts under the list).</summary>
+    Public Sub Marcar(ByVal r As ReplicaToolBar, ByVal lista As String, ByVal ParamArray indices() As Integer)
+        Dim marcas As CheckedListBox = CType(Buscar(r, "Check" & lista), CheckedListBox)
+        For Each i As Integer In indices
+            marcas.SetItemChecked(i, True)
+        Next
+    End Sub
+
+    Public Function Buscar(ByVal raiz As Control, ByVal nombre As String) As Control
+        Return Controles(raiz).First(Function(c) c.Name = nombre)
+    End Function
+
+    ''' <summary>The summary's shown rows: resource and quantity.</summary>
+    Public Function Cantidades(ByVal s As ResumenMatriz) As Dictionary(Of String, Double)
+        Dim d As New Dictionary(Of String, Double)
+        For i As Integer = 0 To s.gridViewResumen.RowCount - 1
+            Dim fila As DataRow = s.gridViewResumen.GetDataRow(i)
+            d(CStr(fila("Nombre")).Trim()) = CDbl(fila("Cantidad"))
+        Next
+        Return d
+    End Function
+
+    ' ---- reading the tables ----
+
+    Public Sub Sql(ByVal carpeta As String, ByVal texto As String, ParamArray valores() As Object)
+        Using cn As New OleDbConnection("Data Source=" & carpeta)
+            cn.Open()
+            Dim cmd As New OleDbCommand(texto, cn)
+            For Each v As Object In valores
+                cmd.Parameters.AddWithValue("@p", v)
+            Next
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    Public Function Fox(ByVal carpeta As String, ByVal texto As String) As DataTable
+        Using cn As New OleDbConnection("Data Source=" & carpeta)
+            cn.Open()
+            Dim t As New DataTable
+            Call New OleDbDataAdapter(texto, cn).Fill(t)
+            Return t
+        End Using
+    End Function
+
+    Public Function Ce(ByVal archivo As String, ByVal texto As String) As DataTable
+        Dim cn As SqlCeConnection
+        SqlConexionNueva(archivo, cn, True)
+        Dim t As New DataTable
+        Call New SqlCeDataAdapter(texto, cn).Fill(t)
+        SqlCerrarConexion(cn)
+        Return t
+    End Function
+
+End Module
