@@ -232,6 +232,8 @@ Public Class EditorSelect
             If editor.Operacion = "Aceptar" Then
                 celda = editor.Sentencia
             End If
+            ' A dialog shown with ShowDialog is only hidden: disposed here, before Mono's finalizer disposes it with its owner.
+            editor.Dispose()
 
         Catch ex As Exception
             Titulo(1) = "Armar_select"

@@ -706,6 +706,8 @@ Error_Verificar_Expresion:
                 txtExpresion.Text = txtExpresion.Text + expresiones.Sentencia
             End If
         End If
+        ' A dialog shown with ShowDialog is only hidden: disposed here, before Mono's finalizer disposes it with its owner.
+        expresiones.Dispose()
     End Sub
     ''' <summary>
     ''' Finds the SELECT block that contains position ubicacion and returns it as "SELECT(...)".

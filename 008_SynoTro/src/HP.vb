@@ -1236,8 +1236,8 @@ Module HP
     Public Sub AbrirMatriz(ByVal arbol As TreeList)
         If rutaInicioMatricesEbook = "" Then rutaInicioMatricesEbook = Mid(DirectorioMatrices, 1, DirectorioMatrices.LastIndexOf("\"))
         Dim seleccion As String = ""
-        Dim dialogo As New Form With {.Text = "Asociar matriz", .ClientSize = New Size(672, 639), .StartPosition = FormStartPosition.CenterParent}
-        Dim explorador As New ExploradorMatrices With {.Dock = DockStyle.Fill}
+        Dim dialogo As New Form With {.Text = "Asociar matriz", .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .StartPosition = FormStartPosition.CenterParent}
+        Dim explorador As New ExploradorMatrices
         dialogo.Controls.Add(explorador)
         explorador.InitRoot(rutaInicioMatricesEbook)
         AddHandler explorador.ExploradorDobleClick, Sub(sender As Object, e As EventArgs)

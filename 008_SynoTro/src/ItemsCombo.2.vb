@@ -321,6 +321,8 @@ falla:
                 End If
 
             End If
+            ' A dialog shown with ShowDialog is only hidden: disposed here, before Mono's finalizer disposes it with its owner.
+            Expre.Dispose()
         End If
         Exit Sub
 falla:

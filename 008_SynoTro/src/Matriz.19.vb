@@ -147,7 +147,8 @@ Partial Public Class Matriz
             End If
 
         End If
-
+        ' A dialog shown with ShowDialog is only hidden: disposed here, before Mono's finalizer disposes it with its owner.
+        frm.Dispose()
         Exit Sub
 L0:
         Select Case Err.Number

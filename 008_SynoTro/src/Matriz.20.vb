@@ -425,6 +425,8 @@ fin:
         Dim NForm As New BuscarMatrizLink
         NForm.Owner = Me
         NForm.ShowDialog()
+        ' A dialog shown with ShowDialog is only hidden: disposed here, before Mono's finalizer disposes it with its owner.
+        NForm.Dispose()
         Exit Sub
 fin:
         Select Case Err.Number

@@ -79,7 +79,6 @@ Partial Public Class ReplicaToolBar
 
         End Select
 
-        e.Handled = True
     End Sub
 
     Public Sub HP_CustomDrawColumnHeader(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.CustomDrawColumnHeaderEventArgs)
@@ -101,7 +100,6 @@ Partial Public Class ReplicaToolBar
 
         End Select
 
-        e.Handled = True
     End Sub
 
     ' Guardamos la clave del nodo arrastrado

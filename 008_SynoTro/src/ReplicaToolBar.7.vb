@@ -88,13 +88,14 @@ VALOR_VACIO:
         ' AccessibleName "True" marks a drawing control, which opens the matching .dwg file. Every
         ' other control opens its media file.
         If (If(DirectCast(sender, Control).AccessibleName, "") <> "True") Then
+            ' The desktop's opener shows a document: Mono's Process.Start of a document runs it as a program.
             If tipo = "Video" OrElse tipo = "Audio" Then
-                Process.Start(DirectorioMatrices & "\" & token)
+                Process.Start("xdg-open", """" & (DirectorioMatrices & "\" & token).Replace("\", "/") & """")
             ElseIf tipo = "Imagen" Then
                 Dim ic As New Imagen(sender, Width, Height, Left, Top)
                 ic.Show()
             Else
-                Process.Start(DirectorioMatrices & "\" & token)
+                Process.Start("xdg-open", """" & (DirectorioMatrices & "\" & token).Replace("\", "/") & """")
             End If
             Verifica_MultiSelect()
         Else
@@ -131,7 +132,7 @@ DOBLE:
 
     Private Sub AbrePlano(ByVal plano As String, ByVal extension As String)
         plano = plano.Replace(extension, ".dwg")
-        Process.Start(DirectorioMatrices & "\" & plano)
+        Process.Start("xdg-open", """" & (DirectorioMatrices & "\" & plano).Replace("\", "/") & """")
     End Sub
     Public Sub TreesEventCatcher(sender As Object, e As TreeViewCancelEventArgs)
 
@@ -452,7 +453,8 @@ SIN_IMAGEN:
     Private Sub Reproducir_Sonido()
         On Error GoTo SONANDO
         If SonidoMatriz <> "" Then
-            Process.Start(DirectorioMatrices & "\" & SonidoMatriz)
+            ' The desktop's opener plays it: Mono's Process.Start of a document runs it as a program.
+            Process.Start("xdg-open", """" & (DirectorioMatrices & "\" & SonidoMatriz).Replace("\", "/") & """")
         End If
         Exit Sub
 SONANDO:
@@ -471,7 +473,8 @@ SONANDO:
     Private Sub Ver_Pagina()
         On Error GoTo LINKERROR
         If LinkPagina <> "" Then
-            Process.Start(LinkPagina)
+            ' The desktop's opener shows the page: Mono's Process.Start of a page or a document runs it as a program.
+            Process.Start("xdg-open", """" & LinkPagina.Replace("\", "/") & """")
         End If
         Exit Sub
 LINKERROR:

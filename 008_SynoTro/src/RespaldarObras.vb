@@ -30,7 +30,7 @@ Public Class RespaldarObras
 
         SqlLLenarDataSet(DsCtl, "Control", Sql, CnCtl, TblCtl, False)
 
-        Cerrar_DataSet(DsCtl)
+        ' The filled table is the caller's (TblCtl): its data set isn't cleared here.
         SqlCerrarConexion(CnCtl)
 
         Exit Sub

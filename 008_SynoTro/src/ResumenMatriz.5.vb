@@ -142,7 +142,9 @@ Partial Public Class ResumenMatriz
         If (MessageBox.Show("Desea Abrir el Archivo Generado ?", "Exportar a Matriz Generada...", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes) Then
             Try
                 Dim psi As New System.Diagnostics.Process()
-                psi.StartInfo.FileName = fileName
+                ' The desktop's opener shows it: Mono's Process.Start of a document runs it as a program.
+                psi.StartInfo.FileName = "xdg-open"
+                psi.StartInfo.Arguments = """" & fileName.Replace("\", "/") & """"
                 ' Opens the file with the application associated with its extension. If none is
                 ' found, the Catch shows a message instead.
                 psi.StartInfo.Verb = "Open"
@@ -161,9 +163,10 @@ Partial Public Class ResumenMatriz
         pointer = Cursor.Current
         Cursor.Current = Cursors.WaitCursor
         ' The Formula column is hidden for the text export, and its former position is put back
-        ' afterwards.
-        Dim visible As Integer = gridViewResumen.Columns("Formula").VisibleIndex
-        gridViewResumen.Columns("Formula").VisibleIndex = -1
+        ' afterwards. The summary's grid of this version has no such column (Columns gives Nothing).
+        Dim formula As GridColumn = gridViewResumen.Columns("Formula")
+        Dim visible As Integer = If(formula Is Nothing, -1, formula.VisibleIndex)
+        If formula IsNot Nothing Then formula.VisibleIndex = -1
 
         Dim link As DevExpress.XtraGrid.Export.BaseExportLink = gridViewResumen.CreateExportLink(provider)
         ' DirectCast throws if the view returns a link of any other type.
@@ -172,7 +175,7 @@ Partial Public Class ResumenMatriz
         link.ExportTo(True)
         ' Restore the previous cursor
         Cursor.Current = pointer
-        gridViewResumen.Columns("Formula").VisibleIndex = visible
+        If formula IsNot Nothing Then formula.VisibleIndex = visible
     End Sub
 
     Private Sub BarButtonItem5_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnOPUS.ItemClick

@@ -51,13 +51,11 @@ Partial Public Class ResumenMatriz
         continuar = True
         SqlLlenarDataReader(rd, cnn, SQL1, continuar, True)
 
-        ' Everything below, including the insert into J, runs only when this test passes.
-        ' Otherwise the method ends without touching J.
-        If rd.RecordsAffected > 0 Then
-
-            ' Only the first matching row is read. If several GenioJ rows share the same NOMBRE,
-            ' the rest are ignored.
-            Call rd.Read
+        ' Everything below, including the insert into J, runs only when a row is found (a SQL CE
+        ' reader's RecordsAffected is -1 for a SELECT). Otherwise the method ends without touching J.
+        ' Only the first matching row is read. If several GenioJ rows share the same NOMBRE, the
+        ' rest are ignored.
+        If rd.Read Then
 
             ' Every value ends with charSep, just like the column names passed to AsignaEnTabla.
             ' Column name and value are both given in this terminated form.

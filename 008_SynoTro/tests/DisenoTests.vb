@@ -2,12 +2,11 @@ Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports DevExpress.XtraNavBar
-Imports Microsoft.Win32
 Imports Xunit
 
-' The designer of a template (Matriz), opened as Diseñar opens it (Principal.ModificarMatriz), and its dialogs, run
-' through the program's own classes in a scenario process each (Escenarios). The OPUS install and the obra whose
-' resources the template uses are made for each scenario (Entorno).
+' The designer of a template (Matriz), opened from the explorer's list with Diseñar, and its dialogs, run through the
+' program's own classes in a scenario process each (Escenarios); the user's steps inside the program's windows are
+' answers to them (Responder). The obra whose resources the templates use is made for each scenario (Entorno).
 Public Class DisenoTests
 
     <Fact>
@@ -75,12 +74,37 @@ Public Class DisenoTests
         Correr("DisenoTests.EnlazarSubMatriz")
     End Sub
 
+    <Fact>
+    Public Sub El_selector_de_recursos_muestra_y_busca_los_de_una_obra()
+        Correr("DisenoTests.BuscarRecursosDeUnaObra")
+    End Sub
+
+    <Fact>
+    Public Sub El_selector_muestra_los_recursos_guardados_en_la_plantilla()
+        Correr("DisenoTests.RecursosGuardadosEnLaPlantilla")
+    End Sub
+
+    <Fact>
+    Public Sub Las_reglas_de_habilitacion_deshabilitan_mientras_se_cumplen()
+        Correr("DisenoTests.ReglasDeHabilitacion")
+    End Sub
+
+    <Fact>
+    Public Sub Un_libro_de_Excel_y_una_celda_se_enlazan()
+        Correr("DisenoTests.LibroYCeldaDeExcel")
+    End Sub
+
+    <Fact>
+    Public Sub En_un_ensamblado_se_sueltan_la_hoja_de_presupuesto_y_los_precios()
+        Correr("DisenoTests.SoltarEnUnEnsamblado")
+    End Sub
+
 #Region "Scenarios"
 
     ''' <summary>
     ''' The whole design of a template as a user does it: quantities, a list and a frame dropped from the toolbox, the
-    ''' list's items imported from the resources of the obra (the picker), a formula written and checked, the template
-    ''' saved with its resources, and reopened with the same controls and resources.
+    ''' list's items written, a resource of the obra assigned to an item (the picker), a formula written and checked,
+    ''' the template saved with its resources, and reopened with the same controls, items, formula and resources.
     ''' </summary>
     Public Sub DisenarDePuntaAPunta()
         Dim plantilla As String = Entorno.Preparar()
@@ -583,6 +607,212 @@ Public Class DisenoTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The picker of resources: each kind of the obra in its grid; the search by key from its start ("Por") and in the
+    ''' description ("En"), downwards and upwards; the rows accepted return to the caller with their obra.
+    ''' </summary>
+    Public Sub BuscarRecursosDeUnaObra()
+        Entorno.Preparar()
+        Obra_Insumos = Entorno.Obra
+        Dir_Insumos = Entorno.DirObra.Replace("/", "\")
+        Dim porClase As New Dictionary(Of String, String)
+        Dim halladas As New List(Of String)
+        Using picker As New Seleccion_Conceptos
+            Responder(En(Of Seleccion_Conceptos)(Sub(p)
+                                                     For Each link As NavBarItemLink In p.Catálogos.ItemLinks
+                                                         link.PerformClick()
+                                                         Dim v As DevExpress.XtraGrid.Views.Grid.GridView = p.VistaActual()
+                                                         porClase(link.Caption) = String.Join(",", Enumerable.Range(0, v.RowCount).Select(Function(k) CStr(v.GetDataRow(k)("nombre"))))
+                                                     Next
+                                                     ' "Todos" is the last kind: the search runs over every resource.
+                                                     Dim clave As Func(Of String) = Function() CStr(p.VistaTodos.GetDataRow(p.VistaTodos.FocusedRowHandle)("nombre"))
+                                                     p.rbPor.Checked = True
+                                                     p.cbxTipoBusqueda.SelectedIndex = 0
+                                                     p.txtBusqueda.Text = "m"
+                                                     p.btnBuscar.PerformClick() : halladas.Add(clave())
+                                                     p.btnAbajo.PerformClick() : halladas.Add(clave())
+                                                     p.btnAbajo.PerformClick() : halladas.Add(clave())
+                                                     p.btnArriba.PerformClick() : halladas.Add(clave())
+                                                     p.rbEn.Checked = True
+                                                     p.cbxEn.SelectedIndex = 1
+                                                     p.txtBusqueda.Text = "TABIQUE"
+                                                     p.btnBuscar.PerformClick() : halladas.Add(clave())
+                                                     p.btnAbajo.PerformClick() : halladas.Add(clave())
+                                                     ' In the grid, the keys typed find the row whose key starts with them; Enter accepts it.
+                                                     Dim celdas As Control = p.GridTodos.Controls.OfType(Of DataGridView)().First()
+                                                     For Each tecla As Keys In {Keys.M, Keys.U}
+                                                         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New KeyEventArgs(tecla)})
+                                                     Next
+                                                     halladas.Add(clave())
+                                                     GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New KeyPressEventArgs(ChrW(13))})
+                                                 End Sub))
+            picker.ShowDialog()
+            Assert.Equal("ARE01,CEM01,TAB01", porClase("Materiales"))
+            Assert.Equal("ALB,PEON", porClase("Mano de Obra"))
+            Assert.Equal("HERR", porClase("Herramienta"))
+            Assert.Equal("REV01", porClase("Equipo"))
+            Assert.Equal("MORT", porClase("Auxiliares"))
+            Assert.Equal("MURO01", porClase("Conceptos"))
+            Assert.Equal(9, porClase("Todos").Split(","c).Length)
+            ' Por clave "m": MORT, then MURO01, no other below (it stays), MORT above; en descripción "tabique": MURO01,
+            ' TAB01; "MU" typed in the grid: MURO01.
+            Assert.Equal({"MORT", "MURO01", "MURO01", "MORT", "MURO01", "TAB01", "MURO01"}, halladas)
+            Assert.Equal(1, picker.TablaSeleccionMapeo.Rows.Count)
+            Assert.Equal({"MURO01", "Muro de tabique rojo", "m2", "32", "380", "CASA", Dir_Insumos},
+                         picker.TablaSeleccionMapeo.Rows(0).ItemArray.Select(Function(o) CStr(o)))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' An obra whose tables are not on this machine is listed from the copies of resources the template keeps
+    ''' (GenioP); the picker opened by itself (CargaLocal) offers the obras of the catalogue.
+    ''' </summary>
+    Public Sub RecursosGuardadosEnLaPlantilla()
+        Dim plantilla As String = Entorno.Preparar()
+        Entorno.Ejecutar(Entorno.Opus, "INSERT INTO cucb (nombre, directorio) VALUES ('VIEJA', '\no\existe\VIEJA')")
+        DirectorioMatrices = plantilla
+        Dim cn As System.Data.SqlServerCe.SqlCeConnection
+        SqlConexionNueva(plantilla & "\" & sqlFileName, cn, True)
+        For Each r As String() In {({"BLK01", "Block hueco", "pza", "12", "1"}), ({"OPE", "Oficial", "jor", "700", "2"})}
+            Dim cmd As New System.Data.SqlServerCe.SqlCeCommand("INSERT INTO GenioP (Nombre, Descripcion, Unidad, Precio, Prefijo) VALUES (@n, @d, @u, @p, @f)", cn)
+            cmd.Parameters.AddWithValue("@n", r(0)) : cmd.Parameters.AddWithValue("@d", r(1)) : cmd.Parameters.AddWithValue("@u", r(2))
+            cmd.Parameters.AddWithValue("@p", r(3)) : cmd.Parameters.AddWithValue("@f", r(4))
+            cmd.ExecuteNonQuery()
+        Next
+        SqlCerrarConexion(cn)
+        Dim obras As New List(Of String)
+        Dim materiales As String = ""
+        Using picker As New Seleccion_Conceptos With {.CargaLocal = True}
+            Responder(En(Of Seleccion_Conceptos)(Sub(p)
+                                                     obras.AddRange(p.ComboObra.Items.Cast(Of Object)().Select(Function(o) CStr(o)))
+                                                     p.ComboObra.SelectedItem = "VIEJA"
+                                                     p.Catálogos.ItemLinks.Cast(Of NavBarItemLink)().First(Function(l) l.Item Is p.Cat_Materiales).PerformClick()
+                                                     materiales = String.Join(",", Enumerable.Range(0, p.VistaMateriales.RowCount).Select(Function(k) CStr(p.VistaMateriales.GetDataRow(k)("nombre"))))
+                                                     p.VistaMateriales.FocusedRowHandle = 0
+                                                     p.SimpleButton1.PerformClick()
+                                                 End Sub))
+            picker.ShowDialog()
+            Assert.Equal({"CASA", "VIEJA"}, obras)
+            Assert.Equal("BLK01", materiales)
+            Assert.Equal("VIEJA", picker.Obra)
+            Assert.Equal("BLK01", picker.TablaSeleccionMapeo.Rows(0)("Nombre"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The enabling rules as the template in use applies them: a control is disabled while its rule holds (terms
+    ''' Name:Value of lists and boxes joined by AND / OR) and gets its colours back when it no longer does.
+    ''' </summary>
+    Public Sub ReglasDeHabilitacion()
+        Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim replica As New Panel
+            Dim material As New ComboBox With {.Name = "1", .Tag = "ComboBox"}
+            material.Items.AddRange({"Tabique", "Block"})
+            Dim acabado As New CheckBox With {.Name = "2", .Tag = "Check"}
+            Dim espesor As New TextBox With {.Name = "3", .Tag = "TextBox", .BackColor = Color.White}
+            replica.Controls.AddRange({material, acabado, espesor})
+            For Each c As Control In {material, acabado}
+                ItUser.Control = c
+                ItUser.NombreUsuario = If(c Is material, "MATERIAL", "ACABADO")
+                DatosUser.Add(ItUser, ItUser.NombreUsuario)
+            Next
+            Dim estados As New List(Of Boolean)
+            Dim regla As String = "MATERIAL:Block AND ACABADO:VERDADERO"
+            For Each caso As Object() In {({"Tabique", False}), ({"Block", False}), ({"Block", True}), ({"Tabique", True})}
+                material.SelectedItem = caso(0)
+                acabado.Checked = caso(1)
+                Analiza_Habilitados(regla, espesor, "", replica)
+                estados.Add(espesor.Enabled)
+            Next
+            Assert.Equal({True, True, False, True}, estados)
+            Assert.Equal(Color.White.ToArgb(), espesor.BackColor.ToArgb())
+            material.SelectedItem = "Tabique"
+            acabado.Checked = True
+            Analiza_Habilitados("MATERIAL:Block OR ACABADO:VERDADERO", espesor, "", replica)
+            Assert.False(espesor.Enabled)
+            Assert.Equal(SystemColors.Control.ToArgb(), espesor.BackColor.ToArgb())
+            Analiza_Habilitados("TRUE", espesor, "", replica)
+            Assert.False(espesor.Enabled)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A workbook linked to the template (kept in it) and a cell of it linked to a quantity: picked by a double-click
+    ''' on the cell in the workbook's window, as the designer asks for it.
+    ''' </summary>
+    Public Sub LibroYCeldaDeExcel()
+        Dim plantilla As String = Entorno.Preparar()
+        Dim libro As String = IO.Path.Combine(Entorno.Carpeta, "Costos.xls")
+        IO.File.Copy(IO.Path.Combine(Application.StartupPath, "Eval.xls"), libro)
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim celda As String = ""
+            Dim abrirExcel As Boolean
+            Disenar(f, plantilla, True, Sub(m)
+                                            Responder(ElegirArchivo(libro))
+                                            m.MenuCAsociarExcel.PerformClick()
+                                            abrirExcel = m.NavBarAbreExcel.Visible And tieneExcelAsociado
+                                            Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
+                                            Dim cantidad As Control = Hijos(m.Panel1).First()
+                                            Seleccionar(m, cantidad)
+                                            ' The Excel stand-in makes its window on a thread of its own when first shown, and showing
+                                            ' it again before that window has a handle fails (Office stand-in, ShowWindow): it is made
+                                            ' once beforehand.
+                                            utilsXls.SetView(True)
+                                            Esperar(1000)
+                                            utilsXls.SetView(False)
+                                            Esperar(300)
+                                            DobleClicEnExcel(1, 2)
+                                            m.MenuCAsociarCelda.PerformClick()
+                                            celda = CType(DatosControles(cantidad.Name), DatosControlesItems).SalidaXLS
+                                        End Sub)
+            Assert.True(abrirExcel)
+            Assert.Matches("^\{.+\$B3\}$", celda)
+            Dim cn As System.Data.SqlServerCe.SqlCeConnection
+            SqlConexionNueva(plantilla & "\" & sqlFileName, cn, True)
+            Dim largo As Object = New System.Data.SqlServerCe.SqlCeCommand("SELECT Length FROM CONFIG", cn).ExecuteScalar()
+            Dim salida As Object = New System.Data.SqlServerCe.SqlCeCommand("SELECT SalidaXLS FROM GenioCTL WHERE Tag = 'TextBox'", cn).ExecuteScalar()
+            SqlCerrarConexion(cn)
+            Assert.Equal(New IO.FileInfo(libro).Length, CLng(largo))
+            Assert.Equal(celda, CStr(salida))
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' In an assembly (.ens) the toolbox also offers the budget sheet (HP) and the price panel (Precios): dropped,
+    ''' saved and reopened, they come back.
+    ''' </summary>
+    Public Sub SoltarEnUnEnsamblado()
+        Dim plantilla As String = Entorno.Preparar().Replace("Caja.mat", "Casa.ens")
+        IO.Directory.CreateDirectory(plantilla.Replace("\", "/"))
+        CopiarVacio(plantilla)
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim disenados As New List(Of String)
+            Dim etiquetas As Integer
+            Disenar(f, plantilla, True, Sub(m)
+                                            Assert.True(m.NavBarHP.Visible And m.NavBarPrecios.Visible)
+                                            Soltar(m, m.Panel1, m.NavBarHP, 10, 10)
+                                            Soltar(m, m.Panel1, m.NavBarPrecios, 10, 300)
+                                            disenados.AddRange(Descripcion(m.Panel1))
+                                            etiquetas = Hijos(m.Panel1).First(Function(c) c.Tag = "Precios").Controls.OfType(Of Label)().Count()
+                                        End Sub)
+            Dim reabiertos As New List(Of String)
+            Disenar(f, plantilla, False, Sub(m) reabiertos.AddRange(Descripcion(m.Panel1)))
+            Assert.Equal({"HP", "Precios", "Label", "Label", "Label", "Label", "Label", "Label"}, disenados.Select(Function(d) d.Split(" "c)(0)))
+            Assert.Equal(6, etiquetas)
+            Assert.Equal(disenados, reabiertos)
+            f.Close()
+        End Using
+    End Sub
+
 #End Region
 
 #Region "What a user does on the design surface"
@@ -704,6 +934,27 @@ Public Class DisenoTests
         grid.SelectedGridItem = todos.First(Function(g) g IsNot actual AndAlso g.Label <> "Fórmula" AndAlso g.Label <> "Items")
     End Sub
 
+    ''' <summary>
+    ''' Double-clicks the cell (column, row) of the workbook's window once the program shows it (the window lives on a
+    ''' thread of its own while the program waits for the pick).
+    ''' </summary>
+    Friend Shared Sub DobleClicEnExcel(ByVal columna As Integer, ByVal fila As Integer)
+        Dim clic As New Threading.Thread(Sub()
+                                             Dim ventana As Form = Nothing
+                                             Dim hasta As DateTime = DateTime.Now.AddSeconds(30)
+                                             Do While ventana Is Nothing And DateTime.Now < hasta
+                                                 Threading.Thread.Sleep(200)
+                                                 ventana = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = "ExcelWindow" AndAlso x.Visible)
+                                             Loop
+                                             If ventana Is Nothing Then Exit Sub
+                                             ventana.Invoke(Sub()
+                                                                Dim grid As DataGridView = CType(ventana.GetType().GetField("grid", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ventana), DataGridView)
+                                                                GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {New DataGridViewCellEventArgs(columna, fila)})
+                                                            End Sub)
+                                         End Sub) With {.IsBackground = True}
+        clic.Start()
+    End Sub
+
     ''' <summary>The text of a message box.</summary>
     Friend Shared Function TextoDelMensaje(ByVal aviso As Form) As String
         Return CStr(aviso.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(aviso))
@@ -725,9 +976,9 @@ Public Class DisenoTests
 End Class
 
 ''' <summary>
-''' What the designer finds around it: an OPUS install (registered where Obtener_Directorio_Opus reads it, in a registry
-''' of the scenario) with its catalogue of obras (cucb) and typical measures (MedTip), an obra "CASA" with resources of
-''' every kind (CASAP) and the composition of an auxiliary (CASAF), and a start folder with an empty template "Muro".
+''' What the designer finds around it: the start folder with its template Caja.mat and the OPUS install of Escenarios,
+''' whose catalogue (cucb) gets an obra "CASA" with resources of every kind (CASAP) and the composition of an auxiliary
+''' (CASAF), and whose typical measures (MedTip) get one.
 ''' </summary>
 Friend Module Entorno
 
@@ -736,7 +987,10 @@ Friend Module Entorno
     Public DirObra As String
     Public Const Obra As String = "CASA"
 
-    ''' <summary>Makes the install, the obra and the template; returns the template's folder as the program names it.</summary>
+    ''' <summary>
+    ''' Makes the start folder, the install and the obra; returns the template's folder as the program names it. The
+    ''' text of each message box the program shows is written to the scenario's output (what a failure reports).
+    ''' </summary>
     Public Function Preparar() As String
         Dim vistos As New HashSet(Of Form)
         Dim reloj As New Timer With {.Interval = 200}
@@ -747,18 +1001,13 @@ Friend Module Entorno
                                    Next
                                End Sub
         reloj.Start()
-        Carpeta = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
-        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", IO.Path.Combine(Carpeta, "registro"))
+        ' The start folder with its template Caja.mat, and the OPUS install beside it (Escenarios).
+        Dim inicio As String = CarpetaDeInicio()
+        Carpeta = IO.Path.GetDirectoryName(inicio.Replace("\", "/"))
         Opus = IO.Path.Combine(Carpeta, "OPUS")
         DirObra = IO.Path.Combine(Opus, "Obras", Obra)
         IO.Directory.CreateDirectory(DirObra)
-        Dim clave As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\JalreRex\OPUSCMS")
-        clave.SetValue("Ruta", Opus.Replace("/", "\"))
-        clave.Close()
-
-        Ejecutar(Opus, "CREATE TABLE cucb (nombre C(30), directorio C(254))",
-                 "INSERT INTO cucb (nombre, directorio) VALUES ('" & Obra & "', '" & DirObra.Replace("/", "\") & "')",
-                 "CREATE TABLE MedTip (nombre C(20), unidad C(10), comentario M, formula M)",
+        Ejecutar(Opus, "INSERT INTO cucb (nombre, directorio) VALUES ('" & Obra & "', '" & DirObra.Replace("/", "\") & "')",
                  "INSERT INTO MedTip (nombre, unidad, comentario, formula) VALUES ('AREA', 'm2', 'Area de un rectangulo', 'LARGO*ANCHO')")
         Ejecutar(DirObra,
                  "CREATE TABLE " & Obra & "P (NOMBRE C(20), DESCRIPCIO M, UNIDAD C(10), PRECIO N(14,4), PREFIJO N(5,0), BASICO N(14,4), FSR_MINIMO N(10,4), FSR N(10,4), FECHA D, " &
@@ -779,15 +1028,10 @@ Friend Module Entorno
         Ejecutar(DirObra, "INSERT INTO " & Obra & "F (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (16, 'MORT', 1, 'CEM01', 0.3)",
                  "INSERT INTO " & Obra & "F (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (16, 'MORT', 1, 'ARE01', 1.1)")
 
-        ' The start folder with the template as the program makes a new one: the empty template database copied in.
-        Dim plantilla As String = IO.Path.Combine(Carpeta, "Plantillas", "Muro.mat")
-        IO.Directory.CreateDirectory(plantilla)
-        CopiarVacio(plantilla)
-        IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "Config.Ini"), "[INICIO]" & vbCrLf & "Path=" & IO.Path.GetDirectoryName(plantilla).Replace("/", "\") & vbCrLf)
-        Return plantilla.Replace("/", "\")
+        Return inicio & "\Caja.mat"
     End Function
 
-    Private Sub Ejecutar(ByVal carpeta As String, ByVal ParamArray sentencias() As String)
+    Friend Sub Ejecutar(ByVal carpeta As String, ByVal ParamArray sentencias() As String)
         Using cn As New FoxPro.OleDbConnection("Provider=VFPOLEDB.1;Data Source=" & carpeta)
             cn.Open()
             For Each s As String In sentencias

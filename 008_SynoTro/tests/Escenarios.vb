@@ -22,15 +22,25 @@ Public Module Escenarios
 
     ''' <summary>Runs the scenario in a process of its own and fails with its output when it fails or overruns.</summary>
     Public Sub Correr(ByVal escenario As String, Optional ByVal segundos As Integer = Limite)
+        Dim salida As String = ""
+        Dim resultado As Integer = Ejecutar(escenario, segundos, salida)
+        ' A process that couldn't reach the X server (Xvfb busy) never ran the scenario: it runs once more.
+        If resultado <> 0 AndAlso salida.Contains("XplatUIX11.SetDisplay") Then resultado = Ejecutar(escenario, segundos, salida)
+        Assert.True(resultado <> -1, escenario & ": sin terminar" & vbLf & salida)
+        Assert.True(resultado = 0, escenario & ":" & vbLf & salida)
+    End Sub
+
+    ''' <summary>The scenario's process: its exit code (-1 when it had to be ended) and its output.</summary>
+    Private Function Ejecutar(ByVal escenario As String, ByVal segundos As Integer, ByRef salida As String) As Integer
         Dim exe As String = New Uri(GetType(Escenarios).Assembly.CodeBase).LocalPath
         Dim inicio As New ProcessStartInfo("mono", """" & exe & """ " & escenario & " " & segundos) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True,
             .WorkingDirectory = IO.Path.GetDirectoryName(exe)}
-        Dim salida As New Text.StringBuilder()
+        Dim texto As New Text.StringBuilder()
         Using p As New Process With {.StartInfo = inicio}
             Dim anotar As DataReceivedEventHandler = Sub(s, e)
-                                                         SyncLock salida
-                                                             salida.AppendLine(e.Data)
+                                                         SyncLock texto
+                                                             texto.AppendLine(e.Data)
                                                          End SyncLock
                                                      End Sub
             AddHandler p.OutputDataReceived, anotar
@@ -39,15 +49,15 @@ Public Module Escenarios
             p.BeginOutputReadLine()
             p.BeginErrorReadLine()
             ' The scenario ends itself at its limit; this is the margin for a process that can't.
-            If Not p.WaitForExit((segundos + 30) * 1000) Then
-                p.Kill()
-                p.WaitForExit(10000)
-                Assert.True(False, escenario & ": sin terminar" & vbLf & salida.ToString())
-            End If
+            Dim termino As Boolean = p.WaitForExit((segundos + 30) * 1000)
+            If Not termino Then p.Kill()
             p.WaitForExit()
-            Assert.True(p.ExitCode = 0, escenario & ":" & vbLf & salida.ToString())
+            SyncLock texto
+                salida = texto.ToString()
+            End SyncLock
+            Return If(termino, p.ExitCode, -1)
         End Using
-    End Sub
+    End Function
 
     ''' <summary>
     ''' The start of a scenario's process: args(0) is "Clase.Metodo" (or a method of ExploradorTests), args(1) the

@@ -33,6 +33,7 @@ Public Class ExploradorTests
     <InlineData("Respaldar_y_enviar_por_correo")>
     <InlineData("Cancelar_el_respaldo_no_respalda")>
     <InlineData("Restaurar_un_respaldo")>
+    <InlineData("Una_obra_de_la_plantilla_va_en_el_respaldo_y_al_restaurar_se_registra_en_OPUS")>
     <InlineData("Arrastrar_una_plantilla_a_una_carpeta_la_mueve_y_con_Ctrl_la_copia")>
     <InlineData("Arrastrar_una_carpeta_del_arbol_a_otra")>
     <InlineData("Ayuda_abre_el_manual")>
@@ -464,6 +465,61 @@ Public Class ExploradorTests
             ' The list shows what was restored.
             Assert.Contains("Caja", Nombres(f.treeList2, "Nombre2"))
             f.Close()
+        End Using
+    End Sub
+
+    Public Sub Una_obra_de_la_plantilla_va_en_el_respaldo_y_al_restaurar_se_registra_en_OPUS()
+        Dim inicio As String = CarpetaDeInicio()
+        Dim escenario As String = IO.Path.GetDirectoryName(Local(inicio))
+        Dim opus As String = IO.Path.Combine(escenario, "OPUS")
+        ' The template takes resources from the obra CASA, kept outside OPUS.
+        Dim obra As String = IO.Path.Combine(escenario, "Obras", "CASA")
+        IO.Directory.CreateDirectory(obra)
+        IO.File.WriteAllText(IO.Path.Combine(obra, "CASAP.dbf"), "obra")
+        Dim cn As SqlCeConnection
+        SqlConexionNueva(Local(inicio & "\Caja.mat\" & sqlFileName), cn, True)
+        For Each concepto As String In {"MURO01", "LOSA01"}
+            Dim alta As New SqlCeCommand("INSERT INTO Genio (Obra, Concepto, Directorio) VALUES (@obra, @concepto, @directorio)", cn)
+            alta.Parameters.AddWithValue("@obra", "CASA")
+            alta.Parameters.AddWithValue("@concepto", concepto)
+            alta.Parameters.AddWithValue("@directorio", obra.Replace("/", "\"))
+            alta.ExecuteNonQuery()
+        Next
+        SqlCerrarConexion(cn)
+        Dim zip As String = IO.Path.Combine(escenario, "respaldo.zip")
+        Dim obras As New List(Of String)
+        Using f As Principal = Abrir()
+            SeleccionarEnLaLista(f, "Caja")
+            ' The obra is listed once, and taken.
+            Responder(Sub(v)
+                          Dim r As RespaldarObras = CType(v, RespaldarObras)
+                          obras.AddRange(CType(r.GridObras.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(o) CStr(o("Obra"))))
+                          r.GridView1.SetRowCellValue(0, "Respaldar", True)
+                          Pulsar("Respaldar")(v)
+                      End Sub)
+            Responder(ElegirArchivo(zip))
+            Responder(Contestar(DialogResult.OK))
+            f.Respaldar.PerformClick()
+            Assert.Equal(0, RespuestasPendientes)
+            Assert.Equal({"CASA"}, obras)
+
+            Responder(Sub(v)
+                          Dim r As FrmRestaurar = CType(v, FrmRestaurar)
+                          r.Archivo.Text = zip
+                          r.ColocarEn.Text = Local(inicio & "\Obras")
+                          Responder(Contestar(DialogResult.OK))
+                          r.CmdAceptar.PerformClick()
+                          r.cmdCancelar.PerformClick()
+                      End Sub)
+            f.Restaurar.PerformClick()
+            Assert.Equal(0, RespuestasPendientes)
+            f.Close()
+        End Using
+        Assert.Equal("obra", IO.File.ReadAllText(IO.Path.Combine(opus, "Obras", "CASA", "CASAP.dbf")))
+        Using catalogo As New FoxPro.OleDbConnection("Provider=VFPOLEDB.1;Data Source=" & opus)
+            catalogo.Open()
+            Dim directorio As Object = New FoxPro.OleDbCommand("SELECT directorio FROM cucb WHERE nombre = 'CASA'", catalogo).ExecuteScalar()
+            Assert.Equal(Local(opus.Replace("/", "\") & "\Obras\CASA"), Local(CStr(directorio).Trim()))
         End Using
     End Sub
 

@@ -37,6 +37,51 @@ Public Class UsoTests
         Correr("UsoTests.PrevisualizarImprimirYExportar", 150)
     End Sub
 
+    <Fact>
+    Public Sub El_sobrecosto_del_resumen_da_el_precio_de_venta_impreso()
+        Correr("UsoTests.SobrecostoDelResumen")
+    End Sub
+
+    <Fact>
+    Public Sub Los_porcentajes_de_la_plantilla_en_uso_se_guardan()
+        Correr("UsoTests.PorcentajesEnUso")
+    End Sub
+
+    <Fact>
+    Public Sub Numeros_generadores_llevan_valores_y_claves_a_la_hoja()
+        Correr("UsoTests.NumerosGeneradores")
+    End Sub
+
+    <Fact>
+    Public Sub Los_ultimos_valores_y_los_guardados_vuelven_al_formulario()
+        Correr("UsoTests.ValoresDelFormulario")
+    End Sub
+
+    <Fact>
+    Public Sub Siguiente_y_Anterior_recorren_las_paginas_y_se_abren_la_pagina_y_el_relato()
+        Correr("UsoTests.NavegacionPaginaYRelato")
+    End Sub
+
+    <Fact>
+    Public Sub Una_matriz_subsidiaria_entra_al_resumen_y_a_OPUS()
+        Correr("UsoTests.MatrizSubsidiaria", 150)
+    End Sub
+
+    <Fact>
+    Public Sub A_una_obra_sin_los_recursos_van_tambien_sus_registros_P_F_y_J()
+        Correr("UsoTests.EnviarAOtraObra")
+    End Sub
+
+    <Fact>
+    Public Sub El_escritor_OG_guarda_registros_con_el_tipo_de_cada_campo()
+        Correr("UsoTests.EscritorOG")
+    End Sub
+
+    <Fact>
+    Public Sub Las_formulas_se_evaluan_con_los_valores_del_formulario()
+        Correr("UsoTests.Formulas")
+    End Sub
+
 #Region "Scenarios"
 
     ''' <summary>
@@ -47,6 +92,7 @@ Public Class UsoTests
     Public Sub GenerarCalculaLasCantidades()
         Dim plantilla As String = Uso.Preparar()
         Dim cantidades As New Dictionary(Of String, Double)
+        Dim precioHerramienta As Double
         Using f As Principal = Abrir()
             Responder(Uso.EnLaPlantilla(Sub(r)
                                             Uso.Llenar(r, 10, 2.5, 1, True)
@@ -55,6 +101,7 @@ Public Class UsoTests
                                             Uso.Marcar(r, "9", 0, 1)
                                             Responder(Sub(s)
                                                           cantidades = Uso.Cantidades(CType(s, ResumenMatriz))
+                                                          precioHerramienta = Uso.Precio(CType(s, ResumenMatriz), "HERRAMIENTA")
                                                           s.Close()
                                                       End Sub)
                                             r.btnGenerar.PerformClick()
@@ -64,8 +111,10 @@ Public Class UsoTests
             f.Close()
         End Using
         Assert.Equal(New Dictionary(Of String, Double) From {
-            {"LADRILLO", 1500}, {"MORTERO", 0.5}, {"OFICIAL", 2.5}, {"REVOLVEDORA", 1.25},
+            {"LADRILLO", 1500}, {"MORTERO", 0.5}, {"OFICIAL", 2.5}, {"REVOLVEDORA", 1.25}, {"HERRAMIENTA", 0.03},
             {"PINTURA", 12.5}, {"ANDAMIO", 2}, {"PEON", 0.5}}, cantidades)
+        ' A percentage of the labour ("(%)mo") is priced at the labour's total: 2.5 OFICIAL × 450 + 0.5 PEON × 350.
+        Assert.Equal(1300.0, precioHerramienta)
     End Sub
 
     ''' <summary>
@@ -94,7 +143,7 @@ Public Class UsoTests
         Assert.Equal(32, CInt(p.Rows(0)("prefijo")))
         Assert.Equal("M2", CStr(p.Rows(0)("unidad")).Trim())
         Dim f2 As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGF ORDER BY clavenum")
-        Assert.Equal({"MURO-01 BLOCK15 312.5", "MURO-01 MORTERO 0.5", "MURO-01 OFICIAL 2.5", "MURO-01 REVOLVEDORA 1.25", "MURO-01 ARENA 0.75"},
+        Assert.Equal({"MURO-01 BLOCK15 312.5", "MURO-01 MORTERO 0.5", "MURO-01 OFICIAL 2.5", "MURO-01 REVOLVEDORA 1.25", "MURO-01 HERRAMIENTA 0.03", "MURO-01 ARENA 0.75"},
                      f2.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim() & " " & CStr(x("componente")).Trim() & " " & CDec(x("cantidad")).ToString("0.####", Globalization.CultureInfo.InvariantCulture)))
     End Sub
 
@@ -122,10 +171,10 @@ Public Class UsoTests
         End Using
         Dim p As DataTable = Uso.Ce(catalogo, "SELECT * FROM EBOOKP")
         Assert.Equal("MURO-LAD", CStr(p.Rows(0)("NOMBRE")))
-        Assert.Equal(1486.0, CDbl(p.Rows(0)("PRECIO")), 6)
+        Assert.Equal(1496.8, CDbl(p.Rows(0)("PRECIO")), 6)
         Assert.Equal("Muro de ladrillo de 4 m", CStr(p.Rows(0)("DESCRIPCIO")))
         Dim f2 As DataTable = Uso.Ce(catalogo, "SELECT * FROM EBOOKF ORDER BY CLAVENUM")
-        Assert.Equal({"LADRILLO 480 2.1", "OFICIAL 0.8 450", "REVOLVEDORA 0.4 85", "ARENA 0.24 350"},
+        Assert.Equal({"LADRILLO 480 2.1", "OFICIAL 0.8 450", "REVOLVEDORA 0.4 85", "HERRAMIENTA 0.03 360", "ARENA 0.24 350"},
                      f2.Rows.Cast(Of DataRow).Select(Function(x) x("COMPONENTE") & " " & CDbl(x("CANTIDAD")).ToString(Globalization.CultureInfo.InvariantCulture) & " " & CDbl(x("COSTO")).ToString(Globalization.CultureInfo.InvariantCulture)))
     End Sub
 
@@ -147,8 +196,8 @@ Public Class UsoTests
         Dim clave As String = "MURO-P"
         Dim ds As DataSet = New Principal(True).AbreMatrizPlanet(plantilla, clave)
         Assert.Equal("MURO-P", clave)
-        Assert.Equal({"MURO-P", "BLOCK15", "OFICIAL", "REVOLVEDORA", "ARENA"}, ds.Tables("TablaP").Rows.Cast(Of DataRow).Select(Function(x) CStr(x("Nombre")).Trim()))
-        Assert.Equal({"BLOCK15 187.5", "OFICIAL 1.5", "REVOLVEDORA 0.75", "ARENA 0.45"},
+        Assert.Equal({"MURO-P", "BLOCK15", "OFICIAL", "REVOLVEDORA", "HERRAMIENTA", "ARENA"}, ds.Tables("TablaP").Rows.Cast(Of DataRow).Select(Function(x) CStr(x("Nombre")).Trim()))
+        Assert.Equal({"BLOCK15 187.5", "OFICIAL 1.5", "REVOLVEDORA 0.75", "HERRAMIENTA 0.03", "ARENA 0.45"},
                      ds.Tables("TablaF").Rows.Cast(Of DataRow).Select(Function(x) CStr(x("Componente")).Trim() & " " & CDbl(x("Cantidad")).ToString(Globalization.CultureInfo.InvariantCulture)))
         Assert.Equal({"REVOLVEDORA"}, ds.Tables("TablaJ").Rows.Cast(Of DataRow).Select(Function(x) CStr(x("Nombre")).Trim()))
     End Sub
@@ -177,10 +226,10 @@ Public Class UsoTests
                                                                         d.DialogResult = DialogResult.Cancel
                                                                     End Sub)
                                                           resumen.btnImprimir.PerformClick()
-                                                          For Each formato As String() In {({"btnExcel", "xls"}), ({"btnWord", "rtf"}), ({"btnHTML", "htm"}), ({"btnPDF", "pdf"}), ({"btnTXT", "txt"})}
+                                                          For Each formato As Object() In {({resumen.btnExcel, "xls"}), ({resumen.btnWord, "rtf"}), ({resumen.btnHTML, "htm"}), ({resumen.btnPDF, "pdf"}), ({resumen.btnTXT, "txt"})}
                                                               Responder(ElegirArchivo(IO.Path.Combine(carpeta, "Matriz." & formato(1))))
                                                               Responder(Contestar(DialogResult.No))
-                                                              CType(CallByName(resumen, formato(0), CallType.Get), DevExpress.XtraBars.BarItem).PerformClick()
+                                                              CType(formato(0), DevExpress.XtraBars.BarItem).PerformClick()
                                                           Next
                                                           s.Close()
                                                       End Sub)
@@ -201,6 +250,319 @@ Public Class UsoTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Sobrecosto in the summary: the surcharges typed in Porcentajes (Genio.ptj) are printed, with "Incluir sobrecosto"
+    ''' down, after the direct cost, each on the cost before it, ending with the sale price.
+    ''' </summary>
+    Public Sub SobrecostoDelResumen()
+        Dim plantilla As String = Uso.Preparar()
+        Dim html As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N") & ".htm")
+        Using f As Principal = Abrir()
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 10, 2.5, 0, False)
+                                            Responder(Sub(s)
+                                                          Dim resumen As ResumenMatriz = CType(s, ResumenMatriz)
+                                                          resumen.txtClave.Text = "MURO-01"
+                                                          Responder(Sub(p)
+                                                                        Dim porcentajes As Porcentajes = CType(p, Porcentajes)
+                                                                        porcentajes.GridViewPorcentajes.SetRowCellValue(0, "ColLeyenda", "Indirectos")
+                                                                        porcentajes.GridViewPorcentajes.SetRowCellValue(0, "ColPtj", "10")
+                                                                        porcentajes.GridViewPorcentajes.AddNewRow()
+                                                                        porcentajes.GridViewPorcentajes.SetRowCellValue(1, "ColLeyenda", "Utilidad")
+                                                                        porcentajes.GridViewPorcentajes.SetRowCellValue(1, "ColPtj", "5")
+                                                                        porcentajes.GridViewPorcentajes.AddNewRow()
+                                                                        Responder(Contestar(DialogResult.Yes))
+                                                                        porcentajes.BtnAceptar.PerformClick()
+                                                                    End Sub)
+                                                          resumen.btnSobrecosto.PerformClick()
+                                                          resumen.btnIncluirSobrecosto.Down = True
+                                                          Responder(ElegirArchivo(html))
+                                                          Responder(Contestar(DialogResult.No))
+                                                          resumen.btnHTML.PerformClick()
+                                                          s.Close()
+                                                      End Sub)
+                                            r.btnGenerar.PerformClick()
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Dim texto As String = IO.File.ReadAllText(html)
+        IO.File.Delete(IO.Path.Combine(Application.StartupPath, "Genio.ptj"))
+        ' Direct cost 4183.75: Indirectos 10% = 418.38, Utilidad 5% of 4602.13 = 230.11, sale price 4832.23.
+        Assert.Contains("Indirectos:", texto)
+        Assert.Contains("418.38", texto)
+        Assert.Contains("230.11", texto)
+        Assert.Contains("Precio de venta:", texto)
+        Assert.Contains("4,832.23", texto)
+    End Sub
+
+    ''' <summary>Porcentajes from the template's window (BtnPtj) keeps the lines typed in Genio.ptj.</summary>
+    Public Sub PorcentajesEnUso()
+        Dim plantilla As String = Uso.Preparar()
+        Using f As Principal = Abrir()
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Responder(Sub(p)
+                                                          Dim porcentajes As Porcentajes = CType(p, Porcentajes)
+                                                          porcentajes.GridViewPorcentajes.SetRowCellValue(0, "ColLeyenda", "Financiamiento")
+                                                          porcentajes.GridViewPorcentajes.SetRowCellValue(0, "ColPtj", "3")
+                                                          porcentajes.GridViewPorcentajes.AddNewRow()
+                                                          Responder(Contestar(DialogResult.Yes))
+                                                          porcentajes.BtnAceptar.PerformClick()
+                                                      End Sub)
+                                            r.BtnPtj.PerformClick()
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Dim ptj As String = IO.Path.Combine(Application.StartupPath, "Genio.ptj")
+        Dim lineas As String() = IO.File.ReadAllLines(ptj)
+        IO.File.Delete(ptj)
+        Assert.Equal({"Financiamiento\3\\Sumatoria"}, lineas)
+    End Sub
+
+    ''' <summary>
+    ''' A template with its workbook: Números generadores writes each quantity to its cell (SalidaXLS) and the keys of the
+    ''' chosen item's resources to theirs (Formula1); Ver hoja de cálculo shows the workbook.
+    ''' </summary>
+    Public Sub NumerosGeneradores()
+        Dim plantilla As String = Uso.Preparar(conHoja:=True)
+        Dim largo, clave As Object
+        Dim visible As Boolean
+        Using f As Principal = Abrir()
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 10, 2.5, 0, False)
+                                            r.BtnNumGen.PerformClick()
+                                            largo = utilsXls.GetCellValue("Hoja1", "B2")
+                                            clave = utilsXls.GetCellValue("Hoja1", "C2")
+                                            r.BtnExcelAsociado.PerformClick()
+                                            visible = Uso.HojaVisible()
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Assert.Equal("10", CStr(largo))
+        Assert.Equal("BLOCK15", CStr(clave))
+        Assert.True(visible, "la hoja de cálculo a la vista")
+    End Sub
+
+    ''' <summary>
+    ''' The values generated last come back when the template is used again; Guardar valores keeps the form's values as
+    ''' its defaults and Leer valores brings them back after they were changed.
+    ''' </summary>
+    Public Sub ValoresDelFormulario()
+        Dim plantilla As String = Uso.Preparar()
+        Dim vueltos, leidos As String
+        Using f As Principal = Abrir()
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 7, 3, 1, True)
+                                            Uso.Elegir(r, "6", "2")
+                                            Responder(Sub(s) s.Close())
+                                            r.btnGenerar.PerformClick()
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            vueltos = Uso.Valores(r)
+                                            Uso.Llenar(r, 4, 2, 0, False)
+                                            Responder(Contestar(DialogResult.Yes))
+                                            r.GuardarValores.PerformClick()
+                                            Uso.Llenar(r, 9, 9, 1, True)
+                                            Responder(Contestar(DialogResult.Yes))
+                                            r.LeerValores.PerformClick()
+                                            leidos = Uso.Valores(r)
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Assert.Equal("7 3 1 True 2", vueltos)
+        Assert.Equal("4 2 0 False 2", leidos)
+    End Sub
+
+    ''' <summary>
+    ''' The template's pages: Siguiente goes to the next (and is disabled on the last), Anterior back. Ver página hands
+    ''' the template's information page, and the relato its sound file, to the desktop's opener.
+    ''' </summary>
+    Public Sub NavegacionPaginaYRelato()
+        Dim plantilla As String = Uso.Preparar()
+        Dim abiertos As String = Uso.AbridorDeEscritorio()
+        Dim paginas As New List(Of String)
+        Using f As Principal = Abrir()
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Dim hojas As TabControl = CType(Uso.Buscar(r, "10"), TabControl)
+                                            r.BtnSiguiente.PerformClick()
+                                            paginas.Add(hojas.SelectedTab.Text & " " & r.BtnSiguiente.Enabled & " " & r.BtnAnterior.Enabled)
+                                            r.BtnAnterior.PerformClick()
+                                            paginas.Add(hojas.SelectedTab.Text & " " & r.BtnSiguiente.Enabled & " " & r.BtnAnterior.Enabled)
+                                            r.btnVerPagina.PerformClick()
+                                            Uso.Esperando(abiertos, 1)
+                                            r.btnSonido.PerformClick()
+                                            Uso.Esperando(abiertos, 2)
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Assert.Equal({"Acabado False True", "Muro True False"}, paginas)
+        Dim lineas As String() = IO.File.ReadAllLines(abiertos)
+        Assert.Equal("http://localhost/muro.html", lineas(0))
+        Assert.Equal(IO.Path.Combine(plantilla.Replace("\", "/"), "relato.wav"), lineas(1).Replace("\", "/"))
+    End Sub
+
+    ''' <summary>
+    ''' The subsidiary's button opens its template; generated, its price (and description) go back to the parent, whose
+    ''' summary shows it as a row of its own (a "Matriz", its quantity by the button's formula); sent to OPUS, the
+    ''' subsidiary goes with its own analysis.
+    ''' </summary>
+    Public Sub MatrizSubsidiaria()
+        Dim plantilla As String = Uso.Preparar()
+        Dim fila As String = ""
+        Using f As Principal = Abrir()
+            Uso.ComoLoIniciaOpus("MURO-01", "Muro")
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 10, 2.5, 0, False)
+                                            Responder(Uso.EnLaPlantilla(Sub(sub1)
+                                                                            Uso.Buscar(sub1, "1").Text = "0.6"
+                                                                            sub1.btnGenerar.PerformClick()
+                                                                        End Sub))
+                                            CType(Uso.Buscar(r, "13"), Button).PerformClick()
+                                            Responder(Sub(s)
+                                                          Dim resumen As ResumenMatriz = CType(s, ResumenMatriz)
+                                                          fila = Uso.Fila(resumen, "Cimiento")
+                                                          resumen.txtClave.Text = "MURO-01"
+                                                          resumen.btnOPUS.PerformClick()
+                                                      End Sub)
+                                            r.btnGenerar.PerformClick()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        ' Cimiento of 0.6 m: 0.21 ton of cement (672) and 0.3 m3 of sand (105) per metre, 10 m.
+        Assert.Equal("3 Cimiento de 0.6 m M 777 10", fila)
+        Dim p As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGP")
+        Assert.Equal({"CIMIENTO", "MURO-01"}, p.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim().ToUpper()).OrderBy(Function(x) x))
+        Dim f2 As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGF")
+        Assert.Contains("MURO-01 CIMIENTO 32", f2.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim() & " " & CStr(x("componente")).Trim().ToUpper() & " " & CStr(x("prefcomp"))))
+        Assert.Contains("CIMIENTO CEMENTO 0.21", f2.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim().ToUpper() & " " & CStr(x("componente")).Trim() & " " & CDec(x("cantidad")).ToString("0.####", Globalization.CultureInfo.InvariantCulture)))
+    End Sub
+
+    ''' <summary>
+    ''' Started by OPUS for an obra that lacks the template's resources (NUEVA): the OG tables get, besides the concept,
+    ''' each resource used (its P record as the obra CASA has it), an auxiliary's composition (F) with its components,
+    ''' and a machine's costs (J).
+    ''' </summary>
+    Public Sub EnviarAOtraObra()
+        ' The program's dates go through text in the Mexican form (day/month/year), as on the Windows it was made for.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
+        Dim plantilla As String = Uso.Preparar()
+        Dim nueva As String = Uso.ObraVacia("NUEVA")
+        Using f As Principal = Abrir()
+            Uso.ComoLoIniciaOpus("MURO-02", "Muro")
+            Recibido_Obra = "NUEVA"
+            Recibido_Directorio = nueva.Replace("/", "\")
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 10, 2.5, 0, True)
+                                            Responder(Sub(s)
+                                                          CType(s, ResumenMatriz).txtClave.Text = "MURO-02"
+                                                          CType(s, ResumenMatriz).btnOPUS.PerformClick()
+                                                      End Sub)
+                                            r.btnGenerar.PerformClick()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Dim p As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGP ORDER BY nombre")
+        Assert.Equal({"ARENA 1 M3", "BLOCK15 1 PZA", "CEMENTO 1 TON", "HERRAMIENTA 4 (%)mo", "MORTERO 16 M3", "MURO-02 32 M2", "OFICIAL 2 JOR", "REVOLVEDORA 8 HR"},
+                     p.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim() & " " & CStr(x("prefijo")) & " " & CStr(x("unidad")).Trim()))
+        Dim block As DataRow = p.Select("nombre = 'BLOCK15'")(0)
+        Assert.Equal(8.5D, CDec(block("precio")))
+        Assert.Equal(New Date(2020, 3, 5), CDate(block("fecha")))
+        Assert.Equal("Block de concreto 15x20x40", CStr(block("descripcio")))
+        Dim f2 As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGF WHERE nombre = 'MORTERO'")
+        Assert.Equal({"CEMENTO 0.3", "ARENA 1"}, f2.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("componente")).Trim() & " " & CDec(x("cantidad")).ToString("0.####", Globalization.CultureInfo.InvariantCulture)))
+        Dim j As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGJ")
+        Assert.Equal({"REVOLVEDORA 85 25000"}, j.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim() & " " & CDec(x("renta_hora")).ToString("0.##", Globalization.CultureInfo.InvariantCulture) & " " & CDec(x("costo_base")).ToString("0.##", Globalization.CultureInfo.InvariantCulture)))
+    End Sub
+
+    ''' <summary>
+    ''' The writer that stands in for OG.dll: Crea opens an obra (its P, F and J made from the program's empty tables when
+    ''' missing); a record begun with InsertEnTabla gets its fields (text, numbers, a date, a logical; the "')" that some
+    ''' callers end a record with is dropped) and is written by PostEnTabla; Existe1/Existe2 find it; ActualizaDatos runs
+    ''' the SQL it is given; Finaliza answers 0 once a field or a command failed.
+    ''' </summary>
+    Public Sub EscritorOG()
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(carpeta)
+        Dim s As String = charSep
+        Assert.Equal(1, Inicia((carpeta & s).ToCharArray, ("OGF" & s).ToCharArray, charSep))
+        Assert.Equal(1, Crea((carpeta & s).ToCharArray, s.ToCharArray, charSep, ("PRU" & s).ToCharArray, 0))
+        InsertEnTabla("P"c)
+        For Each campo As String() In {({"Prefijo", "1"}), ({"Nombre", "CEMENTO"}), ({"unidad", "TON"}), ({"Precio", "3200.5"}),
+                                       ({"fecha", New Date(2021, 7, 9).ToShortDateString}), ({"descripcio", "Cemento gris"}), ({"clv_provee", "PROV-7')"})}
+            AsignaEnTabla((campo(0) & s).ToCharArray, (campo(1) & s).ToCharArray, "P"c)
+        Next
+        PostEnTabla("P"c)
+        InsertEnTabla("F"c)
+        AsignaEnTabla(("nombre" & s).ToCharArray, ("MURO" & s).ToCharArray, "F"c)
+        AsignaEnTabla(("componente" & s).ToCharArray, ("CEMENTO" & s).ToCharArray, "F"c)
+        AsignaEnTabla(("cantidad" & s).ToCharArray, ("0.25" & s).ToCharArray, "F"c)
+        AsignaEnTabla(("darendim" & s).ToCharArray, ("True" & s).ToCharArray, "F"c)
+        PostEnTabla("F"c)
+        Assert.Equal(1, Existe1(("Nombre" & s).ToCharArray, ("CEMENTO" & s).ToCharArray, ("PRUP.DBF" & s).ToCharArray))
+        Assert.Equal(0, Existe1(("Nombre" & s).ToCharArray, ("ARENA" & s).ToCharArray, ("PRUP.DBF" & s).ToCharArray))
+        Assert.Equal(1, Existe2(("Nombre" & s).ToCharArray, ("Componente" & s).ToCharArray, ("MURO" & s).ToCharArray, ("CEMENTO" & s).ToCharArray, ("PRUF.DBF" & s).ToCharArray))
+        Assert.Equal(0, Existe2(("Nombre" & s).ToCharArray, ("Componente" & s).ToCharArray, ("MURO" & s).ToCharArray, ("ARENA" & s).ToCharArray, ("PRUF.DBF" & s).ToCharArray))
+        ActualizaDatosWideString(("Insert into PRUF.DBF (pref,nombre,prefcomp,componente,cantidad) values ('32','MURO','1','ARENA','0.5')" & s).ToCharArray)
+        Assert.Equal(1, Existe2(("Nombre" & s).ToCharArray, ("Componente" & s).ToCharArray, ("MURO" & s).ToCharArray, ("ARENA" & s).ToCharArray, ("PRUF.DBF" & s).ToCharArray))
+        Destruye()
+        Assert.Equal(1, Finaliza())
+
+        Dim p As DataRow = Uso.Fox(carpeta, "SELECT * FROM PRUP").Rows(0)
+        Assert.Equal("1 CEMENTO TON 3200.5 2021-07-09 Cemento gris PROV-7", p("prefijo") & " " & CStr(p("nombre")).Trim() & " " & CStr(p("unidad")).Trim() & " " &
+                     CDec(p("precio")).ToString("0.##", Globalization.CultureInfo.InvariantCulture) & " " & CDate(p("fecha")).ToString("yyyy-MM-dd") & " " &
+                     CStr(p("descripcio")) & " " & CStr(p("clv_provee")).Trim())
+        Dim f As DataTable = Uso.Fox(carpeta, "SELECT * FROM PRUF")
+        Assert.Equal({"CEMENTO 0.25 True", "ARENA 0.5 False"}, f.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("componente")).Trim() & " " & CDec(x("cantidad")).ToString("0.##", Globalization.CultureInfo.InvariantCulture) & " " & CBool(x("darendim"))))
+
+        ' A field the table lacks, or SQL that can't run, makes Finaliza answer 0.
+        Inicia((carpeta & s).ToCharArray, ("OGF" & s).ToCharArray, charSep)
+        Crea((carpeta & s).ToCharArray, s.ToCharArray, charSep, ("PRU" & s).ToCharArray, 0)
+        InsertEnTabla("P"c)
+        AsignaEnTabla(("NoExiste" & s).ToCharArray, ("1" & s).ToCharArray, "P"c)
+        PostEnTabla("P"c)
+        Destruye()
+        Assert.Equal(0, Finaliza())
+        Inicia((carpeta & s).ToCharArray, ("OGF" & s).ToCharArray, charSep)
+        ActualizaDatos(("Insert into NOHAY.DBF (a) values ('1')" & s).ToCharArray)
+        Assert.Equal(0, Finaliza())
+    End Sub
+
+    ''' <summary>
+    ''' A formula takes the form's values by name (quantities, checks, options), Excel's functions in Spanish or English,
+    ''' and numbers with a decimal point.
+    ''' </summary>
+    Public Sub Formulas()
+        Dim plantilla As String = Uso.Preparar()
+        Dim resultados As New List(Of Double)
+        Using f As Principal = Abrir()
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 10, 2.5, 0, True)
+                                            CType(Uso.Buscar(r, "8"), RadioButton).Checked = True
+                                            For Each formula As String In {"Largo*Alto", "(Largo+Alto)*2+ConMortero", "REDONDEAR(Largo/3;2)", "ROUND(Alto*1.333;1)",
+                                                                           "Largo*DosManos+UnaMano", "REDONDMAS(Largo/3;0)-0.5"}
+                                                resultados.Add(r.Evaluar_Formula(formula))
+                                            Next
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Assert.Equal({25.0, 26.0, 3.33, 3.3, 10.0, 3.5}, resultados)
+    End Sub
+
 #End Region
 
 End Class
@@ -217,12 +579,27 @@ Friend Module Uso
     Public DirObra As String
 
     ''' <summary>Makes the start folder, the OPUS install, the obra and the template; returns the template's folder.</summary>
-    Public Function Preparar() As String
+    Public Function Preparar(Optional ByVal conHoja As Boolean = False) As String
         Dim inicio As String = CarpetaDeInicio()
         Dim opus As String = IO.Path.Combine(IO.Path.GetDirectoryName(inicio.Replace("\", "/")), "OPUS")
         DirObra = IO.Path.Combine(opus, "Obras", Obra)
         HacerObra(opus)
-        Return HacerPlantilla(IO.Path.Combine(inicio.Replace("\", "/"), "Muro.mat"))
+        Dim muro As String = IO.Path.Combine(inicio.Replace("\", "/"), "Muro.mat")
+        HacerSubsidiaria(IO.Path.Combine(muro, "Cimiento.mat"))
+        Dim plantilla As String = HacerPlantilla(muro)
+        If conHoja Then
+            ' The workbook linked as the designer links one (its bytes kept in CONFIG): Largo's quantity goes to B2,
+            ' the key of BLOCK15 to C2.
+            Dim hoja As String = IO.Path.Combine(IO.Path.GetDirectoryName(inicio.Replace("\", "/")), "Muro.xls")
+            IO.File.Copy(IO.Path.Combine(Application.StartupPath, "Eval.xls"), hoja)
+            Call New UtilXls().InsertaXlsEnBD(hoja.Replace("/", "\"))
+            Dim cn As SqlCeConnection
+            SqlConexionNueva(IO.Path.Combine(plantilla.Replace("\", "/"), sqlFileName), cn, True)
+            Call New SqlCeCommand("UPDATE GenioCTL SET SalidaXLS = '{Hoja1$B2}' WHERE Name = 1", cn).ExecuteNonQuery()
+            Call New SqlCeCommand("UPDATE Genio SET Formula1 = '{Hoja1$C2}' WHERE Concepto = 'BLOCK15'", cn).ExecuteNonQuery()
+            SqlCerrarConexion(cn)
+        End If
+        Return plantilla
     End Function
 
     Private Sub HacerObra(ByVal opus As String)
@@ -244,6 +621,7 @@ Friend Module Uso
             New Object() {1, "PINTURA", "LT", "S", 95D, "Pintura vinílica"},
             New Object() {2, "OFICIAL", "JOR", "S", 450D, "Oficial albañil"},
             New Object() {2, "PEON", "JOR", "S", 350D, "Peón"},
+            New Object() {4, "HERRAMIENTA", "(%)mo", "S", 0D, "Herramienta menor"},
             New Object() {8, "REVOLVEDORA", "HR", "S", 85D, "Revolvedora de 1 saco"},
             New Object() {8, "ANDAMIO", "DIA", "S", 150D, "Andamio tubular"},
             New Object() {16, "MORTERO", "M3", "N", 1310D, "Mortero cemento-arena 1:4"}}
@@ -258,40 +636,79 @@ Friend Module Uso
         RegistraObra(opus, Obra, DirObra.Replace("/", "\"))
     End Sub
 
+    ''' <summary>An obra with empty P, F and J (the program's OGV tables) and its C, in the OPUS folder; returns its folder.</summary>
+    Public Function ObraVacia(ByVal nombre As String) As String
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetDirectoryName(DirObra), nombre)
+        Directory.CreateDirectory(carpeta)
+        For Each t As String In {"P", "F", "J"}
+            For Each ext As String In {".dbf", ".fpt", ".cdx"}
+                Dim origen As String = IO.Path.Combine(Application.StartupPath, "OGV", "OGV" & t & ext)
+                If File.Exists(origen) Then File.Copy(origen, IO.Path.Combine(carpeta, nombre & t & ext))
+            Next
+        Next
+        Sql(carpeta, "CREATE TABLE " & nombre & "C (DECCAND I, DECPRE I, VERSION N(18,6))")
+        Sql(carpeta, "INSERT INTO " & nombre & "C (DECCAND, DECPRE, VERSION) VALUES (4, 2, 0)")
+        Return carpeta
+    End Function
+
     ''' <summary>
-    ''' Muro.mat: two pages of a tab control; on "Muro" the sizes (Largo, Alto), the material list and the mortar check; on
-    ''' "Acabado" the labour list, the finishes tree, the coats options and the multiple selection of extras.
+    ''' Muro.mat: two pages of a tab control; on "Muro" the sizes (Largo, Alto), the material list, the mortar check and
+    ''' the subsidiary template "Cimiento" (a button; its quantity is Largo); on "Acabado" the labour list, the finishes
+    ''' tree, the coats options and the multiple selection of extras. Its information page and relato are in Panel1.
     ''' </summary>
     Private Function HacerPlantilla(ByVal carpeta As String) As String
+        Return Plantilla(carpeta, Sub(cn)
+                                      Poner(cn, "Panel1", 0, -1, "0", 0, {{"Alto", 320}, {"Ancho", 470}, {"Formula", "Muro de [Material] de [Largo] m"}, {"Padre", "M2"},
+                                          {"AccName", "http://localhost/muro.html"}, {"Text", "relato.wav"}})
+                                      Poner(cn, "TabControl", 10, 0, "0", 5, {{"Alto", 260}, {"Ancho", 440}})
+                                      Poner(cn, "TabPage", 11, 1, "10", 0, {{"Text", "Muro"}, {"Alto", 230}, {"Ancho", 430}})
+                                      Poner(cn, "TabPage", 12, 2, "10", 0, {{"Text", "Acabado"}, {"Alto", 230}, {"Ancho", 430}})
+                                      Poner(cn, "TextBox", 1, 3, "11", 10, {{"AccName", "Largo"}, {"NombreUser", "Largo"}, {"Text", "Largo"}})
+                                      Poner(cn, "TextBox", 2, 4, "11", 40, {{"AccName", "Alto"}, {"NombreUser", "Alto"}, {"Text", "Alto"}})
+                                      Poner(cn, "ComboBox", 3, 5, "11", 70, {{"NombreUser", "Material"}, {"Items", Items("Block", "Ladrillo")}})
+                                      Poner(cn, "Check", 4, 6, "11", 100, {{"NombreUser", "ConMortero"}, {"Text", "Con mortero"}})
+                                      Poner(cn, "Button", 13, 7, "11", 130, {{"NombreUser", "Cimiento"}, {"Text", "Cimiento"}, {"Formula", "Largo"},
+                                          {"Reserv5", "Cimiento.mat"}, {"ImgItems", "SI"}})
+                                      Poner(cn, "ComboBox", 5, 8, "12", 10, {{"NombreUser", "Mano"}, {"Items", Items("Oficial")}})
+                                      Poner(cn, "Tree", 6, 9, "12", 40, {{"NombreUser", "Acabado"}, {"Alto", 80},
+                                          {"Items", "Acabados" & Chr(202) & "0" & Chr(202) & Nodo("Aplanado", "0", "1") & Nodo("Pintura", "0", "2")}})
+                                      Poner(cn, "Radio", 7, 10, "12", 130, {{"NombreUser", "UnaMano"}, {"Text", "Una mano"}})
+                                      Poner(cn, "Radio", 8, 11, "12", 155, {{"NombreUser", "DosManos"}, {"Text", "Dos manos"}})
+                                      Poner(cn, "ComboBox", 9, 12, "12", 180, {{"NombreUser", "Extras"}, {"Items", Items("Andamio", "Limpieza")}, {"Reserv5", "True"}})
+                                  End Sub,
+                         New Object() {"BLOCK15", 3, 0, 1, "Largo*Alto*12.5", "PZA", "block"},
+                         New Object() {"LADRILLO", 3, 1, 1, "Largo*Alto*60", "PZA", "ladrillo"},
+                         New Object() {"MORTERO", 3, 0, 16, "Largo*Alto*0.02*ConMortero", "M3", ""},
+                         New Object() {"MORTERO", 3, 1, 16, "Largo*Alto*0.02*ConMortero", "M3", ""},
+                         New Object() {"OFICIAL", 5, 0, 2, "Largo*Alto/10", "JOR", ""},
+                         New Object() {"REVOLVEDORA", 5, 0, 8, "Largo*Alto*0.05", "HR", ""},
+                         New Object() {"HERRAMIENTA", 5, 0, 4, "0.03", "(%)mo", ""},
+                         New Object() {"ARENA", 6, 1, 1, "Largo*Alto*0.03", "M3", "aplanado"},
+                         New Object() {"PINTURA", 6, 2, 1, "Largo*Alto*0.25*(UnaMano+2*DosManos)", "LT", "pintura"},
+                         New Object() {"ANDAMIO", 9, 0, 8, "Largo/5", "DIA", ""},
+                         New Object() {"PEON", 9, 1, 2, "0.5", "JOR", ""})
+    End Function
+
+    ''' <summary>Cimiento.mat, the subsidiary: its width and a concrete list with cement and sand per metre.</summary>
+    Private Sub HacerSubsidiaria(ByVal carpeta As String)
+        Plantilla(carpeta, Sub(cn)
+                               Poner(cn, "Panel1", 0, -1, "0", 0, {{"Alto", 200}, {"Ancho", 300}, {"Formula", "Cimiento de [Ancho] m"}, {"Padre", "M"}})
+                               Poner(cn, "TextBox", 1, 0, "0", 10, {{"AccName", "Ancho"}, {"NombreUser", "Ancho"}, {"Text", "Ancho"}})
+                               Poner(cn, "ComboBox", 2, 1, "0", 40, {{"NombreUser", "Concreto"}, {"Items", Items("Simple")}})
+                           End Sub,
+                  New Object() {"CEMENTO", 2, 0, 1, "Ancho*0.35", "TON", ""},
+                  New Object() {"ARENA", 2, 0, 1, "Ancho*0.5", "M3", ""})
+    End Sub
+
+    ''' <summary>A template as the designer saves one: its controls, the resources of its items, unprotected.</summary>
+    Private Function Plantilla(ByVal carpeta As String, ByVal controles As Action(Of SqlCeConnection), ByVal ParamArray recursos As Object()()) As String
         Directory.CreateDirectory(carpeta)
         CopiarVacio(carpeta)
+        File.WriteAllBytes(IO.Path.Combine(carpeta, "relato.wav"), New Byte() {})
         Dim cn As SqlCeConnection
         SqlConexionNueva(IO.Path.Combine(carpeta, sqlFileName), cn, True)
-        Poner(cn, "Panel1", 0, -1, "0", 0, {{"Alto", 320}, {"Ancho", 470}, {"Formula", "Muro de [Material] de [Largo] m"}, {"Padre", "M2"}})
-        Poner(cn, "TabControl", 10, 0, "0", 5, {{"Alto", 260}, {"Ancho", 440}})
-        Poner(cn, "TabPage", 11, 1, "10", 0, {{"Text", "Muro"}, {"Alto", 230}, {"Ancho", 430}})
-        Poner(cn, "TabPage", 12, 2, "10", 0, {{"Text", "Acabado"}, {"Alto", 230}, {"Ancho", 430}})
-        Poner(cn, "TextBox", 1, 3, "11", 10, {{"AccName", "Largo"}, {"NombreUser", "Largo"}, {"Text", "Largo"}})
-        Poner(cn, "TextBox", 2, 4, "11", 40, {{"AccName", "Alto"}, {"NombreUser", "Alto"}, {"Text", "Alto"}})
-        Poner(cn, "ComboBox", 3, 5, "11", 70, {{"NombreUser", "Material"}, {"Items", Items("Block", "Ladrillo")}})
-        Poner(cn, "Check", 4, 6, "11", 100, {{"NombreUser", "ConMortero"}, {"Text", "Con mortero"}})
-        Poner(cn, "ComboBox", 5, 7, "12", 10, {{"NombreUser", "Mano"}, {"Items", Items("Oficial")}})
-        Poner(cn, "Tree", 6, 8, "12", 40, {{"NombreUser", "Acabado"}, {"Alto", 80},
-            {"Items", "Acabados" & Chr(202) & "0" & Chr(202) & Nodo("Aplanado", "0", "1") & Nodo("Pintura", "0", "2")}})
-        Poner(cn, "Radio", 7, 9, "12", 130, {{"NombreUser", "UnaMano"}, {"Text", "Una mano"}})
-        Poner(cn, "Radio", 8, 10, "12", 155, {{"NombreUser", "DosManos"}, {"Text", "Dos manos"}})
-        Poner(cn, "ComboBox", 9, 11, "12", 180, {{"NombreUser", "Extras"}, {"Items", Items("Andamio", "Limpieza")}, {"Reserv5", "True"}})
-        For Each m As Object() In {
-            New Object() {"BLOCK15", 3, 0, 1, "Largo*Alto*12.5", "PZA", "block"},
-            New Object() {"LADRILLO", 3, 1, 1, "Largo*Alto*60", "PZA", "ladrillo"},
-            New Object() {"MORTERO", 3, 0, 16, "Largo*Alto*0.02*ConMortero", "M3", ""},
-            New Object() {"MORTERO", 3, 1, 16, "Largo*Alto*0.02*ConMortero", "M3", ""},
-            New Object() {"OFICIAL", 5, 0, 2, "Largo*Alto/10", "JOR", ""},
-            New Object() {"REVOLVEDORA", 5, 0, 8, "Largo*Alto*0.05", "HR", ""},
-            New Object() {"ARENA", 6, 1, 1, "Largo*Alto*0.03", "M3", "aplanado"},
-            New Object() {"PINTURA", 6, 2, 1, "Largo*Alto*0.25*(UnaMano+2*DosManos)", "LT", "pintura"},
-            New Object() {"ANDAMIO", 9, 0, 8, "Largo/5", "DIA", ""},
-            New Object() {"PEON", 9, 1, 2, "0.5", "JOR", ""}}
+        controles(cn)
+        For Each m As Object() In recursos
             Dim cmd As New SqlCeCommand("INSERT INTO Genio (Obra, Concepto, Descripcio, Control, Item, Prefijo, Directorio, Formula, Unidad, Constantes, DescCorta) " &
                                         "VALUES (@o, @c, '', @ctl, @it, @p, @dir, @f, @u, '', @dc)", cn)
             cmd.Parameters.AddWithValue("@o", Obra)
@@ -397,6 +814,12 @@ Friend Module Uso
         Next
     End Sub
 
+    ''' <summary>The first page's values and the tree's node: "Largo Alto Material ConMortero Acabado".</summary>
+    Public Function Valores(ByVal r As ReplicaToolBar) As String
+        Return Buscar(r, "1").Text & " " & Buscar(r, "2").Text & " " & CType(Buscar(r, "3"), ComboBox).SelectedIndex & " " &
+            CType(Buscar(r, "4"), CheckBox).Checked & " " & CStr(CType(Buscar(r, "6"), Tree).TreeView1.SelectedNode.Tag)
+    End Function
+
     Public Function Buscar(ByVal raiz As Control, ByVal nombre As String) As Control
         Return Controles(raiz).First(Function(c) c.Name = nombre)
     End Function
@@ -410,6 +833,54 @@ Friend Module Uso
         Next
         Return d
     End Function
+
+    ''' <summary>A summary row: prefix, description, unit, price and quantity.</summary>
+    Public Function Fila(ByVal s As ResumenMatriz, ByVal nombre As String) As String
+        For i As Integer = 0 To s.gridViewResumen.RowCount - 1
+            Dim r As DataRow = s.gridViewResumen.GetDataRow(i)
+            If CStr(r("Nombre")).Trim() = nombre Then Return r("Prefijo") & " " & r("Descripcion") & " " & r("Unidad") & " " & CDbl(r("Precio")).ToString(Globalization.CultureInfo.InvariantCulture) & " " & CDbl(r("Cantidad")).ToString(Globalization.CultureInfo.InvariantCulture)
+        Next
+        Return ""
+    End Function
+
+    Public Function Precio(ByVal s As ResumenMatriz, ByVal nombre As String) As Double
+        For i As Integer = 0 To s.gridViewResumen.RowCount - 1
+            If CStr(s.gridViewResumen.GetDataRow(i)("Nombre")).Trim() = nombre Then Return CDbl(s.gridViewResumen.GetDataRow(i)("Precio"))
+        Next
+        Return Double.NaN
+    End Function
+
+    ''' <summary>Whether the template's workbook shows (the Excel stand-in's window, on a thread of its own).</summary>
+    Public Function HojaVisible() As Boolean
+        Dim fin As Date = Now.AddSeconds(10)
+        While Now < fin
+            If Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "ExcelWindow" AndAlso f.Visible) Then Return True
+            Esperar(200)
+        End While
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The desktop's opener (xdg-open), where the system hands a page or a document: here one that adds what it was
+    ''' given to a file, whose path it returns.
+    ''' </summary>
+    Public Function AbridorDeEscritorio() As String
+        Dim bin As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(bin)
+        Dim nota As String = IO.Path.Combine(bin, "abiertos.txt")
+        IO.File.WriteAllText(IO.Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & nota & "'" & vbLf)
+        Process.Start("chmod", "+x """ & IO.Path.Combine(bin, "xdg-open") & """").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Return nota
+    End Function
+
+    ''' <summary>Waits until the opener has been handed so many things.</summary>
+    Public Sub Esperando(ByVal nota As String, ByVal cuantos As Integer)
+        For i As Integer = 1 To 50
+            If IO.File.Exists(nota) AndAlso IO.File.ReadAllLines(nota).Length >= cuantos Then Exit Sub
+            Esperar(100)
+        Next
+    End Sub
 
     ' ---- reading the tables ----
 

@@ -2,9 +2,9 @@
 // is an SQLite file, worked through the Mono.Data.Sqlite that Mono ships (Debian's libsqlite3 underneath). The
 // password of the connection string is accepted and ignored: Debian's SQLite has no encryption, so the file is not
 // encrypted. The few T-SQL forms the callers send are turned into SQLite's: `int identity(1,1)` becomes
-// `INTEGER PRIMARY KEY AUTOINCREMENT`, text columns compare without regard to case (as SQL Server Compact's default
-// collation does), `TOP n` becomes `LIMIT n`; nvarchar/ntext/image/datetime/bit/money/float and [bracketed] names
-// SQLite takes as they are. Only the members the callers use are here.
+// `INTEGER PRIMARY KEY AUTOINCREMENT`, text columns compare without regard to case and to trailing blanks (as SQL Server
+// Compact's default collation does), `TOP n` becomes `LIMIT n`; nvarchar/ntext/image/datetime/bit/money/float and
+// [bracketed] names SQLite takes as they are. Only the members the callers use are here.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -76,11 +76,26 @@ namespace System.Data.SqlServerCe
             }
         }
 
+        static CeFile() { SqliteFunction.RegisterFunction(typeof(CeCollation)); }
+
         public static SqliteConnection OpenSqlite(string path)
         {
             var c = new SqliteConnection("Data Source=" + path + ";Version=3");
             c.Open();
             return c;
+        }
+    }
+
+    /// <summary>
+    /// SQL Server Compact's comparison of text: without regard to case or to trailing blanks ('ABC' = 'abc  '). It takes
+    /// the place of SQLite's NOCASE, the collation the text columns are made with.
+    /// </summary>
+    [SqliteFunction(Name = "NOCASE", FuncType = FunctionType.Collation)]
+    internal sealed class CeCollation : SqliteFunction
+    {
+        public override int Compare(string param1, string param2)
+        {
+            return string.Compare(param1.TrimEnd(' '), param2.TrimEnd(' '), StringComparison.OrdinalIgnoreCase);
         }
     }
 
