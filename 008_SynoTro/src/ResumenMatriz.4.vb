@@ -174,6 +174,8 @@ Partial Public Class ResumenMatriz
                 btnOPUS.Enabled = False
             Else
                 btnEnviarOPUS.Enabled = True
+                ' Shown for the run started by OPUS CMS (the designer leaves it to customizing only).
+                btnOPUS.Visibility = BarItemVisibility.Always
                 btnOPUS.ImageIndex = 2
                 btnOPUS.Hint = "Envía a OPUS CMS"
                 btnOPUS.Caption = "Enviar a OPUS CMS"

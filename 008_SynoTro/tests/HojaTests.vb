@@ -50,7 +50,7 @@ Public Class HojaTests
         Correr("HojaTests.GenerarEnUnaObra")
     End Sub
 
-    <Fact> Public Sub La_hoja_se_exporta_a_un_archivo()
+    <Fact> Public Sub La_hoja_se_previsualiza_imprime_y_exporta()
         Correr("HojaTests.ExportarLaHoja")
     End Sub
 
@@ -414,7 +414,10 @@ Public Class HojaTests
         Assert.Equal({"MURO01|CEM01|0.05", "MURO01|HERR|0.03", "MURO01|PEON|0.1"}, Filas(LeerObra(nueva, "SELECT nombre, componente, cantidad FROM NUEVAF ORDER BY componente")))
     End Sub
 
-    ''' <summary>Exportar a HTML and to Excel: the sheet's rows, in their order, go to the file chosen.</summary>
+    ''' <summary>
+    ''' Vista previa shows the sheet, Imprimir asks for the printer, and Exportar a HTML and to Excel write the sheet's rows,
+    ''' in their order, to the file chosen.
+    ''' </summary>
     Public Sub ExportarLaHoja()
         Dim inicio As String = CarpetaDeInicio()
         Plantilla(inicio, "Presupuesto.ens", ControlDe("HP", 1, 0, 10, 10, "1", 300, 760))
@@ -424,6 +427,8 @@ Public Class HojaTests
         Dim xls As String = IO.Path.Combine(carpeta, "Presupuesto.xls")
         ' The save dialogs start in the user's desktop folder.
         IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
+        Dim previa As Boolean
+        Dim impresion As String = Nothing
         Using f As Principal = Abrir()
             Utilizar(f, "Presupuesto", Sub(v)
                                            Dim r As ReplicaToolBar = CType(v, ReplicaToolBar)
@@ -433,6 +438,15 @@ Public Class HojaTests
                                            arbolHP.FocusedNode = arbolHP.Nodes(0).Nodes(0)
                                            Renglon(arbolHP.FocusedNode, "C1", "Excavación", 3, 12.5)
                                            r.btnRecalcular.PerformClick()
+                                           r.btnVistaPrevia.PerformClick()
+                                           Dim vista As Form = Application.OpenForms.OfType(Of PrintPreviewDialog)().FirstOrDefault()
+                                           previa = vista IsNot Nothing
+                                           If previa Then vista.Close()
+                                           Responder(Sub(d)
+                                                         impresion = d.Text
+                                                         d.DialogResult = DialogResult.Cancel
+                                                     End Sub)
+                                           r.btnImprimir.PerformClick()
                                            ' The file, then "¿Desea abrir el archivo generado?".
                                            Responder(ElegirArchivo(html))
                                            Responder(Contestar(DialogResult.No))
@@ -445,6 +459,8 @@ Public Class HojaTests
             f.Close()
         End Using
         Assert.Equal(0, RespuestasPendientes)
+        Assert.True(previa)
+        Assert.Equal("Print", impresion)
         Dim texto As String = IO.File.ReadAllText(html)
         Assert.True(texto.IndexOf("<td>CAP1</td>") >= 0 AndAlso texto.IndexOf("<td>CAP1</td>") < texto.IndexOf("<td>C1</td>"), texto)
         Assert.Contains("<td>3.00</td><td>12.50</td><td>37.50</td>", texto)

@@ -86,22 +86,28 @@ Public Class UsoTests
 
     ''' <summary>
     ''' The form filled in: sizes typed on the first page, a list item and the mortar check; on the second page the
-    ''' labour list, a node of the tree, an option and two items of the multiple selection. Generar shows the summary
+    ''' labour list, a node of the tree, an option and all the items of the multiple selection (its menu). Generar shows the summary
     ''' with the quantities of the chosen resources as their formulas give them, and only those.
     ''' </summary>
     Public Sub GenerarCalculaLasCantidades()
         Dim plantilla As String = Uso.Preparar()
         Dim cantidades As New Dictionary(Of String, Double)
         Dim precioHerramienta As Double
+        Dim imagenes As String = ""
         Using f As Principal = Abrir()
             Responder(Uso.EnLaPlantilla(Sub(r)
                                             Uso.Llenar(r, 10, 2.5, 1, True)
                                             Uso.Elegir(r, "6", "2")
                                             CType(Uso.Buscar(r, "8"), RadioButton).Checked = True
-                                            Uso.Marcar(r, "9", 0, 1)
+                                            ' Every extra, through the list's menu (Seleccionar todo).
+                                            r.ComboBox_MouseDown(Uso.Buscar(r, "9"), New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+                                            r.SeleccionarTodo.PerformClick()
+                                            Dim foto As PictureBox = CType(Uso.Buscar(r, "14"), PictureBox)
+                                            imagenes = foto.AccessibleDescription & " " & (foto.Image IsNot Nothing)
                                             Responder(Sub(s)
                                                           cantidades = Uso.Cantidades(CType(s, ResumenMatriz))
                                                           precioHerramienta = Uso.Precio(CType(s, ResumenMatriz), "HERRAMIENTA")
+                                                          imagenes &= " " & CType(s, ResumenMatriz).picPrincipal.AccessibleDescription
                                                           s.Close()
                                                       End Sub)
                                             r.btnGenerar.PerformClick()
@@ -115,6 +121,8 @@ Public Class UsoTests
             {"PINTURA", 12.5}, {"ANDAMIO", 2}, {"PEON", 0.5}}, cantidades)
         ' A percentage of the labour ("(%)mo") is priced at the labour's total: 2.5 OFICIAL × 450 + 0.5 PEON × 350.
         Assert.Equal(1300.0, precioHerramienta)
+        ' The template's picture, shown in its window and in the summary.
+        Assert.Equal("muro.png True muro.png", imagenes)
     End Sub
 
     ''' <summary>
@@ -138,6 +146,7 @@ Public Class UsoTests
             f.UsarMatriz(plantilla)
             f.Close()
         End Using
+        File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
         Dim p As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGP")
         Assert.Equal({"MURO-01"}, p.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim()))
         Assert.Equal(32, CInt(p.Rows(0)("prefijo")))
@@ -440,6 +449,7 @@ Public Class UsoTests
             f.UsarMatriz(plantilla)
             f.Close()
         End Using
+        File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
         ' Cimiento of 0.6 m: 0.21 ton of cement (672) and 0.3 m3 of sand (105) per metre, 10 m.
         Assert.Equal("3 Cimiento de 0.6 m M 777 10", fila)
         Dim p As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGP")
@@ -474,6 +484,7 @@ Public Class UsoTests
             f.UsarMatriz(plantilla)
             f.Close()
         End Using
+        File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
         Dim p As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGP ORDER BY nombre")
         Assert.Equal({"ARENA 1 M3", "BLOCK15 1 PZA", "CEMENTO 1 TON", "HERRAMIENTA 4 (%)mo", "MORTERO 16 M3", "MURO-02 32 M2", "OFICIAL 2 JOR", "REVOLVEDORA 8 HR"},
                      p.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim() & " " & CStr(x("prefijo")) & " " & CStr(x("unidad")).Trim()))
@@ -491,7 +502,7 @@ Public Class UsoTests
     ''' The writer that stands in for OG.dll: Crea opens an obra (its P, F and J made from the program's empty tables when
     ''' missing); a record begun with InsertEnTabla gets its fields (text, numbers, a date, a logical; the "')" that some
     ''' callers end a record with is dropped) and is written by PostEnTabla; Existe1/Existe2 find it; ActualizaDatos runs
-    ''' the SQL it is given; Finaliza answers 0 once a field or a command failed.
+    ''' the SQL it is given; Finaliza answers 0 once a field or a command failed. EcoConvertidor's RegistraObra lists an obra.
     ''' </summary>
     Public Sub EscritorOG()
         Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
@@ -538,6 +549,12 @@ Public Class UsoTests
         Inicia((carpeta & s).ToCharArray, ("OGF" & s).ToCharArray, charSep)
         ActualizaDatos(("Insert into NOHAY.DBF (a) values ('1')" & s).ToCharArray)
         Assert.Equal(0, Finaliza())
+
+        ' EcoConvertidor's RegistraObra: the obra goes into OPUS's catalogue of obras (cucb), once.
+        Uso.Sql(carpeta, "CREATE TABLE cucb (NOMBRE C(60), DIRECTORIO C(254))")
+        Assert.True(RegistraObra(carpeta, "PRU", "C:\Obras\PRU"))
+        Assert.True(RegistraObra(carpeta, "PRU", "C:\Obras\PRU"))
+        Assert.Equal({"PRU C:\Obras\PRU"}, Uso.Fox(carpeta, "SELECT * FROM cucb").Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim() & " " & CStr(x("directorio")).Trim()))
     End Sub
 
     ''' <summary>
@@ -653,13 +670,15 @@ Friend Module Uso
 
     ''' <summary>
     ''' Muro.mat: two pages of a tab control; on "Muro" the sizes (Largo, Alto), the material list, the mortar check and
-    ''' the subsidiary template "Cimiento" (a button; its quantity is Largo); on "Acabado" the labour list, the finishes
+    ''' the subsidiary template "Cimiento" (a button; its quantity is Largo) and a picture (the summary's too); on "Acabado" the labour list, the finishes
     ''' tree, the coats options and the multiple selection of extras. Its information page and relato are in Panel1.
     ''' </summary>
     Private Function HacerPlantilla(ByVal carpeta As String) As String
+        Directory.CreateDirectory(carpeta)
+        File.Copy(IO.Path.Combine(Application.StartupPath, "Gen.sys"), IO.Path.Combine(carpeta, "muro.png"))
         Return Plantilla(carpeta, Sub(cn)
                                       Poner(cn, "Panel1", 0, -1, "0", 0, {{"Alto", 320}, {"Ancho", 470}, {"Formula", "Muro de [Material] de [Largo] m"}, {"Padre", "M2"},
-                                          {"AccName", "http://localhost/muro.html"}, {"Text", "relato.wav"}})
+                                          {"AccName", "http://localhost/muro.html"}, {"Text", "relato.wav"}, {"Reserv4", "14"}})
                                       Poner(cn, "TabControl", 10, 0, "0", 5, {{"Alto", 260}, {"Ancho", 440}})
                                       Poner(cn, "TabPage", 11, 1, "10", 0, {{"Text", "Muro"}, {"Alto", 230}, {"Ancho", 430}})
                                       Poner(cn, "TabPage", 12, 2, "10", 0, {{"Text", "Acabado"}, {"Alto", 230}, {"Ancho", 430}})
@@ -669,6 +688,7 @@ Friend Module Uso
                                       Poner(cn, "Check", 4, 6, "11", 100, {{"NombreUser", "ConMortero"}, {"Text", "Con mortero"}})
                                       Poner(cn, "Button", 13, 7, "11", 130, {{"NombreUser", "Cimiento"}, {"Text", "Cimiento"}, {"Formula", "Largo"},
                                           {"Reserv5", "Cimiento.mat"}, {"ImgItems", "SI"}})
+                                      Poner(cn, "PictureBox", 14, 13, "11", 10, {{"Left", 200}, {"Alto", 80}, {"Ancho", 100}, {"Items", "muro.png"}})
                                       Poner(cn, "ComboBox", 5, 8, "12", 10, {{"NombreUser", "Mano"}, {"Items", Items("Oficial")}})
                                       Poner(cn, "Tree", 6, 9, "12", 40, {{"NombreUser", "Acabado"}, {"Alto", 80},
                                           {"Items", "Acabados" & Chr(202) & "0" & Chr(202) & Nodo("Aplanado", "0", "1") & Nodo("Pintura", "0", "2")}})
@@ -804,14 +824,6 @@ Friend Module Uso
         Dim n As TreeNode = t.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(x) CStr(x.Tag) = clave)
         t.TreeView1.SelectedNode = n
         t.popupContainerEdit1.Text = n.Text
-    End Sub
-
-    ''' <summary>Checks items of a multiple selection list (the check list the window puts under the list).</summary>
-    Public Sub Marcar(ByVal r As ReplicaToolBar, ByVal lista As String, ByVal ParamArray indices() As Integer)
-        Dim marcas As CheckedListBox = CType(Buscar(r, "Check" & lista), CheckedListBox)
-        For Each i As Integer In indices
-            marcas.SetItemChecked(i, True)
-        Next
     End Sub
 
     ''' <summary>The first page's values and the tree's node: "Largo Alto Material ConMortero Acabado".</summary>

@@ -272,6 +272,15 @@ namespace DevExpress.XtraBars
     public class BarDockControls : Collection<BarDockControl>
     {
         public void AddRange(BarDockControl[] controls) { foreach (var c in controls) Add(c); }
+
+        /// <summary>A dock control added with no edge set takes its edge from its order: top, bottom, left, right.</summary>
+        protected override void InsertItem(int index, BarDockControl item)
+        {
+            base.InsertItem(index, item);
+            int n = this.Count(d => !(d is StandaloneBarDockControl)) - 1;
+            if (item.Dock == DockStyle.None && !(item is StandaloneBarDockControl) && n < 4)
+                item.Dock = new[] { DockStyle.Top, DockStyle.Bottom, DockStyle.Left, DockStyle.Right }[n];
+        }
     }
 
     /// <summary>A menu shown at a point (ShowPopup) or by a right-click of a control (BarManager.SetPopupContextMenu).</summary>

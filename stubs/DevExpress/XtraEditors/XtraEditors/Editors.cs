@@ -258,6 +258,8 @@ namespace DevExpress.XtraEditors
         protected override bool ShowsButton(EditorButton b) => b.Visible && b.Kind != ButtonPredefines.Combo && b.Kind != ButtonPredefines.Down;
 
         object[] shownItems;
+        bool refilling;
+        /// <summary>Shows Properties.Items again; refilling keeps EditValue and raises no SelectedIndexChanged.</summary>
         void FillItems()
         {
             if (InnerControl == null) return;
@@ -265,6 +267,7 @@ namespace DevExpress.XtraEditors
             if (shownItems != null && items.SequenceEqual(shownItems)) return;
             shownItems = items;
             Updating++;
+            refilling = true;
             try
             {
                 Combo.BeginUpdate();
@@ -273,7 +276,7 @@ namespace DevExpress.XtraEditors
                 Combo.EndUpdate();
                 ShowValue(EditValue);
             }
-            finally { Updating--; }
+            finally { Updating--; refilling = false; }
         }
 
         protected override void ApplyProperties()
@@ -288,6 +291,7 @@ namespace DevExpress.XtraEditors
 
         void Combo_SelectedIndexChanged(object sender, EventArgs e)
         {
+            if (refilling) return;
             if (Updating == 0 && Combo.SelectedIndex >= 0) SetEditValue(Properties.GetItemValue(Combo.SelectedItem), false);
             OnSelectedIndexChanged(EventArgs.Empty);
             OnSelectedValueChanged(EventArgs.Empty);
