@@ -86,8 +86,8 @@ Public Class UsoTests
 
     ''' <summary>
     ''' The form filled in: sizes typed on the first page, a list item and the mortar check; on the second page the
-    ''' labour list, a node of the tree, an option and all the items of the multiple selection (its menu). Generar shows the summary
-    ''' with the quantities of the chosen resources as their formulas give them, and only those.
+    ''' labour list, a node of the tree, an option and all the items of the multiple selection (its menu). Generar shows
+    ''' the summary with the quantities of the chosen resources as their formulas give them, and only those.
     ''' </summary>
     Public Sub GenerarCalculaLasCantidades()
         Dim plantilla As String = Uso.Preparar()
@@ -127,8 +127,8 @@ Public Class UsoTests
 
     ''' <summary>
     ''' Started by OPUS for the obra CASA (its key and description for the concept in GenDesc.txt): the concept, under
-    ''' the key typed in the summary, is written to the OG tables beside the program with its analysis; the obra's
-    ''' resources are not repeated, the new ones (and an auxiliary's composition, a machine's costs) are.
+    ''' the key typed and with the description edited in the summary, is written to the OG tables beside the program
+    ''' with its analysis; the resources the obra has are not repeated (A_una_obra_sin_los_recursos: the others are).
     ''' </summary>
     Public Sub EnviarAOpus()
         Dim plantilla As String = Uso.Preparar()
@@ -139,6 +139,7 @@ Public Class UsoTests
                                             Responder(Sub(s)
                                                           Dim resumen As ResumenMatriz = CType(s, ResumenMatriz)
                                                           resumen.txtClave.Text = "MURO-01"
+                                                          resumen.txtDescripcion.Text = "Muro de block de 10 m con aplanado"
                                                           resumen.btnOPUS.PerformClick()
                                                       End Sub)
                                             r.btnGenerar.PerformClick()
@@ -151,6 +152,7 @@ Public Class UsoTests
         Assert.Equal({"MURO-01"}, p.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim()))
         Assert.Equal(32, CInt(p.Rows(0)("prefijo")))
         Assert.Equal("M2", CStr(p.Rows(0)("unidad")).Trim())
+        Assert.Equal("Muro de block de 10 m con aplanado", CStr(p.Rows(0)("descripcio")))
         Dim f2 As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGF ORDER BY clavenum")
         Assert.Equal({"MURO-01 BLOCK15 312.5", "MURO-01 MORTERO 0.5", "MURO-01 OFICIAL 2.5", "MURO-01 REVOLVEDORA 1.25", "MURO-01 HERRAMIENTA 0.03", "MURO-01 ARENA 0.75"},
                      f2.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim() & " " & CStr(x("componente")).Trim() & " " & CDec(x("cantidad")).ToString("0.####", Globalization.CultureInfo.InvariantCulture)))
