@@ -167,6 +167,9 @@ Module GeneradorMatrices
                         EnviarOpusDesdeEBook()
                     End If
                 End If
+            ElseIf Proyecto Then
+                ' An item opened from a project writes its OG tables into the item's folder, where the project reads them.
+                EnviarObraOPUS(ObraProy, PathObraProy)
             Else
                 EnviarObraOPUS("OG", Application.StartupPath)
             End If

@@ -78,7 +78,8 @@ Partial Public Class ResumenMatriz
         Dim claveHP As String
         Dim descripcionHP As String
 
-        If Not Es_Subsidiaria Then
+        ' A subsidiary and an item of a project write into the folder given; any other run beside the program.
+        If Not Es_Subsidiaria And Not Proyecto Then
             ruta = Application.StartupPath + CStr(charSep)
             obraNivel = "OG" + CStr(charSep)
         Else

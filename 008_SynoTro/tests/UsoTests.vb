@@ -1,4 +1,4 @@
-Imports System.Data.SqlServerCe
+﻿Imports System.Data.SqlServerCe
 Imports System.IO
 Imports System.Windows.Forms
 Imports FoxPro
@@ -20,6 +20,11 @@ Public Class UsoTests
     <Fact>
     Public Sub Enviar_a_OPUS_escribe_el_concepto_en_las_tablas_OG()
         Correr("UsoTests.EnviarAOpus")
+    End Sub
+
+    <Fact>
+    Public Sub Un_item_de_proyecto_escribe_sus_tablas_OG_en_su_carpeta()
+        Correr("UsoTests.EnviarAUnItemDeProyecto")
     End Sub
 
     <Fact>
@@ -156,6 +161,36 @@ Public Class UsoTests
         Dim f2 As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGF ORDER BY clavenum")
         Assert.Equal({"MURO-01 BLOCK15 312.5", "MURO-01 MORTERO 0.5", "MURO-01 OFICIAL 2.5", "MURO-01 REVOLVEDORA 1.25", "MURO-01 HERRAMIENTA 0.03", "MURO-01 ARENA 0.75"},
                      f2.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim() & " " & CStr(x("componente")).Trim() & " " & CDec(x("cantidad")).ToString("0.####", Globalization.CultureInfo.InvariantCulture)))
+    End Sub
+
+    ''' <summary>
+    ''' Opened as an item of a project (the project's window names the item's folder as its obra, OG), the summary's
+    ''' Enviar writes the concept and its analysis into that folder, where the project reads its items from.
+    ''' </summary>
+    Public Sub EnviarAUnItemDeProyecto()
+        Dim plantilla As String = Uso.Preparar()
+        Dim item As String = IO.Path.Combine(IO.Path.GetDirectoryName(plantilla.Replace("\", "/")), "Casa.pry", "10")
+        Directory.CreateDirectory(item)
+        Using f As Principal = Abrir()
+            Uso.ComoLoIniciaOpus("MURO-01", "Muro")
+            Proyecto = True
+            ObraProy = "OG"
+            PathObraProy = item.Replace("/", "\")
+            PathProyINI = PathObraProy & "\Genio.ini"
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 10, 2.5, 0, True)
+                                            Responder(Sub(s)
+                                                          CType(s, ResumenMatriz).txtClave.Text = "MURO-01"
+                                                          CType(s, ResumenMatriz).btnOPUS.PerformClick()
+                                                      End Sub)
+                                            r.btnGenerar.PerformClick()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
+        Assert.Contains("MURO-01", Uso.Fox(item, "SELECT * FROM OGP").Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim()))
+        Assert.Equal(6, Uso.Fox(item, "SELECT * FROM OGF WHERE nombre = 'MURO-01'").Rows.Count)
     End Sub
 
     ''' <summary>

@@ -225,7 +225,7 @@ namespace DevExpress.XtraBars
             {
                 strip.Parent?.Controls.Remove(strip);
                 strip.Dock = target is BarDockControl && !(target is StandaloneBarDockControl)
-                    ? (vertical ? System.Windows.Forms.DockStyle.Left : System.Windows.Forms.DockStyle.Top)
+                    ? (vertical ? System.Windows.Forms.DockStyle.Left : DockStyle == BarDockStyle.Top ? System.Windows.Forms.DockStyle.None : System.Windows.Forms.DockStyle.Top)
                     : DockStyle == BarDockStyle.Bottom ? System.Windows.Forms.DockStyle.Bottom : vertical ? (DockStyle == BarDockStyle.Left ? System.Windows.Forms.DockStyle.Left : System.Windows.Forms.DockStyle.Right) : System.Windows.Forms.DockStyle.Top;
                 target.Controls.Add(strip);
                 // Bars of lower DockRow go nearer the form's edge (docked first: a higher child index).
@@ -240,8 +240,24 @@ namespace DevExpress.XtraBars
         {
             if (!(target is BarDockControl dc)) return;
             var strips = dc.Controls.OfType<ToolStrip>().Where(s => barsOfStrips.TryGetValue(s, out var b) && b.visible).ToList();
-            if (dc.Dock == System.Windows.Forms.DockStyle.Top || dc.Dock == System.Windows.Forms.DockStyle.Bottom || dc is StandaloneBarDockControl)
+            if (dc.Dock == System.Windows.Forms.DockStyle.Bottom || dc is StandaloneBarDockControl)
                 dc.Height = strips.Sum(s => s.PreferredSize.Height);
+            else if (dc.Dock == System.Windows.Forms.DockStyle.Top)
+            {
+                // The bars of one DockRow share a row, side by side in DockCol order, each of its own size.
+                int y = 0;
+                foreach (var row in strips.Select(s => { barsOfStrips.TryGetValue(s, out var b); return b; }).GroupBy(b => b.DockRow).OrderBy(g => g.Key))
+                {
+                    int x = 0;
+                    foreach (var b in row.OrderBy(b => b.DockCol))
+                    {
+                        b.strip.Location = new Point(x, y);
+                        x += b.strip.Width;
+                    }
+                    y += row.Max(b => b.strip.Height);
+                }
+                dc.Height = y;
+            }
             else if (dc.Dock == System.Windows.Forms.DockStyle.Left || dc.Dock == System.Windows.Forms.DockStyle.Right)
                 dc.Width = strips.Sum(s => s.PreferredSize.Width);
         }
