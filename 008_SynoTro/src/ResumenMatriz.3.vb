@@ -78,13 +78,10 @@ Partial Public Class ResumenMatriz
         Dim claveHP As String
         Dim descripcionHP As String
 
-        ' A subsidiary and an item of a project write into the folder given; any other run beside the program.
-        If Not Es_Subsidiaria And Not Proyecto Then
-            ruta = Application.StartupPath + CStr(charSep)
-            obraNivel = "OG" + CStr(charSep)
-        Else
-            ruta = directorio + CStr(charSep)
-            obraNivel = obra + CStr(charSep)
+        ' The obra and folder given: OG beside the program, an item's folder in a project, a subsidiary's own.
+        ruta = directorio + CStr(charSep)
+        obraNivel = obra + CStr(charSep)
+        If Es_Subsidiaria Then
             Limpiar_Coleccion(coleccionInicial)
         End If
 
