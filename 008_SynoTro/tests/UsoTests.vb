@@ -177,14 +177,7 @@ Public Class UsoTests
             ObraProy = "OG"
             PathObraProy = item.Replace("/", "\")
             PathProyINI = PathObraProy & "\Genio.ini"
-            Responder(Uso.EnLaPlantilla(Sub(r)
-                                            Uso.Llenar(r, 10, 2.5, 0, True)
-                                            Responder(Sub(s)
-                                                          CType(s, ResumenMatriz).txtClave.Text = "MURO-01"
-                                                          CType(s, ResumenMatriz).btnOPUS.PerformClick()
-                                                      End Sub)
-                                            r.btnGenerar.PerformClick()
-                                        End Sub))
+            Responder(Uso.GenerarYEnviar("MURO-01"))
             f.UsarMatriz(plantilla)
             f.Close()
         End Using
@@ -510,14 +503,7 @@ Public Class UsoTests
             Uso.ComoLoIniciaOpus("MURO-02", "Muro")
             Recibido_Obra = "NUEVA"
             Recibido_Directorio = nueva.Replace("/", "\")
-            Responder(Uso.EnLaPlantilla(Sub(r)
-                                            Uso.Llenar(r, 10, 2.5, 0, True)
-                                            Responder(Sub(s)
-                                                          CType(s, ResumenMatriz).txtClave.Text = "MURO-02"
-                                                          CType(s, ResumenMatriz).btnOPUS.PerformClick()
-                                                      End Sub)
-                                            r.btnGenerar.PerformClick()
-                                        End Sub))
+            Responder(Uso.GenerarYEnviar("MURO-02"))
             f.UsarMatriz(plantilla)
             f.Close()
         End Using
@@ -845,6 +831,18 @@ Friend Module Uso
                                            End Sub
                    espera.Start()
                End Sub
+    End Function
+
+    ''' <summary>The first page filled in, Generar, and the summary sent to OPUS under the key given.</summary>
+    Public Function GenerarYEnviar(ByVal clave As String) As Action(Of Form)
+        Return EnLaPlantilla(Sub(r)
+                                 Llenar(r, 10, 2.5, 0, True)
+                                 Responder(Sub(s)
+                                               CType(s, ResumenMatriz).txtClave.Text = clave
+                                               CType(s, ResumenMatriz).btnOPUS.PerformClick()
+                                           End Sub)
+                                 r.btnGenerar.PerformClick()
+                             End Sub)
     End Function
 
     ''' <summary>The first page: sizes, material (list item) and the mortar check.</summary>
