@@ -160,9 +160,9 @@ namespace JalreRex.Commons.Services.Reporting.Custom.Servicios
     {
         private static readonly ConditionalWeakTable<TRow, Tuple<TRow[], string[]>> niveles =
             new ConditionalWeakTable<TRow, Tuple<TRow[], string[]>>();
-        private static readonly object bloqueo = new object();
-        private static int maximo;
-        private static bool registrado;
+        private static readonly CamposNumerados<TRow> campos = new CamposNumerados<TRow>(
+            (ServicioReportesWBSConstantes.AGRUPADORPREFIX, typeof(TRow), (renglon, nivel) => Agrupador(renglon, nivel)),
+            (ServicioReportesWBSConstantes.SECCIONWBSPREFIX, typeof(string), (renglon, nivel) => Clave(renglon, nivel)));
 
         internal static void Asigna(TRow renglon, TRow[] agrupadores, string[] claves)
         {
@@ -184,84 +184,7 @@ namespace JalreRex.Commons.Services.Reporting.Custom.Servicios
 
         internal static void Registra(int cuantos)
         {
-            lock (bloqueo)
-            {
-                maximo = Math.Max(maximo, cuantos);
-                if (registrado)
-                    return;
-                registrado = true;
-                TypeDescriptor.AddProvider(new Proveedor(TypeDescriptor.GetProvider(typeof(TRow))), typeof(TRow));
-            }
-        }
-
-        private sealed class Proveedor : TypeDescriptionProvider
-        {
-            public Proveedor(TypeDescriptionProvider padre) : base(padre)
-            {
-            }
-
-            public override ICustomTypeDescriptor GetTypeDescriptor(Type objectType, object instance)
-            {
-                return new Descriptor(base.GetTypeDescriptor(objectType, instance));
-            }
-        }
-
-        private sealed class Descriptor : CustomTypeDescriptor
-        {
-            public Descriptor(ICustomTypeDescriptor padre) : base(padre)
-            {
-            }
-
-            public override PropertyDescriptorCollection GetProperties()
-            {
-                return Agrega(base.GetProperties());
-            }
-
-            public override PropertyDescriptorCollection GetProperties(Attribute[] attributes)
-            {
-                return Agrega(base.GetProperties(attributes));
-            }
-
-            private static PropertyDescriptorCollection Agrega(PropertyDescriptorCollection propias)
-            {
-                var todas = propias.Cast<PropertyDescriptor>().ToList();
-                for (int n = 1; n <= maximo; n++)
-                {
-                    todas.Add(new Propiedad(ServicioReportesWBSConstantes.AGRUPADORPREFIX + n, typeof(TRow), n, false));
-                    todas.Add(new Propiedad(ServicioReportesWBSConstantes.SECCIONWBSPREFIX + n, typeof(string), n, true));
-                }
-                return new PropertyDescriptorCollection(todas.ToArray(), true);
-            }
-        }
-
-        private sealed class Propiedad : PropertyDescriptor
-        {
-            private readonly Type tipo;
-            private readonly int nivel;
-            private readonly bool esClave;
-
-            public Propiedad(string nombre, Type tipo, int nivel, bool esClave) : base(nombre, null)
-            {
-                this.tipo = tipo;
-                this.nivel = nivel;
-                this.esClave = esClave;
-            }
-
-            public override Type ComponentType => typeof(TRow);
-            public override bool IsReadOnly => true;
-            public override Type PropertyType => tipo;
-            public override bool CanResetValue(object component) => false;
-            public override void ResetValue(object component) { }
-            public override void SetValue(object component, object value) { }
-            public override bool ShouldSerializeValue(object component) => false;
-
-            public override object GetValue(object component)
-            {
-                var renglon = component as TRow;
-                if (renglon == null)
-                    return null;
-                return esClave ? (object)Clave(renglon, nivel) : Agrupador(renglon, nivel);
-            }
+            campos.Registra(cuantos);
         }
     }
 }

@@ -8,6 +8,7 @@ using DevExpress.XtraPrinting;
 using DevExpress.XtraReports.UI;
 using Jalrerex.Commons.BusinessServices.Programacion;
 using JalreRex.Commons.Data.Programacion;
+using JalreRex.Commons.Services.Reporting.Custom.Servicios;
 using Jalrerex.Commons.Services.VisualReporting;
 using Opus.BusinessComponents.Repositories;
 using Opus.BusinessDomain.Presupuesto;
@@ -279,9 +280,9 @@ namespace Opus.Planet.AdministradorReportes.Services
     internal static class PropiedadesDePeriodo<TRow> where TRow : class
     {
         private static readonly ConditionalWeakTable<TRow, decimal[]> valores = new ConditionalWeakTable<TRow, decimal[]>();
-        private static readonly object bloqueo = new object();
-        private static int maximo;
-        private static bool registrado;
+        private static readonly CamposNumerados<TRow> campos = new CamposNumerados<TRow>(
+            (ServicioReportesSistemaConGantt<ReporteModulo1Base>.PREFIJOPERIODO, typeof(decimal?), (renglon, periodo) => Valor(renglon, periodo)),
+            (ServicioReportesSistemaConGantt<ReporteModulo1Base>.PREFIJOBARRA, typeof(decimal?), (renglon, periodo) => Valor(renglon, periodo)));
 
         internal static void Asigna(TRow renglon, decimal[] periodos)
         {
@@ -299,78 +300,7 @@ namespace Opus.Planet.AdministradorReportes.Services
 
         internal static void Registra(int cuantos)
         {
-            lock (bloqueo)
-            {
-                maximo = Math.Max(maximo, cuantos);
-                if (registrado)
-                    return;
-                registrado = true;
-                TypeDescriptor.AddProvider(new Proveedor(TypeDescriptor.GetProvider(typeof(TRow))), typeof(TRow));
-            }
-        }
-
-        private sealed class Proveedor : TypeDescriptionProvider
-        {
-            public Proveedor(TypeDescriptionProvider padre) : base(padre)
-            {
-            }
-
-            public override ICustomTypeDescriptor GetTypeDescriptor(Type objectType, object instance)
-            {
-                return new Descriptor(base.GetTypeDescriptor(objectType, instance));
-            }
-        }
-
-        private sealed class Descriptor : CustomTypeDescriptor
-        {
-            public Descriptor(ICustomTypeDescriptor padre) : base(padre)
-            {
-            }
-
-            public override PropertyDescriptorCollection GetProperties()
-            {
-                return Agrega(base.GetProperties());
-            }
-
-            public override PropertyDescriptorCollection GetProperties(Attribute[] attributes)
-            {
-                return Agrega(base.GetProperties(attributes));
-            }
-
-            private static PropertyDescriptorCollection Agrega(PropertyDescriptorCollection propias)
-            {
-                var todas = propias.Cast<PropertyDescriptor>().ToList();
-                for (int k = 1; k <= maximo; k++)
-                {
-                    todas.Add(new Propiedad(ServicioReportesSistemaConGantt<ReporteModulo1Base>.PREFIJOPERIODO + k, k));
-                    todas.Add(new Propiedad(ServicioReportesSistemaConGantt<ReporteModulo1Base>.PREFIJOBARRA + k, k));
-                }
-                return new PropertyDescriptorCollection(todas.ToArray(), true);
-            }
-        }
-
-        private sealed class Propiedad : PropertyDescriptor
-        {
-            private readonly int periodo;
-
-            public Propiedad(string nombre, int periodo) : base(nombre, null)
-            {
-                this.periodo = periodo;
-            }
-
-            public override Type ComponentType => typeof(TRow);
-            public override bool IsReadOnly => true;
-            public override Type PropertyType => typeof(decimal?);
-            public override bool CanResetValue(object component) => false;
-            public override void ResetValue(object component) { }
-            public override void SetValue(object component, object value) { }
-            public override bool ShouldSerializeValue(object component) => false;
-
-            public override object GetValue(object component)
-            {
-                var renglon = component as TRow;
-                return renglon == null ? null : Valor(renglon, periodo);
-            }
+            campos.Registra(cuantos);
         }
     }
 }
