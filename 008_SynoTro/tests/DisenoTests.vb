@@ -103,7 +103,7 @@ Public Class DisenoTests
 
     ''' <summary>
     ''' The whole design of a template as a user does it: quantities, a list and a frame dropped from the toolbox, the
-    ''' list's items written, a resource of the obra assigned to an item (the picker), a formula written and checked,
+    ''' list's items written, two resources of the obra assigned to an item (the picker), a formula written and checked,
     ''' the template saved with its resources, and reopened with the same controls, items, formula and resources.
     ''' </summary>
     Public Sub DisenarDePuntaAPunta()
@@ -136,9 +136,9 @@ Public Class DisenoTests
                                     End Sub))
                           m.MenuCEditarItems.PerformClick()
 
-                          ' The first item's resource: a row added to the resources of the item, its obra chosen and
-                          ' the resource picked from the obra's (the picker, searching by key).
-                          Asignar(m, CType(lista, ComboBox), 0, "TAB")
+                          ' The first item's resources: a row added to the resources of the item, its obra chosen and
+                          ' two resources picked from the obra's (the picker, searching by key).
+                          Asignar(m, CType(lista, ComboBox), 0, "TAB", "CEM")
 
                           ' The area's formula, checked by the formula editor.
                           Seleccionar(m, cantidades(2))
@@ -175,7 +175,7 @@ Public Class DisenoTests
             Assert.Equal(disenados, reabiertos)
             Assert.Equal({"Tabique", "Muro"}, items)
             Assert.Equal("LARGO*ANCHO", formula)
-            Assert.Equal({"CASA TAB01 8/0"}, recursos)
+            Assert.Equal({"CASA CEM01 8/0", "CASA TAB01 8/0"}, recursos)
             f.Close()
         End Using
     End Sub
@@ -884,7 +884,8 @@ Public Class DisenoTests
 
     ''' <summary>
     ''' Chooses the item of the list, adds a resource to it (the resources' menu, Agregar), sets its obra to CASA and
-    ''' picks resources with the picker: for each key, the first resource whose key starts with it.
+    ''' picks resources with the picker, opened by the "…" of the key's cell in the Recursos tab (the cell's editor
+    ''' open): for each key, the first resource whose key starts with it.
     ''' </summary>
     Friend Shared Sub Asignar(ByVal m As Matriz, ByVal lista As ComboBox, ByVal item As Integer, ByVal ParamArray claves() As String)
         lista.SelectedIndex = item
@@ -904,8 +905,16 @@ Public Class DisenoTests
                       Next
                       picker.SimpleButton1.PerformClick()
                   End Sub))
-        Dim v = m.Conceptos1.gridView1
-        GetType(Conceptos).GetMethod("repositoryItemButtonEdit1_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m.Conceptos1, New Object() {Nothing, Nothing})
+        m.panelContainer1.Visibility = DevExpress.XtraBars.Docking.DockVisibility.Visible
+        m.panelContainer1.ActiveChild = m.DockPanel1
+        Application.DoEvents()
+        Dim celdas As DataGridView = m.Conceptos1.gridControl1.Controls.OfType(Of DataGridView)().First()
+        Dim columna As Integer = celdas.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.HeaderText = "Clave").Index
+        celdas.CurrentCell = celdas(columna, m.Conceptos1.gridView1.FocusedRowHandle)
+        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New DataGridViewCellEventArgs(columna, celdas.CurrentCell.RowIndex)})
+        Application.DoEvents()
+        Dim editor As Control = m.Conceptos1.gridControl1.Controls.OfType(Of DevExpress.XtraEditors.ButtonEdit)().First()
+        editor.Controls.OfType(Of Panel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).First().PerformClick()
     End Sub
 
     ''' <summary>Clicks in the quantity and types its name.</summary>

@@ -17,6 +17,7 @@ namespace DevExpress.XtraGrid.Views.Base
     {
         InPlaceEditor inPlace;
         int inPlaceRow = -1;
+        GridColumn inPlaceColumn;
 
         internal void HookGrid(InnerGrid g)
         {
@@ -178,6 +179,7 @@ namespace DevExpress.XtraGrid.Views.Base
             var r = g.GetCellDisplayRectangle(col, row, false);
             r.Offset(g.Location);
             inPlaceRow = row;
+            inPlaceColumn = c;
             inPlace.Show(c.ColumnEdit, r, ValueOf(rows[row], c, c.FieldName),
                 v => { if (inPlaceRow >= 0 && inPlaceRow < rows.Count && !Equals(v, ValueOf(rows[inPlaceRow], c, c.FieldName))) SetCell(inPlaceRow, c, c.FieldName, v); },
                 v => RaiseCellValueChanging(inPlaceRow, c, v),

@@ -146,6 +146,7 @@ namespace DevExpress.XtraGrid.Views.Base
             {
                 source.SetValue(item, fieldName, value);
             }
+            if (rowHandle == inPlaceRow && column == inPlaceColumn) inPlace.Refresh(value);
             Grid?.InvalidateRow(rowHandle);
             if (column != null) CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(rowHandle, column, value));
         }
@@ -171,7 +172,7 @@ namespace DevExpress.XtraGrid.Views.Base
         internal string DisplayText(int rowHandle, GridColumn column, object value) => RowSource.Format(value, column.DisplayFormat.FormatString);
 
         /// <summary>Starts a new row at the end of the list and focuses it; it joins the list when
-        /// another row is focused or UpdateCurrentRow is called.</summary>
+        /// another row is focused, the filter changes or UpdateCurrentRow is called.</summary>
         public void AddNewRow() => AddNew(true);
 
         internal int AddNew(bool focus)
@@ -395,6 +396,7 @@ namespace DevExpress.XtraGrid.Views.Base
 
         internal void OnFilterChanged()
         {
+            CommitNew();
             dirty = true;
             EnsureRows();
         }

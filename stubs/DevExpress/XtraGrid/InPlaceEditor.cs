@@ -53,6 +53,15 @@ namespace DevExpress.XtraGrid.Internal
             owner.BeginInvoke((MethodInvoker)(() => { if (editor != null && !editor.ContainsFocus) Hide(true); }));
         }
 
+        /// <summary>Shows the value the cell got from the code while the editor is open.</summary>
+        public void Refresh(object value)
+        {
+            if (editor == null || posting) return;
+            editor.EditValueChanged -= OnChanged;
+            editor.EditValue = value;
+            editor.EditValueChanged += OnChanged;
+        }
+
         public void Post()
         {
             if (editor == null || posting) return;
