@@ -38,9 +38,6 @@ Partial Public Class Seleccion_Conceptos
         cbxTipoBusqueda.SelectedIndex = 0
         cbxEn.SelectedIndex = 1
         rbPor.Checked = True
-        ' The area the grid of the chosen kind fills: beside the catalogues, below the obra and the search.
-        GridX = Sel_Catalogos.Right + 4 : GridY = Obras.Bottom + 4
-        GridW = ClientSize.Width - GridX - 4 : GridH = SimpleButton1.Top - GridY - 6
         MostrarGrid(GridTodos)
     End Sub
 
@@ -61,6 +58,10 @@ Partial Public Class Seleccion_Conceptos
     End Function
 
     Private Sub MostrarGrid(ByVal grid As GridControl)
+        ' The area the grid of the chosen kind fills: beside the catalogues, below the obra and the search (as the
+        ' form is laid out now: it is scaled to its font when shown).
+        GridX = Sel_Catalogos.Right + 4 : GridY = Obras.Bottom + 4
+        GridW = ClientSize.Width - GridX - 4 : GridH = SimpleButton1.Top - GridY - 6
         For Each g As GridControl In Grids()
             g.Visible = g Is grid
         Next

@@ -232,7 +232,10 @@ namespace DevExpress.XtraNavBar
                 Enabled = link.Item.Enabled;
                 Margin = new Padding(0, 0, 0, 1);
                 Cursor = Cursors.Hand;
-                owner.Appearance.Item.ApplyTo(this);
+                // A link is drawn over its group's background: the item appearance gives its caption's colour and font.
+                var a = owner.Appearance.Item;
+                if (a.Options.UseForeColor && !a.ForeColor.IsEmpty) ForeColor = a.ForeColor;
+                if (a.Options.UseFont && a.Font != null) Font = a.Font;
                 if (!string.IsNullOrEmpty(link.Item.Hint)) ToolTipController.SetPlainHint(this, link.Item.Hint);
             }
 
