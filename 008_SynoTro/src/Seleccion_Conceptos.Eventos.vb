@@ -252,7 +252,7 @@ Partial Public Class Seleccion_Conceptos
     End Sub
 
     ' Leaving the grid ends its incremental search (the view's LostFocus).
-    Private Sub VistaMateriales_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles GridMateriales.Leave, GridTodos.Leave
+    Private Sub VistaMateriales_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles VistaMateriales.LostFocus, VistaTodos.LostFocus
         teclasBuscadas = ""
     End Sub
 

@@ -41,6 +41,7 @@ namespace DevExpress.XtraGrid.Views.Base
             g.KeyDown += OnGridKeyDown;
             g.MouseDown += OnGridMouseDown;
             g.MouseMove += OnGridMouseMove;
+            if (g.Parent != null) g.Parent.Leave += OnGridLeave;
         }
 
         internal void UnhookGrid(InnerGrid g)
@@ -65,6 +66,7 @@ namespace DevExpress.XtraGrid.Views.Base
             g.KeyDown -= OnGridKeyDown;
             g.MouseDown -= OnGridMouseDown;
             g.MouseMove -= OnGridMouseMove;
+            if (g.Parent != null) g.Parent.Leave -= OnGridLeave;
         }
 
         static GridColumn ColumnOf(DataGridView g, int index) => index >= 0 && index < g.ColumnCount ? g.Columns[index].Tag as GridColumn : null;
@@ -244,6 +246,7 @@ namespace DevExpress.XtraGrid.Views.Base
         void OnGridDoubleClick(object sender, EventArgs e) => RaiseDoubleClick(e);
         void OnGridKeyDown(object sender, KeyEventArgs e) => RaiseKeyDown(e);
         void OnGridMouseMove(object sender, MouseEventArgs e) => RaiseMouseMove(e);
+        void OnGridLeave(object sender, EventArgs e) => RaiseLostFocus(e);
 
         void OnGridMouseDown(object sender, MouseEventArgs e)
         {

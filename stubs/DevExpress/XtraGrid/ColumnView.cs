@@ -68,12 +68,14 @@ namespace DevExpress.XtraGrid.Views.Base
         public event KeyEventHandler KeyDown;
         public event MouseEventHandler MouseDown;
         public event MouseEventHandler MouseMove;
+        public event EventHandler LostFocus;
 
         internal void RaiseClick(EventArgs e) => Click?.Invoke(this, e);
         internal void RaiseDoubleClick(EventArgs e) => DoubleClick?.Invoke(this, e);
         internal void RaiseKeyDown(KeyEventArgs e) => KeyDown?.Invoke(this, e);
         internal void RaiseMouseDown(MouseEventArgs e) => MouseDown?.Invoke(this, e);
         internal void RaiseMouseMove(MouseEventArgs e) => MouseMove?.Invoke(this, e);
+        internal void RaiseLostFocus(EventArgs e) => LostFocus?.Invoke(this, e);
     }
 
     public abstract partial class ColumnView : BaseView
