@@ -117,6 +117,8 @@ Public Class ExploradorProyectos
         GridEnsamblados.RepositoryItems.AddRange(New DevExpress.XtraEditors.Repository.RepositoryItem() {RepositorBoton})
         ID = 0
         Cargar_Ensamblados()
+        ' Laid out again at the form's final size: its auto-scaling (by the font) ends after the Resize it raised.
+        ExploradorProyectos_Resize(Me, e)
 
         Exit Sub
 

@@ -13,7 +13,8 @@ Partial Public Class Principal
     ''' </summary>
     Private Sub Principal_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Inicializar()
-        If eBook Then Exit Sub
+        ' A hidden EBook run ends once its template has been used.
+        If eBook Then BeginInvoke(New MethodInvoker(AddressOf Close)) : Exit Sub
         InicializaLoad()
         If Not tieneExcel Then Exit Sub
         InitDrives()

@@ -511,9 +511,10 @@ Partial Public Class Principal
                 eBook = True
                 Me.Visible = False
             Else
-                ' Falls back to design mode when the project file is missing.
+                ' Falls back to design mode, with no obra, when the project file is missing.
                 Ejecucion_full = Obra_existente(ArgArray(1), ArgArray(2))
-                desdeOpus = True
+                desdeOpus = Ejecucion_full
+                If Not Ejecucion_full Then Recibido_Obra = "" : Recibido_Directorio = ""
             End If
         End If
         If Ejecucion_full Then

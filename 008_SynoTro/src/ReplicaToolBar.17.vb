@@ -335,8 +335,10 @@ L0:
     Private Sub CargaColeccionInicial()
         Dim Sql As String
         Dim c As OleDb.OleDbConnection = New OleDb.OleDbConnection
-        ' Loads only in full mode; the budget table is the work name with "P" appended.
-        If Ejecucion_full Then
+        ' Loads only in full mode and for OPUS's obra (a project's item has its own folder); the budget table is
+        ' the work name with "P" appended.
+        coleccionInicial.Clear()
+        If Ejecucion_full And Not Proyecto Then
             Fox_Conexion_Nueva(Recibido_Directorio, c, Estado)
             Sql = "select * from `" & Recibido_Obra & "P`"
             LLenar_DataSet(DsObra, TablaP, Sql, c, ObraP, False)

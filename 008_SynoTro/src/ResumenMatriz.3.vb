@@ -90,7 +90,8 @@ Partial Public Class ResumenMatriz
         ci.Show()
 
         If (Not Ensamblado And Not Es_Subsidiaria) Then
-            claveHP = txtClave.Text
+            ' A project's item keeps its concept as SYNOTRO: the project renames it to the item's key (Copiar_Ensamblado).
+            claveHP = If(Proyecto, "SYNOTRO", txtClave.Text)
             descripcionHP = txtDescripcion.Text
         Else
             If (Not Es_Subsidiaria) Then

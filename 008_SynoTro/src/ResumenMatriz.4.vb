@@ -106,7 +106,8 @@ Partial Public Class ResumenMatriz
             gridViewResumen = gv
             Call Obtener_Formato(Me)
 
-            If Not planet Then txtClave.Text = ""
+            ' A key given by OPUS (SeteaValoresOpus locks it) stays.
+            If Not planet And txtClave.Enabled Then txtClave.Text = ""
         Else
             treeResumen.Left = gridResumen.Left
             treeResumen.Top = gridResumen.Top
@@ -169,7 +170,9 @@ Partial Public Class ResumenMatriz
             End If
         Else
             btnEnviarEBook.Visibility = BarItemVisibility.Never
-            If Not Ejecucion_full Then
+            ' Planet's send is the host's (eBook mode); a project's item is sent to its own folder.
+            btnEnviarPlanet.Visibility = BarItemVisibility.Never
+            If Not Ejecucion_full And Not Proyecto Then
                 btnEnviarOPUS.Enabled = False
                 btnOPUS.Enabled = False
             Else

@@ -82,6 +82,7 @@ Module UtilidadesOpus
         'Me Situo en el Directorio Indicado
         ' Only a path that names a drive changes the drive; a path of this machine names none.
         If Drive_Disco Like "[A-Za-z]:*" Then ChDrive(Drive_Disco)
+        Dim Directorio_Actual As String = CurDir()
         ChDir(Drive_Disco)
 
         'verifico si el directorio existe, si no existe debo crearlo
@@ -89,6 +90,8 @@ Module UtilidadesOpus
         If Directorio_Creado = "" Then
             MkDir(Directorio_Nuevo1)
         End If
+        ' Back in the folder the program works in, where relative obra folders (a command line's) are found.
+        ChDir(Directorio_Actual)
 
         'Obtengo la Cantidad de Caracteres de la Obra Original
         Longitud_Obra_Copiar = Len(Obra_Origen)

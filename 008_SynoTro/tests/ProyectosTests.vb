@@ -29,28 +29,22 @@ Public Class ProyectosTests
 
     Private raiz, opus, proyecto As String
 
-    ' A start folder "Plantillas" with the project "Casa.pry" and the two items it takes, the template "Muro.mat" and
-    ' the assembly "Losa.ens"; an OPUS folder (its obras' list, cucb, and "Obras") that the registry names as OPUS
-    ' does; Config.Ini beside the program points the start at Plantillas.
+    ' The start folder "Plantillas" with the template "Muro.mat" on the obra CASA of OPUS (Uso), the project "Casa.pry"
+    ' and the assembly "Losa.ens" that it takes besides; Config.Ini beside the program points the start at Plantillas.
     Private Sub Preparar()
-        Dim base As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
-        For Each carpeta As String In {"Plantillas/Casa.pry", "Plantillas/Muro.mat", "Plantillas/Losa.ens", "OPUS/Obras"}
-            IO.Directory.CreateDirectory(IO.Path.Combine(base, carpeta))
-        Next
-        raiz = IO.Path.Combine(base, "Plantillas").Replace("/", "\")
-        opus = IO.Path.Combine(base, "OPUS").Replace("/", "\")
+        raiz = IO.Path.GetDirectoryName(Uso.Preparar().Replace("\", "/")).Replace("/", "\")
+        opus = IO.Path.Combine(IO.Path.GetDirectoryName(raiz.Replace("\", "/")), "OPUS").Replace("/", "\")
         proyecto = raiz & "\Casa.pry"
-        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", IO.Path.Combine(base, "registro"))
-        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\JalreRex\OPUSCMS").SetValue("Ruta", opus)
-        Sql(opus, "CREATE TABLE cucb (NOMBRE CHAR(30), DIRECTORIO CHAR(254))")
-        IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "Config.Ini"), "[INICIO]" & vbCrLf & "Path=" & raiz & vbCrLf)
+        For Each carpeta As String In {"Casa.pry", "Losa.ens"}
+            IO.Directory.CreateDirectory(IO.Path.Combine(raiz.Replace("\", "/"), carpeta))
+        Next
         ' The program's own templates folder, made beside it by its build.
         IO.Directory.CreateDirectory(IO.Path.Combine(Application.StartupPath, "Componentes", "Matrices"))
     End Sub
 
-    ' The project as ExploradorProyectos saves it (ENSEMP and a folder of OG tables per item), and what using its
-    ' items left there: the template Muro its concept SYNOTRO, a wall of 12.5 blocks; the assembly Losa its budget,
-    ' the chapter LOSAS with 12 m2 of the slab LOSA01 (0.02 t of cement each).
+    ' The project as ExploradorProyectos saves it (ENSEMP and a folder of OG tables per item), and what using the
+    ' assembly Losa left in its item: its budget, the chapter LOSAS with 12 m2 of the slab LOSA01 (0.02 t of cement
+    ' each). The template Muro's item is filled by using it (Usar_el_item).
     Private Sub Proyecto_con_items()
         IO.File.Copy(IO.Path.Combine(Application.StartupPath, "ENSEMP.dbf"), proyecto & "\ENSEMP.dbf")
         IO.File.Copy(IO.Path.Combine(Application.StartupPath, "ENSEMP.fpt"), proyecto & "\ENSEMP.fpt")
@@ -62,10 +56,6 @@ Public Class ProyectosTests
                 IO.File.Copy(archivo, proyecto & "\" & item & "\OG" & IO.Path.GetFileName(archivo).Substring(3), True)
             Next
         Next
-        Sql(proyecto & "\10",
-            "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (32, 'SYNOTRO', 'M2', 150, 'Muro de block')",
-            "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (1, 'BLOCK', 'PZA', 10, 'Block de concreto')",
-            "INSERT INTO OGF (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (32, 'SYNOTRO', 1, 'BLOCK', 12.5)")
         Sql(proyecto & "\20",
             "INSERT INTO OG1 (PRE_ID, PRE_IDUNI, PRE_TIP, PRE_NIVEL, PRE_IDPAD, PRE_VIS, PRE_COM, PRE_VOL) VALUES (1000, 1, 1, 1, 0, 'S', 'LOSAS', 0)",
             "INSERT INTO OG1 (PRE_ID, PRE_IDUNI, PRE_TIP, PRE_NIVEL, PRE_IDPAD, PRE_VIS, PRE_COM, PRE_VOL) VALUES (2000, 2, 0, 2, 1, 'S', 'LOSA01', 12)",
@@ -183,10 +173,18 @@ Public Class ProyectosTests
         Preparar()
         Proyecto_con_items()
         Desde_Principal(
-            Sub(f) f.Usar.PerformClick(),
+            Sub(f)
+                ' Started by OPUS for its obra CASA.
+                Uso.ComoLoIniciaOpus("MURO-01", "Muro")
+                f.Usar.PerformClick()
+            End Sub,
             Sub(v)
                 Dim g As GeneradorProyectos = DirectCast(v, GeneradorProyectos)
                 Assert.Equal({"Muro", "Losa"}, DirectCast(g.GridEnsamblados.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("ColClave")).ToArray())
+                ' The template's item used first (its "Abrir"): filled in, generated and sent, into the item's folder.
+                g.GridViewEns.FocusedRowHandle = 0
+                Responder(Uso.GenerarYEnviar("MURO-01"))
+                Llamar(g, "RepositorBoton_Click", g.RepositorBoton, EventArgs.Empty)
                 Crear_obra(g, "Prueba")
                 Assert.True(g.GridAgrupadores.Enabled)
                 ' The assembly with its chapters, and the template, dropped on the budget's level 0.
@@ -198,8 +196,9 @@ Public Class ProyectosTests
                 g.BtnGenerar.PerformClick()
             End Sub)
 
+        IO.File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
         Dim obra As String = opus & "\Obras\PRUEBA"
-        Assert.Equal({"PRUEBA"}, Leer(opus, "SELECT NOMBRE FROM cucb").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))).ToArray())
+        Assert.Contains("PRUEBA", Leer(opus, "SELECT NOMBRE FROM cucb").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))))
         ' The budget, each drop right after the row it fell on: the template's concept, under its item's name, at
         ' level 1; the chapter LOSAS (a grouper, described in A) holding 12 of LOSA01.
         Dim budget As DataTable = Leer(obra, "SELECT * FROM PRUEBA1 ORDER BY PRE_ID")
@@ -209,15 +208,18 @@ Public Class ProyectosTests
         Assert.Equal({"-", "+", "-"}, budget.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("PRE_SIGNO"))).ToArray())
         Assert.Equal(CInt(budget.Rows(1)("PRE_IDUNI")), CInt(budget.Rows(2)("PRE_IDPAD")))
         Assert.Equal({12D, 300D}, {CDec(budget.Rows(2)("PRE_VOL")), CDec(budget.Rows(2)("PRE_PRE"))})
+        ' The wall with the description its summary gave it.
+        Assert.Equal("Muro de block de 10 m", Trim(Leer(obra, "SELECT DESCRIPCIO FROM PRUEBAP WHERE NOMBRE = 'Muro'").Rows(0)(0)))
         Dim capitulos As DataTable = Leer(obra, "SELECT * FROM PRUEBAA")
         Assert.Equal(1, capitulos.Rows.Count)
         Assert.Equal(CInt(budget.Rows(1)("PRE_IDUNI")), CInt(capitulos.Rows(0)("IDUNI")))
         Assert.Equal("Losas de concreto", Trim(capitulos.Rows(0)("DESC")))
         ' The items' resources and analyses, each once, numbered 10 apart in the items' order.
-        Assert.Equal({"BLOCK", "CEMENTO", "LOSA01", "Muro"}, Leer(obra, "SELECT NOMBRE FROM PRUEBAP").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))).OrderBy(Function(c) c, StringComparer.Ordinal).ToArray())
+        Assert.Equal({"ARENA", "BLOCK15", "CEMENTO", "HERRAMIENTA", "LOSA01", "MORTERO", "Muro", "OFICIAL", "REVOLVEDORA"}, Leer(obra, "SELECT NOMBRE FROM PRUEBAP").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))).OrderBy(Function(c) c, StringComparer.Ordinal).ToArray())
         Dim analisis As DataTable = Leer(obra, "SELECT * FROM PRUEBAF ORDER BY CLAVENUM")
-        Assert.Equal({"Muro", "LOSA01"}, analisis.Rows.Cast(Of DataRow)().Select(Function(r) Trim(r("NOMBRE"))).ToArray())
-        Assert.Equal({10D, 20D}, analisis.Rows.Cast(Of DataRow)().Select(Function(r) CDec(r("CLAVENUM"))).ToArray())
+        Assert.Equal({"Muro BLOCK15", "Muro MORTERO", "MORTERO CEMENTO", "MORTERO ARENA", "Muro OFICIAL", "Muro REVOLVEDORA", "Muro HERRAMIENTA", "Muro ARENA", "LOSA01 CEMENTO"},
+                     analisis.Rows.Cast(Of DataRow)().Select(Function(r) Trim(r("NOMBRE")) & " " & Trim(r("COMPONENTE"))).ToArray())
+        Assert.Equal(Enumerable.Range(1, 9).Select(Function(i) 10D * i).ToArray(), analisis.Rows.Cast(Of DataRow)().Select(Function(r) CDec(r("CLAVENUM"))).ToArray())
         Assert.Equal(2000D, CDec(Leer(obra, "SELECT VERSION FROM PRUEBAC").Rows(0)(0)))
     End Sub
 

@@ -131,21 +131,18 @@ Public Class UsoTests
     End Sub
 
     ''' <summary>
-    ''' Started by OPUS for the obra CASA (its key and description for the concept in GenDesc.txt): the concept, under
-    ''' the key typed and with the description edited in the summary, is written to the OG tables beside the program
-    ''' with its analysis; the resources the obra has are not repeated (A_una_obra_sin_los_recursos: the others are).
+    ''' Started by OPUS for the obra CASA with the concept's key and description given (GenDesc.txt, option 2): the
+    ''' concept is OPUS's own: its analysis goes to the OG tables beside the program under that key, and no P record;
+    ''' the resources the obra has are not repeated (A_una_obra_sin_los_recursos: the others are).
     ''' </summary>
     Public Sub EnviarAOpus()
         Dim plantilla As String = Uso.Preparar()
         Using f As Principal = Abrir()
-            Uso.ComoLoIniciaOpus("MURO-01", "Muro")
+            Uso.ComoLoIniciaOpus("MURO-01", "Muro de block de 10 m con aplanado", "2")
             Responder(Uso.EnLaPlantilla(Sub(r)
                                             Uso.Llenar(r, 10, 2.5, 0, True)
                                             Responder(Sub(s)
-                                                          Dim resumen As ResumenMatriz = CType(s, ResumenMatriz)
-                                                          resumen.txtClave.Text = "MURO-01"
-                                                          resumen.txtDescripcion.Text = "Muro de block de 10 m con aplanado"
-                                                          resumen.btnOPUS.PerformClick()
+                                                          CType(s, ResumenMatriz).btnOPUS.PerformClick()
                                                       End Sub)
                                             r.btnGenerar.PerformClick()
                                         End Sub))
@@ -153,26 +150,22 @@ Public Class UsoTests
             f.Close()
         End Using
         File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
-        Dim p As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGP")
-        Assert.Equal({"MURO-01"}, p.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim()))
-        Assert.Equal(32, CInt(p.Rows(0)("prefijo")))
-        Assert.Equal("M2", CStr(p.Rows(0)("unidad")).Trim())
-        Assert.Equal("Muro de block de 10 m con aplanado", CStr(p.Rows(0)("descripcio")))
+        Assert.Equal(0, Uso.Fox(Application.StartupPath, "SELECT * FROM OGP").Rows.Count)
         Dim f2 As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGF ORDER BY clavenum")
         Assert.Equal({"MURO-01 BLOCK15 312.5", "MURO-01 MORTERO 0.5", "MURO-01 OFICIAL 2.5", "MURO-01 REVOLVEDORA 1.25", "MURO-01 HERRAMIENTA 0.03", "MURO-01 ARENA 0.75"},
                      f2.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim() & " " & CStr(x("componente")).Trim() & " " & CDec(x("cantidad")).ToString("0.####", Globalization.CultureInfo.InvariantCulture)))
     End Sub
 
     ''' <summary>
-    ''' Opened as an item of a project (the project's window names the item's folder as its obra, OG), the summary's
-    ''' Enviar writes the concept and its analysis into that folder, where the project reads its items from.
+    ''' Opened as an item of a project from the program's own start (the project's window names the item's folder as
+    ''' its obra, OG), the summary's Enviar writes the concept, as SYNOTRO, and its analysis into that folder, where
+    ''' the project reads its items from.
     ''' </summary>
     Public Sub EnviarAUnItemDeProyecto()
         Dim plantilla As String = Uso.Preparar()
         Dim item As String = IO.Path.Combine(IO.Path.GetDirectoryName(plantilla.Replace("\", "/")), "Casa.pry", "10")
         Directory.CreateDirectory(item)
         Using f As Principal = Abrir()
-            Uso.ComoLoIniciaOpus("MURO-01", "Muro")
             Proyecto = True
             ObraProy = "OG"
             PathObraProy = item.Replace("/", "\")
@@ -181,9 +174,8 @@ Public Class UsoTests
             f.UsarMatriz(plantilla)
             f.Close()
         End Using
-        File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
-        Assert.Contains("MURO-01", Uso.Fox(item, "SELECT * FROM OGP").Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim()))
-        Assert.Equal(6, Uso.Fox(item, "SELECT * FROM OGF WHERE nombre = 'MURO-01'").Rows.Count)
+        Assert.Contains("SYNOTRO", Uso.Fox(item, "SELECT * FROM OGP").Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim()))
+        Assert.Equal(6, Uso.Fox(item, "SELECT * FROM OGF WHERE nombre = 'SYNOTRO'").Rows.Count)
     End Sub
 
     ''' <summary>
@@ -806,8 +798,8 @@ Friend Module Uso
     End Function
 
     ''' <summary>As OPUS starts the program for the obra (the command line "CASA,folder") after leaving GenDesc.txt.</summary>
-    Public Sub ComoLoIniciaOpus(ByVal clave As String, ByVal descripcion As String)
-        File.WriteAllText(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"), clave & vbCrLf & "0" & vbCrLf & descripcion & vbCrLf)
+    Public Sub ComoLoIniciaOpus(ByVal clave As String, ByVal descripcion As String, Optional ByVal opcion As String = "0")
+        File.WriteAllText(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"), clave & vbCrLf & opcion & vbCrLf & descripcion & vbCrLf)
         Recibido_Obra = Obra
         Recibido_Directorio = DirObra.Replace("/", "\")
         Ejecucion_full = True
