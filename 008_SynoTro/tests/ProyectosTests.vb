@@ -44,8 +44,9 @@ Public Class ProyectosTests
 
     ' The project as ExploradorProyectos saves it (ENSEMP and a folder of OG tables per item), and what using the
     ' assembly Losa left in its item: its budget, the chapter LOSAS with 12 m2 of the slab LOSA01 (0.02 t of cement
-    ' each). The template Muro's item is filled by using it (Usar_el_item).
-    Private Sub Proyecto_con_items()
+    ' each); unless it is to be used, the template Muro's item as its summary sends it (its concept SYNOTRO, a wall of
+    ' 12.5 blocks).
+    Private Sub Proyecto_con_items(Optional ByVal usado As Boolean = True)
         IO.File.Copy(IO.Path.Combine(Application.StartupPath, "ENSEMP.dbf"), proyecto & "\ENSEMP.dbf")
         IO.File.Copy(IO.Path.Combine(Application.StartupPath, "ENSEMP.fpt"), proyecto & "\ENSEMP.fpt")
         Sql(proyecto, "INSERT INTO ENSEMP (ID, IDUNI, NIVEL, IDPAD, TIPO, ENSAMBLADO, CLAVE, DIRECTORIO) VALUES (10, 10, 1, 0, 0, 'Muro', 'Muro', '" & raiz & "\Muro.mat')",
@@ -63,6 +64,11 @@ Public Class ProyectosTests
             "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (32, 'LOSA01', 'M2', 300, 'Losa maciza')",
             "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (1, 'CEMENTO', 'TON', 2500, 'Cemento gris')",
             "INSERT INTO OGF (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (32, 'LOSA01', 1, 'CEMENTO', 0.02)")
+        If Not usado Then Exit Sub
+        Sql(proyecto & "\10",
+            "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (32, 'SYNOTRO', 'M2', 150, 'Muro de block')",
+            "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (1, 'BLOCK', 'PZA', 10, 'Block de concreto')",
+            "INSERT INTO OGF (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (32, 'SYNOTRO', 1, 'BLOCK', 12.5)")
     End Sub
 
     Private Shared Sub Sql(ByVal carpeta As String, ByVal ParamArray ordenes() As String)
@@ -171,7 +177,7 @@ Public Class ProyectosTests
 
     Public Sub Generar_obra_nueva()
         Preparar()
-        Proyecto_con_items()
+        Proyecto_con_items(usado:=False)
         Desde_Principal(
             Sub(f)
                 ' Started by OPUS for its obra CASA.
@@ -274,7 +280,7 @@ Public Class ProyectosTests
             Sub(v)
                 Dim g As GeneradorProyectos = DirectCast(v, GeneradorProyectos)
                 ' Chosen from OPUS's list and opened: the budget comes back under level 0, with its descriptions.
-                g.ListaObras.Items(0).Selected = True
+                g.ListaObras.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "PRUEBA").Selected = True
                 Assert.Equal("PRUEBA", g.TxtObraNueva.Text)
                 g.BtnAbrir.PerformClick()
                 Dim filas As DataRow() = Presupuesto(g)
