@@ -191,11 +191,22 @@ L0:
         ActualizaSalidaExcelTextbox(CType(sender, TextBox))
     End Sub
 
+    ' True from a refusal until its box has the focus back: the message box takes the focus from the box being left,
+    ' and Mono raises Leave before that and LostFocus at it, so the check answers once per leaving.
+    Private verificando As Boolean
+
+    Private Sub Devolver_Foco(ByVal caja As Control)
+        caja.Select()
+        verificando = False
+    End Sub
+
     Public Sub Verifica_Cantidades_Texto(sender As Object, e As System.EventArgs)
         On Error GoTo L0
         Dim resultadoControl As Boolean
         Dim Controles As New Variables_Globales.DatosControlesItems
         Dim cantTemp As Double = 0
+        If verificando Then Exit Sub
+        verificando = True
         If Not IsNumeric(CType(sender, TextBox).Text) And Not CType(sender, TextBox).Text = "" Then
             MsgBox("Debe Ingresar una Cantidad", vbInformation, "SynoTro")
             CType(sender, TextBox).Text = ""
@@ -215,17 +226,19 @@ L0:
                         Titulo(2) = "mayor o igual que " & Controles.Min & " y menor o igual que " & Controles.Max
                         mensaje = Centrar_MsgBox(Titulo, 2)
                         MsgBox(mensaje, MsgBoxStyle.Critical, "Valor Incorrecto")
-                        CType(sender, Control).Select()
                     Else
                         ' A non-empty MultiSelect on a text control replaces the standard range
                         ' message with its own text.
                         mensaje = Controles.MultiSelect
                         MsgBox(mensaje, MsgBoxStyle.Critical, "Valor Incorrecto")
-                        CType(sender, Control).Select()
                     End If
+                    ' The focus goes back to the box once the focus change that left it has ended.
+                    BeginInvoke(New Action(Of Control)(AddressOf Devolver_Foco), sender)
+                    Exit Sub
                 End If
             End If
         End If
+        verificando = False
 
         Exit Sub
 L0:
@@ -237,6 +250,7 @@ L0:
                 cantTemp = 0
                 Resume Next
             Case Else
+                verificando = False
                 Titulo(1) = "Verifica Cantidades Texto"
                 Titulo(2) = Err.Number & ": " & Err.Description
                 mensaje = Centrar_MsgBox(Titulo, 2)

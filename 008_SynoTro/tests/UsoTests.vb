@@ -53,6 +53,11 @@ Public Class UsoTests
     End Sub
 
     <Fact>
+    Public Sub Un_valor_fuera_de_sus_topes_se_avisa_una_vez_y_vuelve_a_su_casilla()
+        Correr("UsoTests.ValoresTope")
+    End Sub
+
+    <Fact>
     Public Sub Numeros_generadores_llevan_valores_y_claves_a_la_hoja()
         Correr("UsoTests.NumerosGeneradores")
     End Sub
@@ -326,6 +331,43 @@ Public Class UsoTests
         Assert.Contains("230.11", texto)
         Assert.Contains("Precio de venta:", texto)
         Assert.Contains("4,832.23", texto)
+    End Sub
+
+    ''' <summary>
+    ''' Alto limited to 0.08-0.3 (Valores Tope): leaving it with 2.5 for Largo says "Valor Incorrecto" once and puts the
+    ''' focus back in Alto; within its limits the focus goes on.
+    ''' </summary>
+    Public Sub ValoresTope()
+        Dim plantilla As String = Uso.Preparar()
+        Dim cn As SqlCeConnection
+        SqlConexionNueva(IO.Path.Combine(plantilla.Replace("\", "/"), sqlFileName), cn, True)
+        Call New SqlCeCommand("UPDATE GenioCTL SET Minimo = 0.08, Maximo = 0.3 WHERE Name = 2", cn).ExecuteNonQuery()
+        SqlCerrarConexion(cn)
+        Dim avisos As Integer
+        Dim foco As String = ""
+        Using f As Principal = Abrir()
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Dim largo As Control = Uso.Buscar(r, "1"), alto As Control = Uso.Buscar(r, "2")
+                                            alto.Select()
+                                            alto.Text = "2.5"
+                                            Responder(Sub(m)
+                                                          avisos += 1
+                                                          m.DialogResult = DialogResult.OK
+                                                      End Sub)
+                                            largo.Select()
+                                            Esperar(1000)
+                                            foco = If(r.ActiveControl Is alto, "Alto", "")
+                                            alto.Text = "0.15"
+                                            largo.Select()
+                                            Esperar(500)
+                                            foco &= If(r.ActiveControl Is largo, " Largo", "")
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Assert.Equal(1, avisos)
+        Assert.Equal("Alto Largo", foco)
     End Sub
 
     ''' <summary>Porcentajes from the template's window (BtnPtj) keeps the lines typed in Genio.ptj.</summary>
