@@ -137,10 +137,9 @@ Partial Public Class Principal
                         NombreDeMatriz = Variables_Globales.ObtenerNombreMatriz(full)
                         Nombre = NombreDeMatriz.Replace(".mat", "")
                         If ValidoNombreArchivo(Nueva.GetDisplayText("Nombre2")) Then
-                            ' The old name is cut out of the full path and the new name plus
-                            ' ".mat" is put in its place, so only a sibling with the same new name
-                            ' counts as a clash.
-                            If Not Directory.Exists(full.Replace(Nombre & ".mat", "") & Nueva.GetDisplayText("Nombre2") & ".mat") Then
+                            ' The folder to be made (the new name with the suffix added below)
+                            ' must not exist yet.
+                            If Not Directory.Exists(full.Replace(Nombre, Nueva.GetDisplayText("Nombre2")) & IIf(Variables_Globales.Wizard, ".wiz", "") & IIf(Ensamblado, ".ens", "") & IIf(Proyecto, ".pry", "")) Then
                                 DirectorioMatrices = full.Replace(Nombre, Nueva.GetDisplayText("Nombre2"))
                                 Nueva.SetValue("FullName2", DirectorioMatrices)
                                 ' The suffixes are added in this order (.wiz, then .ens, then

@@ -64,7 +64,7 @@ Public Class ExploradorTests
     Private Shared Sub Escribir(ByVal f As Principal, ByVal texto As String)
         Esperar()
         Dim rejilla As DataGridView = Controles(f.treeList2).OfType(Of DataGridView)().First()
-        Assert.True(rejilla.IsCurrentCellInEditMode, "no se abrió el editor del nombre")
+        Assert.True(rejilla.IsCurrentCellInEditMode AndAlso rejilla.EditingControl.Focused, "no se abrió el editor del nombre")
         rejilla.EditingControl.Text = texto
         f.treeList2.EndCurrentEdit()
         Esperar()
@@ -235,17 +235,18 @@ Public Class ExploradorTests
 
     Public Sub Un_nombre_repetido_o_con_caracteres_prohibidos_se_pide_de_nuevo()
         Dim inicio As String = CarpetaDeInicio()
+        IO.Directory.CreateDirectory(Local(inicio & "\Losa.ens"))
         Using f As Principal = Abrir()
-            f.MatrizNueva.PerformClick()
+            f.BtnEnsamblado.PerformClick()
             Responder(Contestar(DialogResult.OK))
-            Escribir(f, "Caja")
+            Escribir(f, "Losa")
             Assert.Equal(0, RespuestasPendientes)
             Responder(Contestar(DialogResult.OK))
-            Escribir(f, "Mu/ro")
+            Escribir(f, "Lo/sa")
             Assert.Equal(0, RespuestasPendientes)
             Escribir(f, "Muro")
-            Assert.True(IO.Directory.Exists(Local(inicio & "\Muro.mat")))
-            Assert.Equal(2, IO.Directory.GetDirectories(Local(inicio), "*.mat").Length)
+            Assert.True(IO.Directory.Exists(Local(inicio & "\Muro.ens")))
+            Assert.Equal(2, IO.Directory.GetDirectories(Local(inicio), "*.ens").Length)
             f.Close()
         End Using
     End Sub

@@ -29,7 +29,7 @@ namespace DevExpress.XtraTreeList
             g.CurrentCellChanged += OnCurrentCellChanged;
             g.SelectionChanged += OnGridSelectionChanged;
             g.CellBeginEdit += OnCellBeginEdit;
-            g.CellEndEdit += (s, e) => SetState(TreeListState.Regular);
+            g.CellEndEdit += (s, e) => { endingEdit = true; try { SetState(TreeListState.Regular); } finally { endingEdit = false; } };
             g.EditingControlShowing += (s, e) => SetState(TreeListState.Editing);
             g.CellClick += OnCellClick;
             g.ColumnHeaderMouseClick += OnHeaderClick;

@@ -30,7 +30,7 @@ namespace DevExpress.XtraTreeList
         IBindingList watched;
         object dataSource;
         string dataMember = "";
-        bool nodesDirty, shownDirty = true, syncing;
+        bool nodesDirty, shownDirty = true, syncing, endingEdit;
         int initCount, updateCount, unboundLoad, lastId;
         TreeListNode focusedNode;
         TreeListState state;
@@ -550,6 +550,8 @@ namespace DevExpress.XtraTreeList
         public void ShowEditor()
         {
             if (!OptionsBehavior.Editable) return;
+            // Asked while the grid is still ending an edit (a StateChanged handler): the editor opens once it has ended.
+            if (endingEdit && IsHandleCreated) { BeginInvoke((MethodInvoker)ShowEditor); return; }
             ShowFocus();
             var cell = Grid.CurrentCell;
             if (cell != null) Grid.BeginEdit(true);
