@@ -528,21 +528,29 @@ Public Class ExploradorTests
 
 #Region "Drag and drop"
 
-    ''' <summary>Drops what was dragged on the left tree's node, at the node's place on the screen (scrolled into view).</summary>
-    Private Shared Sub Soltar(ByVal f As Principal, ByVal destino As TreeListNode, ByVal datos As Object, ByVal teclas As Integer)
+    ''' <summary>Drags what was picked over the left tree, crossing the nodes named on the way, and drops it on the destination
+    ''' node, at their places on the screen as they show when the drag starts; the tree list hands the drag on.</summary>
+    Private Shared Sub Soltar(ByVal f As Principal, ByVal destino As TreeListNode, ByVal datos As Object, ByVal teclas As Integer, ByVal ParamArray cruzados() As TreeListNode)
         Dim rejilla As DataGridView = Controles(f.treeList1).OfType(Of DataGridView)().First()
+        Dim puntos As List(Of Drawing.Point) = cruzados.Concat({destino}).Select(Function(n) Sobre(f, rejilla, n)).ToList()
+        Dim arrastre As New DataObject(datos)
+        For Each p As Drawing.Point In puntos
+            Dim encima As New DragEventArgs(arrastre, teclas, p.X, p.Y, DragDropEffects.All, DragDropEffects.Move)
+            GetType(DataGridView).GetMethod("OnDragOver", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(rejilla, {encima})
+        Next
+        Dim e As New DragEventArgs(arrastre, teclas, puntos.Last().X, puntos.Last().Y, DragDropEffects.All, DragDropEffects.Move)
+        GetType(DataGridView).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(rejilla, {e})
+    End Sub
+
+    ''' <summary>The middle of the node's row on the screen.</summary>
+    Private Shared Function Sobre(ByVal f As Principal, ByVal rejilla As DataGridView, ByVal nodo As TreeListNode) As Drawing.Point
         For fila As Integer = 0 To rejilla.RowCount - 1
-            rejilla.FirstDisplayedScrollingRowIndex = fila
             Dim r As Drawing.Rectangle = rejilla.GetRowDisplayRectangle(fila, True)
             Dim p As Drawing.Point = rejilla.PointToScreen(New Drawing.Point(r.Left + r.Width \ 2, r.Top + r.Height \ 2))
-            If f.treeList1.GetHitInfo(f.treeList1.PointToClient(p)).Node Is destino Then
-                Dim e As New DragEventArgs(New DataObject(datos), teclas, p.X, p.Y, DragDropEffects.All, DragDropEffects.Move)
-                Manejar(f, "treeList1_DragDrop", f.treeList1, e)
-                Exit Sub
-            End If
+            If r.Height > 0 AndAlso f.treeList1.GetHitInfo(f.treeList1.PointToClient(p)).Node Is nodo Then Return p
         Next
-        Assert.True(False, "sin fila para " & destino.GetDisplayText("FullName"))
-    End Sub
+        Assert.True(False, "sin fila para " & nodo.GetDisplayText("FullName"))
+    End Function
 
     Public Sub Arrastrar_una_plantilla_a_una_carpeta_la_mueve_y_con_Ctrl_la_copia()
         Dim inicio As String = CarpetaDeInicio()
@@ -577,15 +585,22 @@ Public Class ExploradorTests
     Public Sub Arrastrar_una_carpeta_del_arbol_a_otra()
         Dim inicio As String = CarpetaDeInicio()
         IO.Directory.CreateDirectory(Local(inicio & "\Casas\Norte"))
+        IO.Directory.CreateDirectory(Local(inicio & "\Lotes\Sur"))
         Using f As Principal = Abrir()
             Dim inicial As TreeListNode = f.treeList1.FocusedNode
             Dim casas As TreeListNode = inicial.Nodes.Cast(Of TreeListNode)().First(Function(n) n.GetDisplayText("Nombre") = "Casas")
             Dim obras As TreeListNode = inicial.Nodes.Cast(Of TreeListNode)().First(Function(n) n.GetDisplayText("Nombre") = "Obras")
+            Dim lotes As TreeListNode = inicial.Nodes.Cast(Of TreeListNode)().First(Function(n) n.GetDisplayText("Nombre") = "Lotes")
+            ' Obras dropped on the lower of Casas and Lotes, the pointer crossing the upper one (whose folder doesn't open).
+            Dim rejilla As DataGridView = Controles(f.treeList1).OfType(Of DataGridView)().First()
+            Dim arriba As TreeListNode = If(Sobre(f, rejilla, casas).Y < Sobre(f, rejilla, lotes).Y, casas, lotes)
+            Dim abajo As TreeListNode = If(arriba Is casas, lotes, casas)
             Manejar(f, "treeList1_MouseLeave", f.treeList1, EventArgs.Empty)
-            Soltar(f, obras, casas, 0)
-            Assert.True(IO.Directory.Exists(Local(inicio & "\Obras\Casas\Norte")))
-            Assert.False(IO.Directory.Exists(Local(inicio & "\Casas")))
-            Assert.Equal(inicio & "\Obras\Casas", casas.GetDisplayText("FullName"))
+            Soltar(f, abajo, obras, 0, arriba)
+            Assert.False(arriba.Expanded)
+            Assert.True(IO.Directory.Exists(Local(abajo.GetDisplayText("FullName") & "\Obras")))
+            Assert.False(IO.Directory.Exists(Local(inicio & "\Obras")))
+            Assert.Equal(inicio & "\" & abajo.GetDisplayText("Nombre") & "\Obras", obras.GetDisplayText("FullName"))
             f.Close()
         End Using
     End Sub

@@ -189,6 +189,9 @@ namespace DevExpress.XtraGrid
             return first?.Index ?? -1;
         }
 
+        /// <summary>Moves the current cell without scrolling it into view.</summary>
+        internal void SetCurrentCellQuietly(int column, int row) => SetCurrentCellAddressCore(column, row, true, false, false);
+
         /// <summary>Lets the view see keys (Enter, Delete...) before the grid acts on them.</summary>
         public event KeyEventHandler PreviewKey;
 

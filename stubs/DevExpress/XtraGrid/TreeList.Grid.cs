@@ -17,7 +17,8 @@ namespace DevExpress.XtraTreeList
     public partial class TreeList
     {
         Point dragStart = Point.Empty;
-        TreeListNode dragNode;
+        TreeListNode dragNode, dragOverNode;
+        Timer expandTimer;
 
         void HookGrid()
         {
@@ -47,10 +48,23 @@ namespace DevExpress.XtraTreeList
             g.MouseMove += OnGridMouseMove;
             g.MouseEnter += (s, e) => OnMouseEnter(e);
             g.MouseLeave += (s, e) => OnMouseLeave(e);
-            g.DragEnter += (s, e) => OnDragEnter(e);
-            g.DragOver += (s, e) => OnDragOver(e);
+            g.DragEnter += (s, e) => WithKeys(e, OnDragEnter);
+            g.DragOver += (s, e) => WithKeys(e, OnDragOver);
             g.DragLeave += (s, e) => OnDragLeave(e);
-            g.DragDrop += (s, e) => OnDragDrop(e);
+            g.DragDrop += (s, e) => WithKeys(e, OnDragDrop);
+        }
+
+        /// <summary>Mono hands on a drag's events with no key state: it is made from the buttons and keys held, as Windows
+        /// gives it (1 left, 2 right, 4 Shift, 8 Ctrl, 16 middle, 32 Alt), and the effect chosen goes back.</summary>
+        void WithKeys(DragEventArgs e, Action<DragEventArgs> raise)
+        {
+            var b = MouseButtons;
+            var k = ModifierKeys;
+            int state = ((b & MouseButtons.Left) != 0 ? 1 : 0) | ((b & MouseButtons.Right) != 0 ? 2 : 0) | ((k & Keys.Shift) != 0 ? 4 : 0)
+                | ((k & Keys.Control) != 0 ? 8 : 0) | ((b & MouseButtons.Middle) != 0 ? 16 : 0) | ((k & Keys.Alt) != 0 ? 32 : 0);
+            var a = new DragEventArgs(e.Data, e.KeyState == 0 ? state : e.KeyState, e.X, e.Y, e.AllowedEffect, e.Effect);
+            raise(a);
+            e.Effect = a.Effect;
         }
 
         MouseEventArgs Translate(MouseEventArgs e)
@@ -280,6 +294,8 @@ namespace DevExpress.XtraTreeList
             BeforeDragNode?.Invoke(this, be);
             if (!be.CanDrag) return;
             SetState(TreeListState.NodeDragging);
+            // The drag takes the mouse from the tree list: on Windows it gets MouseLeave then, under Mono it doesn't.
+            OnMouseLeave(EventArgs.Empty);
             try { DoDragDrop(new DataObject(typeof(TreeListNode).FullName, node), DragDropEffects.Move | DragDropEffects.Copy); }
             finally { SetState(TreeListState.Regular); }
         }
@@ -289,17 +305,33 @@ namespace DevExpress.XtraTreeList
             if (OptionsBehavior.DragNodes && drgevent.Data.GetData(typeof(TreeListNode)) is TreeListNode n && n.TreeList == this)
                 drgevent.Effect = DragDropEffects.Move;
             base.OnDragOver(drgevent);
-            if (OptionsBehavior.ExpandNodeOnDrag)
+            if (!OptionsBehavior.ExpandNodeOnDrag) return;
+            // A collapsed node opens once the drag has stayed over it a while, not each node the pointer crosses.
+            var hit = GetHitInfo(PointToClient(new Point(drgevent.X, drgevent.Y))).Node;
+            if (hit == dragOverNode) return;
+            dragOverNode = hit;
+            if (expandTimer == null)
             {
-                var hit = GetHitInfo(PointToClient(new Point(drgevent.X, drgevent.Y)));
-                if (hit.Node != null && hit.Node.HasChildren && !hit.Node.Expanded) hit.Node.Expanded = true;
+                expandTimer = new Timer { Interval = 800 };
+                expandTimer.Tick += (s, e) => { expandTimer.Stop(); if (dragOverNode != null && dragOverNode.HasChildren) dragOverNode.Expanded = true; };
             }
+            expandTimer.Stop();
+            if (hit != null && hit.HasChildren && !hit.Expanded) expandTimer.Start();
+        }
+
+        protected override void OnDragLeave(EventArgs e)
+        {
+            dragOverNode = null;
+            expandTimer?.Stop();
+            base.OnDragLeave(e);
         }
 
         /// <summary>After the DragDrop handlers, a node of this tree dropped on another (and not refused
         /// with Effect None) moves under it.</summary>
         protected override void OnDragDrop(DragEventArgs drgevent)
         {
+            dragOverNode = null;
+            expandTimer?.Stop();
             base.OnDragDrop(drgevent);
             if (!OptionsBehavior.DragNodes || drgevent.Effect == DragDropEffects.None) return;
             if (!(drgevent.Data.GetData(typeof(TreeListNode)) is TreeListNode node) || node.TreeList != this) return;

@@ -32,7 +32,7 @@ namespace DevExpress.XtraTreeList
         string dataMember = "";
         bool nodesDirty, shownDirty = true, syncing, endingEdit;
         int initCount, updateCount, unboundLoad, lastId;
-        TreeListNode focusedNode;
+        TreeListNode focusedNode, currentNode;
         TreeListState state;
         InPlaceEditor inPlace;
 
@@ -741,7 +741,10 @@ namespace DevExpress.XtraTreeList
                     if (dc != null) col = dc.Index;
                 }
                 if (col < 0) return;
-                if (Grid.CurrentCell == null || Grid.CurrentCell.RowIndex != r || Grid.CurrentCell.ColumnIndex != col) Grid.CurrentCell = Grid.Rows[r].Cells[col];
+                // The focused node only moved to another row (nodes opened or closed above it): the tree keeps its scroll.
+                if (Grid.CurrentCell != null && currentNode == focusedNode && Grid.CurrentCell.RowIndex != r && Grid.CurrentCell.ColumnIndex == col) Grid.SetCurrentCellQuietly(col, r);
+                else if (Grid.CurrentCell == null || Grid.CurrentCell.RowIndex != r || Grid.CurrentCell.ColumnIndex != col) Grid.CurrentCell = Grid.Rows[r].Cells[col];
+                currentNode = focusedNode;
                 if (!OptionsSelection.MultiSelect) { Grid.ClearSelection(); Grid.Rows[r].Selected = true; }
                 else foreach (var n in Selection) { int i = shown.IndexOf(n); if (i >= 0) Grid.Rows[i].Selected = true; }
             }
