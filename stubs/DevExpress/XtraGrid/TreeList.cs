@@ -30,9 +30,9 @@ namespace DevExpress.XtraTreeList
         IBindingList watched;
         object dataSource;
         string dataMember = "";
-        bool nodesDirty, shownDirty = true, syncing;
+        bool nodesDirty, shownDirty = true, syncing, endingEdit;
         int initCount, updateCount, unboundLoad, lastId;
-        TreeListNode focusedNode;
+        TreeListNode focusedNode, currentNode;
         TreeListState state;
         InPlaceEditor inPlace;
 
@@ -550,6 +550,8 @@ namespace DevExpress.XtraTreeList
         public void ShowEditor()
         {
             if (!OptionsBehavior.Editable) return;
+            // Asked while the grid is still ending an edit (a StateChanged handler): the editor opens once it has ended.
+            if (endingEdit && IsHandleCreated) { BeginInvoke((MethodInvoker)ShowEditor); return; }
             ShowFocus();
             var cell = Grid.CurrentCell;
             if (cell != null) Grid.BeginEdit(true);
@@ -739,7 +741,10 @@ namespace DevExpress.XtraTreeList
                     if (dc != null) col = dc.Index;
                 }
                 if (col < 0) return;
-                if (Grid.CurrentCell == null || Grid.CurrentCell.RowIndex != r || Grid.CurrentCell.ColumnIndex != col) Grid.CurrentCell = Grid.Rows[r].Cells[col];
+                // The focused node only moved to another row (nodes opened or closed above it): the tree keeps its scroll.
+                if (Grid.CurrentCell != null && currentNode == focusedNode && Grid.CurrentCell.RowIndex != r && Grid.CurrentCell.ColumnIndex == col) Grid.SetCurrentCellQuietly(col, r);
+                else if (Grid.CurrentCell == null || Grid.CurrentCell.RowIndex != r || Grid.CurrentCell.ColumnIndex != col) Grid.CurrentCell = Grid.Rows[r].Cells[col];
+                currentNode = focusedNode;
                 if (!OptionsSelection.MultiSelect) { Grid.ClearSelection(); Grid.Rows[r].Selected = true; }
                 else foreach (var n in Selection) { int i = shown.IndexOf(n); if (i >= 0) Grid.Rows[i].Selected = true; }
             }
