@@ -124,7 +124,6 @@ Partial Class DlgCrearProyecto
         '
         'brtnCrearProyecto
         '
-        Me.brtnCrearProyecto.DialogResult = System.Windows.Forms.DialogResult.Yes
         Me.brtnCrearProyecto.Location = New System.Drawing.Point(319, 287)
         Me.brtnCrearProyecto.Name = "brtnCrearProyecto"
         Me.brtnCrearProyecto.Size = New System.Drawing.Size(75, 23)

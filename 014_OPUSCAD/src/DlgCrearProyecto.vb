@@ -35,11 +35,12 @@ Public Class DlgCrearProyecto
     End Sub
 
     ''' <summary>
-    ''' This handler runs before the close that the button's DialogResult starts, so FormClosing
-    ''' sees the result.
+    ''' The dialog's result is set here, after the check, so FormClosing sees the check's result
+    ''' (Mono closes a modal form as soon as a button sets it, before the button's Click).
     ''' </summary>
     Private Sub brtnCrearProyecto_Click(sender As Object, e As EventArgs) Handles brtnCrearProyecto.Click
         crear = CreaProyecto()
+        DialogResult = DialogResult.Yes
     End Sub
 
 #End Region

@@ -4,8 +4,21 @@ Public Class ProyectoTests
     <Fact>
     Public Sub CrearProyectoHaceLaBaseConSusTablasYLaAbre()
         Using s As New Sesion
-            Dim poc = s.CrearProyecto("Obra")
+            ' Crear with no name first: the code's message, and the dialog stays open.
+            Dim abierto As Boolean
+            s.Responder(Sub(f)
+                            Dim d = DirectCast(f, DlgCrearProyecto)
+                            d.btnEditDirectorio.Text = s.Carpeta
+                            d.brtnCrearProyecto.PerformClick()
+                            abierto = d.DialogResult = DialogResult.None
+                            d.txtProyecto.Text = "Obra"
+                            d.brtnCrearProyecto.PerformClick()
+                        End Sub, Sesion.Aceptar)
+            s.Opus.btnBarCrearProyecto.PerformClick()
+            Dim poc = Path.Combine(s.Carpeta, "Obra.poc")
 
+            Assert.True(abierto)
+            Assert.Equal(0, s.Pendientes)
             Assert.True(File.Exists(poc))
             Assert.True(s.Opus.btnBarAbrirPlano.Enabled)
             Assert.Equal(0, s.Consulta("SELECT * FROM REFERENCIAS").Rows.Count)
