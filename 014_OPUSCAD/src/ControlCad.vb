@@ -903,7 +903,8 @@ Public Class ControlCad
         ret = VdFramedControl1.BaseControl.ActiveDocument.ActionUtility.getUserEntity(fig, objfig)
 
         If Not IsNothing(fig) Then
-
+            listaEntidades.Clear()
+            listaEntidades.Add(fig)
             GetLengthAndArea(fig, longitud, m_Linear)
             ' Only the area is returned, multiplied once by escala, so area 12.5 with escala 2
             ' returns 25. An unsupported type returns -escala, because GetLengthAndArea reports

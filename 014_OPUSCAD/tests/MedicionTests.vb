@@ -61,11 +61,13 @@ Public Class MedicionTests
             Preparar(s, "D2")
             s.Opus.btnBarMedirArea.PerformClick()
             s.Opus.btnBarFactorEscala.EditValue = 3
-            s.Dar(Figuras(Of vdPolyline)(s).Single())
+            Dim figura = Figuras(Of vdPolyline)(s).Single()
+            s.Dar(figura)
             s.Responder(Sesion.Si)
             s.Opus.btnBarEntidades.PerformClick()
 
             Assert.Equal(36.0, CDbl(s.Celda("D2")))
+            Assert.Equal(figura.Handle.Value.ToString, s.Consulta("SELECT Handle FROM REFERENCIAS WHERE CeldaExcel = 'D2'").Rows(0)(0))
         End Using
     End Sub
 
