@@ -58,6 +58,23 @@ Public Class HojaTests
     End Sub
 
     <Fact>
+    Public Sub FormulaErroneaSeRechazaYLaCeldaQueda()
+        Using s As New Sesion
+            s.AbrirHoja("generadora.xls")
+            s.Opus.SeteaValorCelda("B4", "8")
+            s.IrA("B4")
+            Dim barra = Sesion.Controles(s.Opus.SpreadSheet).OfType(Of SpreadsheetGear.Windows.Forms.FormulaBar).Single()
+            Dim caja = Sesion.Controles(barra).OfType(Of TextBox).Single()
+            caja.Text = "=B4/"
+            s.Responder(Sesion.Aceptar)
+            Sesion.Llamar(caja, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+
+            Assert.Equal(0, s.Pendientes)
+            Assert.Equal("8", s.Celda("B4"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GrisesPesanRojoVerdeYAzul()
         Using s As New Sesion
             Dim color As New Bitmap(2, 1)

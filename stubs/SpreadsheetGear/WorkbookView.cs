@@ -173,9 +173,15 @@ namespace SpreadsheetGear.Windows.Forms
             foreach (var (row, col, text) in edits)
             {
                 ICell cell = CellAt(row, col, true);
-                before.Add((row, col, Cell.Entry(cell, Culture)));
+                string was = Cell.Entry(cell, Culture);
+                try { Cell.Enter(cell, text, Culture); }
+                catch (NPOI.SS.Formula.FormulaParseException)
+                {
+                    MessageBox.Show(FindForm(), "The formula contains an error: " + text, "SpreadsheetGear", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    continue;
+                }
+                before.Add((row, col, was));
                 after.Add((row, col, text));
-                Cell.Enter(cell, text, Culture);
             }
             if (undoable) ActiveCommandManager.Done(ActiveWorksheet, before, after);
             workbook.OnChanged();
@@ -269,6 +275,9 @@ namespace SpreadsheetGear.Windows.Forms
             readonly WorkbookView view;
 
             internal Grid(WorkbookView view) { this.view = view; }
+
+            // A click gives the sheet the keyboard, also when it was the active control before a dialog took the focus.
+            protected override void OnMouseDown(MouseEventArgs e) { Focus(); base.OnMouseDown(e); }
 
             protected override void OnHandleCreated(EventArgs e) => view.Quietly(() => base.OnHandleCreated(e));
 
