@@ -133,11 +133,20 @@ Public Class MedicionTests
             s.Responder(Sesion.No)
             s.Opus.btnBarLinea.PerformClick()
             Assert.Equal(3, Figuras(Of vdLine)(s).Count)
+            ' The view is drawn again each time.
+            Dim pintadas = 0
+            AddHandler s.Opus.ControlCad1.VdFramedControl1.BaseControl.Paint, Sub() pintadas += 1
+            Application.DoEvents()
 
             s.Opus.btnBarDeshacer.PerformClick()
+            Application.DoEvents()
             Assert.Equal(2, Figuras(Of vdLine)(s).Count)
+            Assert.NotEqual(0, pintadas)
+            pintadas = 0
             s.Opus.btnBarRehacer.PerformClick()
+            Application.DoEvents()
             Assert.Equal(3, Figuras(Of vdLine)(s).Count)
+            Assert.NotEqual(0, pintadas)
         End Using
     End Sub
 

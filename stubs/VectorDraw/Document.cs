@@ -106,7 +106,7 @@ namespace VectorDraw.Professional.vdObjects
         ulong handSeed;
         vdLayer activeLayer;
 
-        public vdDocument() { CommandAction = new vdCommandAction(this); ActionUtility = new vdActionUtility(this); UndoHistory = new vdUndoHistory(); Reset(); FileName = ""; }
+        public vdDocument() { CommandAction = new vdCommandAction(this); ActionUtility = new vdActionUtility(this); UndoHistory = new vdUndoHistory { doc = this }; Reset(); FileName = ""; }
         internal vdDocument(VectorDrawBaseControl c) : this() { control = c; }
 
         void Reset()
@@ -254,6 +254,7 @@ namespace VectorDraw.Professional.UndoRedoCollection
     {
         readonly Stack<Tuple<Action, Action>> undo = new Stack<Tuple<Action, Action>>(), redo = new Stack<Tuple<Action, Action>>();
         bool replaying;
+        internal VectorDraw.Professional.vdObjects.vdDocument doc;
         internal void Push(Action undoAction, Action redoAction)
         {
             if (replaying) return;
@@ -267,6 +268,7 @@ namespace VectorDraw.Professional.UndoRedoCollection
             var e = undo.Pop();
             replaying = true; try { e.Item1(); } finally { replaying = false; }
             redo.Push(e);
+            doc.Invalidate();
             return true;
         }
         public bool Redo()
@@ -275,6 +277,7 @@ namespace VectorDraw.Professional.UndoRedoCollection
             var e = redo.Pop();
             replaying = true; try { e.Item2(); } finally { replaying = false; }
             undo.Push(e);
+            doc.Invalidate();
             return true;
         }
     }
