@@ -28,6 +28,16 @@ namespace DevExpress.XtraBars
     }
     public delegate void ItemClickEventHandler(object sender, ItemClickEventArgs e);
 
+    /// <summary>
+    /// A menu item whose shortcut keys are not looked for from a window inside a drop-down (a tool strip's overflow):
+    /// Mono's menu item takes the top-level control of the window that has the key for a Form, and throws there.
+    /// </summary>
+    class ShortcutMenuItem : ToolStripMenuItem
+    {
+        protected override bool ProcessCmdKey(ref Message m, Keys keyData) =>
+            Control.FromHandle(m.HWnd) is Control c && !(c.TopLevelControl is Form) ? false : base.ProcessCmdKey(ref m, keyData);
+    }
+
     public class BarShortcut
     {
         public BarShortcut() { }
@@ -213,7 +223,7 @@ namespace DevExpress.XtraBars
 
         protected virtual IEnumerable<ToolStripItem> CreateToolStripItems(BarItemLink link, bool inMenu)
         {
-            ToolStripItem t = inMenu ? (ToolStripItem)new ToolStripMenuItem() : new ToolStripButton();
+            ToolStripItem t = inMenu ? (ToolStripItem)new ShortcutMenuItem() : new ToolStripButton();
             t.Click += (s, e) => PerformClick(link);
             yield return t;
         }
@@ -300,7 +310,7 @@ namespace DevExpress.XtraBars
                 yield break;
             }
             ToolStripDropDownItem d;
-            if (inMenu) d = new ToolStripMenuItem();
+            if (inMenu) d = new ShortcutMenuItem();
             else if (ActAsDropDown) d = new ToolStripDropDownButton();
             else
             {
@@ -415,7 +425,7 @@ namespace DevExpress.XtraBars
 
         protected override IEnumerable<ToolStripItem> CreateToolStripItems(BarItemLink link, bool inMenu)
         {
-            ToolStripDropDownItem d = inMenu ? (ToolStripDropDownItem)new ToolStripMenuItem() : new ToolStripDropDownButton { ShowDropDownArrow = true };
+            ToolStripDropDownItem d = inMenu ? (ToolStripDropDownItem)new ShortcutMenuItem() : new ToolStripDropDownButton { ShowDropDownArrow = true };
             BarManager.Fill(d.DropDownItems, ItemLinks, true);
             d.DropDownOpening += (s, e) =>
             {
