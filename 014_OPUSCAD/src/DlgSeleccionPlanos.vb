@@ -226,6 +226,9 @@ Public Class DlgSeleccionPlanos
         comando.Parameters.AddWithValue("@ruta", ruta)
         comando.Parameters.AddWithValue("@tipo", tipo)
         comando.ExecuteNonQuery()
+        ' The row added gets its Id, so Quitar can delete it in the same dialog.
+        comando.CommandText = "SELECT MAX(ID) FROM ASOCIACIONES"
+        fila("Id") = comando.ExecuteScalar()
         comando.Dispose()
 
     End Sub

@@ -47,30 +47,22 @@ Public Class ProyectoTests
     End Sub
 
     <Fact>
-    Public Sub ListaDePlanosAgregaAbreYQuita()
+    Public Sub ListaDePlanosAgregaQuitaYAbre()
         Using s As New Sesion
             s.CrearProyecto("Obra")
             Dim plano = s.HacerPlano("planta.dxf")
-            ' Agregar (answering its open dialog), then Abrir the row added.
+            ' Agregar (answering its open dialog), Quitar the row added (confirming), Agregar again, then Abrir.
             s.Responder(Sub(f)
                             Dim d = DirectCast(f, DlgSeleccionPlanos)
                             d.btnAgregarPlano.PerformClick()
+                            d.btnQuitarPlano.PerformClick()
+                            d.btnAgregarPlano.PerformClick()
                             d.btnAbrirPlano.PerformClick()
-                        End Sub, Sesion.Archivo(plano))
+                        End Sub, Sesion.Archivo(plano), Sesion.Si, Sesion.Archivo(plano))
             s.Opus.btnBarAbrirPlano.PerformClick()
 
             Assert.Equal(plano, s.Opus.ControlCad1.RutaPlano())
             Assert.Equal(1, s.Consulta("SELECT * FROM ASOCIACIONES WHERE TIPO = 0").Rows.Count)
-
-            ' Quitar the row, confirming.
-            s.Responder(Sub(f)
-                            Dim d = DirectCast(f, DlgSeleccionPlanos)
-                            d.gridviewPlanos.FocusedRowHandle = 0
-                            d.btnQuitarPlano.PerformClick()
-                            d.Close()
-                        End Sub, Sesion.Si)
-            s.Opus.btnBarAbrirPlano.PerformClick()
-            Assert.Equal(0, s.Consulta("SELECT * FROM ASOCIACIONES").Rows.Count)
         End Using
     End Sub
 
