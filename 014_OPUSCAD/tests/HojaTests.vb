@@ -1,4 +1,4 @@
-Imports NPOI.HSSF.UserModel
+Imports NPOI.XSSF.UserModel
 Imports VectorDraw.Professional.vdFigures
 Imports VectorDraw.Professional.vdPrimaries
 
@@ -47,12 +47,19 @@ Public Class HojaTests
         Using s As New Sesion
             s.CrearProyecto("Obra")
             Sesion.Llamar(s.Opus, "AbrePlanoCad", s.HacerPlano("planta.dxf"))
-            Dim libro = s.AbrirHoja("generadora.xls")
+            ' A workbook of one's own that gives no row height.
+            Dim libro = Path.Combine(s.Carpeta, "medidas.xlsx")
+            Dim nuevo As New XSSFWorkbook()
+            DirectCast(nuevo.CreateSheet("Medidas"), XSSFSheet).GetCTWorksheet().sheetFormatPr = Nothing
+            Using f = File.Create(libro)
+                nuevo.Write(f)
+            End Using
+            s.Opus.AbrirExcel(libro)
             s.Opus.cmdPlanoCompleto.PerformClick()
             s.Opus.SpreadSheet.Guardar()
 
             Using f = File.OpenRead(libro)
-                Assert.Equal(1, New HSSFWorkbook(f).GetAllPictures().Count)
+                Assert.Equal(1, New XSSFWorkbook(f).GetAllPictures().Count)
             End Using
         End Using
     End Sub

@@ -377,6 +377,7 @@ namespace SpreadsheetGear
 
         internal double ColumnWidth(int column) => worksheet.sheet.GetColumnWidthInPixels(column) * 0.75;
 
-        internal double RowHeight(int row) => worksheet.sheet.GetRow(row)?.HeightInPoints ?? worksheet.sheet.DefaultRowHeightInPoints;
+        /// <summary>A workbook that gives no row height (an .xlsx without a default) has Excel's own, 15 points.</summary>
+        internal double RowHeight(int row) => (worksheet.sheet.GetRow(row)?.HeightInPoints ?? worksheet.sheet.DefaultRowHeightInPoints) is float h && h > 0 ? h : 15;
     }
 }
