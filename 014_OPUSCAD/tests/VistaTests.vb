@@ -67,13 +67,18 @@ Public Class VistaTests
         Using s As New Sesion
             Preparar(s)
             Dim dialogo As String = Nothing
+            Dim visible As Boolean
+            ' Closed with its Cerrar button, which shows inside its row.
             s.Responder(Sub(f)
                             dialogo = f.GetType().Name
-                            f.Close()
+                            Dim cerrar = Sesion.Controles(f).OfType(Of Button).Single(Function(b) b.Text = "Cerrar")
+                            visible = cerrar.Right <= cerrar.Parent.ClientSize.Width AndAlso cerrar.Bottom <= cerrar.Parent.ClientSize.Height
+                            cerrar.PerformClick()
                         End Sub)
             s.Opus.btnBarCapas.PerformClick()
 
             Assert.Equal("LayerDialog", dialogo)
+            Assert.True(visible)
         End Using
     End Sub
 

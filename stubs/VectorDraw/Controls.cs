@@ -240,7 +240,7 @@ namespace VectorDraw.Professional.Control
         {
             doc = d;
             Text = "Capas";
-            Size = new Size(420, 360);
+            Size = new Size(500, 360);
             StartPosition = FormStartPosition.CenterParent;
             list.Columns.Add("Capa", 220);
             list.Columns.Add("Color", 120);
