@@ -61,11 +61,13 @@ Public Class MedicionTests
             Preparar(s, "D2")
             s.Opus.btnBarMedirArea.PerformClick()
             s.Opus.btnBarFactorEscala.EditValue = 3
-            s.Dar(Figuras(Of vdPolyline)(s).Single())
+            Dim figura = Figuras(Of vdPolyline)(s).Single()
+            s.Dar(figura)
             s.Responder(Sesion.Si)
             s.Opus.btnBarEntidades.PerformClick()
 
             Assert.Equal(36.0, CDbl(s.Celda("D2")))
+            Assert.Equal(figura.Handle.Value.ToString, s.Consulta("SELECT Handle FROM REFERENCIAS WHERE CeldaExcel = 'D2'").Rows(0)(0))
         End Using
     End Sub
 
@@ -131,11 +133,20 @@ Public Class MedicionTests
             s.Responder(Sesion.No)
             s.Opus.btnBarLinea.PerformClick()
             Assert.Equal(3, Figuras(Of vdLine)(s).Count)
+            ' The view is drawn again each time.
+            Dim pintadas = 0
+            AddHandler s.Opus.ControlCad1.VdFramedControl1.BaseControl.Paint, Sub() pintadas += 1
+            Application.DoEvents()
 
             s.Opus.btnBarDeshacer.PerformClick()
+            Application.DoEvents()
             Assert.Equal(2, Figuras(Of vdLine)(s).Count)
+            Assert.NotEqual(0, pintadas)
+            pintadas = 0
             s.Opus.btnBarRehacer.PerformClick()
+            Application.DoEvents()
             Assert.Equal(3, Figuras(Of vdLine)(s).Count)
+            Assert.NotEqual(0, pintadas)
         End Using
     End Sub
 
