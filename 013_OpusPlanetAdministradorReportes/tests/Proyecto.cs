@@ -55,7 +55,6 @@ namespace Opus.Planet.AdministradorReportes.Tests
     {
         public Action<OpcionesImpresionDialog> Opciones;
         public Action<XtraReport> Parametros;
-        public XtraReport Impreso;
 
         protected override bool PideOpciones(OpcionesImpresionDialog dialogo)
         {
@@ -67,11 +66,6 @@ namespace Opus.Planet.AdministradorReportes.Tests
         {
             Parametros?.Invoke(reporte);
             return true;
-        }
-
-        protected override void Imprime(XtraReport reporte)
-        {
-            Impreso = reporte;
         }
 
         public static void Opcion(OpcionesImpresionDialog dialogo, string id, object valor)

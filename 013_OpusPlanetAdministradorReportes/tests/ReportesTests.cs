@@ -2,7 +2,10 @@ using System;
 using System.Collections.Generic;
 using System.Globalization;
 using System.IO;
+using System.IO.Compression;
 using System.Linq;
+using System.Text;
+using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using JalreRex.Commons.Data.Programacion;
 using JalreRex.Commons.Services.Reporting;
@@ -66,12 +69,47 @@ namespace Opus.Planet.AdministradorReportes.Tests
                 vista.Close();
         }
 
+        /// <summary>Prints on the default printer (CUPS-PDF, .ci/printer) as the user does: OK in the print dialog; the job lands in ~/PDF under the report's name.</summary>
         [Fact]
-        public void ImprimeElReportePreparado()
+        public void ImprimeElReporteEnLaImpresora()
         {
-            var servicio = new Servicio();
-            servicio.Ejecuta(Proyecto.Layout("Presupuesto"), AccionReporte.Imprimir);
-            Assert.Contains(Servicio.Renglones(servicio.Impreso), r => r.StartsWith("EXC-01\tExcavación a mano"));
+            var carpeta = new DirectoryInfo(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF"));
+            var desde = DateTime.Now.AddSeconds(-1);
+            using (var reloj = new Timer { Interval = 200 })
+            {
+                reloj.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible).SelectMany(Todos)
+                    .OfType<Button>().FirstOrDefault(b => b.Text == "OK")?.PerformClick();
+                reloj.Start();
+                new Servicio().Ejecuta(Proyecto.Layout("Presupuesto"), AccionReporte.Imprimir);
+            }
+            FileInfo pdf = null;
+            for (int i = 0; i < 120 && pdf == null; i++, System.Threading.Thread.Sleep(500))
+                pdf = carpeta.Exists ? carpeta.GetFiles("Presupuesto*.pdf").FirstOrDefault(f => f.LastWriteTime >= desde && f.Length > 0) : null;
+            Assert.NotNull(pdf);
+            string texto = TextoDePdf(File.ReadAllBytes(pdf.FullName));
+            Assert.Contains("EXC-01", texto);
+            Assert.Contains("IMPORTE TOTAL DEL PRESUPUESTO", texto);
+            Assert.Contains("286,794.22", texto);
+            pdf.Delete();
+        }
+
+        private static IEnumerable<Control> Todos(Control padre)
+        {
+            return padre.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(Todos(c)));
+        }
+
+        /// <summary>The text a PDF shows: the strings of its deflated streams, run together.</summary>
+        private static string TextoDePdf(byte[] pdf)
+        {
+            string crudo = Encoding.GetEncoding(28591).GetString(pdf), texto = string.Empty;
+            for (int i = crudo.IndexOf("/FlateDecode"); i >= 0; i = crudo.IndexOf("/FlateDecode", i + 1))
+            {
+                int inicio = crudo.IndexOf("stream\n", i) + 9, fin = crudo.IndexOf("endstream", inicio) - 5;   // past zlib's header, before its checksum
+                using (var flujo = new DeflateStream(new MemoryStream(pdf, inicio, fin - inicio), CompressionMode.Decompress))
+                using (var lector = new StreamReader(flujo, Encoding.GetEncoding(28591)))
+                    texto += string.Concat(Regex.Matches(lector.ReadToEnd(), @"\(((?:\\.|[^\\)])*)\)").Cast<Match>().Select(m => m.Groups[1].Value));
+            }
+            return texto;
         }
 
         [Fact]
@@ -102,6 +140,10 @@ namespace Opus.Planet.AdministradorReportes.Tests
             var titulos = Servicio.Renglones(reporte)[0].Split('\t');
             Assert.Equal("06/01-12/01", titulos[6]);
             Assert.Equal(12, titulos.Length - 6);
+            string pdf = Temporal(".pdf");
+            reporte.ExportToPdf(pdf);
+            Assert.Contains("/Count 2 ", File.ReadAllText(pdf));   // the weeks past the page's width go on to a second page
+            File.Delete(pdf);
         }
 
         [Fact]

@@ -106,12 +106,12 @@ namespace DevExpress.XtraPrinting
             var pages = new List<string>();
             for (int p = 0; p < doc.PageCount; p++)
             {
-                float top = p * doc.BodyHeight;
+                var origin = doc.Origin(p);
                 var c = new StringBuilder();
-                foreach (var b in doc.AllBricks.Where(b => b.Rect.Bottom > top && b.Rect.Top < top + doc.BodyHeight))
+                foreach (var b in doc.OnPage(origin))
                 {
-                    float x = (doc.MarginLeft + b.Rect.X) * pt, w = b.Rect.Width * pt, h = b.Rect.Height * pt;
-                    float yTop = pageH - (doc.MarginTop + b.Rect.Y - top) * pt;
+                    float x = (doc.MarginLeft + b.Rect.X - origin.X) * pt, w = b.Rect.Width * pt, h = b.Rect.Height * pt;
+                    float yTop = pageH - (doc.MarginTop + b.Rect.Y - origin.Y) * pt;
                     if (b.BackColor.A > 0) c.Append(Rgb(b.BackColor)).Append(" rg ").Append(F(x)).Append(' ').Append(F(yTop - h)).Append(' ').Append(F(w)).Append(' ').Append(F(h)).Append(" re f\n");
                     if (b is TextBrick tb && !string.IsNullOrEmpty(tb.PrintedText)) PdfText(c, tb, x, yTop, w, h);
                     if (b.Sides != BorderSide.None)

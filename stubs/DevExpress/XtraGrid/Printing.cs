@@ -3,12 +3,14 @@
 // BrickGraphics). The document prints and previews through System.Drawing.Printing, and exports to text, HTML,
 // RTF, PDF and XLS files (see PrintExport.cs).
 using System;
+using System.Collections;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
 using System.Drawing;
 using System.Drawing.Printing;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 
 namespace DevExpress.XtraPrinting
@@ -190,14 +192,21 @@ namespace DevExpress.XtraPrinting
         internal readonly List<Brick> Bricks = new List<Brick>();
         internal Margins Margins = new Margins(100, 100, 100, 100);
         internal bool Landscape;
-        internal int PageCount => Math.Max(1, (int)Math.Ceiling(Height / BodyHeight));
+        internal string Name = "";
+        internal int PageCount => Math.Max(1, (int)Math.Ceiling(Height / BodyHeight)) * Across;
+        /// <summary>The pages across: what is right of a page's body goes on to the next page.</summary>
+        internal int Across => Math.Max(1, (int)Math.Ceiling((AllBricks.Select(b => b.Rect.Right).DefaultIfEmpty(0).Max() - 1) / BodyWidth));
         internal float Height => Bricks.SelectMany(b => b.Parts()).Select(b => b.Rect.Bottom).DefaultIfEmpty(0).Max();
         internal float PageWidth => Landscape ? 1056 : 816;
         internal float PageHeight => Landscape ? 816 : 1056;
         internal float MarginLeft => Margins.Left * 0.96f;
         internal float MarginTop => Margins.Top * 0.96f;
         internal float BodyHeight => Math.Max(100, PageHeight - (Margins.Top + Margins.Bottom) * 0.96f);
+        internal float BodyWidth => Math.Max(100, PageWidth - (Margins.Left + Margins.Right) * 0.96f);
         internal IEnumerable<Brick> AllBricks => Bricks.SelectMany(b => b.Parts());
+        /// <summary>Where page n (counted across, then down) starts in the document.</summary>
+        internal PointF Origin(int page) => new PointF(page % Across * BodyWidth, page / Across * BodyHeight);
+        internal IEnumerable<Brick> OnPage(PointF o) => AllBricks.Where(b => b.Rect.Bottom > o.Y && b.Rect.Top < o.Y + BodyHeight && b.Rect.Right > o.X && b.Rect.Left < o.X + BodyWidth);
     }
 
     public class PrintingSystem : Component, ISupportInitialize
@@ -254,26 +263,47 @@ namespace DevExpress.XtraPrinting
         {
             this.document = document;
             DefaultPageSettings.Landscape = document.Landscape;
+            DocumentName = document.Name;
         }
 
         protected override void OnBeginPrint(PrintEventArgs e) { page = 0; base.OnBeginPrint(e); }
 
+        /// <summary>Mono's preview makes each page as its paper stands, whatever the orientation: a landscape page gets the paper turned.</summary>
+        protected override void OnQueryPageSettings(QueryPageSettingsEventArgs e)
+        {
+            var paper = e.PageSettings.PaperSize;
+            if (e.PageSettings.Landscape && PrintController?.IsPreview == true) e.PageSettings.PaperSize = new PaperSize(paper.PaperName, paper.Height, paper.Width);
+            base.OnQueryPageSettings(e);
+        }
+
         protected override void OnPrintPage(PrintPageEventArgs e)
         {
             var g = e.Graphics;
-            g.PageUnit = GraphicsUnit.Display;
-            float top = page * document.BodyHeight;
+            // The preview draws in hundredths of an inch; a printer in points (Mono's printer Graphics draws in
+            // points whatever its PageUnit, and clips in other units: the page is not clipped, as in the PDF export).
+            bool preview = PrintController?.IsPreview == true;
+            if (page == 0 && !preview) NameJob();
+            g.PageUnit = preview ? GraphicsUnit.Display : GraphicsUnit.Point;
+            var origin = document.Origin(page);
+            float scale = (preview ? 100f : 72f) / 96;
             var state = g.Save();
-            g.ScaleTransform(100f / 96, 100f / 96);
-            g.TranslateTransform(document.MarginLeft, document.MarginTop - top);
-            g.SetClip(new RectangleF(0, top, document.PageWidth, document.BodyHeight));
-            foreach (var b in document.AllBricks.Where(b => b.Rect.Bottom > top && b.Rect.Top < top + document.BodyHeight)) Draw(g, b);
+            g.ScaleTransform(scale, scale);
+            g.TranslateTransform(document.MarginLeft - origin.X, document.MarginTop - origin.Y);
+            foreach (var b in document.OnPage(origin)) Draw(g, b, !preview);
             g.Restore(state);
             page++;
             e.HasMorePages = page < document.PageCount;
         }
 
-        internal static void Draw(Graphics g, Brick b)
+        /// <summary>Mono's CUPS printing keeps the job's title on a copy of its document info: the job is named there.</summary>
+        void NameJob()
+        {
+            var jobs = typeof(PrintDocument).Assembly.GetType("System.Drawing.Printing.PrintingServicesUnix")?
+                .GetField("doc_info", BindingFlags.NonPublic | BindingFlags.Static)?.GetValue(null) as IDictionary;
+            foreach (var info in jobs?.Values.Cast<object>().ToList() ?? new List<object>()) info.GetType().GetField("title")?.SetValue(info, DocumentName);
+        }
+
+        internal static void Draw(Graphics g, Brick b, bool printer = false)
         {
             var r = b.Rect;
             if (b.BackColor.A > 0) using (var br = new SolidBrush(b.BackColor)) g.FillRectangle(br, r);
@@ -281,7 +311,10 @@ namespace DevExpress.XtraPrinting
             if (b is TextBrick tb && !string.IsNullOrEmpty(tb.PrintedText))
                 using (var br = new SolidBrush(tb.ForeColor))
                 using (var sf = tb.StringFormat.ToStringFormat())
+                {
+                    if (printer) sf.FormatFlags |= StringFormatFlags.NoClip;   // Mono's printer cuts the tops of a line set high in its box
                     g.DrawString(tb.PrintedText, tb.Font ?? SystemFonts.DefaultFont, br, r, sf);
+                }
             using (var pen = new Pen(b.BorderColor, 0.5f))
             {
                 if ((b.Sides & BorderSide.Left) != 0) g.DrawLine(pen, r.Left, r.Top, r.Left, r.Bottom);

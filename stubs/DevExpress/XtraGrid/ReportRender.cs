@@ -34,6 +34,7 @@ namespace DevExpress.XtraReports.UI
             var doc = ps.Document;
             doc.Landscape = report.Landscape;
             doc.Margins = report.Margins;
+            doc.Name = report.DisplayName;
             pageHeight = doc.BodyHeight;
             var rows = Rows();
             var bands = report.Bands.OfType<Band>().ToList();
