@@ -36,6 +36,13 @@ namespace Opus.Planet.AdministradorReportes.Tests
         {
             tlExplorer.FocusedNode = Nodos().First(n => (string)n.Tag == ruta);
         }
+
+        /// <summary>Types a new name over the node of the path, as the in-place editor does; the messages shown.</summary>
+        public List<string> Renombra(string ruta, string nombre)
+        {
+            CreateControl();
+            return Proyecto.Responde(() => Nodos().First(n => (string)n.Tag == ruta).SetValue(colName, nombre));
+        }
     }
 
     [Collection("Proyecto")]
@@ -160,9 +167,14 @@ namespace Opus.Planet.AdministradorReportes.Tests
             using (var explorador = Abre())
             {
                 var presentador = explorador.Presenter;
+                presentador.CambiaCarpetaRaiz(raiz);
+                explorador.CargaArbol(null);
                 string reporte = Path.Combine(raiz, "Sistema", "Presupuesto.rm1x");
-                Assert.Equal(Path.Combine(raiz, "Sistema", "Presupuesto de obra.rm1x"), presentador.Renombra(reporte, "Presupuesto de obra"));
+                Assert.Equal(new[] { "Explorador de reportes" }, explorador.Renombra(reporte, "mal/nombre"));
+                Assert.Equal("Presupuesto", explorador.Nodos().Single(n => (string)n.Tag == reporte).GetValue("Nombre"));
+                Assert.Empty(explorador.Renombra(reporte, "Presupuesto de obra"));
                 Assert.False(File.Exists(reporte));
+                Assert.Equal("Presupuesto de obra", explorador.Nodos().Single(n => (string)n.Tag == Path.Combine(raiz, "Sistema", "Presupuesto de obra.rm1x")).GetValue("Nombre"));
                 Assert.Equal(Path.Combine(raiz, "Reportes"), presentador.Renombra(Path.Combine(raiz, "Sistema"), "Reportes"));
                 Assert.True(File.Exists(Path.Combine(raiz, "Reportes", "Presupuesto de obra.rm1x")));
                 presentador.NuevaCarpeta(raiz);

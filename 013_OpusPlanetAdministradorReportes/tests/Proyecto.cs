@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Windows.Forms;
 using DevExpress.XtraReports.UI;
 using JalreRex.Commons.Services.Reporting;
 using JalreRex.Commons.Services.Reporting.IU;
@@ -36,6 +37,33 @@ namespace Opus.Planet.AdministradorReportes.Tests
         public static string Layout(string nombre)
         {
             return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reportes", "Sistema", nombre + ".rm1x");
+        }
+
+        /// <summary>Runs an action (and what it puts off) while a timer plays the user: OK in each dialog it opens. The dialogs' captions.</summary>
+        public static List<string> Responde(Action accion)
+        {
+            var vistos = new List<string>();
+            using (var reloj = new Timer { Interval = 100 })
+            {
+                reloj.Tick += (s, e) =>
+                {
+                    foreach (var dialogo in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible).ToList())
+                    {
+                        vistos.Add(dialogo.Text);
+                        Controles(dialogo).OfType<Button>().FirstOrDefault(b => b.Text == "OK")?.PerformClick();
+                    }
+                };
+                reloj.Start();
+                accion();
+                for (int i = 0; i < 10; i++, System.Threading.Thread.Sleep(50))
+                    Application.DoEvents();
+            }
+            return vistos;
+        }
+
+        private static IEnumerable<Control> Controles(Control padre)
+        {
+            return padre.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(Controles(c)));
         }
 
         public void Dispose()

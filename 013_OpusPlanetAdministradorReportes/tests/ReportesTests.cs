@@ -75,13 +75,7 @@ namespace Opus.Planet.AdministradorReportes.Tests
         {
             var carpeta = new DirectoryInfo(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF"));
             var desde = DateTime.Now.AddSeconds(-1);
-            using (var reloj = new Timer { Interval = 200 })
-            {
-                reloj.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible).SelectMany(Todos)
-                    .OfType<Button>().FirstOrDefault(b => b.Text == "OK")?.PerformClick();
-                reloj.Start();
-                new Servicio().Ejecuta(Proyecto.Layout("Presupuesto"), AccionReporte.Imprimir);
-            }
+            Proyecto.Responde(() => new Servicio().Ejecuta(Proyecto.Layout("Presupuesto"), AccionReporte.Imprimir));
             FileInfo pdf = null;
             for (int i = 0; i < 120 && pdf == null; i++, System.Threading.Thread.Sleep(500))
                 pdf = carpeta.Exists ? carpeta.GetFiles("Presupuesto*.pdf").FirstOrDefault(f => f.LastWriteTime >= desde && f.Length > 0) : null;
@@ -91,11 +85,6 @@ namespace Opus.Planet.AdministradorReportes.Tests
             Assert.Contains("IMPORTE TOTAL DEL PRESUPUESTO", texto);
             Assert.Contains("286,794.22", texto);
             pdf.Delete();
-        }
-
-        private static IEnumerable<Control> Todos(Control padre)
-        {
-            return padre.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(Todos(c)));
         }
 
         /// <summary>The text a PDF shows: the strings of its deflated streams, run together.</summary>

@@ -240,7 +240,12 @@ namespace JalreRex.Commons.Services.Reporting.Custom
             string actual = Directory.Exists(ruta) ? Path.GetFileName(ruta) : Path.GetFileNameWithoutExtension(ruta);
             if (nombre == actual)
                 return;
-            BeginInvoke(new Action(() => Intenta(() => CargaArbol(presenter.Renombra(ruta, nombre)))));
+            BeginInvoke(new Action(() => Intenta(() =>
+            {
+                string renombrada = ruta;   // a refused name leaves the tree showing the name on disk
+                try { renombrada = presenter.Renombra(ruta, nombre); }
+                finally { CargaArbol(renombrada); }
+            })));
         }
 
         private void bbiDelete_ItemClick(object sender, ItemClickEventArgs e)
