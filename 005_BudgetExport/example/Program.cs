@@ -56,7 +56,8 @@ static class Program
                     "RECALCULAR L, INDIRECTOS N(12,6), FINANCIA N(12,6), UTILIDAD N(12,6), OTROS N(12,6))");
                 catalogo.Disconnect();
             }
-            Registry.LocalMachine.CreateSubKey(@"Software\JalreRex\OPUSCMS").SetValue("Ruta", opus);
+            // Ruta ends with a separator, as the dialog reads it (its default target is Obras in the folder of Ruta).
+            Registry.LocalMachine.CreateSubKey(@"Software\JalreRex\OPUSCMS").SetValue("Ruta", opus.TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar);
         }
 
         Application.EnableVisualStyles();

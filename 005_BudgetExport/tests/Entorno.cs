@@ -102,7 +102,7 @@ namespace BudgetExport.Tests
                     "RECALCULAR L, INDIRECTOS N(12,6), FINANCIA N(12,6), UTILIDAD N(12,6), OTROS N(12,6))");
                 catalogo.Disconnect();
             }
-            Registry.LocalMachine.CreateSubKey(@"Software\JalreRex\OPUSCMS").SetValue("Ruta", Opus2010);
+            Registry.LocalMachine.CreateSubKey(@"Software\JalreRex\OPUSCMS").SetValue("Ruta", Opus2010 + Path.DirectorySeparatorChar);   // ending with a separator, as the dialog reads it
         }
 
         /// <summary>
@@ -115,7 +115,7 @@ namespace BudgetExport.Tests
         {
             var form = new OpusExportForm("p1");
             var mensajes = Responde(() => Invoca(form, "btnabrirCmp_Click", null, EventArgs.Empty));
-            return Tuple.Create(Path.Combine(Carpeta, "Obras", "Casa Río-2"), mensajes);
+            return Tuple.Create(Path.Combine(Opus2010, "Obras", "Casa Río-2"), mensajes);
         });
 
         public static void DesinstalaOpus2010()

@@ -30,7 +30,7 @@ namespace BudgetExport.Tests
         {
             var form = new OpusExportForm("p1");
             Assert.Equal("Casa Río-2", ((ButtonEdit)Entorno.Control(form, "ObraNameBox")).Text);
-            Assert.Equal(Carpeta + @"\Obras\Casa Río-2", Texto(form, "txtDirectorio"));
+            Assert.Equal(Opus2010 + @"\Obras\Casa Río-2", Texto(form, "txtDirectorio"));
 
             var sinProyecto = new OpusExportForm(null);
             Assert.Equal(string.Empty, ((ButtonEdit)Entorno.Control(sinProyecto, "ObraNameBox")).Text);
@@ -55,7 +55,7 @@ namespace BudgetExport.Tests
             // The cost adjustments are not offered.
             Assert.Equal(new[] { "Casa Río-2", "Otra obra" }, listados);
             Assert.Equal("Otra obra", ((ButtonEdit)Entorno.Control(form, "ObraNameBox")).Text);
-            Assert.Equal(Carpeta + @"\Obras\Otra obra", Texto(form, "txtDirectorio"));
+            Assert.Equal(Opus2010 + @"\Obras\Otra obra", Texto(form, "txtDirectorio"));
         }
 
         [Fact]
@@ -95,7 +95,7 @@ namespace BudgetExport.Tests
             var catalogo = new OpusExportForm("p1").LoadProjectTable().Rows.Cast<DataRow>().ToList();
             var obra = Assert.Single(catalogo);
             Assert.Equal("CASA_R_O_2", obra["nombre"]);
-            Assert.Equal((Carpeta + @"\Obras\Casa Río-2").ToUpper(), obra["directorio"]);
+            Assert.Equal((Opus2010 + @"\Obras\Casa Río-2").ToUpper(), obra["directorio"]);
         }
 
         [Fact]
@@ -143,7 +143,7 @@ namespace BudgetExport.Tests
             Application.DoEvents();
 
             Assert.True(form.IsDisposed);
-            Assert.False(Directory.Exists(Path.Combine(Carpeta, "Obras", "Otra obra")));
+            Assert.False(Directory.Exists(Path.Combine(Opus2010, "Obras", "Otra obra")));
         }
     }
 }
