@@ -263,7 +263,8 @@ Partial Public Class Principal
 
             Dim dInfo As DirectoryInfo
             Dim folder, folderP, ext As String
-            Dim Paths() As String = System.IO.Directory.GetDirectories(path).Select(Function(d) d.Replace("/", "\").Replace("\\", "\")).ToArray()
+            ' In name order, as Windows lists a folder (Linux lists it in no order).
+            Dim Paths() As String = System.IO.Directory.GetDirectories(path).Select(Function(d) d.Replace("/", "\").Replace("\\", "\")).OrderBy(Function(d) d, StringComparer.OrdinalIgnoreCase).ToArray()
             For Each folderP In Paths
                 Try
                     dInfo = New DirectoryInfo(folderP)

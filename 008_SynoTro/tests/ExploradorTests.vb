@@ -139,7 +139,10 @@ Public Class ExploradorTests
     Public Sub Abrir_otra_carpeta_tras_volver_corta_el_historial()
         Dim inicio As String = CarpetaDeInicio()
         IO.Directory.CreateDirectory(Local(inicio & "\Casas"))
+        IO.Directory.CreateDirectory(Local(inicio & "\Bodegas"))
         Using f As Principal = Abrir()
+            ' The folders in name order.
+            Assert.Equal({"Bodegas", "Casas", "Obras"}, f.treeList1.FocusedNode.Nodes.Cast(Of TreeListNode)().Select(Function(n) n.GetDisplayText("Nombre")))
             AbrirCarpeta(f, "Obras")
             f.Atras.PerformClick()
             AbrirCarpeta(f, "Casas")
