@@ -567,8 +567,9 @@ Public Class ExploradorTests
             Soltar(f, Hijo(inicial, "Obras"), FilaDeLaLista(f, "Muro"), 8)
             Assert.True(IO.File.Exists(Local(inicio & "\Muro.mat\" & sqlFileName)))
             Assert.True(IO.File.Exists(Local(inicio & "\Obras\Muro.mat\" & sqlFileName)))
-            ' The list shows the folder dropped on.
+            ' The list shows the folder dropped on, nothing selected: a click on its empty part changes nothing.
             Assert.Equal({"Muro"}, Nombres(f.treeList2, "Nombre2"))
+            Manejar(f, "treeList2_Click", f.treeList2, EventArgs.Empty)
 
             ' Back in the start folder, without Ctrl: a move.
             f.treeList1.FocusedNode = Hijo(inicial, "Obras")

@@ -775,7 +775,8 @@ namespace DevExpress.XtraTreeList
         internal TreeListMultiSelection(TreeList tree) { this.tree = tree; }
 
         public int Count => list.Count;
-        public TreeListNode this[int index] => list[index];
+        /// <summary>The selected node at the index, or null past the end (the callers test Selection(0) for Nothing).</summary>
+        public TreeListNode this[int index] => index >= 0 && index < list.Count ? list[index] : null;
         internal bool Contains(TreeListNode node) => list.Contains(node);
 
         public void Add(TreeListNode node)
