@@ -139,7 +139,10 @@ Public Class ExploradorTests
     Public Sub Abrir_otra_carpeta_tras_volver_corta_el_historial()
         Dim inicio As String = CarpetaDeInicio()
         IO.Directory.CreateDirectory(Local(inicio & "\Casas"))
+        IO.Directory.CreateDirectory(Local(inicio & "\Bodegas"))
         Using f As Principal = Abrir()
+            ' The folders in name order.
+            Assert.Equal({"Bodegas", "Casas", "Obras"}, f.treeList1.FocusedNode.Nodes.Cast(Of TreeListNode)().Select(Function(n) n.GetDisplayText("Nombre")))
             AbrirCarpeta(f, "Obras")
             f.Atras.PerformClick()
             AbrirCarpeta(f, "Casas")
@@ -564,8 +567,9 @@ Public Class ExploradorTests
             Soltar(f, Hijo(inicial, "Obras"), FilaDeLaLista(f, "Muro"), 8)
             Assert.True(IO.File.Exists(Local(inicio & "\Muro.mat\" & sqlFileName)))
             Assert.True(IO.File.Exists(Local(inicio & "\Obras\Muro.mat\" & sqlFileName)))
-            ' The list shows the folder dropped on.
+            ' The list shows the folder dropped on, nothing selected: a click on its empty part changes nothing.
             Assert.Equal({"Muro"}, Nombres(f.treeList2, "Nombre2"))
+            Manejar(f, "treeList2_Click", f.treeList2, EventArgs.Empty)
 
             ' Back in the start folder, without Ctrl: a move.
             f.treeList1.FocusedNode = Hijo(inicial, "Obras")
