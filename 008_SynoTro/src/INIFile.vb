@@ -47,11 +47,12 @@ Public Class INIFile
                 If k >= 0 Then
                     Dim valor As String = lineas(k).Substring(lineas(k).IndexOf("="c) + 1).Trim()
                     If valor.Length > 1 AndAlso valor.StartsWith("""") AndAlso valor.EndsWith("""") Then valor = valor.Substring(1, valor.Length - 2)
-                    Return valor
+                    Return If(valor = "", Nothing, valor)
                 End If
             End If
         Next
-        Return porDefecto
+        ' Nothing read (no characters copied) is Nothing, as the callers test it with IsNothing.
+        Return If(porDefecto = "", Nothing, porDefecto)
     End Function
 
     Public Sub WriteString(ByVal seccion As String, ByVal clave As String, ByVal valor As String)

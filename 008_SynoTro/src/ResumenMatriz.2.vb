@@ -86,7 +86,7 @@ Partial Public Class ResumenMatriz
         ' A previous sort on another column is restored. Otherwise rows sort by Orden, then
         ' ItemAux.
         If Not IsNothing(columnaOrden) Then
-            If columnaOrden.Name <> "Orden" Then
+            If columnaOrden.FieldName <> "Orden" Then
                 columnaOrden.SortOrder = DevExpress.Data.ColumnSortOrder.Ascending
             Else
                 gridViewResumen.Columns(("Orden")).SortOrder = DevExpress.Data.ColumnSortOrder.Ascending

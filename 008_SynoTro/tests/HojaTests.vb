@@ -247,17 +247,30 @@ Public Class HojaTests
 
     ''' <summary>
     ''' A matrix associated to a row (the button of its Matriz cell, then the matrix chosen in the explorer) opens as
-    ''' the row's subsidiary; generated, it gives the row its description, unit and price and keeps its resources
-    ''' beside the assembly (SUB\MSC&lt;row&gt;). Desasociar empties the row again.
+    ''' the row's subsidiary, its lists at their first items; generated with the second concrete, it gives the row its
+    ''' description, unit and price and keeps the resources chosen beside the assembly (SUB\MSC&lt;row&gt;). Desasociar
+    ''' empties the row again.
     ''' </summary>
     Public Sub AsociarUnaMatriz()
         Dim inicio As String = CarpetaDeInicio()
         Dim ens As String = Plantilla(inicio, "Presupuesto.ens", ControlDe("HP", 1, 0, 10, 10, "1", 300, 760))
-        Plantilla(inicio, "Zapata.mat", ControlDe("TextBox", 1, 0, 20, 20, "LARGO"))
-        Escribir(inicio & "\Zapata.mat", "UPDATE GenioCTL SET Formula = 'Zapata aislada', Padre = 'pza' WHERE Tag = 'Panel1'")
+        Plantilla(inicio, "Zapata.mat", ControlDe("TextBox", 1, 0, 20, 20, "LARGO"), ControlDe("ComboBox", 2, 1, 20, 50, "CONCRETO"), ControlDe("ComboBox", 3, 2, 20, 80, "CIMBRA"))
+        ' Its lists' two concretes and one formwork, each a resource.
+        Escribir(inicio & "\Zapata.mat", "UPDATE GenioCTL SET Formula = 'Zapata aislada', Padre = 'pza' WHERE Tag = 'Panel1'",
+                 "UPDATE GenioCTL SET Items = 'fc200" & Chr(206) & "fc250" & Chr(206) & "' WHERE Name = 2", "UPDATE GenioCTL SET AccName = 'LARGO' WHERE Name = 1",
+                 "UPDATE GenioCTL SET Items = 'Madera" & Chr(206) & "' WHERE Name = 3",
+                 "INSERT INTO Genio (Concepto, Control, Item, Prefijo, Formula, Unidad) VALUES ('CONC200', '2', '0', 1, 'LARGO*0.5', 'm3')",
+                 "INSERT INTO Genio (Concepto, Control, Item, Prefijo, Formula, Unidad) VALUES ('CONC250', '2', '1', 1, 'LARGO*0.5', 'm3')",
+                 "INSERT INTO Genio (Concepto, Control, Item, Prefijo, Formula, Unidad) VALUES ('CIMBRA', '3', '0', 1, 'LARGO*2', 'm2')",
+                 "INSERT INTO GenioP (Control, Item, Nombre, Descripcio, Unidad, Precio, Prefijo, Basico) VALUES ('2', '0', 'CONC200', 'Concreto 200', 'm3', '2100', '1', 'S')",
+                 "INSERT INTO GenioP (Control, Item, Nombre, Descripcio, Unidad, Precio, Prefijo, Basico) VALUES ('2', '1', 'CONC250', 'Concreto 250', 'm3', '2350', '1', 'S')",
+                 "INSERT INTO GenioP (Control, Item, Nombre, Descripcio, Unidad, Precio, Prefijo, Basico) VALUES ('3', '0', 'CIMBRA', 'Cimbra', 'm2', '180', '1', 'S')")
         Dim asociado As String = Nothing
         Dim desasociado As String = Nothing
+        Dim lista As String = Nothing
         Using f As Principal = Abrir()
+            Dim casa As String = ObraConRecursos()
+            Escribir(inicio & "\Zapata.mat", "UPDATE Genio SET Obra = 'CASA', Directorio = '" & casa & "'")
             Utilizar(f, "Presupuesto", Sub(v)
                                            Dim r As ReplicaToolBar = CType(v, ReplicaToolBar)
                                            r.btnInsertarMismoNivelHP.PerformClick()
@@ -266,6 +279,10 @@ Public Class HojaTests
                                                          Dim explorador As ExploradorMatrices = Controles(d).OfType(Of ExploradorMatrices)().First()
                                                          explorador.treeMatrices.FocusedNode = explorador.treeMatrices.Nodes.Cast(Of TreeListNode)().First(Function(n) n.GetDisplayText("Name") = "Zapata")
                                                          Responder(Cargada(Sub(subsidiaria)
+                                                                               lista = Controles(subsidiaria).OfType(Of ComboBox)().First().Text
+                                                                               ' 3 m of the second concrete.
+                                                                               Controles(subsidiaria).First(Function(c) c.Name = "1").Text = "3"
+                                                                               Controles(subsidiaria).OfType(Of ComboBox)().First().SelectedIndex = 1
                                                                                CType(subsidiaria, ReplicaToolBar).btnGenerar.PerformClick()
                                                                            End Sub))
                                                          explorador.btnAceptar.PerformClick()
@@ -285,8 +302,11 @@ Public Class HojaTests
             f.Close()
         End Using
         Assert.Equal(0, RespuestasPendientes)
-        Assert.Equal("Z1|Zapata aislada|pza|0|Zapata.mat|1", asociado)
-        Assert.True(IO.File.Exists(ens & "\SUB\MSC1P.dbf"))
+        ' The list, with no value kept for the row yet, takes its first item.
+        Assert.Equal("fc200", lista)
+        Assert.Equal("Z1|Zapata aislada|pza|4605|Zapata.mat|1", asociado)
+        Assert.Equal({"CIMBRA|6", "CONC250|1.5"}, Filas(LeerObra(ens & "\SUB", "SELECT COMPONENTE, CANTIDAD FROM MSC1F")).OrderBy(Function(x) x))
+        Assert.Equal({"CIMBRA", "CONC250"}, Filas(LeerObra(ens & "\SUB", "SELECT NOMBRE FROM MSC1P WHERE PREFIJO = 1")).OrderBy(Function(x) x))
         Assert.Equal("|||0|", desasociado)
     End Sub
 
