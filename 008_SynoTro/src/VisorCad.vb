@@ -46,6 +46,10 @@ Public Class VisorCad
         PanelCantidades.BringToFront()
 
         BtnAceptar.Text = "Aceptar"
+        ' The toolbar's pictures are not in the repository: the buttons that the designer left with its own names show
+        ' their names (those of the fields) instead.
+        BtnMedirLineal.Caption = "Medir lineal" : BtnMedirArea.Caption = "Medir área" : BtnMedirPieza.Caption = "Medir piezas"
+        BtnPolilinea.Caption = "Polilínea" : BtnEntidad.Caption = "Entidad" : BtnEntidadArea.Caption = "Piezas iguales" : BtnUpDown.Caption = "Factor"
         ClientSize = New Size(1000, 560)
     End Sub
 
@@ -211,6 +215,17 @@ Public Class VisorCad
         If med = 0 And Not seleccion.CheckCero.Checked Then Exit Sub
         GridView1.SetRowCellValue(GridView1.FocusedRowHandle, "ColEtiqueta", etiqueta)
         GridView1.SetRowCellValue(GridView1.FocusedRowHandle, "ColMedicion", med)
+    End Sub
+
+    ''' <summary>
+    ''' A measurement of the viewer's own commands (a line, points, an entity, equal pieces: the base's Medicion) goes
+    ''' into the focused quantity under the command's caption, as a label's does; a cancelled one leaves it.
+    ''' </summary>
+    Private Sub Medido(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BtnLinea.ItemClick, BtnPolilinea.ItemClick, BtnEntidad.ItemClick, BtnEntidadArea.ItemClick
+        If GridView1.FocusedRowHandle < 0 Or Medicion = 0 Then Exit Sub
+        GridView1.SetRowCellValue(GridView1.FocusedRowHandle, "ColEtiqueta", e.Item.Caption)
+        GridView1.SetRowCellValue(GridView1.FocusedRowHandle, "ColMedicion", Medicion)
+        Medicion = 0
     End Sub
 
     ''' <summary>

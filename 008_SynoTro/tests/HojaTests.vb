@@ -58,11 +58,12 @@ Public Class HojaTests
 
     ''' <summary>
     ''' CAD: the drawing is opened in the viewer, two walls are labelled, the area of the label is measured into the
-    ''' quantity "MUROS" and accepted; the template's quantity takes it.
+    ''' quantity "MUROS"; a line picked (Linea: two points) into "EJES", and the area of points picked (Polilínea,
+    ''' ended with Enter) into "LOSA"; accepted, the template's quantities take them.
     ''' </summary>
     Public Sub MedirUnPlano()
         Dim inicio As String = CarpetaDeInicio()
-        Plantilla(inicio, "Cimientos.mat", ControlDe("TextBox", 1, 0, 20, 20, "MUROS"), ControlDe("TextBox", 2, 1, 20, 60, "EJES"))
+        Plantilla(inicio, "Cimientos.mat", ControlDe("TextBox", 1, 0, 20, 20, "MUROS"), ControlDe("TextBox", 2, 1, 20, 60, "EJES"), ControlDe("TextBox", 3, 2, 20, 100, "LOSA"))
         Dim dxf As String = Plano()
         ' Mono's open dialog starts in the user's desktop folder (read once, at the start of the process).
         IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
@@ -88,17 +89,23 @@ Public Class HojaTests
                                                                      eti.BtnAceptar.PerformClick()
                                                                  End Sub)
                                                        visor.BtnMedirEtiqueta.PerformClick()
+                                                       visor.GridView1.FocusedRowHandle = 1
+                                                       dibujo.ActionUtility.Feed(New VectorDraw.Geometry.gPoint(0, 5, 0), New VectorDraw.Geometry.gPoint(3, 9, 0))
+                                                       visor.BtnLinea.PerformClick()
+                                                       visor.GridView1.FocusedRowHandle = 2
+                                                       dibujo.ActionUtility.Feed(New VectorDraw.Geometry.gPoint(0, 0, 0), New VectorDraw.Geometry.gPoint(4, 0, 0), New VectorDraw.Geometry.gPoint(4, 3, 0), New VectorDraw.Geometry.gPoint(0, 3, 0), "")
+                                                       visor.BtnPolilinea.PerformClick()
                                                        visor.BtnAceptar.PerformClick()
                                                    End Sub)
                                          replica.BtnCad.PerformClick()
-                                         medido = CType(ControlesCad("MUROS"), DatosControlesCad).Control.Text
+                                         medido = String.Join(" ", {"MUROS", "EJES", "LOSA"}.Select(Function(c) CType(ControlesCad(c), DatosControlesCad).Control.Text))
                                          replica.Close()
                                      End Sub)
             f.Close()
         End Using
         Assert.Equal(0, RespuestasPendientes)
-        ' Two walls of 4 x 3 and 2 x 2.
-        Assert.Equal(16.0, CDbl(medido))
+        ' Two walls of 4 x 3 and 2 x 2; the axis from (0,5) to (3,9); a slab of 4 x 3.
+        Assert.Equal("16 5 12", medido)
     End Sub
 
     ''' <summary>
