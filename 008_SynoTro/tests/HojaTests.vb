@@ -442,7 +442,7 @@ Public Class HojaTests
     End Sub
 
     ''' <summary>
-    ''' Vista previa shows the sheet, Imprimir asks for the printer, and Exportar a HTML and to Excel write the sheet's rows,
+    ''' Vista previa shows the sheet, Imprimir prints it on the printer chosen (the PDF printer), and Exportar a HTML and to Excel write the sheet's rows,
     ''' in their order, to the file chosen.
     ''' </summary>
     Public Sub ExportarLaHoja()
@@ -456,6 +456,8 @@ Public Class HojaTests
         IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         Dim previa As Boolean
         Dim impresion As String = Nothing
+        Dim pdf As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim antes As Date = Now
         Using f As Principal = Abrir()
             Utilizar(f, "Presupuesto", Sub(v)
                                            Dim r As ReplicaToolBar = CType(v, ReplicaToolBar)
@@ -471,7 +473,7 @@ Public Class HojaTests
                                            If previa Then vista.Close()
                                            Responder(Sub(d)
                                                          impresion = d.Text
-                                                         d.DialogResult = DialogResult.Cancel
+                                                         d.DialogResult = DialogResult.OK
                                                      End Sub)
                                            r.btnImprimir.PerformClick()
                                            ' The file, then "¿Desea abrir el archivo generado?".
@@ -488,6 +490,14 @@ Public Class HojaTests
         Assert.Equal(0, RespuestasPendientes)
         Assert.True(previa)
         Assert.Equal("Print", impresion)
+        ' Printed on the default printer, CUPS-PDF, which leaves the job in ~/PDF.
+        Dim impreso As Boolean
+        For i As Integer = 1 To 60
+            impreso = IO.Directory.Exists(pdf) AndAlso IO.Directory.GetFiles(pdf, "*.pdf").Any(Function(a) IO.File.GetLastWriteTime(a) >= antes)
+            If impreso Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.True(impreso, "el PDF impreso en " & pdf)
         Dim texto As String = IO.File.ReadAllText(html)
         Assert.True(texto.IndexOf("<td>CAP1</td>") >= 0 AndAlso texto.IndexOf("<td>CAP1</td>") < texto.IndexOf("<td>C1</td>"), texto)
         Assert.Contains("<td>3.00</td><td>12.50</td><td>37.50</td>", texto)

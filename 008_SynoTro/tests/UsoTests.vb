@@ -239,7 +239,7 @@ Public Class UsoTests
     End Sub
 
     ''' <summary>
-    ''' The summary's preview shows the document; Imprimir asks for the printer; each export writes its file with the
+    ''' The summary's preview shows the document; Imprimir prints it on the printer chosen (the PDF printer); each export writes its file with the
     ''' concept's key and resources (Excel, Word, HTML, PDF; text through the grid).
     ''' </summary>
     Public Sub PrevisualizarImprimirYExportar()
@@ -259,7 +259,7 @@ Public Class UsoTests
                                                           previa?.Close()
                                                           Responder(Sub(d)
                                                                         impresora = True
-                                                                        d.DialogResult = DialogResult.Cancel
+                                                                        d.DialogResult = DialogResult.OK
                                                                     End Sub)
                                                           resumen.btnImprimir.PerformClick()
                                                           For Each formato As Object() In {({resumen.btnExcel, "xls"}), ({resumen.btnWord, "rtf"}), ({resumen.btnHTML, "htm"}), ({resumen.btnPDF, "pdf"}), ({resumen.btnTXT, "txt"})}

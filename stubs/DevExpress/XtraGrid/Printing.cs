@@ -261,19 +261,22 @@ namespace DevExpress.XtraPrinting
         protected override void OnPrintPage(PrintPageEventArgs e)
         {
             var g = e.Graphics;
-            g.PageUnit = GraphicsUnit.Display;
+            // Mono's printer graphics (not a preview's) place a clip and the text laid out in a rectangle as if the
+            // page unit were points: on paper the page is drawn in points.
+            bool papel = !PrintController.IsPreview;
+            g.PageUnit = papel ? GraphicsUnit.Point : GraphicsUnit.Display;
             float top = page * document.BodyHeight;
             var state = g.Save();
-            g.ScaleTransform(100f / 96, 100f / 96);
+            g.ScaleTransform(papel ? 72f / 96 : 100f / 96, papel ? 72f / 96 : 100f / 96);
             g.TranslateTransform(document.MarginLeft, document.MarginTop - top);
             g.SetClip(new RectangleF(0, top, document.PageWidth, document.BodyHeight));
-            foreach (var b in document.AllBricks.Where(b => b.Rect.Bottom > top && b.Rect.Top < top + document.BodyHeight)) Draw(g, b);
+            foreach (var b in document.AllBricks.Where(b => b.Rect.Bottom > top && b.Rect.Top < top + document.BodyHeight)) Draw(g, b, papel);
             g.Restore(state);
             page++;
             e.HasMorePages = page < document.PageCount;
         }
 
-        internal static void Draw(Graphics g, Brick b)
+        internal static void Draw(Graphics g, Brick b, bool enPuntos)
         {
             var r = b.Rect;
             if (b.BackColor.A > 0) using (var br = new SolidBrush(b.BackColor)) g.FillRectangle(br, r);
@@ -281,7 +284,12 @@ namespace DevExpress.XtraPrinting
             if (b is TextBrick tb && !string.IsNullOrEmpty(tb.PrintedText))
                 using (var br = new SolidBrush(tb.ForeColor))
                 using (var sf = tb.StringFormat.ToStringFormat())
-                    g.DrawString(tb.PrintedText, tb.Font ?? SystemFonts.DefaultFont, br, r, sf);
+                {
+                    // In points a font would shrink with the page's scale: it keeps its size on the page.
+                    var f = tb.Font ?? SystemFonts.DefaultFont;
+                    using (var enPagina = enPuntos ? new Font(f.FontFamily, f.SizeInPoints * 96 / 72, f.Style) : null)
+                        g.DrawString(tb.PrintedText, enPagina ?? f, br, r, sf);
+                }
             using (var pen = new Pen(b.BorderColor, 0.5f))
             {
                 if ((b.Sides & BorderSide.Left) != 0) g.DrawLine(pen, r.Left, r.Top, r.Left, r.Bottom);
