@@ -178,6 +178,7 @@ Public Class ProyectosTests
     Public Sub Generar_obra_nueva()
         Preparar()
         Proyecto_con_items(usado:=False)
+        Dim trabajo As String = CurDir()
         Desde_Principal(
             Sub(f)
                 ' Started by OPUS for its obra CASA.
@@ -203,6 +204,8 @@ Public Class ProyectosTests
             End Sub)
 
         IO.File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
+        ' Crear Obra leaves the working folder, where relative obra folders (OPUS's command line) are found, as it was.
+        Assert.Equal(trabajo, CurDir())
         Dim obra As String = opus & "\Obras\PRUEBA"
         Assert.Contains("PRUEBA", Leer(opus, "SELECT NOMBRE FROM cucb").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))))
         ' The budget, each drop right after the row it fell on: the template's concept, under its item's name, at
