@@ -158,6 +158,8 @@ Public Class ProyectosTests
                     GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(e.Lista_Resultado, {EventArgs.Empty})
                 Next
                 Assert.Equal(2, e.GridViewEns.RowCount)
+                ' Laid out at the form's size (as scaled to its font): its grid within it, its buttons where they can be clicked.
+                Assert.True(e.BtnCancelar.Left + e.BtnCancelar.Width \ 2 < e.ClientSize.Width AndAlso e.GridEnsamblados.Right <= e.ClientSize.Width, e.BtnCancelar.Bounds.ToString() & " " & e.ClientSize.ToString())
                 e.BtnGuardar.PerformClick()
             End Sub)
 
