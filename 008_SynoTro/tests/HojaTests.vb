@@ -58,11 +58,12 @@ Public Class HojaTests
 
     ''' <summary>
     ''' CAD: the drawing is opened in the viewer, two walls are labelled, the area of the label is measured into the
-    ''' quantity "MUROS" and accepted; the template's quantity takes it.
+    ''' quantity "MUROS"; a line picked (Linea: two points) into "EJES", and the area of points picked (Polilínea,
+    ''' ended with Enter) into "LOSA"; accepted, the template's quantities take them.
     ''' </summary>
     Public Sub MedirUnPlano()
         Dim inicio As String = CarpetaDeInicio()
-        Plantilla(inicio, "Cimientos.mat", ControlDe("TextBox", 1, 0, 20, 20, "MUROS"), ControlDe("TextBox", 2, 1, 20, 60, "EJES"))
+        Plantilla(inicio, "Cimientos.mat", ControlDe("TextBox", 1, 0, 20, 20, "MUROS"), ControlDe("TextBox", 2, 1, 20, 60, "EJES"), ControlDe("TextBox", 3, 2, 20, 100, "LOSA"))
         Dim dxf As String = Plano()
         ' Mono's open dialog starts in the user's desktop folder (read once, at the start of the process).
         IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
@@ -88,17 +89,23 @@ Public Class HojaTests
                                                                      eti.BtnAceptar.PerformClick()
                                                                  End Sub)
                                                        visor.BtnMedirEtiqueta.PerformClick()
+                                                       visor.GridView1.FocusedRowHandle = 1
+                                                       dibujo.ActionUtility.Feed(New VectorDraw.Geometry.gPoint(0, 5, 0), New VectorDraw.Geometry.gPoint(3, 9, 0))
+                                                       visor.BtnLinea.PerformClick()
+                                                       visor.GridView1.FocusedRowHandle = 2
+                                                       dibujo.ActionUtility.Feed(New VectorDraw.Geometry.gPoint(0, 0, 0), New VectorDraw.Geometry.gPoint(4, 0, 0), New VectorDraw.Geometry.gPoint(4, 3, 0), New VectorDraw.Geometry.gPoint(0, 3, 0), "")
+                                                       visor.BtnPolilinea.PerformClick()
                                                        visor.BtnAceptar.PerformClick()
                                                    End Sub)
                                          replica.BtnCad.PerformClick()
-                                         medido = CType(ControlesCad("MUROS"), DatosControlesCad).Control.Text
+                                         medido = String.Join(" ", {"MUROS", "EJES", "LOSA"}.Select(Function(c) CType(ControlesCad(c), DatosControlesCad).Control.Text))
                                          replica.Close()
                                      End Sub)
             f.Close()
         End Using
         Assert.Equal(0, RespuestasPendientes)
-        ' Two walls of 4 x 3 and 2 x 2.
-        Assert.Equal(16.0, CDbl(medido))
+        ' Two walls of 4 x 3 and 2 x 2; the axis from (0,5) to (3,9); a slab of 4 x 3.
+        Assert.Equal("16 5 12", medido)
     End Sub
 
     ''' <summary>
@@ -247,17 +254,30 @@ Public Class HojaTests
 
     ''' <summary>
     ''' A matrix associated to a row (the button of its Matriz cell, then the matrix chosen in the explorer) opens as
-    ''' the row's subsidiary; generated, it gives the row its description, unit and price and keeps its resources
-    ''' beside the assembly (SUB\MSC&lt;row&gt;). Desasociar empties the row again.
+    ''' the row's subsidiary, its lists at their first items; generated with the second concrete, it gives the row its
+    ''' description, unit and price and keeps the resources chosen beside the assembly (SUB\MSC&lt;row&gt;). Desasociar
+    ''' empties the row again.
     ''' </summary>
     Public Sub AsociarUnaMatriz()
         Dim inicio As String = CarpetaDeInicio()
         Dim ens As String = Plantilla(inicio, "Presupuesto.ens", ControlDe("HP", 1, 0, 10, 10, "1", 300, 760))
-        Plantilla(inicio, "Zapata.mat", ControlDe("TextBox", 1, 0, 20, 20, "LARGO"))
-        Escribir(inicio & "\Zapata.mat", "UPDATE GenioCTL SET Formula = 'Zapata aislada', Padre = 'pza' WHERE Tag = 'Panel1'")
+        Plantilla(inicio, "Zapata.mat", ControlDe("TextBox", 1, 0, 20, 20, "LARGO"), ControlDe("ComboBox", 2, 1, 20, 50, "CONCRETO"), ControlDe("ComboBox", 3, 2, 20, 80, "CIMBRA"))
+        ' Its lists' two concretes and one formwork, each a resource.
+        Escribir(inicio & "\Zapata.mat", "UPDATE GenioCTL SET Formula = 'Zapata aislada', Padre = 'pza' WHERE Tag = 'Panel1'",
+                 "UPDATE GenioCTL SET Items = 'fc200" & Chr(206) & "fc250" & Chr(206) & "' WHERE Name = 2", "UPDATE GenioCTL SET AccName = 'LARGO' WHERE Name = 1",
+                 "UPDATE GenioCTL SET Items = 'Madera" & Chr(206) & "' WHERE Name = 3",
+                 "INSERT INTO Genio (Concepto, Control, Item, Prefijo, Formula, Unidad) VALUES ('CONC200', '2', '0', 1, 'LARGO*0.5', 'm3')",
+                 "INSERT INTO Genio (Concepto, Control, Item, Prefijo, Formula, Unidad) VALUES ('CONC250', '2', '1', 1, 'LARGO*0.5', 'm3')",
+                 "INSERT INTO Genio (Concepto, Control, Item, Prefijo, Formula, Unidad) VALUES ('CIMBRA', '3', '0', 1, 'LARGO*2', 'm2')",
+                 "INSERT INTO GenioP (Control, Item, Nombre, Descripcio, Unidad, Precio, Prefijo, Basico) VALUES ('2', '0', 'CONC200', 'Concreto 200', 'm3', '2100', '1', 'S')",
+                 "INSERT INTO GenioP (Control, Item, Nombre, Descripcio, Unidad, Precio, Prefijo, Basico) VALUES ('2', '1', 'CONC250', 'Concreto 250', 'm3', '2350', '1', 'S')",
+                 "INSERT INTO GenioP (Control, Item, Nombre, Descripcio, Unidad, Precio, Prefijo, Basico) VALUES ('3', '0', 'CIMBRA', 'Cimbra', 'm2', '180', '1', 'S')")
         Dim asociado As String = Nothing
         Dim desasociado As String = Nothing
+        Dim lista As String = Nothing
         Using f As Principal = Abrir()
+            Dim casa As String = ObraConRecursos()
+            Escribir(inicio & "\Zapata.mat", "UPDATE Genio SET Obra = 'CASA', Directorio = '" & casa & "'")
             Utilizar(f, "Presupuesto", Sub(v)
                                            Dim r As ReplicaToolBar = CType(v, ReplicaToolBar)
                                            r.btnInsertarMismoNivelHP.PerformClick()
@@ -266,6 +286,10 @@ Public Class HojaTests
                                                          Dim explorador As ExploradorMatrices = Controles(d).OfType(Of ExploradorMatrices)().First()
                                                          explorador.treeMatrices.FocusedNode = explorador.treeMatrices.Nodes.Cast(Of TreeListNode)().First(Function(n) n.GetDisplayText("Name") = "Zapata")
                                                          Responder(Cargada(Sub(subsidiaria)
+                                                                               lista = Controles(subsidiaria).OfType(Of ComboBox)().First().Text
+                                                                               ' 3 m of the second concrete.
+                                                                               Controles(subsidiaria).First(Function(c) c.Name = "1").Text = "3"
+                                                                               Controles(subsidiaria).OfType(Of ComboBox)().First().SelectedIndex = 1
                                                                                CType(subsidiaria, ReplicaToolBar).btnGenerar.PerformClick()
                                                                            End Sub))
                                                          explorador.btnAceptar.PerformClick()
@@ -285,8 +309,11 @@ Public Class HojaTests
             f.Close()
         End Using
         Assert.Equal(0, RespuestasPendientes)
-        Assert.Equal("Z1|Zapata aislada|pza|0|Zapata.mat|1", asociado)
-        Assert.True(IO.File.Exists(ens & "\SUB\MSC1P.dbf"))
+        ' The list, with no value kept for the row yet, takes its first item.
+        Assert.Equal("fc200", lista)
+        Assert.Equal("Z1|Zapata aislada|pza|4605|Zapata.mat|1", asociado)
+        Assert.Equal({"CIMBRA|6", "CONC250|1.5"}, Filas(LeerObra(ens & "\SUB", "SELECT COMPONENTE, CANTIDAD FROM MSC1F")).OrderBy(Function(x) x))
+        Assert.Equal({"CIMBRA", "CONC250"}, Filas(LeerObra(ens & "\SUB", "SELECT NOMBRE FROM MSC1P WHERE PREFIJO = 1")).OrderBy(Function(x) x))
         Assert.Equal("|||0|", desasociado)
     End Sub
 
@@ -415,7 +442,7 @@ Public Class HojaTests
     End Sub
 
     ''' <summary>
-    ''' Vista previa shows the sheet, Imprimir asks for the printer, and Exportar a HTML and to Excel write the sheet's rows,
+    ''' Vista previa shows the sheet, Imprimir prints it on the printer chosen (the PDF printer), and Exportar a HTML and to Excel write the sheet's rows,
     ''' in their order, to the file chosen.
     ''' </summary>
     Public Sub ExportarLaHoja()
@@ -429,6 +456,8 @@ Public Class HojaTests
         IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         Dim previa As Boolean
         Dim impresion As String = Nothing
+        Dim pdf As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim antes As Date = Now
         Using f As Principal = Abrir()
             Utilizar(f, "Presupuesto", Sub(v)
                                            Dim r As ReplicaToolBar = CType(v, ReplicaToolBar)
@@ -444,7 +473,7 @@ Public Class HojaTests
                                            If previa Then vista.Close()
                                            Responder(Sub(d)
                                                          impresion = d.Text
-                                                         d.DialogResult = DialogResult.Cancel
+                                                         d.DialogResult = DialogResult.OK
                                                      End Sub)
                                            r.btnImprimir.PerformClick()
                                            ' The file, then "¿Desea abrir el archivo generado?".
@@ -461,6 +490,14 @@ Public Class HojaTests
         Assert.Equal(0, RespuestasPendientes)
         Assert.True(previa)
         Assert.Equal("Print", impresion)
+        ' Printed on the default printer, CUPS-PDF, which leaves the job in ~/PDF.
+        Dim impreso As Boolean
+        For i As Integer = 1 To 60
+            impreso = IO.Directory.Exists(pdf) AndAlso IO.Directory.GetFiles(pdf, "*.pdf").Any(Function(a) IO.File.GetLastWriteTime(a) >= antes)
+            If impreso Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.True(impreso, "el PDF impreso en " & pdf)
         Dim texto As String = IO.File.ReadAllText(html)
         Assert.True(texto.IndexOf("<td>CAP1</td>") >= 0 AndAlso texto.IndexOf("<td>CAP1</td>") < texto.IndexOf("<td>C1</td>"), texto)
         Assert.Contains("<td>3.00</td><td>12.50</td><td>37.50</td>", texto)

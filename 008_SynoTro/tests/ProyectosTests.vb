@@ -158,6 +158,8 @@ Public Class ProyectosTests
                     GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(e.Lista_Resultado, {EventArgs.Empty})
                 Next
                 Assert.Equal(2, e.GridViewEns.RowCount)
+                ' Laid out at the form's size (as scaled to its font): its grid within it, its buttons where they can be clicked.
+                Assert.True(e.BtnCancelar.Left + e.BtnCancelar.Width \ 2 < e.ClientSize.Width AndAlso e.GridEnsamblados.Right <= e.ClientSize.Width, e.BtnCancelar.Bounds.ToString() & " " & e.ClientSize.ToString())
                 e.BtnGuardar.PerformClick()
             End Sub)
 
@@ -178,6 +180,7 @@ Public Class ProyectosTests
     Public Sub Generar_obra_nueva()
         Preparar()
         Proyecto_con_items(usado:=False)
+        Dim trabajo As String = CurDir()
         Desde_Principal(
             Sub(f)
                 ' Started by OPUS for its obra CASA.
@@ -203,6 +206,8 @@ Public Class ProyectosTests
             End Sub)
 
         IO.File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
+        ' Crear Obra leaves the working folder, where relative obra folders (OPUS's command line) are found, as it was.
+        Assert.Equal(trabajo, CurDir())
         Dim obra As String = opus & "\Obras\PRUEBA"
         Assert.Contains("PRUEBA", Leer(opus, "SELECT NOMBRE FROM cucb").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))))
         ' The budget, each drop right after the row it fell on: the template's concept, under its item's name, at
