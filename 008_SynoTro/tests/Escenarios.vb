@@ -20,10 +20,18 @@ Public Module Escenarios
     ''' <summary>Seconds a scenario may take before its process is ended.</summary>
     Public Const Limite As Integer = 90
 
+    Private ReadOnly solo As New Object
+
     ''' <summary>Runs the scenario in a process of its own and fails with its output when it fails or overruns.</summary>
     Public Sub Correr(ByVal escenario As String, Optional ByVal segundos As Integer = Limite)
         Dim salida As String = ""
-        Dim resultado As Integer = Ejecutar(escenario, segundos, salida)
+        Dim resultado As Integer = -2
+        ' Until the first scenario that needs it has made the empty template database beside the program (Vacio.SDF),
+        ' scenarios run one at a time: two making it at once clash.
+        SyncLock solo
+            If Not IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(Escenarios).Assembly.CodeBase).LocalPath), "Vacio.SDF")) Then resultado = Ejecutar(escenario, segundos, salida)
+        End SyncLock
+        If resultado = -2 Then resultado = Ejecutar(escenario, segundos, salida)
         ' A process that couldn't reach the X server (Xvfb busy) never ran the scenario: it runs once more.
         If resultado <> 0 AndAlso salida.Contains("XplatUIX11.SetDisplay") Then resultado = Ejecutar(escenario, segundos, salida)
         Assert.True(resultado <> -1, escenario & ": sin terminar" & vbLf & salida)
