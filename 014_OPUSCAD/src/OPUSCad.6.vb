@@ -453,7 +453,7 @@ Partial Public Class OPUSCad
         End If
         ' The default color "64, 224, 208" has spaces. ActualizaConfiguracionParametros splits it
         ' on commas, and CInt accepts the padded parts.
-        strSql = String.Format("INSERT INTO ETIQUETAS (PREFIJO, LAYER, COLOR, DECIMALES, ESCALAFONT, FONT) VALUES ('{0}','OPUSCAD','64, 224, 208',2,100, 'Arial')",
+        strSql = String.Format("INSERT INTO ETIQUETAS (PREFIJO, LAYER, COLOR, DECIMALES, ESCALAFONT, FONT) VALUES ('{0}','OPUSCAD','64, 224, 208',2,1, 'Arial')",
                                EscaparTextoSql(prefijo))
         Conexiones.ExecuteNonQuery(strSql, conexionProyecto)
 

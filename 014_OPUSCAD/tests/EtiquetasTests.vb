@@ -130,6 +130,8 @@ Public Class EtiquetasTests
 
             Dim prefijos = s.Consulta("SELECT PREFIJO FROM ETIQUETAS").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))
             Assert.Equal({"MURO"}, prefijos)
+            ' With the first prefix's text scale.
+            Assert.Equal(1, CInt(s.Consulta("SELECT ESCALAFONT FROM ETIQUETAS").Rows(0)(0)))
             Assert.Equal({"MURO"}, s.Opus.ControlCad1.ParametrosCAD1.comboPrefijos.Properties.Items.Cast(Of Object).Select(Function(o) CStr(o)))
         End Using
     End Sub
