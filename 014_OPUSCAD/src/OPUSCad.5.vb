@@ -544,6 +544,7 @@ Partial Public Class OPUSCad
     ''' </summary>
     Public Sub NumerosGeneradores_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
         RaiseEvent CerrarDockPanelEvent()
+        GuardarExcelFinal()
         CerrarExcel()
     End Sub
 

@@ -205,9 +205,12 @@ Friend Class Sesion
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' Closing asks whether to save the sheet: not unless the test closed it itself.
+        respuestas.Clear()
+        Responder(No)
+        If Not Ventana.IsDisposed Then Ventana.Close()
         reloj.Stop()
         reloj.Dispose()
-        Ventana.Close()
         Ventana.Dispose()
         Try
             Directory.Delete(Carpeta, True)

@@ -30,6 +30,22 @@ Public Class VentanaTests
     End Sub
 
     <Fact>
+    Public Sub CerrarLaVentanaGuardaLaHojaSiSeAcepta()
+        Using s As New Sesion
+            Dim libro = s.AbrirHoja("generadora.xls")
+            Dim hoja = s.Hoja
+            s.Opus.SeteaValorCelda("B3", 10.0)
+            s.Responder(Sesion.Si)
+            s.Ventana.Close()
+
+            Assert.Equal(0, s.Pendientes)
+            Using f = File.OpenRead(libro)
+                Assert.Equal("10", NPOI.SS.UserModel.WorkbookFactory.Create(f).GetSheet(hoja).GetRow(2).GetCell(1).ToString())
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BotonesDelAnfitrionLeAvisan()
         Using s As New Sesion
             Dim avisos As New List(Of String)
