@@ -500,10 +500,36 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Opens OPUS CAD (014) in its own window, beside the template in use.
+    ''' Opens OPUS CAD (014) in its own window, beside the template in use, as the host of its events for the obra OPUS
+    ''' started SynoTro with: Datos de obra shows the obra's budget in its OPUS panel; OPUS (cmdOPUS) writes the quantity
+    ''' cell of each concept's sheet (named "ID &lt;pre_iduni&gt; - &lt;clave&gt;" by the panel) into the obra's budget;
+    ''' Restablecer opens the program's base sheet in place of the open workbook.
     ''' </summary>
     Private Sub AbrirOPUSCAD()
         Dim opusCad As New Global.OPUSCAD.Form2
+        Dim control As Global.OPUSCAD.OPUSCad = opusCad.OpusCad1
+        AddHandler control.AgregarDatosOpus, Sub() control.CargaOPUS(Recibido_Obra, Recibido_Directorio, Recibido_Obra & "1")
+        AddHandler control.ActualizaHPEvent,
+            Sub()
+                Dim hoja As Global.OPUSCAD.SpreadSheet = control.ObtenerControl()
+                Dim celda As String = New INIFile(Application.StartupPath & "\Config.Ini").GetString("CELDAS", "CANTIDADES", "")
+                Dim cn As OleDb.OleDbConnection = Nothing
+                Dim hojas As Integer
+                Fox_Conexion_Nueva(Recibido_Directorio, cn)
+                hoja.obtenerNoHojas(hojas)
+                For i As Integer = 0 To hojas - 1
+                    Dim nombre As String = "", cantidad As String = ""
+                    hoja.ObtenerNombreHoja(i, nombre)
+                    If Not nombre.StartsWith("ID ") Then Continue For
+                    hoja.ObtenerValorCelda(nombre, celda, cantidad)
+                    Dim cmd As New OleDb.OleDbCommand("UPDATE '" & Recibido_Obra & "1' SET PRE_VOL = ? WHERE PRE_IDUNI = ?", cn)
+                    cmd.Parameters.AddWithValue("?", Val(cantidad))
+                    cmd.Parameters.AddWithValue("?", CInt(nombre.Substring(3, nombre.IndexOf("-") - 3)))
+                    cmd.ExecuteNonQuery()
+                Next
+                Conexion_Cerrar(cn)
+            End Sub
+        AddHandler control.RestablecerExcel, Sub() control.AbrirExcel(Application.StartupPath & "\SoldaTia.xls")
         opusCad.Show()
     End Sub
 

@@ -140,7 +140,9 @@ Public Class HojaTests
 
     ''' <summary>
     ''' Abrir OPUS CAD, in the menu of a template's picture marked as a drawing (a right click on it), opens OPUS CAD's
-    ''' main window.
+    ''' main window as the host of its events for the obra OPUS started SynoTro with: Datos de obra shows the obra's budget
+    ''' in the OPUS panel, a concept sent to the sheet fills its cells, OPUS (cmdOPUS) writes the concept sheet's quantity
+    ''' into the obra's budget, Restablecer opens the base sheet in place of the workbook open.
     ''' </summary>
     Public Sub AbrirOpusCad()
         Dim inicio As String = CarpetaDeInicio()
@@ -149,7 +151,22 @@ Public Class HojaTests
         Using imagen As New Drawing.Bitmap(16, 16)
             imagen.Save(IO.Path.Combine(cimientos.Replace("\", "/"), "planta.jpg"), Drawing.Imaging.ImageFormat.Jpeg)
         End Using
+        ' The obra: its settings (C), a concept (P) and its budget (1), a chapter holding the concept.
+        Dim obra As String = IO.Path.Combine(IO.Path.GetDirectoryName(inicio.Replace("\", "/")), "CASA")
+        IO.Directory.CreateDirectory(obra)
+        Sql(obra, "CREATE TABLE CASAC (OBRDES C(60), DECCAND N(1,0), DECPRE N(1,0))")
+        Sql(obra, "INSERT INTO CASAC (OBRDES, DECCAND, DECPRE) VALUES ('Casa habitacion', 2, 2)")
+        Sql(obra, "CREATE TABLE CASAP (NOMBRE C(20), DESCRIPCIO C(80), UNIDAD C(6))")
+        Sql(obra, "INSERT INTO CASAP (NOMBRE, DESCRIPCIO, UNIDAD) VALUES ('MURO01', 'Muro de tabique', 'm2')")
+        Sql(obra, "CREATE TABLE CASA1 (PRE_IDUNI N(10,0), PRE_IDPAD N(10,0), PRE_TIP N(1,0), PRE_NIVEL N(3,0), PRE_COM C(20), PRE_VOL N(14,4))")
+        Sql(obra, "INSERT INTO CASA1 (PRE_IDUNI, PRE_IDPAD, PRE_TIP, PRE_NIVEL, PRE_COM, PRE_VOL) VALUES (1, 0, 1, 1, 'CIM', 0)")
+        Sql(obra, "INSERT INTO CASA1 (PRE_IDUNI, PRE_IDPAD, PRE_TIP, PRE_NIVEL, PRE_COM, PRE_VOL) VALUES (2, 1, 0, 2, 'MURO01', 12.5)")
+        Recibido_Obra = "CASA"
+        Recibido_Directorio = obra.Replace("/", "\")
+        Dim libro As String = IO.Path.Combine(IO.Path.GetDirectoryName(obra), "generadora.xls")
+        IO.File.Copy(IO.Path.Combine(Application.StartupPath, "SoldaTia.xls"), libro)
         Dim abierta As Form = Nothing
+        Dim celdas As String() = Nothing, restablecida As String() = Nothing
         Using f As Principal = Abrir()
             Utilizar(f, "Cimientos", Sub(v)
                                          Dim replica As ReplicaToolBar = CType(v, ReplicaToolBar)
@@ -157,12 +174,37 @@ Public Class HojaTests
                                          replica.Control_click(planta, New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0))
                                          replica.btnAbrirOpusCad.PerformClick()
                                          abierta = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().FullName = "OPUSCAD.Form2")
-                                         If abierta IsNot Nothing Then abierta.Close()
+                                         Dim cad As OPUSCAD.OPUSCad = CType(abierta, OPUSCAD.Form2).OpusCad1
+                                         ' Its buttons and panel, as the user reaches them.
+                                         Dim miembro As Func(Of String, Object) = Function(n) GetType(OPUSCAD.OPUSCad).GetProperty(n, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cad)
+                                         Dim valor As Func(Of String, String) = Function(c)
+                                                                                     Dim t As String = ""
+                                                                                     cad.SpreadSheet.ObtenerValorCelda(cad.ObtenerHojaActiva(), c, t)
+                                                                                     Return t
+                                                                                 End Function
+                                         cad.AbrirExcel(libro.Replace("/", "\"))
+                                         CType(miembro("btnBarDatosObra"), DevExpress.XtraBars.BarItem).PerformClick()
+                                         Dim arbol As DevExpress.XtraTreeList.TreeList = CType(miembro("treeHP"), DevExpress.XtraTreeList.TreeList)
+                                         arbol.FocusedNode = arbol.Nodes(0).Nodes(0)
+                                         CType(miembro("btnEnviaraCelda"), DevExpress.XtraBars.BarItem).PerformClick()
+                                         celdas = {valor("A1"), valor("A3"), valor("A5"), cad.ObtenerHojaActiva()}
+                                         cad.SeteaValorCelda("A5", "7.25")
+                                         CType(miembro("BarButtonItem2"), DevExpress.XtraBars.BarItem).PerformClick()
+                                         Responder(Contestar(DialogResult.Yes))
+                                         CType(miembro("BarButtonItemRestablecer"), DevExpress.XtraBars.BarItem).PerformClick()
+                                         restablecida = {cad.ObtenerRutaExcel(), valor("A5")}
+                                         Responder(Contestar(DialogResult.No))
+                                         abierta.Close()
                                          v.Close()
                                      End Sub)
             f.Close()
         End Using
         Assert.NotNull(abierta)
+        Assert.Equal(0, RespuestasPendientes)
+        Assert.Equal({"Casa habitacion", "Muro de tabique", "12.5000", "ID 2 - MURO01"}, celdas)
+        Assert.Equal(7.25, CDbl(Fox(obra, "SELECT PRE_VOL FROM CASA1 WHERE PRE_IDUNI = 2").Rows(0)(0)))
+        Assert.EndsWith("SoldaTia.xls", restablecida(0))
+        Assert.Null(restablecida(1))
     End Sub
 
     ''' <summary>

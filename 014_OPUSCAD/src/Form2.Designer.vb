@@ -47,5 +47,5 @@ Partial Class Form2
 
     End Sub
 
-    Friend WithEvents OpusCad1 As Global.OPUSCAD.OPUSCad
+    Public WithEvents OpusCad1 As Global.OPUSCAD.OPUSCad
 End Class
