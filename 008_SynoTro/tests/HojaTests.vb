@@ -172,6 +172,11 @@ Public Class HojaTests
         Recibido_Directorio = obra.Replace("/", "\")
         Dim libro As String = IO.Path.Combine(IO.Path.GetDirectoryName(obra), "generadora.xls")
         IO.File.Copy(IO.Path.Combine(Application.StartupPath, "SoldaTia.xls"), libro)
+        ' The cells OPUS CAD fills, as its Config.Ini ships them (the file beside the program is the other scenarios' too).
+        Dim ini As New INIFile(Application.StartupPath & "\Config.Ini")
+        For Each celda As String In {"OBRA=A1", "CLAVE=A2", "DESCRIPCION=A3", "UNIDAD=A4", "CANTIDADES=A5"}
+            ini.WriteString("CELDAS", celda.Split("="c)(0), celda.Split("="c)(1))
+        Next
         Dim abierta As Form = Nothing
         Dim celdas As String() = Nothing, restablecida As String() = Nothing
         Using f As Principal = Abrir()

@@ -146,10 +146,12 @@ Public Class ProyectosTests
 
     Public Sub Editar_y_guardar()
         Preparar()
+        Dim explorador As ExploradorProyectos = Nothing
         Desde_Principal(
             Sub(f) f.Modificar.PerformClick(),
             Sub(v)
                 Dim e As ExploradorProyectos = DirectCast(v, ExploradorProyectos)
+                explorador = e
                 ' From the machine's root down to the start folder, then each item twice-clicked into the grid.
                 e.ComboUnidades.SelectedIndex = e.ComboUnidades.Properties.Items.Cast(Of Object)().ToList().FindIndex(Function(i) CStr(i.Value) = "/")
                 For Each carpeta As String In raiz.Split("\"c).Where(Function(c) c <> "").Concat({"Muro", "Losa"})
@@ -158,10 +160,11 @@ Public Class ProyectosTests
                     GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(e.Lista_Resultado, {EventArgs.Empty})
                 Next
                 Assert.Equal(2, e.GridViewEns.RowCount)
-                ' Laid out at the form's size (as scaled to its font): its grid within it, its buttons where they can be clicked.
-                Assert.True(e.BtnCancelar.Left + e.BtnCancelar.Width \ 2 < e.ClientSize.Width AndAlso e.GridEnsamblados.Right <= e.ClientSize.Width, e.BtnCancelar.Bounds.ToString() & " " & e.ClientSize.ToString())
                 e.BtnGuardar.PerformClick()
             End Sub)
+        ' Laid out at the form's size (as scaled to its font) once its Load has ended (the answer above comes while Load
+        ' lists the folders): its grid within it, its buttons where they can be clicked.
+        Assert.True(explorador.BtnCancelar.Left + explorador.BtnCancelar.Width \ 2 < explorador.ClientSize.Width AndAlso explorador.GridEnsamblados.Right <= explorador.ClientSize.Width, explorador.BtnCancelar.Bounds.ToString() & " " & explorador.ClientSize.ToString())
 
         Dim items As DataTable = Leer(proyecto, "SELECT * FROM ENSEMP ORDER BY ID")
         Assert.Equal({10, 20}, items.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("ID"))).ToArray())
