@@ -129,9 +129,9 @@ Public Class DisenoTests
                           Seleccionar(m, lista)
                           Responder(En(Of ItemsCombo)(Sub(editorItems)
                                         editorItems.MenuCNuevo.PerformClick()
-                                        editorItems.gridView1.GetDataRow(0)("Item") = "Tabique"
+                                        editorItems.gridView1.SetRowCellValue(0, "Item", "Tabique")
                                         editorItems.MenuCNuevo.PerformClick()
-                                        editorItems.gridView1.GetDataRow(1)("Item") = "Muro"
+                                        editorItems.gridView1.SetRowCellValue(1, "Item", "Muro")
                                         editorItems.btnAceptar.PerformClick()
                                     End Sub))
                           m.MenuCEditarItems.PerformClick()

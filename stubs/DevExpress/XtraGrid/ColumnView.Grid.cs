@@ -180,6 +180,7 @@ namespace DevExpress.XtraGrid.Views.Base
             if (inPlace == null) inPlace = new InPlaceEditor(GridControl);
             var r = g.GetCellDisplayRectangle(col, row, false);
             r.Offset(g.Location);
+            HideInPlaceEditor(true);
             inPlaceRow = row;
             inPlaceColumn = c;
             inPlace.Show(c.ColumnEdit, r, ValueOf(rows[row], c, c.FieldName),

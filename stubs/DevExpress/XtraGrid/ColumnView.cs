@@ -140,7 +140,7 @@ namespace DevExpress.XtraGrid.Views.Base
         {
             var item = GetRow(rowHandle);
             if (item == null) return;
-            if (column != null && column.IsUnbound)
+            if (Unbound(column))
             {
                 UnboundStore(item)[column] = value;
             }
@@ -156,13 +156,16 @@ namespace DevExpress.XtraGrid.Views.Base
         internal object ValueOf(object item, GridColumn column, string fieldName)
         {
             if (item == null) return null;
-            if (column != null && column.IsUnbound)
+            if (Unbound(column))
             {
                 UnboundStore(item).TryGetValue(column, out var v);
                 return v;
             }
             return source?.GetValue(item, fieldName);
         }
+
+        /// <summary>An unbound column whose field the bound list holds shows and edits that field.</summary>
+        bool Unbound(GridColumn column) => column != null && column.IsUnbound && !(source?.HasField(column.FieldName) ?? false);
 
         Dictionary<GridColumn, object> UnboundStore(object item)
         {
@@ -174,7 +177,7 @@ namespace DevExpress.XtraGrid.Views.Base
         internal string DisplayText(int rowHandle, GridColumn column, object value) => RowSource.Format(value, column.DisplayFormat.FormatString);
 
         /// <summary>Starts a new row at the end of the list and focuses it; it joins the list when
-        /// another row is focused, the filter changes or UpdateCurrentRow is called.</summary>
+        /// another row is focused, the data source is refreshed or UpdateCurrentRow is called.</summary>
         public void AddNewRow() => AddNew(true);
 
         internal int AddNew(bool focus)
@@ -244,6 +247,7 @@ namespace DevExpress.XtraGrid.Views.Base
 
         internal override void RefreshData()
         {
+            CommitNew();
             dirty = true;
             EnsureRows();
             Grid?.Invalidate();
@@ -332,6 +336,8 @@ namespace DevExpress.XtraGrid.Views.Base
             if (source == null && GridControl?.DataSource != null) source = RowSource.Resolve(GridControl.DataSource, GridControl.DataMember);
             object focusedItem = focusedRowHandle >= 0 && focusedRowHandle < rows.Count ? rows[focusedRowHandle] : null;
             var previous = lockCount > 0 ? new List<object>(rows) : null;
+            // An open cell editor posts to its row and closes before the rows are read anew.
+            if (inPlaceRow >= 0) HideInPlaceEditor(true);
             rows.Clear();
             if (source != null)
             {
@@ -398,7 +404,6 @@ namespace DevExpress.XtraGrid.Views.Base
 
         internal void OnFilterChanged()
         {
-            CommitNew();
             dirty = true;
             EnsureRows();
         }
@@ -678,7 +683,7 @@ namespace DevExpress.XtraGrid.Views.Base
             if (c.VisibleIndex >= 0 && c.VisibleIndex < (Grid?.ColumnCount ?? 0)) { try { dc.DisplayIndex = c.VisibleIndex; } catch (Exception) { } }
         }
 
-        internal virtual bool CellEditable(GridColumn c) => Editable && c.OptionsColumn.AllowEdit && !c.OptionsColumn.ReadOnly && !(source?.IsReadOnly(c.FieldName, c.IsUnbound) ?? false);
+        internal virtual bool CellEditable(GridColumn c) => Editable && c.OptionsColumn.AllowEdit && !c.OptionsColumn.ReadOnly && !(source?.IsReadOnly(c.FieldName, Unbound(c)) ?? false);
         internal virtual bool AllowSortOn(GridColumn c) => c.OptionsColumn.AllowSort != DefaultBoolean.False;
         internal virtual void ApplyViewOptions(DataGridView g) { }
     }
