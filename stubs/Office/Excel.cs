@@ -75,7 +75,9 @@ namespace Microsoft.Office.Interop.Excel
             {
                 visible = value;
                 if (value) ShowWindow();
-                else window?.BeginInvoke((MethodInvoker)window.Hide);
+                // Hidden, the window and its thread end: under Mono a second thread reading the display can take
+                // the events the program's own thread waits for.
+                else { var w = window; window = null; w?.BeginInvoke((MethodInvoker)w.Quit); }
             }
         }
 
@@ -161,10 +163,13 @@ namespace Microsoft.Office.Interop.Excel
             {
                 var w = new ExcelWindow(this);
                 w.CreateControl();
+                // The handle exists before the callers' next settings are handed to the window (BeginInvoke).
+                _ = w.Handle;
                 window = w;
                 ready.Set();
                 w.ShowAsExcel();
-                System.Windows.Forms.Application.Run();
+                // Closing the window ends this loop (Mono's ExitThread would end the program's own loop too).
+                System.Windows.Forms.Application.Run(w);
             });
             thread.SetApartmentState(ApartmentState.STA);
             thread.IsBackground = true;
@@ -729,7 +734,6 @@ namespace Microsoft.Office.Interop.Excel
         {
             quitting = true;
             Close();
-            System.Windows.Forms.Application.ExitThread();
         }
 
         protected override void OnFormClosing(FormClosingEventArgs e)
