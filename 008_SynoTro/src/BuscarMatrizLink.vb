@@ -410,7 +410,7 @@ fSalir:
 
         If Lista_Resultado.SelectedItems.Count > 0 Then
             Item = Lista_Resultado.SelectedItems(0)
-            rutaMatriz = IO.Path.Combine(Item.SubItems(1).Text, Item.Text)
+            rutaMatriz = Item.SubItems(1).Text & "\" & Item.Text
             rutaMatriz &= Item.SubItems(2).Text
 
             ' The link is recorded only for controls tagged "Button"; for any other control the

@@ -573,7 +573,7 @@ Public Class DisenoTests
         End Using
     End Sub
 
-    ''' <summary>A button of the template linked to another template (a sub-matrix), found from the root down.</summary>
+    ''' <summary>A button of the template linked to another template (a sub-matrix), found from the root down and copied into it.</summary>
     Public Sub EnlazarSubMatriz()
         Dim plantilla As String = Entorno.Preparar()
         Dim otra As String = IO.Path.Combine(IO.Path.GetDirectoryName(plantilla.Replace("\", "/")), "Tabique.mat")
@@ -596,13 +596,15 @@ Public Class DisenoTests
                                                            Next
                                                            buscar.Lista_Resultado.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "Tabique").Selected = True
                                                            buscar.TextoABuscar.Text = "Tabique"
-                                                           Responder(Contestar(DialogResult.No))
+                                                           Responder(Contestar(DialogResult.Yes))
                                                            buscar.btnAceptar.PerformClick()
                                                        End Sub))
                                              m.MenuCAsignarMatriz.PerformClick()
                                              enlace = CType(DatosControles(boton.Name), DatosControlesItems).LinkMatriz
                                          End Sub)
-            Assert.EndsWith("Tabique.mat", enlace.Replace("/", "\"))
+            ' Copied: the sub-matrix is a copy inside the template's folder, linked by its name.
+            Assert.Equal("Tabique.mat", enlace)
+            Assert.True(IO.File.Exists(IO.Path.Combine(plantilla.Replace("\", "/"), "Tabique.mat", sqlFileName)))
             f.Close()
         End Using
     End Sub
