@@ -304,12 +304,15 @@ Public Class UsoTests
                                                           resumen.txtClave.Text = "MURO-01"
                                                           Responder(Sub(p)
                                                                         Dim porcentajes As Porcentajes = CType(p, Porcentajes)
-                                                                        porcentajes.GridViewPorcentajes.SetRowCellValue(0, "ColLeyenda", "Indirectos")
-                                                                        porcentajes.GridViewPorcentajes.SetRowCellValue(0, "ColPtj", "10")
-                                                                        porcentajes.GridViewPorcentajes.AddNewRow()
-                                                                        porcentajes.GridViewPorcentajes.SetRowCellValue(1, "ColLeyenda", "Utilidad")
-                                                                        porcentajes.GridViewPorcentajes.SetRowCellValue(1, "ColPtj", "5")
-                                                                        porcentajes.GridViewPorcentajes.AddNewRow()
+                                                                        ' Each line typed in the grid's new row; Enter goes down to the next new row.
+                                                                        Dim celdas As DataGridView = porcentajes.GridControl1.Controls.OfType(Of DataGridView)().First()
+                                                                        For Each linea As String() In {({"Indirectos", "10"}), ({"Utilidad", "5"}), Nothing}
+                                                                            celdas.CurrentCell = celdas(0, celdas.RowCount - 1)
+                                                                            Application.DoEvents()
+                                                                            If linea Is Nothing Then Exit For
+                                                                            porcentajes.GridViewPorcentajes.SetRowCellValue(porcentajes.GridViewPorcentajes.RowCount - 1, "ColLeyenda", linea(0))
+                                                                            porcentajes.GridViewPorcentajes.SetRowCellValue(porcentajes.GridViewPorcentajes.RowCount - 1, "ColPtj", linea(1))
+                                                                        Next
                                                                         Responder(Contestar(DialogResult.Yes))
                                                                         porcentajes.BtnAceptar.PerformClick()
                                                                     End Sub)
@@ -343,9 +346,14 @@ Public Class UsoTests
             Responder(Uso.EnLaPlantilla(Sub(r)
                                             Responder(Sub(p)
                                                           Dim porcentajes As Porcentajes = CType(p, Porcentajes)
+                                                          ' The line typed in the grid's new row; Enter goes down to the next new row.
+                                                          Dim celdas As DataGridView = porcentajes.GridControl1.Controls.OfType(Of DataGridView)().First()
+                                                          celdas.CurrentCell = celdas(0, celdas.RowCount - 1)
+                                                          Application.DoEvents()
                                                           porcentajes.GridViewPorcentajes.SetRowCellValue(0, "ColLeyenda", "Financiamiento")
                                                           porcentajes.GridViewPorcentajes.SetRowCellValue(0, "ColPtj", "3")
-                                                          porcentajes.GridViewPorcentajes.AddNewRow()
+                                                          celdas.CurrentCell = celdas(0, celdas.RowCount - 1)
+                                                          Application.DoEvents()
                                                           Responder(Contestar(DialogResult.Yes))
                                                           porcentajes.BtnAceptar.PerformClick()
                                                       End Sub)

@@ -152,6 +152,16 @@ namespace DevExpress.XtraGrid.Views.Base
                 finally { syncing = false; }
             }
             if (col != null && col != focusedColumn) FocusedColumn = col;
+            if (handle == GridControl.NewItemRowHandle && g.IsHandleCreated) g.BeginInvoke((MethodInvoker)EnterNewItemRow);
+        }
+
+        /// <summary>The new item row focused starts a new row, or goes back to the one started and still empty.</summary>
+        void EnterNewItemRow()
+        {
+            var g = Grid;
+            if (g?.CurrentCell == null || g.CurrentCell.RowIndex < rows.Count) return;
+            if (RowSource.RowOf(pendingNew)?.ItemArray.All(v => v is DBNull) == true) FocusedRowHandle = rows.IndexOf(pendingNew);
+            else AddNew(true);
         }
 
         void OnCellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)

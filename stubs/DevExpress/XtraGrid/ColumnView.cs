@@ -107,7 +107,9 @@ namespace DevExpress.XtraGrid.Views.Base
 
         // ---------- rows ----------
 
-        public int RowCount { get { EnsureRows(); return rows.Count; } }
+        /// <summary>The rows shown and, as DevExpress counts it, the new item row of a view that shows one (a row
+        /// started there is that row).</summary>
+        public int RowCount { get { EnsureRows(); return rows.Count + (Grid?.AllowUserToAddRows == true && pendingNew == null ? 1 : 0); } }
 
         bool IsValidRowHandle(int rowHandle) { EnsureRows(); return rowHandle >= 0 && rowHandle < rows.Count; }
         object GetRow(int rowHandle) => IsValidRowHandle(rowHandle) ? rows[rowHandle] : null;
