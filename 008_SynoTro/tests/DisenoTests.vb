@@ -129,9 +129,9 @@ Public Class DisenoTests
                           Seleccionar(m, lista)
                           Responder(En(Of ItemsCombo)(Sub(editorItems)
                                         editorItems.MenuCNuevo.PerformClick()
-                                        editorItems.gridView1.GetDataRow(0)("Item") = "Tabique"
+                                        editorItems.gridView1.SetRowCellValue(0, "Item", "Tabique")
                                         editorItems.MenuCNuevo.PerformClick()
-                                        editorItems.gridView1.GetDataRow(1)("Item") = "Muro"
+                                        editorItems.gridView1.SetRowCellValue(1, "Item", "Muro")
                                         editorItems.btnAceptar.PerformClick()
                                     End Sub))
                           m.MenuCEditarItems.PerformClick()
@@ -531,9 +531,14 @@ Public Class DisenoTests
             Application.DoEvents()
             Disenar(f, plantilla, False, Sub(m)
                                              Responder(En(Of Porcentajes)(Sub(p)
+                                                           ' The line typed in the grid's new row; Enter goes down to the next new row.
+                                                           Dim celdas As DataGridView = p.GridControl1.Controls.OfType(Of DataGridView)().First()
+                                                           celdas.CurrentCell = celdas(0, celdas.RowCount - 1)
+                                                           Application.DoEvents()
                                                            p.GridViewPorcentajes.SetRowCellValue(0, "ColLeyenda", "Indirectos")
                                                            p.GridViewPorcentajes.SetRowCellValue(0, "ColPtj", "12")
-                                                           p.GridViewPorcentajes.AddNewRow()
+                                                           celdas.CurrentCell = celdas(0, celdas.RowCount - 1)
+                                                           Application.DoEvents()
                                                            Responder(Contestar(DialogResult.Yes))
                                                            p.BtnAceptar.PerformClick()
                                                        End Sub))
@@ -573,7 +578,7 @@ Public Class DisenoTests
         End Using
     End Sub
 
-    ''' <summary>A button of the template linked to another template (a sub-matrix), found from the root down.</summary>
+    ''' <summary>A button of the template linked to another template (a sub-matrix), found from the root down and copied into it.</summary>
     Public Sub EnlazarSubMatriz()
         Dim plantilla As String = Entorno.Preparar()
         Dim otra As String = IO.Path.Combine(IO.Path.GetDirectoryName(plantilla.Replace("\", "/")), "Tabique.mat")
@@ -596,13 +601,15 @@ Public Class DisenoTests
                                                            Next
                                                            buscar.Lista_Resultado.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "Tabique").Selected = True
                                                            buscar.TextoABuscar.Text = "Tabique"
-                                                           Responder(Contestar(DialogResult.No))
+                                                           Responder(Contestar(DialogResult.Yes))
                                                            buscar.btnAceptar.PerformClick()
                                                        End Sub))
                                              m.MenuCAsignarMatriz.PerformClick()
                                              enlace = CType(DatosControles(boton.Name), DatosControlesItems).LinkMatriz
                                          End Sub)
-            Assert.EndsWith("Tabique.mat", enlace.Replace("/", "\"))
+            ' Copied: the sub-matrix is a copy inside the template's folder, linked by its name.
+            Assert.Equal("Tabique.mat", enlace)
+            Assert.True(IO.File.Exists(IO.Path.Combine(plantilla.Replace("\", "/"), "Tabique.mat", sqlFileName)))
             f.Close()
         End Using
     End Sub
