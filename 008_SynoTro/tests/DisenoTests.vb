@@ -182,7 +182,8 @@ Public Class DisenoTests
 
     ''' <summary>
     ''' Every kind of the toolbox dropped: on the surface, in a frame and on a wizard's page; saved and reopened, each
-    ''' comes back of its kind, in its container, where it was dropped.
+    ''' comes back of its kind, in its container, where it was dropped. The toolbox is opened as the user opens it: its
+    ''' tab slides it out over the surface, its pin docks it beside the surface; a press on the surface moves nothing.
     ''' </summary>
     Public Sub SoltarCadaComponente()
         Dim plantilla As String = Entorno.Preparar()
@@ -191,6 +192,13 @@ Public Class DisenoTests
             Application.DoEvents()
             Dim disenados As New List(Of String)
             Disenar(f, plantilla, True, Sub(m)
+                                            Dim superficie As Rectangle = m.Panel1.Bounds
+                                            m.hideContainerLeft.Controls(0).Controls.OfType(Of Button)().First().PerformClick()
+                                            Assert.Equal(superficie, m.Panel1.Bounds)
+                                            Dim pin As Label = m.DockPanel6.Controls.Cast(Of Control)().SelectMany(Function(c) c.Controls.OfType(Of Label)()).First(Function(l) l.Text = ChrW(&H2195))
+                                            Raton(pin, "OnClick", MouseButtons.Left, 5, 5)
+                                            Assert.Equal(m.DockPanel6.Right, m.Panel1.Left)
+                                            superficie = m.Panel1.Bounds
                                             Soltar(m, m.Panel1, m.NavBarTexBox, 10, 10)
                                             Soltar(m, m.Panel1, m.NavBarLabel, 10, 40)
                                             Soltar(m, m.Panel1, m.NavBarComboBox, 10, 70)
@@ -204,6 +212,8 @@ Public Class DisenoTests
                                             Soltar(m, m.Panel1, m.NavBarWizard, 300, 160)
                                             Soltar(m, Hijos(m.Panel1).First(Function(c) c.Tag = "GroupBox"), m.NavBarLabel, 10, 20)
                                             Soltar(m, Hijos(m.Panel1).First(Function(c) c.Tag = "TabPage"), m.NavBarTexBox, 10, 20)
+                                            Raton(m.Panel1, "OnClick", MouseButtons.Left, 500, 300)
+                                            Assert.Equal(superficie, m.Panel1.Bounds)
                                             disenados.AddRange(Descripcion(m.Panel1))
                                         End Sub)
             Dim reabiertos As New List(Of String)
@@ -833,7 +843,7 @@ Public Class DisenoTests
 
     ''' <summary>
     ''' The answer to a window of type T: the steps run on it; a failure is kept in Fallos and closes the window, so
-    ''' the scenario goes on to report it.
+    ''' the scenario goes on to report it (the designer is closed by Disenar, which answers its question).
     ''' </summary>
     Friend Shared Function En(Of T As Form)(ByVal pasos As Action(Of T)) As Action(Of Form)
         Return Sub(f)
@@ -841,7 +851,7 @@ Public Class DisenoTests
                        pasos(CType(f, T))
                    Catch ex As Exception
                        Fallos.Add(ex)
-                       If f.Visible Then f.Close()
+                       If f.Visible AndAlso Not TypeOf f Is Matriz Then f.Close()
                    End Try
                End Sub
     End Function

@@ -194,6 +194,7 @@ namespace DevExpress.XtraBars.Docking
         /// <summary>Puts the panel where its visibility says: in the form, hidden, or behind an auto-hide tab.</summary>
         void Place()
         {
+            bool slid = slidOut;
             slidOut = false;
             switch (visibility)
             {
@@ -202,7 +203,7 @@ namespace DevExpress.XtraBars.Docking
                     break;
                 case DockVisibility.Visible:
                     AutoHideContainer?.Detach(this);
-                    if (Parent == null || Parent is AutoHideContainer)
+                    if (Parent == null || Parent is AutoHideContainer || slid)
                     {
                         var form = DockManager?.Form;
                         if (form == null) break;
@@ -225,16 +226,20 @@ namespace DevExpress.XtraBars.Docking
             }
         }
 
-        /// <summary>Slides an auto-hidden panel out beside its strip, or back.</summary>
+        /// <summary>Slides an auto-hidden panel out beside its strip, over the controls there (they keep their place), or back.</summary>
         internal void ToggleSlide()
         {
             var container = AutoHideContainer;
             if (container?.Parent == null) return;
-            if (slidOut) { Visible = false; slidOut = false; return; }
+            // A panel out that the form has since covered (a control raised over it) comes out again instead of going back.
+            if (slidOut && !Parent.Controls.Cast<Control>().TakeWhile(c => c != this).Any(c => c.Visible && c.Bounds.IntersectsWith(Bounds))) { Visible = false; slidOut = false; return; }
             var host = container.Parent;
             if (Parent != host) { Parent?.Controls.Remove(this); host.Controls.Add(this); }
-            base.Dock = container.Dock == DockStyle.Right ? DockStyle.Right : container.Dock == DockStyle.Top ? DockStyle.Top : container.Dock == DockStyle.Bottom ? DockStyle.Bottom : DockStyle.Left;
-            host.Controls.SetChildIndex(this, host.Controls.GetChildIndex(container));
+            base.Dock = DockStyle.None;
+            var r = container.Bounds;
+            Bounds = container.Dock == DockStyle.Right ? new Rectangle(r.Left - Width, r.Top, Width, r.Height) : container.Dock == DockStyle.Top ? new Rectangle(r.Left, r.Bottom, r.Width, Height)
+                : container.Dock == DockStyle.Bottom ? new Rectangle(r.Left, r.Top - Height, r.Width, Height) : new Rectangle(r.Right, r.Top, Width, r.Height);
+            base.BringToFront();
             slidOut = true;
             Visible = true;
             RefreshTabs();
@@ -246,6 +251,9 @@ namespace DevExpress.XtraBars.Docking
 
         public new void Show() => Visibility = DockVisibility.Visible;
         public new void Hide() => Visibility = DockVisibility.Hidden;
+
+        /// <summary>A panel docked at a side of the form keeps its place inside the bars, before the controls that fill the rest.</summary>
+        public new void BringToFront() { if (Parent != null && Parent == DockManager?.Form && base.Dock != DockStyle.Fill && base.Dock != DockStyle.None) DockManager.PutInsideBars(Parent, this); else base.BringToFront(); }
 
         protected override void OnControlAdded(ControlEventArgs e)
         {
