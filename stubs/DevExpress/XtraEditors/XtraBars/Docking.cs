@@ -107,7 +107,8 @@ namespace DevExpress.XtraBars.Docking
             Controls.Add(caption);
             Controls.Add(tabStrip);
             closeButton.Click += (s, e) => Close();
-            hideButton.Click += (s, e) => Visibility = visibility == DockVisibility.AutoHide ? DockVisibility.Visible : DockVisibility.AutoHide;
+            // The pin of a panel within a container pins or auto-hides the whole container.
+            hideButton.Click += (s, e) => { var p = this; while (p.ParentPanel != null) p = p.ParentPanel; p.Visibility = p.visibility == DockVisibility.AutoHide ? DockVisibility.Visible : DockVisibility.AutoHide; };
             captionText.MouseDown += (s, e) => OnMouseDown(e);
             Size = new Size(200, 200);
         }
