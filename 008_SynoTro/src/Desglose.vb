@@ -24,7 +24,9 @@ Public Class Desglose
         btnSubir = New ToolStripButton("Anterior")
         btnBajar = New ToolStripButton("Siguiente")
         btnCerrar = New ToolStripButton("Cerrar") With {.Alignment = ToolStripItemAlignment.Right}
-        Barra = New ToolStrip(btnSubir, btnBajar, btnCerrar) With {.Dock = DockStyle.Top, .GripStyle = ToolStripGripStyle.Hidden}
+        ' Mono's ToolStrip(items) constructor leaves the items unowned and never shows them: they are added afterwards.
+        Barra = New ToolStrip() With {.Dock = DockStyle.Top, .GripStyle = ToolStripGripStyle.Hidden}
+        Barra.Items.AddRange({btnSubir, btnBajar, btnCerrar})
         Grid = New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False,
                                       .RowHeadersVisible = False, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
         Controls.Add(Grid)

@@ -197,6 +197,8 @@ Public Class HojaTests
                                            arbolHP.Nodes(0).Nodes(1).Item("Largo") = "2"
                                            arbolHP.Nodes(0).Nodes(1).Item("Alto") = "3"
                                            r.btnGenreadores.Checked = True
+                                           ' Their columns show side by side after the key, description and ID.
+                                           totales.Add(String.Join("|", arbolHP.Columns.Cast(Of DevExpress.XtraTreeList.Columns.TreeListColumn)().Where(Function(c) c.VisibleIndex >= 0).OrderBy(Function(c) c.VisibleIndex).Select(Function(c) c.FieldName).Take(7)))
                                            r.btnRecalcular.PerformClick()
                                            totales.Add(arbolHP.Nodes(0).Nodes(1).Item("Cantidad") & "|" & arbolHP.Nodes(0).Item("Total"))
                                            arbolHP.FocusedNode = arbolHP.Nodes(0).Nodes(1)
@@ -209,7 +211,7 @@ Public Class HojaTests
             f.Close()
         End Using
         Assert.Equal(0, RespuestasPendientes)
-        Assert.Equal({"57.5|57.5|$ 57.50", "6|97.5"}, totales)
+        Assert.Equal({"57.5|57.5|$ 57.50", "Nombre|Descripcion|Id|Largo|Alto|Ancho|Piezas", "6|97.5"}, totales)
         Dim hp As DataTable = Leer(ens, "SELECT Nombre, Descripcion, Cantidad, Precio, Total, IdPadre FROM HP ORDER BY Posicion")
         Assert.Equal({"CAP1|Cimentación|1|37.5|37.5|-1", "C1|Excavación|3|12.5|37.5|1"},
                      hp.Rows.Cast(Of DataRow)().Select(Function(x) String.Join("|", x.ItemArray)))
@@ -320,7 +322,7 @@ Public Class HojaTests
     ''' <summary>
     ''' Desglose: the analysis of the focused row (a concept of an OPUS obra) shows under the sheet with each
     ''' component's amount; a component in percent of the labour ("(%)mo") takes that percent of the labour's amount.
-    ''' Cerrar hides it.
+    ''' Cerrar, on the panel's strip, hides it.
     ''' </summary>
     Public Sub VerElDesglose()
         Dim inicio As String = CarpetaDeInicio()
@@ -336,6 +338,8 @@ Public Class HojaTests
                                            r.btnDesglose.PerformClick()
                                            Assert.False(contenedorHP.Panel2Collapsed)
                                            desglose.AddRange(Filas(CType(desgloseHP.Grid.DataSource, DataTable).DefaultView.ToTable(False, "COMPONENTE", "TOTAL")).OrderBy(Function(x) x))
+                                           ' The panel's strip shows its buttons (an item the strip doesn't own isn't drawn).
+                                           Assert.Same(desgloseHP.Barra, desgloseHP.btnCerrar.Owner)
                                            desgloseHP.btnCerrar.PerformClick()
                                            cerrado = contenedorHP.Panel2Collapsed
                                            v.Close()

@@ -422,6 +422,7 @@ namespace DevExpress.XtraTreeList
         }
 
         public void BeginInit() => initCount++;
+        internal bool Initializing => initCount > 0;
 
         public void EndInit()
         {

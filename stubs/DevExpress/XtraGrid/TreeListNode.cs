@@ -173,7 +173,19 @@ namespace DevExpress.XtraTreeList.Columns
         public int VisibleIndex
         {
             get => visibleIndex;
-            set { visibleIndex = value < 0 ? -1 : value; visible = visibleIndex >= 0; Changed(); }
+            set
+            {
+                visibleIndex = value < 0 ? -1 : value;
+                visible = visibleIndex >= 0;
+                // Once the tree is built, a column shown at an index goes in there and the others shown move along.
+                if (visible && TreeList != null && !TreeList.Initializing)
+                {
+                    var shown = TreeList.Columns.Where(c => c.Visible && c != this).OrderBy(c => c.visibleIndex).ToList();
+                    shown.Insert(Math.Min(visibleIndex, shown.Count), this);
+                    for (int i = 0; i < shown.Count; i++) shown[i].visibleIndex = i;
+                }
+                Changed();
+            }
         }
 
         internal void SetVisibleIndexQuiet(int i) { visibleIndex = i; visible = true; }
