@@ -760,17 +760,6 @@ Public Class DisenoTests
                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
                                             Dim cantidad As Control = Hijos(m.Panel1).First()
                                             Seleccionar(m, cantidad)
-                                            ' The Excel stand-in makes its window on a thread of its own when first shown, and showing
-                                            ' it again before that window has a handle fails (Office stand-in, ShowWindow): it is made
-                                            ' once beforehand, and waited for.
-                                            utilsXls.SetView(True)
-                                            Dim excel As Assembly = GetType(Microsoft.Office.Interop.Excel.Application).Assembly
-                                            Dim hasta As Date = Now.AddSeconds(20)
-                                            Do Until Now > hasta OrElse Application.OpenForms.Cast(Of Form)().Any(Function(w) w.GetType().Assembly Is excel AndAlso w.IsHandleCreated)
-                                                Esperar(50)
-                                            Loop
-                                            utilsXls.SetView(False)
-                                            Esperar(300)
                                             DobleClicEnExcel(1, 2)
                                             m.MenuCAsociarCelda.PerformClick()
                                             celda = CType(DatosControles(cantidad.Name), DatosControlesItems).SalidaXLS

@@ -160,7 +160,8 @@ namespace Microsoft.Office.Interop.Excel
             var thread = new Thread(() =>
             {
                 var w = new ExcelWindow(this);
-                w.CreateControl();
+                // The handle exists before the window is handed out: showing or hiding it again invokes on it.
+                IntPtr handle = w.Handle;
                 window = w;
                 ready.Set();
                 w.ShowAsExcel();
