@@ -410,7 +410,8 @@ fSalir:
 
         If Lista_Resultado.SelectedItems.Count > 0 Then
             Item = Lista_Resultado.SelectedItems(0)
-            rutaMatriz = IO.Path.Combine(Item.SubItems(1).Text, Item.Text)
+            ' Joined with "\", which ObtenerNombreMatriz splits on (the folder may be written with "/").
+            rutaMatriz = Item.SubItems(1).Text & "\" & Item.Text
             rutaMatriz &= Item.SubItems(2).Text
 
             ' The link is recorded only for controls tagged "Button"; for any other control the
@@ -446,10 +447,10 @@ fSalir:
                 ' Doubled backslashes are collapsed first so the prefix matches, and then the link
                 ' is stored relative to rutaInicioMatricesEbook. If the prefix is D:\Mat, then
                 ' D:\Mat\Sub\Obra1.mat becomes Sub\Obra1.mat. A copied matrix is a bare name and
-                ' passes through unchanged.
+                ' passes through unchanged. With no such prefix (a normal run) the path stays whole.
                 Aux = rutaInicioMatricesEbook & "\"
                 matDst = matDst.Replace("\\", "\")
-                matDst = matDst.Replace(Aux, "")
+                If rutaInicioMatricesEbook <> "" Then matDst = matDst.Replace(Aux, "")
                 ItControles.LinkMatriz = matDst
 
                 ' If the key is absent and Remove raises error 5, the handler's Resume Next

@@ -600,9 +600,10 @@ Public Class DisenoTests
                                                            buscar.btnAceptar.PerformClick()
                                                        End Sub))
                                              m.MenuCAsignarMatriz.PerformClick()
-                                             enlace = CType(DatosControles(boton.Name), DatosControlesItems).LinkMatriz
+                                             ' The link, and the template's name (that of its summary row and its .sub file).
+                                             enlace = CType(DatosControles(boton.Name), DatosControlesItems).LinkMatriz & "|" & CType(DatosControles(boton.Name), DatosControlesItems).NombreUser
                                          End Sub)
-            Assert.EndsWith("Tabique.mat", enlace.Replace("/", "\"))
+            Assert.Equal(otra & "|Tabique", enlace.Replace("\", "/"))
             f.Close()
         End Using
     End Sub
