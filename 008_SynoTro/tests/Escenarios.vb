@@ -253,6 +253,20 @@ Public Module Escenarios
         Return Sub(f) Controles(f).Where(Function(b) TypeOf b Is IButtonControl AndAlso b.Text.Replace("&", "") = texto).Cast(Of IButtonControl)().First().PerformClick()
     End Function
 
+    ''' <summary>Types the values into the cells of a grid's new item row, one cell after the other, as the user does.</summary>
+    Public Sub EscribirFilaNueva(ByVal vista As DevExpress.XtraGrid.Views.Grid.GridView, ByVal ParamArray valores() As String)
+        Dim celdas As DataGridView = vista.GridControl.Controls.OfType(Of DataGridView)().First()
+        Dim fila As Integer = celdas.NewRowIndex
+        For i As Integer = 0 To valores.Length - 1
+            ' Put on the new row at first, Mono's grid adds the next one and stays on the row before: set again.
+            celdas.CurrentCell = celdas(i, fila)
+            If celdas.CurrentCell.RowIndex <> fila Then celdas.CurrentCell = celdas(i, fila)
+            celdas.BeginEdit(True)
+            celdas.EditingControl.Text = valores(i)
+            celdas.EndEdit()
+        Next
+    End Sub
+
     ''' <summary>Every control inside the control, at any depth.</summary>
     Public Function Controles(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(h) {h}.Concat(Controles(h)))

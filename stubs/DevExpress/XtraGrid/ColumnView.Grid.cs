@@ -92,7 +92,9 @@ namespace DevExpress.XtraGrid.Views.Base
         void OnCellValuePushed(object sender, DataGridViewCellValueEventArgs e)
         {
             var c = ColumnOf((DataGridView)sender, e.ColumnIndex);
-            if (c == null || e.RowIndex >= rows.Count) return;
+            if (c == null || e.RowIndex > rows.Count) return;
+            // A value typed into the new item row: Mono's grid raises UserAddedRow, not NewRowNeeded, so the row is added here.
+            if (e.RowIndex == rows.Count) { if (!((DataGridView)sender).AllowUserToAddRows) return; OnNewRowNeeded(sender, null); }
             object v = e.Value;
             if (((DataGridView)sender).Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn && c.ColumnEdit is RepositoryItemCheckEdit ce)
                 v = Equals(v, true) ? ce.ValueChecked : ce.ValueUnchecked;

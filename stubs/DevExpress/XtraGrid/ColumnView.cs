@@ -107,7 +107,9 @@ namespace DevExpress.XtraGrid.Views.Base
 
         // ---------- rows ----------
 
-        public int RowCount { get { EnsureRows(); return rows.Count; } }
+        /// <summary>The rows shown, with the new item row when the view shows one (its handle holds no data row).</summary>
+        public int RowCount { get { EnsureRows(); return rows.Count + (ShowsNewItemRow ? 1 : 0); } }
+        internal virtual bool ShowsNewItemRow => false;
 
         bool IsValidRowHandle(int rowHandle) { EnsureRows(); return rowHandle >= 0 && rowHandle < rows.Count; }
         object GetRow(int rowHandle) => IsValidRowHandle(rowHandle) ? rows[rowHandle] : null;

@@ -47,6 +47,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public string PreviewFieldName { get; set; } = "";
 
         internal override bool Editable => OptionsBehavior.Editable;
+        internal override bool ShowsNewItemRow => Editable && OptionsView.NewItemRowPosition != NewItemRowPosition.None;
         internal override bool MultiSelectEnabled => OptionsSelection.MultiSelect;
 
         public event RowCellCustomDrawEventHandler CustomDrawCell;
