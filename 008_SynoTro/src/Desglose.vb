@@ -27,8 +27,11 @@ Public Class Desglose
         ' Mono's ToolStrip(items) constructor leaves the items unowned and never shows them: they are added afterwards.
         Barra = New ToolStrip() With {.Dock = DockStyle.Top, .GripStyle = ToolStripGripStyle.Hidden}
         Barra.Items.AddRange({btnSubir, btnBajar, btnCerrar})
+        ' The columns fill the width, so it scrolls only down (with both bars, Mono's grid shows and hides them in turn
+        ' at some heights, and paints without end).
         Grid = New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False,
-                                      .RowHeadersVisible = False, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
+                                      .RowHeadersVisible = False, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill,
+                                      .ScrollBars = ScrollBars.Vertical}
         Controls.Add(Grid)
         Controls.Add(Barra)
     End Sub
