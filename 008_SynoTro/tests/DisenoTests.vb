@@ -129,6 +129,8 @@ Public Class DisenoTests
                           Seleccionar(m, lista)
                           Responder(En(Of ItemsCombo)(Sub(editorItems)
                                         editorItems.MenuCNuevo.PerformClick()
+                                        ' The click into the list of items, to type the new one, takes the focus there.
+                                        editorItems.gridControl1.Focus()
                                         editorItems.gridView1.GetDataRow(0)("Item") = "Tabique"
                                         editorItems.MenuCNuevo.PerformClick()
                                         editorItems.gridView1.GetDataRow(1)("Item") = "Muro"

@@ -246,6 +246,8 @@ namespace DevExpress.XtraGrid.Views.Base
 
         internal override void RefreshData()
         {
+            // RefreshDataSource ends a new row's edit: the row is in the data source afterwards.
+            CommitNew();
             dirty = true;
             EnsureRows();
             Grid?.Invalidate();
