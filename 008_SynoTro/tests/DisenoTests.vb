@@ -128,12 +128,16 @@ Public Class DisenoTests
                           ' The list's items, typed in its item editor.
                           Seleccionar(m, lista)
                           Responder(En(Of ItemsCombo)(Sub(editorItems)
-                                        editorItems.MenuCNuevo.PerformClick()
-                                        ' The click into the list of items, to type the new one, takes the focus there.
-                                        editorItems.gridControl1.Focus()
-                                        editorItems.gridView1.GetDataRow(0)("Item") = "Tabique"
-                                        editorItems.MenuCNuevo.PerformClick()
-                                        editorItems.gridView1.GetDataRow(1)("Item") = "Muro"
+                                        ' Each item's name typed into its row of the list (the click there takes the focus).
+                                        Dim celdas As DataGridView = editorItems.gridControl1.Controls.OfType(Of DataGridView)().First()
+                                        For Each nombre As String In {"Tabique", "Muro"}
+                                            editorItems.MenuCNuevo.PerformClick()
+                                            editorItems.gridControl1.Focus()
+                                            celdas.CurrentCell = celdas(0, editorItems.gridView1.FocusedRowHandle)
+                                            celdas.BeginEdit(True)
+                                            celdas.EditingControl.Text = nombre
+                                            celdas.EndEdit()
+                                        Next
                                         editorItems.btnAceptar.PerformClick()
                                     End Sub))
                           m.MenuCEditarItems.PerformClick()

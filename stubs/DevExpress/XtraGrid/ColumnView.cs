@@ -81,6 +81,7 @@ namespace DevExpress.XtraGrid.Views.Base
     public abstract partial class ColumnView : BaseView
     {
         RowSource source;
+        internal bool HasField(string field) => source?.HasField(field) ?? false;
         IBindingList watched;
         readonly List<object> rows = new List<object>();
         bool dirty = true, refreshPosted, syncing;

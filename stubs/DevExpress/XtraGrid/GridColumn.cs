@@ -96,7 +96,8 @@ namespace DevExpress.XtraGrid.Columns
         /// by the view's CustomUnboundColumnData).</summary>
         public UnboundColumnType UnboundType { get => unboundType; set { unboundType = value; Changed(true); } }
         UnboundColumnType unboundType;
-        internal bool IsUnbound => unboundType != UnboundColumnType.Bound;
+        /// <remarks>A column named after a field of the bound list shows that field whatever its UnboundType.</remarks>
+        internal bool IsUnbound => unboundType != UnboundColumnType.Bound && !(View?.HasField(FieldName) ?? false);
 
         public ColumnFilterInfo FilterInfo
         {
