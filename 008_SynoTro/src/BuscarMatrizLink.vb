@@ -446,10 +446,10 @@ fSalir:
                 ' Doubled backslashes are collapsed first so the prefix matches, and then the link
                 ' is stored relative to rutaInicioMatricesEbook. If the prefix is D:\Mat, then
                 ' D:\Mat\Sub\Obra1.mat becomes Sub\Obra1.mat. A copied matrix is a bare name and
-                ' passes through unchanged.
+                ' passes through unchanged. With no such prefix (a normal run) the path stays whole.
                 Aux = rutaInicioMatricesEbook & "\"
                 matDst = matDst.Replace("\\", "\")
-                matDst = matDst.Replace(Aux, "")
+                If rutaInicioMatricesEbook <> "" Then matDst = matDst.Replace(Aux, "")
                 ItControles.LinkMatriz = matDst
 
                 ' If the key is absent and Remove raises error 5, the handler's Resume Next

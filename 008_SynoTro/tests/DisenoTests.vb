@@ -128,10 +128,16 @@ Public Class DisenoTests
                           ' The list's items, typed in its item editor.
                           Seleccionar(m, lista)
                           Responder(En(Of ItemsCombo)(Sub(editorItems)
-                                        editorItems.MenuCNuevo.PerformClick()
-                                        editorItems.gridView1.SetRowCellValue(0, "Item", "Tabique")
-                                        editorItems.MenuCNuevo.PerformClick()
-                                        editorItems.gridView1.SetRowCellValue(1, "Item", "Muro")
+                                        ' Each item's name typed into its row of the list (the click there takes the focus).
+                                        Dim celdas As DataGridView = editorItems.gridControl1.Controls.OfType(Of DataGridView)().First()
+                                        For Each nombre As String In {"Tabique", "Muro"}
+                                            editorItems.MenuCNuevo.PerformClick()
+                                            editorItems.gridControl1.Focus()
+                                            celdas.CurrentCell = celdas(0, editorItems.gridView1.FocusedRowHandle)
+                                            celdas.BeginEdit(True)
+                                            celdas.EditingControl.Text = nombre
+                                            celdas.EndEdit()
+                                        Next
                                         editorItems.btnAceptar.PerformClick()
                                     End Sub))
                           m.MenuCEditarItems.PerformClick()
@@ -588,7 +594,7 @@ Public Class DisenoTests
         End Using
     End Sub
 
-    ''' <summary>A button of the template linked to another template (a sub-matrix), found from the root down and copied into it.</summary>
+    ''' <summary>A button of the template linked to another template (a sub-matrix), found from the root down.</summary>
     Public Sub EnlazarSubMatriz()
         Dim plantilla As String = Entorno.Preparar()
         Dim otra As String = IO.Path.Combine(IO.Path.GetDirectoryName(plantilla.Replace("\", "/")), "Tabique.mat")
@@ -611,15 +617,14 @@ Public Class DisenoTests
                                                            Next
                                                            buscar.Lista_Resultado.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "Tabique").Selected = True
                                                            buscar.TextoABuscar.Text = "Tabique"
-                                                           Responder(Contestar(DialogResult.Yes))
+                                                           Responder(Contestar(DialogResult.No))
                                                            buscar.btnAceptar.PerformClick()
                                                        End Sub))
                                              m.MenuCAsignarMatriz.PerformClick()
-                                             enlace = CType(DatosControles(boton.Name), DatosControlesItems).LinkMatriz
+                                             ' The link, and the template's name (that of its summary row and its .sub file).
+                                             enlace = CType(DatosControles(boton.Name), DatosControlesItems).LinkMatriz & "|" & CType(DatosControles(boton.Name), DatosControlesItems).NombreUser
                                          End Sub)
-            ' Copied: the sub-matrix is a copy inside the template's folder, linked by its name.
-            Assert.Equal("Tabique.mat", enlace)
-            Assert.True(IO.File.Exists(IO.Path.Combine(plantilla.Replace("\", "/"), "Tabique.mat", sqlFileName)))
+            Assert.Equal(otra & "|Tabique", enlace.Replace("\", "/"))
             f.Close()
         End Using
     End Sub
@@ -777,17 +782,6 @@ Public Class DisenoTests
                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
                                             Dim cantidad As Control = Hijos(m.Panel1).First()
                                             Seleccionar(m, cantidad)
-                                            ' The Excel stand-in makes its window on a thread of its own when first shown, and showing
-                                            ' it again before that window has a handle fails (Office stand-in, ShowWindow): it is made
-                                            ' once beforehand, and waited for.
-                                            utilsXls.SetView(True)
-                                            Dim excel As Assembly = GetType(Microsoft.Office.Interop.Excel.Application).Assembly
-                                            Dim hasta As Date = Now.AddSeconds(20)
-                                            Do Until Now > hasta OrElse Application.OpenForms.Cast(Of Form)().Any(Function(w) w.GetType().Assembly Is excel AndAlso w.IsHandleCreated)
-                                                Esperar(50)
-                                            Loop
-                                            utilsXls.SetView(False)
-                                            Esperar(300)
                                             DobleClicEnExcel(1, 2)
                                             m.MenuCAsociarCelda.PerformClick()
                                             celda = CType(DatosControles(cantidad.Name), DatosControlesItems).SalidaXLS
