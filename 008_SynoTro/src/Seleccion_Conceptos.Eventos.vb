@@ -10,9 +10,9 @@ Imports DevExpress.XtraNavBar
 ' (GenioP). The user searches by key or description (from the start of the field, "Por", or anywhere in it, "En"),
 ' selects rows and accepts: each chosen row is added to TablaSeleccionMapeo as Nombre, Descripcion, Unidad, Prefijo,
 ' Item (the price) with its Obra and DirObra, where the callers read it after ShowDialog. The callers keep one
-' picker and show it again, so what the caller sets (CargaLocal, the obra of Obra_Insumos) is read each time it shows.
-' With CargaLocal the picker opens on the obra last used and the user chooses it in ComboObra; without it, on the
-' obra the caller chose (Obra_Insumos, Dir_Insumos).
+' picker and show it again, so what the caller sets (CargaLocal, the obra of Obra_Insumos) is read each time it shows;
+' CargaLocal holds for one showing (a caller sets it before each). With CargaLocal the picker opens on the obra last
+' used and the user chooses it in ComboObra; without it, on the obra the caller chose (Obra_Insumos, Dir_Insumos).
 Partial Public Class Seleccion_Conceptos
 
     ' The obra whose resources are in TBL, and the keys typed in a grid with incremental search.
@@ -83,7 +83,7 @@ Partial Public Class Seleccion_Conceptos
 
     ' Each time the picker shows: the catalogue of obras (cucb), then the obra to list.
     Private Sub Seleccion_Conceptos_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
-        If Not Visible Then Exit Sub
+        If Not Visible Then CargaLocal = False : Exit Sub
         If Lista_Obras Is Nothing Then
             Dim dr As OleDbDataReader = Conexiones_Fox.CargarObras()
             ReDim Lista_Obras(0 To dr.RecordsAffected - 1, 2)

@@ -103,11 +103,20 @@ Public Class DisenoTests
 
     ''' <summary>
     ''' The whole design of a template as a user does it: quantities, a list and a frame dropped from the toolbox, the
-    ''' list's items written, two resources of the obra assigned to an item (the picker), a formula written and checked,
-    ''' the template saved with its resources, and reopened with the same controls, items, formula and resources.
+    ''' list's items written, two resources of the obra and one of a second obra assigned to an item (the picker), a
+    ''' formula written and checked, the template saved with its resources, and reopened with the same controls, items,
+    ''' formula and resources.
     ''' </summary>
     Public Sub DisenarDePuntaAPunta()
         Dim plantilla As String = Entorno.Preparar()
+        ' A second obra, OTRA, after CASA in the catalogue: a copy of its tables and a resource of its own.
+        Dim otra As String = IO.Path.Combine(Entorno.Opus, "Obras", "OTRA")
+        IO.Directory.CreateDirectory(otra)
+        For Each archivo As String In IO.Directory.GetFiles(Entorno.DirObra)
+            IO.File.Copy(archivo, IO.Path.Combine(otra, IO.Path.GetFileName(archivo).Replace(Entorno.Obra, "OTRA")))
+        Next
+        Entorno.Ejecutar(Entorno.Opus, "INSERT INTO cucb (nombre, directorio) VALUES ('OTRA', '" & otra.Replace("/", "\") & "')")
+        Entorno.Ejecutar(otra, "INSERT INTO OTRAP (NOMBRE, DESCRIPCIO, UNIDAD, PRECIO, PREFIJO) VALUES ('VAR01', 'Varilla corrugada', 'ton', 18000, 1)")
         Using f As New Principal()
             f.Show()
             Application.DoEvents()
@@ -142,9 +151,15 @@ Public Class DisenoTests
                                     End Sub))
                           m.MenuCEditarItems.PerformClick()
 
-                          ' The first item's resources: a row added to the resources of the item, its obra chosen and
-                          ' two resources picked from the obra's (the picker, searching by key).
-                          Asignar(m, CType(lista, ComboBox), 0, "TAB", "CEM")
+                          ' The first item's resources: a row added to the resources of the item, its obra left empty and
+                          ' two resources picked (the picker, searching by key, on the first obra it offers); then a row
+                          ' whose obra, OTRA, is chosen in its cell, and a resource picked from OTRA's.
+                          Asignar(m, CType(lista, ComboBox), 0, "", "TAB", "CEM")
+                          Asignar(m, CType(lista, ComboBox), 0, "OTRA", "VAR")
+                          ' One of the second item, dropped again with the menu's Eliminar while its obra's editor is open.
+                          Asignar(m, CType(lista, ComboBox), 1, "OTRA", "VAR")
+                          Clic(m, "Obra")
+                          Menu(m, "Eliminar")
 
                           ' The area's formula, checked by the formula editor.
                           Seleccionar(m, cantidades(2))
@@ -181,7 +196,7 @@ Public Class DisenoTests
             Assert.Equal(disenados, reabiertos)
             Assert.Equal({"Tabique", "Muro"}, items)
             Assert.Equal("LARGO*ANCHO", formula)
-            Assert.Equal({"CASA CEM01 8/0", "CASA TAB01 8/0"}, recursos)
+            Assert.Equal({"CASA CEM01 8/0", "CASA TAB01 8/0", "OTRA VAR01 8/0"}, recursos)
             f.Close()
         End Using
     End Sub
@@ -894,15 +909,17 @@ Public Class DisenoTests
     End Sub
 
     ''' <summary>
-    ''' Chooses the item of the list, adds a resource to it (the resources' menu, Agregar), sets its obra to CASA and
-    ''' picks resources with the picker, opened by the "…" of the key's cell in the Recursos tab (the cell's editor
-    ''' open): for each key, the first resource whose key starts with it.
+    ''' Chooses the item of the list, adds a resource to it (the grid's right-click menu, Agregar), chooses its obra in the
+    ''' drop-down of its Obra cell (none when empty) and picks resources with the picker, opened by the "…" of the key's
+    ''' cell in the Recursos tab (the cell's editor open): for each key, the first resource whose key starts with it.
     ''' </summary>
-    Friend Shared Sub Asignar(ByVal m As Matriz, ByVal lista As ComboBox, ByVal item As Integer, ByVal ParamArray claves() As String)
+    Friend Shared Sub Asignar(ByVal m As Matriz, ByVal lista As ComboBox, ByVal item As Integer, ByVal obra As String, ByVal ParamArray claves() As String)
         lista.SelectedIndex = item
-        m.Conceptos1.MenuCAgregar.PerformClick()
+        m.panelContainer1.Visibility = DevExpress.XtraBars.Docking.DockVisibility.Visible
+        m.panelContainer1.ActiveChild = m.DockPanel1
+        Application.DoEvents()
+        Menu(m, "Agregar")
         m.Conceptos1.gridView1.FocusedRowHandle = m.Conceptos1.gridView1.RowCount - 1
-        m.Conceptos1.gridView1.SetRowCellValue(m.Conceptos1.gridView1.FocusedRowHandle, "Obra", Entorno.Obra)
         Responder(En(Of Seleccion_Conceptos)(Sub(picker)
                       ' Each key searched for, then the rows found selected together (as with Ctrl and a click).
                       Dim halladas As New List(Of Integer)
@@ -916,16 +933,27 @@ Public Class DisenoTests
                       Next
                       picker.SimpleButton1.PerformClick()
                   End Sub))
-        m.panelContainer1.Visibility = DevExpress.XtraBars.Docking.DockVisibility.Visible
-        m.panelContainer1.ActiveChild = m.DockPanel1
-        Application.DoEvents()
+        If obra <> "" Then CType(Clic(m, "Obra"), DevExpress.XtraEditors.ComboBoxEdit).SelectedItem = obra
+        Clic(m, "Clave").Controls.OfType(Of Panel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).First().PerformClick()
+    End Sub
+
+    ''' <summary>A click on the focused row's cell of the column in the Recursos grid: the cell's editor opens.</summary>
+    Friend Shared Function Clic(ByVal m As Matriz, ByVal titulo As String) As Control
         Dim celdas As DataGridView = m.Conceptos1.gridControl1.Controls.OfType(Of DataGridView)().First()
-        Dim columna As Integer = celdas.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.HeaderText = "Clave").Index
+        Dim columna As Integer = celdas.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.HeaderText = titulo).Index
         celdas.CurrentCell = celdas(columna, m.Conceptos1.gridView1.FocusedRowHandle)
         GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New DataGridViewCellEventArgs(columna, celdas.CurrentCell.RowIndex)})
         Application.DoEvents()
-        Dim editor As Control = m.Conceptos1.gridControl1.Controls.OfType(Of DevExpress.XtraEditors.ButtonEdit)().First()
-        editor.Controls.OfType(Of Panel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).First().PerformClick()
+        Return m.Conceptos1.gridControl1.Controls.OfType(Of DevExpress.XtraEditors.BaseEdit)().First()
+    End Function
+
+    ''' <summary>Right-clicks the Recursos grid and clicks the option of the menu it shows.</summary>
+    Friend Shared Sub Menu(ByVal m As Matriz, ByVal opcion As String)
+        Dim celdas As DataGridView = m.Conceptos1.gridControl1.Controls.OfType(Of DataGridView)().First()
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New MouseEventArgs(MouseButtons.Right, 1, 5, celdas.ColumnHeadersHeight + 5, 0)})
+        Dim menu As ContextMenuStrip = CType(GetType(DevExpress.XtraBars.PopupMenu).GetField("menu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m.Conceptos1.PopupMenu2), ContextMenuStrip)
+        menu.Items.OfType(Of ToolStripItem)().First(Function(i) i.Text = opcion).PerformClick()
+        Application.DoEvents()
     End Sub
 
     ''' <summary>Clicks in the quantity and types its name.</summary>

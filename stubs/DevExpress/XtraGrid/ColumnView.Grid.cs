@@ -188,9 +188,12 @@ namespace DevExpress.XtraGrid.Views.Base
         void ShowInPlaceEditor(DataGridView g, int row, int col, GridColumn c)
         {
             if (inPlace == null) inPlace = new InPlaceEditor(GridControl);
+            // The open editor posts, and the rows it changed are read anew, before the next editor opens on them (else
+            // the next read of the rows, as the code's own in a button's click, closes that editor).
+            HideInPlaceEditor(true);
+            EnsureRows();
             var r = g.GetCellDisplayRectangle(col, row, false);
             r.Offset(g.Location);
-            HideInPlaceEditor(true);
             inPlaceRow = row;
             inPlaceColumn = c;
             inPlace.Show(c.ColumnEdit, r, ValueOf(rows[row], c, c.FieldName),

@@ -239,6 +239,8 @@ namespace DevExpress.XtraGrid.Views.Base
         {
             var item = GetRow(rowHandle);
             if (item == null) return;
+            // An open cell editor posts and closes while its row is still there.
+            HideInPlaceEditor(true);
             if (item == pendingNew) { CancelNew(); }
             else if (item is DataRowView drv) drv.Delete();
             else if (item is DataRow dr) dr.Delete();

@@ -83,21 +83,32 @@ namespace DevExpress.XtraBars
             return DockControls.FirstOrDefault(d => !(d is StandaloneBarDockControl) && d.Dock == side) ?? form;
         }
 
-        /// <summary>Shows the popup menu when the user right-clicks the control.</summary>
+        /// <summary>Shows the popup menu when the user right-clicks the control or a control within it (the innermost
+        /// control with a menu of its own shows that one).</summary>
         public void SetPopupContextMenu(Control control, PopupMenu menu)
         {
             if (control == null) return;
             popupMenus[control] = menu;
+            HookMouseUp(control);
+        }
+
+        void HookMouseUp(Control control)
+        {
             control.MouseUp -= Control_MouseUp;
-            if (menu != null) control.MouseUp += Control_MouseUp;
+            control.MouseUp += Control_MouseUp;
+            foreach (Control child in control.Controls) HookMouseUp(child);
         }
 
         readonly Dictionary<Control, PopupMenu> popupMenus = new Dictionary<Control, PopupMenu>();
 
         void Control_MouseUp(object sender, MouseEventArgs e)
         {
-            if (e.Button == MouseButtons.Right && popupMenus.TryGetValue((Control)sender, out var m) && m != null)
-                m.ShowPopup(((Control)sender).PointToScreen(e.Location));
+            var c = (Control)sender;
+            // A control that passes on the mouse of the child under it (a grid, a tree list) leaves the menu to the child.
+            if (e.Button != MouseButtons.Right || c.GetChildAtPoint(e.Location, GetChildAtPointSkip.Invisible) != null) return;
+            PopupMenu m = null;
+            for (var p = c; p != null && m == null; p = p.Parent) popupMenus.TryGetValue(p, out m);
+            m?.ShowPopup(c.PointToScreen(e.Location));
         }
 
         /// <summary>Puts tool strip items for the links into a strip's item list.</summary>
