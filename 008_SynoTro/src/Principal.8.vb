@@ -403,7 +403,7 @@ Partial Public Class Principal
         GC.Collect()
         GC.WaitForPendingFinalizers()
         If System.IO.File.Exists(FullName & "\IM.sys") Then
-            PictureBox2.Image.Dispose()
+            If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose()
             System.IO.File.Delete(FullName & "\IM.sys")
             treeList2_Click(sender, e)
         End If
@@ -412,7 +412,7 @@ Partial Public Class Principal
 ' failed. A failed delete therefore passes silently.
 Err:
 
-        PictureBox2.Image.Dispose()
+        If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose()
         Resume Next
     End Sub
 
@@ -428,7 +428,7 @@ Err:
                         CopiarArchivo(OpenFileDialog1.FileName, FullName & "\IM.sys")
                     Else
                         ' The current preview is released before IM.sys is overwritten.
-                        PictureBox2.Image.Dispose()
+                        If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose()
                         CopiarArchivo(OpenFileDialog1.FileName, FullName & "\IM.sys")
                     End If
                     ' Reloads the selected node so the preview shows the new image.

@@ -26,7 +26,7 @@ Public Class ExploradorTests
     <InlineData("Copiar_plantilla")>
     <InlineData("Copiar_sobre_un_nombre_que_existe_antepone_Copiade")>
     <InlineData("Eliminar_plantilla_y_carpeta")>
-    <InlineData("Renombrar_plantilla")>
+    <InlineData("Renombrar_carpeta_y_plantilla")>
     <InlineData("Asignar_y_eliminar_la_imagen_de_una_carpeta")>
     <InlineData("Buscar_plantillas_y_eliminar_desde_los_resultados")>
     <InlineData("Respaldar_en_un_zip")>
@@ -34,7 +34,7 @@ Public Class ExploradorTests
     <InlineData("Cancelar_el_respaldo_no_respalda")>
     <InlineData("Restaurar_un_respaldo")>
     <InlineData("Una_obra_de_la_plantilla_va_en_el_respaldo_y_al_restaurar_se_registra_en_OPUS")>
-    <InlineData("Arrastrar_una_plantilla_a_una_carpeta_la_mueve_y_con_Ctrl_la_copia")>
+    <InlineData("Arrastrar_a_una_carpeta_mueve_y_con_Ctrl_copia_y_la_carpeta_se_renombra_en_el_arbol")>
     <InlineData("Arrastrar_una_carpeta_del_arbol_a_otra")>
     <InlineData("Ayuda_abre_el_manual")>
     <InlineData("Acerca_de")>
@@ -60,13 +60,14 @@ Public Class ExploradorTests
         Manejar(f, "treeList1_Click", f.treeList1, EventArgs.Empty)
     End Sub
 
-    ''' <summary>Types a name into the list's open editor and ends the edit, as Enter does.</summary>
-    Private Shared Sub Escribir(ByVal f As Principal, ByVal texto As String)
+    ''' <summary>Types a name into the list's (or the tree's) open editor and ends the edit, as Enter does.</summary>
+    Private Shared Sub Escribir(ByVal f As Principal, ByVal texto As String, Optional ByVal arbol As DevExpress.XtraTreeList.TreeList = Nothing)
+        If arbol Is Nothing Then arbol = f.treeList2
         Esperar()
-        Dim rejilla As DataGridView = Controles(f.treeList2).OfType(Of DataGridView)().First()
+        Dim rejilla As DataGridView = Controles(arbol).OfType(Of DataGridView)().First()
         Assert.True(rejilla.IsCurrentCellInEditMode AndAlso rejilla.EditingControl.Focused, "no se abrió el editor del nombre")
         rejilla.EditingControl.Text = texto
-        f.treeList2.EndCurrentEdit()
+        arbol.EndCurrentEdit()
         Esperar()
     End Sub
 
@@ -307,10 +308,17 @@ Public Class ExploradorTests
         End Using
     End Sub
 
-    Public Sub Renombrar_plantilla()
+    Public Sub Renombrar_carpeta_y_plantilla()
         Dim inicio As String = CarpetaDeInicio()
         IO.File.WriteAllText(Local(inicio & "\Caja.mat\Caja.xls"), "hoja")
         Using f As Principal = Abrir()
+            ' A plain folder shows no picture.
+            SeleccionarEnLaLista(f, "Obras")
+            f.CambiarNombre.PerformClick()
+            Escribir(f, "Bodegas")
+            Assert.False(IO.Directory.Exists(Local(inicio & "\Obras")))
+            Assert.True(IO.Directory.Exists(Local(inicio & "\Bodegas")))
+
             SeleccionarEnLaLista(f, "Caja")
             f.CambiarNombre.PerformClick()
             Escribir(f, "Cajon")
@@ -555,29 +563,38 @@ Public Class ExploradorTests
         Assert.True(False, "sin fila para " & nodo.GetDisplayText("FullName"))
     End Function
 
-    Public Sub Arrastrar_una_plantilla_a_una_carpeta_la_mueve_y_con_Ctrl_la_copia()
+    Public Sub Arrastrar_a_una_carpeta_mueve_y_con_Ctrl_copia_y_la_carpeta_se_renombra_en_el_arbol()
         Dim inicio As String = CarpetaDeInicio()
-        IO.Directory.CreateDirectory(Local(inicio & "\Muro.mat"))
-        CopiarVacio(Local(inicio & "\Muro.mat"))
+        ' A project, made by hand: a folder Muro.pry.
+        IO.Directory.CreateDirectory(Local(inicio & "\Muro.pry"))
+        CopiarVacio(Local(inicio & "\Muro.pry"))
         Using f As Principal = Abrir()
             Dim inicial As TreeListNode = f.treeList1.FocusedNode
             ' From the list (the mouse left it last) onto the folder Obras of the tree, Ctrl held: a copy.
-            SeleccionarEnLaLista(f, "Muro")
+            SeleccionarEnLaLista(f, "Muro.pry")
             Manejar(f, "treeList2_MouseLeave", f.treeList2, EventArgs.Empty)
-            Soltar(f, Hijo(inicial, "Obras"), FilaDeLaLista(f, "Muro"), 8)
-            Assert.True(IO.File.Exists(Local(inicio & "\Muro.mat\" & sqlFileName)))
-            Assert.True(IO.File.Exists(Local(inicio & "\Obras\Muro.mat\" & sqlFileName)))
+            Soltar(f, Hijo(inicial, "Obras"), FilaDeLaLista(f, "Muro.pry"), 8)
+            Assert.True(IO.File.Exists(Local(inicio & "\Muro.pry\" & sqlFileName)))
+            Assert.True(IO.File.Exists(Local(inicio & "\Obras\Muro.pry\" & sqlFileName)))
             ' The list shows the folder dropped on, nothing selected: a click on its empty part changes nothing.
-            Assert.Equal({"Muro"}, Nombres(f.treeList2, "Nombre2"))
+            Assert.Equal({"Muro.pry"}, Nombres(f.treeList2, "Nombre2"))
             Manejar(f, "treeList2_Click", f.treeList2, EventArgs.Empty)
 
+            ' Right after the drop (no picture shown), a right click on that folder in the tree, Renombrar.
+            Dim p As Drawing.Point = f.treeList1.PointToClient(Sobre(f, Controles(f.treeList1).OfType(Of DataGridView)().First(), Hijo(inicial, "Obras")))
+            Manejar(f, "treeList1_MouseDown", f.treeList1, New MouseEventArgs(MouseButtons.Right, 1, p.X, p.Y, 0))
+            f.CambiarNombreTree1.PerformClick()
+            Escribir(f, "Bodega", f.treeList1)
+            Assert.False(IO.Directory.Exists(Local(inicio & "\Obras")))
+            Assert.True(IO.File.Exists(Local(inicio & "\Bodega\Muro.pry\" & sqlFileName)))
+
             ' Back in the start folder, without Ctrl: a move.
-            f.treeList1.FocusedNode = Hijo(inicial, "Obras")
+            f.treeList1.FocusedNode = Hijo(inicial, "Bodega")
             f.treeList1.FocusedNode = inicial
             SeleccionarEnLaLista(f, "Caja")
-            Soltar(f, Hijo(inicial, "Obras"), FilaDeLaLista(f, "Caja"), 0)
+            Soltar(f, Hijo(inicial, "Bodega"), FilaDeLaLista(f, "Caja"), 0)
             Assert.False(IO.Directory.Exists(Local(inicio & "\Caja.mat")))
-            Assert.True(IO.File.Exists(Local(inicio & "\Obras\Caja.mat\" & sqlFileName)))
+            Assert.True(IO.File.Exists(Local(inicio & "\Bodega\Caja.mat\" & sqlFileName)))
             f.Close()
         End Using
     End Sub
