@@ -109,15 +109,37 @@ namespace Opus.Planet.AdministradorReportes.Tests
             Assert.Contains(renglones, r => r.StartsWith("LOS-01\tLosa de concreto"));
         }
 
+        /// <summary>The texts of each page of the report exported to PDF.</summary>
+        private static List<string> PaginasEnPdf(string reporte, Servicio servicio)
+        {
+            string pdf = Temporal(".pdf");
+            servicio.Ejecuta(Proyecto.Layout(reporte), AccionReporte.ExportarPdf, pdf);
+            string contenido = File.ReadAllText(pdf, Encoding.GetEncoding(28591));
+            File.Delete(pdf);
+            Assert.StartsWith("%PDF", contenido);
+            return Regex.Matches(contenido, @"stream\n(.*?)\nendstream", RegexOptions.Singleline).Cast<Match>().Select(m => m.Groups[1].Value).ToList();
+        }
+
+        /// <summary>A programme of ten months (Entre fechas, Hasta October in the options) goes on to a second page across, each month printed once; a report of two pages has its column titles on both.</summary>
         [Fact]
         public void ExportaAPdf()
         {
-            string pdf = Temporal(".pdf");
-            new Servicio().Ejecuta(Proyecto.Layout("Presupuesto"), AccionReporte.ExportarPdf, pdf);
-            string contenido = File.ReadAllText(pdf, System.Text.Encoding.GetEncoding(28591));
-            Assert.StartsWith("%PDF", contenido);
-            Assert.Contains("MUR-01", contenido);
-            File.Delete(pdf);
+            var hastaOctubre = new Servicio
+            {
+                Opciones = d =>
+                {
+                    Servicio.Opcion(d, OpcionesReporteProgramaObraBase.OPCPROPERIODOPROGRAMA, PeriodoPrograma.EntreFechas);
+                    Servicio.Opcion(d, OpcionesReporteProgramaObraBase.OPCPROFECHAFIN, new DateTime(2025, 10, 31));
+                }
+            };
+            var programa = PaginasEnPdf("Programa de obra", hastaOctubre);
+            Assert.Equal(2, programa.Count);
+            Assert.Contains("(MUR-01)", programa[0]);
+            foreach (var mes in Enumerable.Range(1, 10).Select(m => new DateTime(2025, m, 1).ToString("MMM yyyy")))
+                Assert.Single(Regex.Matches(string.Concat(programa), Regex.Escape("(" + mes + ")")).Cast<Match>());
+            var suministros = PaginasEnPdf("Programa de suministros por concepto", new Servicio());
+            Assert.Equal(2, suministros.Count);
+            Assert.All(suministros, pagina => Assert.Contains("(Clave)", pagina));
         }
 
         [Fact]
@@ -126,7 +148,7 @@ namespace Opus.Planet.AdministradorReportes.Tests
             var servicio = new Servicio { Parametros = r => r.Parameters["Escala"].Value = Periodicidad.Semanal };
             var reporte = servicio.Ejecuta(Proyecto.Layout("Programa de obra"), AccionReporte.Parametros);
             Application.OpenForms.OfType<PrintPreviewDialog>().ToList().ForEach(v => v.Close());
-            var titulos = Servicio.Renglones(reporte)[0].Split('\t');
+            var titulos = Renglon(Servicio.Renglones(reporte), "Clave\t");
             Assert.Equal("06/01-12/01", titulos[6]);
             Assert.Equal(12, titulos.Length - 6);
             string pdf = Temporal(".pdf");
@@ -202,7 +224,7 @@ namespace Opus.Planet.AdministradorReportes.Tests
         {
             var renglones = Ejecuta("Programa de obra");
             Assert.Equal(new[] { "Jan 2025", "Feb 2025", "Mar 2025" }.Select(m => DateTime.ParseExact(m, "MMM yyyy", CultureInfo.InvariantCulture).ToString("MMM yyyy")),
-                renglones[0].Split('\t').Skip(6));
+                Renglon(renglones, "Clave\t").Skip(6));
             var muro = Renglon(renglones, "MUR-01\t");
             decimal febrero = Numero(muro[7]), marzo = Numero(muro[8]);
             Assert.Equal(Numero(muro[5]), febrero + marzo);

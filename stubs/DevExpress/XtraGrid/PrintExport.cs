@@ -17,7 +17,7 @@ namespace DevExpress.XtraPrinting
         /// <summary>The document's texts as a table: rows by top, columns by left edge.</summary>
         static List<string[]> Table(PrintingDocument doc)
         {
-            var texts = doc.AllBricks.OfType<TextBrick>().Where(b => !string.IsNullOrWhiteSpace(b.PrintedText)).ToList();
+            var texts = doc.AllBricks.OfType<TextBrick>().Where(b => !b.Repeat && !string.IsNullOrWhiteSpace(b.PrintedText)).ToList();
             var lefts = texts.Select(b => (int)Math.Round(b.Rect.Left)).Distinct().OrderBy(x => x).ToList();
             var rows = new List<string[]>();
             foreach (var row in texts.GroupBy(b => (int)Math.Round(b.Rect.Top / 3)).OrderBy(g => g.Key))

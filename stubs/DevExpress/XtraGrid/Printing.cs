@@ -44,6 +44,8 @@ namespace DevExpress.XtraPrinting
         public BorderSide Sides { get; set; }
         internal Color BorderColor { get; set; } = Color.Black;
         internal Color BackColor { get; set; } = Color.Transparent;
+        /// <summary>A page header printed again on a later page: the exports, a single table, hold it once.</summary>
+        internal bool Repeat { get; set; }
         internal virtual string PrintedText => null;
         internal virtual IEnumerable<Brick> Parts() { yield return this; }
     }
@@ -195,7 +197,7 @@ namespace DevExpress.XtraPrinting
         internal string Name = "";
         internal int PageCount => Math.Max(1, (int)Math.Ceiling(Height / BodyHeight)) * Across;
         /// <summary>The pages across: what is right of a page's body goes on to the next page.</summary>
-        internal int Across => Math.Max(1, (int)Math.Ceiling((AllBricks.Select(b => b.Rect.Right).DefaultIfEmpty(0).Max() - 1) / BodyWidth));
+        internal int Across => Lefts().Count;
         internal float Height => Bricks.SelectMany(b => b.Parts()).Select(b => b.Rect.Bottom).DefaultIfEmpty(0).Max();
         internal float PageWidth => Landscape ? 1056 : 816;
         internal float PageHeight => Landscape ? 816 : 1056;
@@ -204,9 +206,21 @@ namespace DevExpress.XtraPrinting
         internal float BodyHeight => Math.Max(100, PageHeight - (Margins.Top + Margins.Bottom) * 0.96f);
         internal float BodyWidth => Math.Max(100, PageWidth - (Margins.Left + Margins.Right) * 0.96f);
         internal IEnumerable<Brick> AllBricks => Bricks.SelectMany(b => b.Parts());
+        /// <summary>Where each page across starts: at the left of the first item that the page before does not hold whole.</summary>
+        internal List<float> Lefts()
+        {
+            var lefts = new List<float> { 0 };
+            for (float? next; (next = AllBricks.Where(b => b.Rect.Left > lefts.Last() && b.Rect.Right - 1 > lefts.Last() + BodyWidth).Select(b => (float?)b.Rect.Left).Min()) != null; ) lefts.Add(next.Value);
+            return lefts;
+        }
         /// <summary>Where page n (counted across, then down) starts in the document.</summary>
-        internal PointF Origin(int page) => new PointF(page % Across * BodyWidth, page / Across * BodyHeight);
-        internal IEnumerable<Brick> OnPage(PointF o) => AllBricks.Where(b => b.Rect.Bottom > o.Y && b.Rect.Top < o.Y + BodyHeight && b.Rect.Right > o.X && b.Rect.Left < o.X + BodyWidth);
+        internal PointF Origin(int page) => new PointF(Lefts()[page % Across], page / Across * BodyHeight);
+        /// <summary>The items of a page: each item is on the page across where it starts.</summary>
+        internal IEnumerable<Brick> OnPage(PointF o)
+        {
+            var lefts = Lefts();
+            return AllBricks.Where(b => b.Rect.Bottom > o.Y && b.Rect.Top < o.Y + BodyHeight && lefts.LastOrDefault(x => x <= b.Rect.Left) == o.X);
+        }
     }
 
     public class PrintingSystem : Component, ISupportInitialize

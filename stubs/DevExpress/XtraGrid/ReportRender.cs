@@ -1,7 +1,7 @@
 // Stands in for DevExpress (the XtraReports document builder): prints a report's bands over the rows of its
-// DataSource/DataMember into a printing system — report and page headers once, group headers and footers where
-// the group fields change, the detail band per row — with each control's bound text, summaries (with their
-// SummaryReset/RowChanged/GetResult events), calculated fields and BeforePrint handlers.
+// DataSource/DataMember into a printing system — the report header once, the page header at the top of each page,
+// group headers and footers where the group fields change, the detail band per row — with each control's bound
+// text, summaries (with their SummaryReset/RowChanged/GetResult events), calculated fields and BeforePrint handlers.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -24,7 +24,8 @@ namespace DevExpress.XtraReports.UI
         readonly Dictionary<XRLabel, List<object>> summaryValues = new Dictionary<XRLabel, List<object>>();
         object root;
         float y;
-        float pageHeight;
+        float pageHeight, headed = -1;
+        Band pageHeader;
 
         public ReportRender(XtraReport report) { this.report = report; }
 
@@ -46,8 +47,8 @@ namespace DevExpress.XtraReports.UI
             foreach (var l in AllLabels()) { summaryValues[l] = new List<object>(); l.RaiseSummaryReset(); }
 
             Print(bands.OfType<TopMarginBand>().FirstOrDefault(), null);
-            Print(bands.OfType<PageHeaderBand>().FirstOrDefault(), null);
             Print(bands.OfType<ReportHeaderBand>().FirstOrDefault(), rows.FirstOrDefault());
+            Print(pageHeader = bands.OfType<PageHeaderBand>().FirstOrDefault(), null);
             if (rows.Count > 0 || report.ReportPrintOptions.PrintOnEmptyDataSource)
             {
                 object[] prevKeys = null;
@@ -107,10 +108,15 @@ namespace DevExpress.XtraReports.UI
             if (band.PageBreak == PageBreak.AfterBand) NewPage();
         }
 
+        /// <summary>Goes on to the top of the next page (unless at a page's top) and prints the page header there.</summary>
         void NewPage()
         {
-            if (y <= 0) return;
+            if (y <= 0 || y == headed) return;
             y = (float)Math.Ceiling(y / pageHeight) * pageHeight;
+            int from = bricks.Count;
+            Print(pageHeader, null);
+            for (int i = from; i < bricks.Count; i++) bricks[i].Repeat = true;
+            headed = y;
         }
 
         void Print(Band band, object row)
@@ -120,20 +126,20 @@ namespace DevExpress.XtraReports.UI
             if (row != null) report.CurrentRow = row;
             if (band.RaiseBeforePrint())
             {
-                float bottom = band.HeightF * Unit;
-                placedFrom = bricks.Count;
+                float bottom = band.HeightF * Unit, top = y;
+                int placedFrom = bricks.Count;
                 foreach (XRControl c in band.Controls.ToList()) bottom = Math.Max(bottom, Place(c, row, 0, y));
-                if (y % pageHeight + bottom > pageHeight && y % pageHeight > 0) { float shift = pageHeight - y % pageHeight; Shift(band, shift); y += shift; }
+                if ((y % pageHeight + bottom > pageHeight || y % pageHeight == 0) && band != pageHeader)
+                {
+                    var placed = bricks.GetRange(placedFrom, bricks.Count - placedFrom);
+                    bricks.RemoveRange(placedFrom, placed.Count);
+                    NewPage();
+                    foreach (var b in placed) b.Rect = new RectangleF(b.Rect.X, b.Rect.Y + y - top, b.Rect.Width, b.Rect.Height);
+                    bricks.AddRange(placed);
+                }
                 y += bottom;
             }
             report.CurrentRow = previous;
-        }
-
-        int placedFrom;
-
-        void Shift(Band band, float dy)
-        {
-            for (int i = placedFrom; i < bricks.Count; i++) { var r = bricks[i].Rect; bricks[i].Rect = new RectangleF(r.X, r.Y + dy, r.Width, r.Height); }
         }
 
         /// <summary>Places a control (and its children) below a band's top; the height it takes.</summary>
