@@ -40,7 +40,7 @@ Public Class OpusTests
             s.Opus.treeHP.FocusedNode = s.Opus.treeHP.Nodes(0).Nodes(0)
             s.Opus.btnEnviaraCelda.PerformClick()
             Assert.Equal("ID 2 - C-01", s.Hoja)
-            Assert.Equal({"Casa habitacion", "Muro de block", "m2", "12.5000"}, {s.Celda("A1"), s.Celda("A3"), s.Celda("A4"), s.Celda("A5")})
+            Assert.Equal({"Casa habitacion", "C-01", "Muro de block", "m2", "12.5000"}, {s.Celda("A1"), s.Celda("A2"), s.Celda("A3"), s.Celda("A4"), s.Celda("A5")})
 
             ' Cantidades: the quantity cell of each "ID" sheet goes back to its budget line.
             s.Opus.SeteaValorCelda("A5", "7.25")

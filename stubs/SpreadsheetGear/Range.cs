@@ -54,7 +54,7 @@ namespace SpreadsheetGear
         /// <summary>The cell at (row, column), counted from 0 at this range's top left cell.</summary>
         public IRange this[int row, int column] => new IRange(worksheet, row1 + row, col1 + column, row1 + row, col1 + column);
 
-        /// <summary>The top left cell's value (a Double, String, Boolean, ValueError or null); a string is set as text.</summary>
+        /// <summary>The top left cell's value (a Double, String, Boolean, ValueError or null); a string is set as text (a leading apostrophe, the mark of text, dropped).</summary>
         public object Value
         {
             get
@@ -382,7 +382,7 @@ namespace SpreadsheetGear.Advanced.Cells
             {
                 case null: cell.SetBlank(); break;
                 case DBNull _: cell.SetBlank(); break;
-                case string s: if (s.Length == 0) cell.SetBlank(); else cell.SetCellValue(s); break;
+                case string s: if (s.Length == 0) cell.SetBlank(); else cell.SetCellValue(s.StartsWith("'") ? s.Substring(1) : s); break;
                 case bool b: cell.SetCellValue(b); break;
                 case DateTime d: cell.SetCellValue(d); break;
                 case ValueError e: cell.SetCellErrorValue(FormulaError.ForString("#" + e.ToString().ToUpperInvariant()).Code); break;
