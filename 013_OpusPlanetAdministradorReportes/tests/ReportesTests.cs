@@ -69,21 +69,22 @@ namespace Opus.Planet.AdministradorReportes.Tests
                 vista.Close();
         }
 
-        /// <summary>Prints on the default printer (CUPS-PDF, .ci/printer) as the user does: OK in the print dialog; the job lands in ~/PDF under the report's name.</summary>
+        /// <summary>Prints on the default printer (CUPS-PDF, .ci/printer) as the user does: OK in the print dialog; the job lands in ~/PDF under the report's name. The landscape supplies programme prints two pages, each landscape (unturned) and whole.</summary>
         [Fact]
         public void ImprimeElReporteEnLaImpresora()
         {
             var carpeta = new DirectoryInfo(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF"));
             var desde = DateTime.Now.AddSeconds(-1);
-            Proyecto.Responde(() => new Servicio().Ejecuta(Proyecto.Layout("Presupuesto"), AccionReporte.Imprimir));
+            Proyecto.Responde(() => new Servicio().Ejecuta(Proyecto.Layout("Programa de suministros por concepto"), AccionReporte.Imprimir));
             FileInfo pdf = null;
             for (int i = 0; i < 120 && pdf == null; i++, System.Threading.Thread.Sleep(500))
-                pdf = carpeta.Exists ? carpeta.GetFiles("Presupuesto*.pdf").FirstOrDefault(f => f.LastWriteTime >= desde && f.Length > 0) : null;
+                pdf = carpeta.Exists ? carpeta.GetFiles("Programa*.pdf").FirstOrDefault(f => f.LastWriteTime >= desde && f.Length > 0) : null;
             Assert.NotNull(pdf);
+            var paginas = Regex.Matches(File.ReadAllText(pdf.FullName, Encoding.GetEncoding(28591)), @"/MediaBox \[0 0 (\d+) (\d+)\]\s*/Rotate (\d+)").Cast<Match>().ToList();
+            Assert.Equal(2, paginas.Count);
+            Assert.All(paginas, p => Assert.True(int.Parse(p.Groups[1].Value) > int.Parse(p.Groups[2].Value) && p.Groups[3].Value == "0"));
             string texto = TextoDePdf(File.ReadAllBytes(pdf.FullName));
-            Assert.Contains("EXC-01", texto);
-            Assert.Contains("IMPORTE TOTAL DEL PRESUPUESTO", texto);
-            Assert.Contains("286,794.22", texto);
+            Assert.Equal(2, Regex.Matches(texto, "Clave").Count);
             pdf.Delete();
         }
 

@@ -280,7 +280,15 @@ namespace DevExpress.XtraPrinting
             DocumentName = document.Name;
         }
 
-        protected override void OnBeginPrint(PrintEventArgs e) { page = 0; base.OnBeginPrint(e); }
+        /// <summary>Mono tells CUPS "landscape" for pages libgdiplus already lays landscape, and CUPS turns every page after the first:
+        /// a printer gets the paper turned instead.</summary>
+        protected override void OnBeginPrint(PrintEventArgs e)
+        {
+            page = 0;
+            var paper = DefaultPageSettings.PaperSize;
+            if (DefaultPageSettings.Landscape && PrintController?.IsPreview != true) { DefaultPageSettings.PaperSize = new PaperSize(paper.PaperName, paper.Height, paper.Width); DefaultPageSettings.Landscape = false; }
+            base.OnBeginPrint(e);
+        }
 
         /// <summary>Mono's preview makes each page as its paper stands, whatever the orientation: a landscape page gets the paper turned.</summary>
         protected override void OnQueryPageSettings(QueryPageSettingsEventArgs e)
