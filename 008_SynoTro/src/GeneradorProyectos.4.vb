@@ -390,7 +390,7 @@ Error_Rutina:
             Encontrado = False
 
             ColeccionJ.Add(DestJAux.Rows(i)("Nombre"), DestJAux.Rows(i)("Nombre"))
-            Copiar_Registro(DestJAux.Rows(i), DestJ)
+            If Not Encontrado Then Copiar_Registro(DestJAux.Rows(i), DestJ)
 
         Next
 

@@ -43,9 +43,9 @@ Public Class ProyectosTests
     End Sub
 
     ' The project as ExploradorProyectos saves it (ENSEMP and a folder of OG tables per item), and what using the
-    ' assembly Losa left in its item: its budget, the chapter LOSAS with 12 m2 of the slab LOSA01 (0.02 t of cement
-    ' each); unless it is to be used, the template Muro's item as its summary sends it (its concept SYNOTRO, a wall of
-    ' 12.5 blocks).
+    ' assembly Losa left in its item: its budget, the chapter LOSAS with 12 m2 of the slab LOSA01 (0.02 t of cement and
+    ' half an hour of the mixer REVOLVEDORA, a machine the template Muro uses too, each); unless it is to be used, the
+    ' template Muro's item as its summary sends it (its concept SYNOTRO, a wall of 12.5 blocks).
     Private Sub Proyecto_con_items(Optional ByVal usado As Boolean = True)
         IO.File.Copy(IO.Path.Combine(Application.StartupPath, "ENSEMP.dbf"), proyecto & "\ENSEMP.dbf")
         IO.File.Copy(IO.Path.Combine(Application.StartupPath, "ENSEMP.fpt"), proyecto & "\ENSEMP.fpt")
@@ -63,7 +63,10 @@ Public Class ProyectosTests
             "INSERT INTO OGA (IDUNI, NOMBRE, DESC) VALUES (1, 'LOSAS', 'Losas de concreto')",
             "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (32, 'LOSA01', 'M2', 300, 'Losa maciza')",
             "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (1, 'CEMENTO', 'TON', 2500, 'Cemento gris')",
-            "INSERT INTO OGF (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (32, 'LOSA01', 1, 'CEMENTO', 0.02)")
+            "INSERT INTO OGF (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (32, 'LOSA01', 1, 'CEMENTO', 0.02)",
+            "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (8, 'REVOLVEDORA', 'HR', 85, 'Revolvedora de 1 saco')",
+            "INSERT INTO OGF (PREF, NOMBRE, PREFCOMP, COMPONENTE, CANTIDAD) VALUES (32, 'LOSA01', 8, 'REVOLVEDORA', 0.5)",
+            "INSERT INTO OGJ (NOMBRE, COSTO_BASE, VIDA_UTIL, HORAS_AN, RENTA_HORA) VALUES ('REVOLVEDORA', 25000, 8000, 1200, 85)")
         If Not usado Then Exit Sub
         Sql(proyecto & "\10",
             "INSERT INTO OGP (PREFIJO, NOMBRE, UNIDAD, PRECIO, DESCRIPCIO) VALUES (32, 'SYNOTRO', 'M2', 150, 'Muro de block')",
@@ -131,6 +134,16 @@ Public Class ProyectosTests
         g.BtnCrearObra.PerformClick()
     End Sub
 
+    ' A click on the row's "Abrir" cell opens its editor, then a click on the editor's "…" button.
+    Private Shared Sub Abrir_item(ByVal g As GeneradorProyectos, ByVal fila As Integer)
+        Dim celdas As DataGridView = g.GridEnsamblados.Controls.OfType(Of DataGridView)().First()
+        Dim columna As Integer = celdas.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.HeaderText = "Abrir").Index
+        celdas.CurrentCell = celdas(columna, fila)
+        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New DataGridViewCellEventArgs(columna, fila)})
+        Application.DoEvents()
+        g.GridEnsamblados.Controls.OfType(Of DevExpress.XtraEditors.ButtonEdit)().First().Controls.OfType(Of Panel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).First().PerformClick()
+    End Sub
+
     ' The item named dragged from the project's grid and dropped on row fila of the budget.
     Private Shared Sub Soltar(ByVal g As GeneradorProyectos, ByVal item As String, ByVal fila As Integer)
         Dim filas As DataTable = DirectCast(g.GridEnsamblados.DataSource, DataTable)
@@ -193,10 +206,9 @@ Public Class ProyectosTests
             Sub(v)
                 Dim g As GeneradorProyectos = DirectCast(v, GeneradorProyectos)
                 Assert.Equal({"Muro", "Losa"}, DirectCast(g.GridEnsamblados.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("ColClave")).ToArray())
-                ' The template's item used first (its "Abrir"): filled in, generated and sent, into the item's folder.
-                g.GridViewEns.FocusedRowHandle = 0
+                ' The template's item used first (the "…" of its "Abrir"): filled in, generated and sent, into the item's folder.
                 Responder(Uso.GenerarYEnviar("MURO-01"))
-                Llamar(g, "RepositorBoton_Click", g.RepositorBoton, EventArgs.Empty)
+                Abrir_item(g, 0)
                 Crear_obra(g, "Prueba")
                 Assert.True(g.GridAgrupadores.Enabled)
                 ' The assembly with its chapters, and the template, dropped on the budget's level 0.
@@ -228,12 +240,13 @@ Public Class ProyectosTests
         Assert.Equal(1, capitulos.Rows.Count)
         Assert.Equal(CInt(budget.Rows(1)("PRE_IDUNI")), CInt(capitulos.Rows(0)("IDUNI")))
         Assert.Equal("Losas de concreto", Trim(capitulos.Rows(0)("DESC")))
-        ' The items' resources and analyses, each once, numbered 10 apart in the items' order.
+        ' The items' resources and analyses, each once (the mixer both use too), numbered 10 apart in the items' order.
         Assert.Equal({"ARENA", "BLOCK15", "CEMENTO", "HERRAMIENTA", "LOSA01", "MORTERO", "Muro", "OFICIAL", "REVOLVEDORA"}, Leer(obra, "SELECT NOMBRE FROM PRUEBAP").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))).OrderBy(Function(c) c, StringComparer.Ordinal).ToArray())
         Dim analisis As DataTable = Leer(obra, "SELECT * FROM PRUEBAF ORDER BY CLAVENUM")
-        Assert.Equal({"Muro BLOCK15", "Muro MORTERO", "MORTERO CEMENTO", "MORTERO ARENA", "Muro OFICIAL", "Muro REVOLVEDORA", "Muro HERRAMIENTA", "Muro ARENA", "LOSA01 CEMENTO"},
+        Assert.Equal({"Muro BLOCK15", "Muro MORTERO", "MORTERO CEMENTO", "MORTERO ARENA", "Muro OFICIAL", "Muro REVOLVEDORA", "Muro HERRAMIENTA", "Muro ARENA", "LOSA01 CEMENTO", "LOSA01 REVOLVEDORA"},
                      analisis.Rows.Cast(Of DataRow)().Select(Function(r) Trim(r("NOMBRE")) & " " & Trim(r("COMPONENTE"))).ToArray())
-        Assert.Equal(Enumerable.Range(1, 9).Select(Function(i) 10D * i).ToArray(), analisis.Rows.Cast(Of DataRow)().Select(Function(r) CDec(r("CLAVENUM"))).ToArray())
+        Assert.Equal(Enumerable.Range(1, 10).Select(Function(i) 10D * i).ToArray(), analisis.Rows.Cast(Of DataRow)().Select(Function(r) CDec(r("CLAVENUM"))).ToArray())
+        Assert.Equal({"REVOLVEDORA"}, Leer(obra, "SELECT NOMBRE FROM PRUEBAJ").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))).ToArray())
         Assert.Equal(2000D, CDec(Leer(obra, "SELECT VERSION FROM PRUEBAC").Rows(0)(0)))
     End Sub
 

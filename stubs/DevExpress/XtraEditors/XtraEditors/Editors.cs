@@ -142,7 +142,7 @@ namespace DevExpress.XtraEditors
             foreach (var b in Properties.Buttons.Where(ShowsButton))
             {
                 var btn = new Button { Text = b.Image == null ? b.DisplayText() : "", Image = b.Image, Enabled = b.Enabled, Dock = b.IsLeft ? DockStyle.Left : DockStyle.Right, Width = b.Width > 0 ? b.Width : 20, Tag = b, TabStop = false, FlatStyle = FlatStyle.System };
-                btn.Click += (s, e) => PressButton((EditorButton)((Control)s).Tag);
+                btn.Click += (s, e) => { PressButton((EditorButton)((Control)s).Tag); base.OnClick(e); };
                 if (b.IsLeft) { buttonsLeft.Controls.Add(btn); wl += btn.Width; } else { buttonsRight.Controls.Add(btn); wr += btn.Width; }
             }
             buttonsRight.Width = wr;
