@@ -90,8 +90,16 @@ Public Class HojaTests
                                                                  End Sub)
                                                        visor.BtnMedirEtiqueta.PerformClick()
                                                        visor.GridView1.FocusedRowHandle = 1
-                                                       dibujo.ActionUtility.Feed(New VectorDraw.Geometry.gPoint(0, 5, 0), New VectorDraw.Geometry.gPoint(3, 9, 0))
-                                                       visor.BtnLinea.PerformClick()
+                                                       ' Linea on the toolbar, then the axis's ends clicked in the drawing (snapping to end points, the
+                                                       ' view zoomed to a window 10 high from (-1,0)).
+                                                       visor.BtnPuntoFinal.PerformClick()
+                                                       Dim lienzo As Control = visor.VDrawPro.Controls.Cast(Of Control)().First(Function(h) h.Dock = DockStyle.Fill)
+                                                       Dim escala As Double = lienzo.ClientSize.Height / 10
+                                                       visor.VDrawPro.CommandAction.Zoom("W", New Object() {-1, 0}, New Object() {-1 + lienzo.ClientSize.Width / escala, 10})
+                                                       Dim linea As ToolStripItem = Controles(visor).OfType(Of ToolStrip)().SelectMany(Function(b) b.Items.Cast(Of ToolStripItem)()).First(Function(i) i.Text = "Linea")
+                                                       Clicar(Tuple.Create(CType(linea.Owner, Control), New Drawing.Point(linea.Bounds.X + linea.Width \ 2, linea.Bounds.Y + linea.Height \ 2)),
+                                                              Tuple.Create(lienzo, New Drawing.Point(CInt(1 * escala), CInt(5 * escala))),
+                                                              Tuple.Create(lienzo, New Drawing.Point(CInt(4 * escala), CInt(1 * escala))))
                                                        visor.GridView1.FocusedRowHandle = 2
                                                        dibujo.ActionUtility.Feed(New VectorDraw.Geometry.gPoint(0, 0, 0), New VectorDraw.Geometry.gPoint(4, 0, 0), New VectorDraw.Geometry.gPoint(4, 3, 0), New VectorDraw.Geometry.gPoint(0, 3, 0), "")
                                                        visor.BtnPolilinea.PerformClick()
@@ -727,6 +735,44 @@ Public Class HojaTests
             String.Join(vbLf, "0", "LINE", "5", "A3", "8", "EJES", "10", "0", "20", "5", "11", "3", "21", "9", "0", "ENDSEC", "0", "EOF") & vbLf)
         Return ruta
     End Function
+
+    ' The mouse as the X server gives it to the program: an event for the window under it, where the program's toolkit
+    ' passes it on to the control that holds the mouse, if one does.
+    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential, Size:=192)>
+    Private Structure XEventoDeRaton
+        Public Tipo As Integer, Serie As IntPtr, Enviado As Integer, Pantalla, Ventana, Raiz, Hija, Hora As IntPtr
+        Public X, Y, XRaiz, YRaiz As Integer, Estado, Boton As UInteger, MismaPantalla As Integer
+    End Structure
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal nombre As IntPtr) As IntPtr
+    Private Declare Function XDefaultRootWindow Lib "libX11.so.6" (ByVal pantalla As IntPtr) As IntPtr
+    Private Declare Function XSendEvent Lib "libX11.so.6" (ByVal pantalla As IntPtr, ByVal ventana As IntPtr, ByVal propagar As Boolean, ByVal mascara As IntPtr, ByRef evento As XEventoDeRaton) As Integer
+    Private Declare Function XFlush Lib "libX11.so.6" (ByVal pantalla As IntPtr) As Integer
+    Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal pantalla As IntPtr) As Integer
+
+    ''' <summary>Clicks each control at its point, one after another, as the mouse does (moved there, pressed, let go),
+    ''' while the program goes on handling its messages.</summary>
+    Private Shared Sub Clicar(ByVal ParamArray clics() As Tuple(Of Control, Drawing.Point))
+        Dim ventanas() As IntPtr = clics.Select(Function(c) c.Item1.Handle).ToArray()
+        Dim enPantalla() As Drawing.Point = clics.Select(Function(c) c.Item1.PointToScreen(c.Item2)).ToArray()
+        Dim raton As New Threading.Thread(Sub()
+                                              Dim conexion As IntPtr = XOpenDisplay(IntPtr.Zero)
+                                              For i As Integer = 0 To clics.Length - 1
+                                                  ' MotionNotify, ButtonPress, ButtonRelease (with the left button down).
+                                                  For Each tipo As Integer In {6, 4, 5}
+                                                      Dim e As New XEventoDeRaton With {.Tipo = tipo, .Enviado = 1, .Pantalla = conexion, .Ventana = ventanas(i), .Raiz = XDefaultRootWindow(conexion), .X = clics(i).Item2.X, .Y = clics(i).Item2.Y, .XRaiz = enPantalla(i).X, .YRaiz = enPantalla(i).Y, .Estado = If(tipo = 5, &H100UI, 0UI), .Boton = If(tipo = 6, 0UI, 1UI), .MismaPantalla = 1}
+                                                      XSendEvent(conexion, ventanas(i), True, New IntPtr(If(tipo = 6, 64, If(tipo = 4, 4, 8))), e)
+                                                      XFlush(conexion)
+                                                      Threading.Thread.Sleep(150)
+                                                  Next
+                                              Next
+                                              XCloseDisplay(conexion)
+                                          End Sub)
+        raton.Start()
+        While raton.IsAlive
+            Esperar(50)
+        End While
+        Esperar(500)
+    End Sub
 
 #End Region
 

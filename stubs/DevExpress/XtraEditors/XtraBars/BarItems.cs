@@ -224,7 +224,9 @@ namespace DevExpress.XtraBars
         protected virtual IEnumerable<ToolStripItem> CreateToolStripItems(BarItemLink link, bool inMenu)
         {
             ToolStripItem t = inMenu ? (ToolStripItem)new ShortcutMenuItem() : new ToolStripButton();
-            t.Click += (s, e) => PerformClick(link);
+            // Raised once the strip has ended its mouse handling (and let go of the mouse): an item that waits for
+            // clicks elsewhere (a point in a drawing) gets the first one.
+            t.Click += (s, e) => { var strip = ((ToolStripItem)s).Owner; if (strip != null && strip.IsHandleCreated) strip.BeginInvoke((MethodInvoker)(() => PerformClick(link))); else PerformClick(link); };
             yield return t;
         }
 
