@@ -295,7 +295,11 @@ Partial Public Class Conceptos
             Fox_Conexion_Nueva(Dir, Conexion_Insumos, True)
             Variables_Globales.Obra_Insumos = Obra
             Variables_Globales.Dir_Insumos = Dir
+            ' Off while the mappings are loaded, so the cells they write do not run gridView1_CellValueChanged (it would
+            ' look the row's obra up in the folder last chosen in an Obra cell); by its flag, as CrearConcepto attaches it.
+            conceptosCellValueChange = False
             CargarMapeos(Form_Sel_Conc, Obra, Dir)
+            conceptosCellValueChange = True
 
         End If
     End Sub

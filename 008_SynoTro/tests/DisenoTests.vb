@@ -103,20 +103,20 @@ Public Class DisenoTests
 
     ''' <summary>
     ''' The whole design of a template as a user does it: quantities, a list and a frame dropped from the toolbox, the
-    ''' list's items written, two resources of the obra and one of a second obra assigned to an item (the picker), a
+    ''' list's items written, one resource of a second obra and two of the obra assigned to an item (the picker), a
     ''' formula written and checked, the template saved with its resources, and reopened with the same controls, items,
     ''' formula and resources.
     ''' </summary>
     Public Sub DisenarDePuntaAPunta()
         Dim plantilla As String = Entorno.Preparar()
-        ' A second obra, OTRA, after CASA in the catalogue: a copy of its tables and a resource of its own.
+        ' A second obra, OTRA, after CASA in the catalogue: a copy of its tables holding a resource of its own.
         Dim otra As String = IO.Path.Combine(Entorno.Opus, "Obras", "OTRA")
         IO.Directory.CreateDirectory(otra)
         For Each archivo As String In IO.Directory.GetFiles(Entorno.DirObra)
             IO.File.Copy(archivo, IO.Path.Combine(otra, IO.Path.GetFileName(archivo).Replace(Entorno.Obra, "OTRA")))
         Next
         Entorno.Ejecutar(Entorno.Opus, "INSERT INTO cucb (nombre, directorio) VALUES ('OTRA', '" & otra.Replace("/", "\") & "')")
-        Entorno.Ejecutar(otra, "INSERT INTO OTRAP (NOMBRE, DESCRIPCIO, UNIDAD, PRECIO, PREFIJO) VALUES ('VAR01', 'Varilla corrugada', 'ton', 18000, 1)")
+        Entorno.Ejecutar(otra, "DELETE FROM OTRAP", "INSERT INTO OTRAP (NOMBRE, DESCRIPCIO, UNIDAD, PRECIO, PREFIJO) VALUES ('VAR01', 'Varilla corrugada', 'ton', 18000, 1)")
         Using f As New Principal()
             f.Show()
             Application.DoEvents()
@@ -134,9 +134,13 @@ Public Class DisenoTests
                           Escribir(m, cantidades(2), "AREA")
                           Dim lista As Control = Hijos(m.Panel1).First(Function(c) c.Tag = "ComboBox")
 
-                          ' The list's items, typed in its item editor.
-                          Seleccionar(m, lista)
+                          ' The list's items, typed in its item editor, opened with the list's right-click menu while the
+                          ' keyboard is the main window's; the editor takes it, and a click on the designer beside the
+                          ' editor does nothing.
+                          Enfocar(f)
                           Responder(En(Of ItemsCombo)(Sub(editorItems)
+                                        Enfocar(editorItems)
+                                        ClicJunto(m, editorItems)
                                         ' Each item's name typed into its row of the list (the click there takes the focus).
                                         Dim celdas As DataGridView = editorItems.gridControl1.Controls.OfType(Of DataGridView)().First()
                                         For Each nombre As String In {"Tabique", "Muro"}
@@ -149,14 +153,16 @@ Public Class DisenoTests
                                         Next
                                         editorItems.btnAceptar.PerformClick()
                                     End Sub))
-                          m.MenuCEditarItems.PerformClick()
+                          MenuDe(m, lista, "Editar Items")
 
-                          ' The first item's resources: a row added to the resources of the item, its obra left empty and
-                          ' two resources picked (the picker, searching by key, on the first obra it offers); then a row
-                          ' whose obra, OTRA, is chosen in its cell, and a resource picked from OTRA's.
-                          Asignar(m, CType(lista, ComboBox), 0, "", "TAB", "CEM")
+                          ' The first item's resources: a row added to the resources of the item whose obra, OTRA, is
+                          ' chosen in its cell, and a resource picked from OTRA's; then a row with its obra left empty and
+                          ' two resources of CASA picked (the picker, on CASA chosen in its list of obras, searching by key).
                           Asignar(m, CType(lista, ComboBox), 0, "OTRA", "VAR")
-                          ' One of the second item, dropped again with the menu's Eliminar while its obra's editor is open.
+                          Asignar(m, CType(lista, ComboBox), 0, "", "TAB", "CEM")
+                          ' One of CASA for the second item, in a row with no obra; another, dropped again with the menu's
+                          ' Eliminar while its obra's editor is open.
+                          Asignar(m, CType(lista, ComboBox), 1, "", "ARE")
                           Asignar(m, CType(lista, ComboBox), 1, "OTRA", "VAR")
                           Clic(m, "Obra")
                           Menu(m, "Eliminar")
@@ -196,7 +202,7 @@ Public Class DisenoTests
             Assert.Equal(disenados, reabiertos)
             Assert.Equal({"Tabique", "Muro"}, items)
             Assert.Equal("LARGO*ANCHO", formula)
-            Assert.Equal({"CASA CEM01 8/0", "CASA TAB01 8/0", "OTRA VAR01 8/0"}, recursos)
+            Assert.Equal({"CASA CEM01 8/0", "CASA TAB01 8/0", "CASA ARE01 8/1", "OTRA VAR01 8/0"}, recursos)
             f.Close()
         End Using
     End Sub
@@ -676,12 +682,11 @@ Public Class DisenoTests
                                                      p.btnBuscar.PerformClick() : halladas.Add(clave())
                                                      p.btnAbajo.PerformClick() : halladas.Add(clave())
                                                      ' In the grid, the keys typed find the row whose key starts with them; Enter accepts it.
-                                                     Dim celdas As Control = p.GridTodos.Controls.OfType(Of DataGridView)().First()
-                                                     For Each tecla As Keys In {Keys.M, Keys.U}
-                                                         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New KeyEventArgs(tecla)})
-                                                     Next
+                                                     Enfocar(p)
+                                                     p.GridTodos.Focus()
+                                                     SendKeys.SendWait("CE")
                                                      halladas.Add(clave())
-                                                     GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New KeyPressEventArgs(ChrW(13))})
+                                                     SendKeys.SendWait("{ENTER}")
                                                  End Sub))
             picker.ShowDialog()
             Assert.Equal("ARE01,CEM01,TAB01", porClase("Materiales"))
@@ -692,10 +697,10 @@ Public Class DisenoTests
             Assert.Equal("MURO01", porClase("Conceptos"))
             Assert.Equal(9, porClase("Todos").Split(","c).Length)
             ' Por clave "m": MORT, then MURO01, no other below (it stays), MORT above; en descripción "tabique": MURO01,
-            ' TAB01; "MU" typed in the grid: MURO01.
-            Assert.Equal({"MORT", "MURO01", "MURO01", "MORT", "MURO01", "TAB01", "MURO01"}, halladas)
+            ' TAB01; "CE" typed in the grid: CEM01, the row Enter takes.
+            Assert.Equal({"MORT", "MURO01", "MURO01", "MORT", "MURO01", "TAB01", "CEM01"}, halladas)
             Assert.Equal(1, picker.TablaSeleccionMapeo.Rows.Count)
-            Assert.Equal({"MURO01", "Muro de tabique rojo", "m2", "32", "380", "CASA", Dir_Insumos},
+            Assert.Equal({"CEM01", "Cemento gris", "ton", "1", "2800", "CASA", Dir_Insumos},
                          picker.TablaSeleccionMapeo.Rows(0).ItemArray.Select(Function(o) CStr(o)))
         End Using
     End Sub
@@ -910,8 +915,9 @@ Public Class DisenoTests
 
     ''' <summary>
     ''' Chooses the item of the list, adds a resource to it (the grid's right-click menu, Agregar), chooses its obra in the
-    ''' drop-down of its Obra cell (none when empty) and picks resources with the picker, opened by the "…" of the key's
-    ''' cell in the Recursos tab (the cell's editor open): for each key, the first resource whose key starts with it.
+    ''' drop-down of its Obra cell (none when empty: the picker's own list of obras is then set to CASA) and picks resources
+    ''' with the picker, opened by the "…" of the key's cell in the Recursos tab (the cell's editor open): for each key, the
+    ''' first resource whose key starts with it.
     ''' </summary>
     Friend Shared Sub Asignar(ByVal m As Matriz, ByVal lista As ComboBox, ByVal item As Integer, ByVal obra As String, ByVal ParamArray claves() As String)
         lista.SelectedIndex = item
@@ -921,6 +927,7 @@ Public Class DisenoTests
         Menu(m, "Agregar")
         m.Conceptos1.gridView1.FocusedRowHandle = m.Conceptos1.gridView1.RowCount - 1
         Responder(En(Of Seleccion_Conceptos)(Sub(picker)
+                      If obra = "" Then picker.ComboObra.SelectedItem = Entorno.Obra
                       ' Each key searched for, then the rows found selected together (as with Ctrl and a click).
                       Dim halladas As New List(Of Integer)
                       For Each clave As String In claves
@@ -954,6 +961,35 @@ Public Class DisenoTests
         Dim menu As ContextMenuStrip = CType(GetType(DevExpress.XtraBars.PopupMenu).GetField("menu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m.Conceptos1.PopupMenu2), ContextMenuStrip)
         menu.Items.OfType(Of ToolStripItem)().First(Function(i) i.Text = opcion).PerformClick()
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>Right-clicks the control on the design surface and clicks the option of the menu it shows.</summary>
+    Friend Shared Sub MenuDe(ByVal m As Matriz, ByVal c As Control, ByVal opcion As String)
+        ClicX(c, 5, 5, 3)
+        Dim menu As ContextMenuStrip = CType(GetType(DevExpress.XtraBars.PopupMenu).GetField("menu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m.PopupMenu2), ContextMenuStrip)
+        Dim item As ToolStripItem = menu.Items.OfType(Of ToolStripItem)().First(Function(i) i.Text = opcion)
+        ClicX(menu, item.Bounds.X + 5, item.Bounds.Y + 5)
+    End Sub
+
+    ''' <summary>A click of the mouse on the designer where the open dialog does not cover it (on the control there).</summary>
+    Friend Shared Sub ClicJunto(ByVal m As Matriz, ByVal dialogo As Form)
+        Dim punto As Point = {New Point(3, 3), New Point(m.ClientSize.Width - 3, 3), New Point(3, m.ClientSize.Height - 3), New Point(m.ClientSize.Width - 3, m.ClientSize.Height - 3)}.Select(Function(p) m.PointToScreen(p)).First(Function(p) Not dialogo.Bounds.Contains(p))
+        Dim c As Control = m
+        Do While c.GetChildAtPoint(c.PointToClient(punto), GetChildAtPointSkip.Invisible) IsNot Nothing
+            c = c.GetChildAtPoint(c.PointToClient(punto), GetChildAtPointSkip.Invisible)
+        Loop
+        ClicX(c, c.PointToClient(punto).X, c.PointToClient(punto).Y)
+    End Sub
+
+    ''' <summary>A click of the mouse (button 1 left, 3 right) at (x, y) of the control: the X server's press and release on its window.</summary>
+    Friend Shared Sub ClicX(ByVal c As Control, ByVal x As Integer, ByVal y As Integer, Optional ByVal boton As Integer = 1)
+        Dim pantalla As IntPtr = XOpenDisplay(IntPtr.Zero)
+        For Each tipo As Integer In {4, 5}
+            Dim evento As New XEventoBoton With {.Tipo = tipo, .Ventana = c.Handle, .X = x, .Y = y, .Boton = boton, .MismaPantalla = 1}
+            XSendEvent(pantalla, c.Handle, False, IntPtr.Zero, evento)
+        Next
+        XCloseDisplay(pantalla)
+        Esperar()
     End Sub
 
     ''' <summary>Clicks in the quantity and types its name.</summary>
@@ -1005,6 +1041,29 @@ Public Class DisenoTests
                                                             End Sub)
                                          End Sub) With {.IsBackground = True}
         clic.Start()
+    End Sub
+
+    ''' <summary>An X button event (XButtonEvent, 64-bit layout, in the size of an XEvent).</summary>
+    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Explicit, Size:=192)>
+    Private Structure XEventoBoton
+        <Runtime.InteropServices.FieldOffset(0)> Dim Tipo As Integer
+        <Runtime.InteropServices.FieldOffset(32)> Dim Ventana As IntPtr
+        <Runtime.InteropServices.FieldOffset(64)> Dim X As Integer
+        <Runtime.InteropServices.FieldOffset(68)> Dim Y As Integer
+        <Runtime.InteropServices.FieldOffset(84)> Dim Boton As Integer
+        <Runtime.InteropServices.FieldOffset(88)> Dim MismaPantalla As Integer
+    End Structure
+
+    Private Declare Function XSendEvent Lib "libX11" (ByVal pantalla As IntPtr, ByVal ventana As IntPtr, ByVal propagar As Boolean, ByVal mascara As IntPtr, ByRef evento As XEventoBoton) As Integer
+    Private Declare Function XOpenDisplay Lib "libX11" (ByVal nombre As IntPtr) As IntPtr
+    Private Declare Function XSetInputFocus Lib "libX11" (ByVal pantalla As IntPtr, ByVal ventana As IntPtr, ByVal revertir As Integer, ByVal tiempo As IntPtr) As Integer
+    Private Declare Function XCloseDisplay Lib "libX11" (ByVal pantalla As IntPtr) As Integer
+
+    ''' <summary>Gives the window the keyboard focus of the X server, as a window manager (or xdotool's windowfocus) does.</summary>
+    Friend Shared Sub Enfocar(ByVal ventana As Form)
+        Dim pantalla As IntPtr = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(pantalla, ventana.Handle, 1, IntPtr.Zero)
+        XCloseDisplay(pantalla)
     End Sub
 
     ''' <summary>The text of a message box.</summary>

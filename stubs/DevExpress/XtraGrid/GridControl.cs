@@ -195,10 +195,12 @@ namespace DevExpress.XtraGrid
         /// <summary>Lets the view see keys (Enter, Delete...) before the grid acts on them.</summary>
         public event KeyEventHandler PreviewKey;
 
+        /// <summary>Enter outside an editor leaves the focused row where it is, as XtraGrid does: what the control's
+        /// KeyPress does with it takes the row the user highlighted.</summary>
         protected override bool ProcessDataGridViewKey(KeyEventArgs e)
         {
             PreviewKey?.Invoke(this, e);
-            return e.Handled || base.ProcessDataGridViewKey(e);
+            return e.Handled || (e.KeyCode == Keys.Enter && !IsCurrentCellInEditMode) || base.ProcessDataGridViewKey(e);
         }
 
         protected override void OnDataError(bool displayErrorDialogIfNoHandler, DataGridViewDataErrorEventArgs e)

@@ -14,6 +14,17 @@ namespace DevExpress.XtraEditors
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         protected override void OnLoad(EventArgs e) { Appearance.ApplyTo(this); base.OnLoad(e); }
+
+        /// <summary>Shown modally over the Owner the caller set (Mono's ShowDialog() makes the window holding the keyboard
+        /// focus its owner instead).</summary>
+        public new DialogResult ShowDialog() => ShowDialog(Owner);
+
+        /// <summary>Disabled (under a modal dialog), the form takes no mouse input: Mono hands it the clicks on its controls.</summary>
+        protected override void WndProc(ref Message m)
+        {
+            if (!Enabled && m.Msg >= 0x200 && m.Msg <= 0x20E) return;
+            base.WndProc(ref m);
+        }
     }
 
     public class XtraUserControl : UserControl
