@@ -946,12 +946,17 @@ Public Class DisenoTests
 
     ''' <summary>A click on the focused row's cell of the column in the Recursos grid: the cell's editor opens.</summary>
     Friend Shared Function Clic(ByVal m As Matriz, ByVal titulo As String) As Control
-        Dim celdas As DataGridView = m.Conceptos1.gridControl1.Controls.OfType(Of DataGridView)().First()
+        Return Clic(m.Conceptos1.gridControl1, titulo, m.Conceptos1.gridView1.FocusedRowHandle)
+    End Function
+
+    ''' <summary>A click on the row's cell of the column in the grid: the cell's editor opens.</summary>
+    Friend Shared Function Clic(ByVal grid As DevExpress.XtraGrid.GridControl, ByVal titulo As String, ByVal fila As Integer) As Control
+        Dim celdas As DataGridView = grid.Controls.OfType(Of DataGridView)().First()
         Dim columna As Integer = celdas.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.HeaderText = titulo).Index
-        celdas.CurrentCell = celdas(columna, m.Conceptos1.gridView1.FocusedRowHandle)
-        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New DataGridViewCellEventArgs(columna, celdas.CurrentCell.RowIndex)})
+        celdas.CurrentCell = celdas(columna, fila)
+        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New DataGridViewCellEventArgs(columna, fila)})
         Application.DoEvents()
-        Return m.Conceptos1.gridControl1.Controls.OfType(Of DevExpress.XtraEditors.BaseEdit)().First()
+        Return grid.Controls.OfType(Of DevExpress.XtraEditors.BaseEdit)().First()
     End Function
 
     ''' <summary>Right-clicks the Recursos grid and clicks the option of the menu it shows.</summary>
@@ -985,7 +990,7 @@ Public Class DisenoTests
     Friend Shared Sub ClicX(ByVal c As Control, ByVal x As Integer, ByVal y As Integer, Optional ByVal boton As Integer = 1)
         Dim pantalla As IntPtr = XOpenDisplay(IntPtr.Zero)
         For Each tipo As Integer In {4, 5}
-            Dim evento As New XEventoBoton With {.Tipo = tipo, .Ventana = c.Handle, .X = x, .Y = y, .Boton = boton, .MismaPantalla = 1}
+            Dim evento As New XEventoDeRaton With {.Tipo = tipo, .Ventana = c.Handle, .X = x, .Y = y, .Boton = CUInt(boton), .MismaPantalla = 1}
             XSendEvent(pantalla, c.Handle, False, IntPtr.Zero, evento)
         Next
         XCloseDisplay(pantalla)
@@ -1042,22 +1047,6 @@ Public Class DisenoTests
                                          End Sub) With {.IsBackground = True}
         clic.Start()
     End Sub
-
-    ''' <summary>An X button event (XButtonEvent, 64-bit layout, in the size of an XEvent).</summary>
-    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Explicit, Size:=192)>
-    Private Structure XEventoBoton
-        <Runtime.InteropServices.FieldOffset(0)> Dim Tipo As Integer
-        <Runtime.InteropServices.FieldOffset(32)> Dim Ventana As IntPtr
-        <Runtime.InteropServices.FieldOffset(64)> Dim X As Integer
-        <Runtime.InteropServices.FieldOffset(68)> Dim Y As Integer
-        <Runtime.InteropServices.FieldOffset(84)> Dim Boton As Integer
-        <Runtime.InteropServices.FieldOffset(88)> Dim MismaPantalla As Integer
-    End Structure
-
-    Private Declare Function XSendEvent Lib "libX11" (ByVal pantalla As IntPtr, ByVal ventana As IntPtr, ByVal propagar As Boolean, ByVal mascara As IntPtr, ByRef evento As XEventoBoton) As Integer
-    Private Declare Function XOpenDisplay Lib "libX11" (ByVal nombre As IntPtr) As IntPtr
-    Private Declare Function XSetInputFocus Lib "libX11" (ByVal pantalla As IntPtr, ByVal ventana As IntPtr, ByVal revertir As Integer, ByVal tiempo As IntPtr) As Integer
-    Private Declare Function XCloseDisplay Lib "libX11" (ByVal pantalla As IntPtr) As Integer
 
     ''' <summary>Gives the window the keyboard focus of the X server, as a window manager (or xdotool's windowfocus) does.</summary>
     Friend Shared Sub Enfocar(ByVal ventana As Form)

@@ -260,4 +260,22 @@ Public Module Escenarios
 
 #End Region
 
+#Region "The mouse and the keyboard focus as the X server gives them"
+
+    ' An X mouse event (XMotionEvent, XButtonEvent; 64-bit layout, in the size of an XEvent): the program's toolkit
+    ' passes it on to the control under it, or to the one that holds the mouse, if one does.
+    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential, Size:=192)>
+    Friend Structure XEventoDeRaton
+        Public Tipo As Integer, Serie As IntPtr, Enviado As Integer, Pantalla, Ventana, Raiz, Hija, Hora As IntPtr
+        Public X, Y, XRaiz, YRaiz As Integer, Estado, Boton As UInteger, MismaPantalla As Integer
+    End Structure
+    Friend Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal nombre As IntPtr) As IntPtr
+    Friend Declare Function XDefaultRootWindow Lib "libX11.so.6" (ByVal pantalla As IntPtr) As IntPtr
+    Friend Declare Function XSendEvent Lib "libX11.so.6" (ByVal pantalla As IntPtr, ByVal ventana As IntPtr, ByVal propagar As Boolean, ByVal mascara As IntPtr, ByRef evento As XEventoDeRaton) As Integer
+    Friend Declare Function XSetInputFocus Lib "libX11.so.6" (ByVal pantalla As IntPtr, ByVal ventana As IntPtr, ByVal revertir As Integer, ByVal tiempo As IntPtr) As Integer
+    Friend Declare Function XFlush Lib "libX11.so.6" (ByVal pantalla As IntPtr) As Integer
+    Friend Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal pantalla As IntPtr) As Integer
+
+#End Region
+
 End Module

@@ -736,19 +736,6 @@ Public Class HojaTests
         Return ruta
     End Function
 
-    ' The mouse as the X server gives it to the program: an event for the window under it, where the program's toolkit
-    ' passes it on to the control that holds the mouse, if one does.
-    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential, Size:=192)>
-    Private Structure XEventoDeRaton
-        Public Tipo As Integer, Serie As IntPtr, Enviado As Integer, Pantalla, Ventana, Raiz, Hija, Hora As IntPtr
-        Public X, Y, XRaiz, YRaiz As Integer, Estado, Boton As UInteger, MismaPantalla As Integer
-    End Structure
-    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal nombre As IntPtr) As IntPtr
-    Private Declare Function XDefaultRootWindow Lib "libX11.so.6" (ByVal pantalla As IntPtr) As IntPtr
-    Private Declare Function XSendEvent Lib "libX11.so.6" (ByVal pantalla As IntPtr, ByVal ventana As IntPtr, ByVal propagar As Boolean, ByVal mascara As IntPtr, ByRef evento As XEventoDeRaton) As Integer
-    Private Declare Function XFlush Lib "libX11.so.6" (ByVal pantalla As IntPtr) As Integer
-    Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal pantalla As IntPtr) As Integer
-
     ''' <summary>Clicks each control at its point, one after another, as the mouse does (moved there, pressed, let go),
     ''' while the program goes on handling its messages.</summary>
     Private Shared Sub Clicar(ByVal ParamArray clics() As Tuple(Of Control, Drawing.Point))

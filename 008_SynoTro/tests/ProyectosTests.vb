@@ -136,12 +136,7 @@ Public Class ProyectosTests
 
     ' A click on the row's "Abrir" cell opens its editor, then a click on the editor's "…" button.
     Private Shared Sub Abrir_item(ByVal g As GeneradorProyectos, ByVal fila As Integer)
-        Dim celdas As DataGridView = g.GridEnsamblados.Controls.OfType(Of DataGridView)().First()
-        Dim columna As Integer = celdas.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.HeaderText = "Abrir").Index
-        celdas.CurrentCell = celdas(columna, fila)
-        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New DataGridViewCellEventArgs(columna, fila)})
-        Application.DoEvents()
-        g.GridEnsamblados.Controls.OfType(Of DevExpress.XtraEditors.ButtonEdit)().First().Controls.OfType(Of Panel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).First().PerformClick()
+        DisenoTests.Clic(g.GridEnsamblados, "Abrir", fila).Controls.OfType(Of Panel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).First().PerformClick()
     End Sub
 
     ' The item named dragged from the project's grid and dropped on row fila of the budget.
