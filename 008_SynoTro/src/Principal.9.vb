@@ -524,9 +524,9 @@ ErrorFuncion:
                 Case ProyectoExt
                     ext = ""
             End Select
-            ' Nombre2 holds the name without its extension (a .pry name keeps its own, as InitFolders
-            ' shows it), so for .mat, .ens and .pry names the suffix mapped above is added back to
-            ' build the destination folder name.
+            ' Nombre2 holds the name without its extension, so for .mat and .ens names the suffix mapped
+            ' above is added back to build the destination folder name; a .pry name keeps its own (InitFolders
+            ' shows it whole), so its kind adds none.
             If EsMatriz(tempDropNode.GetDisplayText("FullName2")) Then
                 newPath = parent.GetDisplayText("FullName") & "\" & tempDropNode.GetDisplayText("Nombre2") & ext
             Else

@@ -214,7 +214,11 @@ namespace DevExpress.XtraPrinting
             return lefts;
         }
         /// <summary>Where page n (counted across, then down) starts in the document.</summary>
-        internal PointF Origin(int page) => new PointF(Lefts()[page % Across], page / Across * BodyHeight);
+        internal PointF Origin(int page)
+        {
+            var lefts = Lefts();
+            return new PointF(lefts[page % lefts.Count], page / lefts.Count * BodyHeight);
+        }
         /// <summary>The items of a page: each item is on the page across where it starts.</summary>
         internal IEnumerable<Brick> OnPage(PointF o)
         {
