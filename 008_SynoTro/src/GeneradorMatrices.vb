@@ -168,8 +168,10 @@ Module GeneradorMatrices
                     End If
                 End If
             ElseIf Proyecto Then
-                ' An item opened from a project writes its OG tables into the item's folder, where the project reads them.
+                ' An item opened from a project writes its OG tables and its description (Pry.dsc) into the item's
+                ' folder, where the project reads them.
                 EnviarObraOPUS(ObraProy, PathObraProy)
+                Guardar_Descripcion_Txt(PathObraProy)
             Else
                 EnviarObraOPUS("OG", Application.StartupPath)
             End If

@@ -24,8 +24,9 @@ Partial Public Class Principal
         oldNameDir = ObtenerNombreMatriz(oldFullPathDir)
         If EsMatriz(oldFullPathDir) Then
             ' The edited text has no suffix, so the last four characters of the old path are put
-            ' back. For example, "C:\T\Casa.mat" renamed to "Casa2" becomes "Casa2.mat".
-            newNameDir = treeList2.FocusedNode.GetDisplayText("Nombre2") & oldFullPathDir.Substring(oldFullPathDir.Length - 4, 4)
+            ' back. For example, "C:\T\Casa.mat" renamed to "Casa2" becomes "Casa2.mat". A project is
+            ' shown with its ".pry" (InitFolders), so "Casa2.pry" and "Casa2" both become "Casa2.pry".
+            newNameDir = treeList2.FocusedNode.GetDisplayText("Nombre2").Replace(".pry", "") & oldFullPathDir.Substring(oldFullPathDir.Length - 4, 4)
         Else
             newNameDir = treeList2.FocusedNode.GetDisplayText("Nombre2")
         End If
@@ -44,6 +45,7 @@ Partial Public Class Principal
             Directory.Delete(oldFullPathDir, True)
             Dim varNodo As TreeListNode
             treeList2.FocusedNode.SetValue("FullName2", oldFullPathDir.Replace(oldNameDir, newNameDir))
+            If Strings.Right(newNameDir, 4) = ".pry" Then treeList2.FocusedNode.SetValue("Nombre2", newNameDir)
             ' The selected folder in treeList1 is reloaded so it lists the renamed entry.
             varNodo = treeList1.Selection(0)
             treeList1.Selection(0).Nodes.Clear()
@@ -60,10 +62,11 @@ Partial Public Class Principal
     End Sub
 
     Private Sub RenombraArchivoExcel(oldName As String, newName As String, path As String)
-        ' The four-character suffix is replaced with ".xls", so "Casa.mat" becomes "Casa.xls".
-        oldName = oldName.Substring(0, Len(oldName) - 4) & ".xls"
-        newName = newName.Substring(0, Len(newName) - 4) & ".xls"
+        ' The four-character suffix is replaced with ".xls", so "Casa.mat" becomes "Casa.xls". A
+        ' folder's name may be shorter than four characters: that too ends in the Catch.
         Try
+            oldName = oldName.Substring(0, Len(oldName) - 4) & ".xls"
+            newName = newName.Substring(0, Len(newName) - 4) & ".xls"
             IO.File.Copy(path & "\" & oldName, path & "\" & newName)
             IO.File.Delete(path & "\" & oldName)
         Catch

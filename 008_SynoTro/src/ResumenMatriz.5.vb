@@ -194,15 +194,9 @@ Partial Public Class ResumenMatriz
         Else
             ' The duplicate-key check is skipped entirely when opcionGenDesc is 2.
             If Not opcionGenDesc = 2 Then
-                Dim clave As String = txtClave.Text
-                ' Pads the key with trailing spaces to 20 characters before the lookup, so "ABC"
-                ' becomes "ABC" plus 17 spaces. A key of 20 or more characters runs the loop zero
-                ' times and stays as typed. The lookup only matches if keys in coleccionInicial
-                ' are stored in this same padded form.
-                For i As Integer = 1 To 20 - txtClave.Text.Length
-                    clave = clave & " "
-                Next
-                If coleccionInicial.Contains(clave) Then
+                ' coleccionInicial holds the obra's names trimmed (Cargar_Coleccion_Inicial), and its keys
+                ' compare without regard to case, so "cimbra" finds CIMBRA.
+                If coleccionInicial.Contains(txtClave.Text.Trim) Then
                     MsgBox("Ya existe la clave en la obra", MsgBoxStyle.Critical, "SynoTro")
                     Exit Sub
                 End If

@@ -308,20 +308,33 @@ Public Class ExploradorTests
         End Using
     End Sub
 
+    Private Shared Sub Renombrar(ByVal f As Principal, ByVal nombre As String, ByVal nuevo As String)
+        SeleccionarEnLaLista(f, nombre)
+        f.CambiarNombre.PerformClick()
+        Escribir(f, nuevo)
+    End Sub
+
     Public Sub Renombrar_carpeta_y_plantilla()
         Dim inicio As String = CarpetaDeInicio()
         IO.File.WriteAllText(Local(inicio & "\Caja.mat\Caja.xls"), "hoja")
+        IO.Directory.CreateDirectory(Local(inicio & "\Casa.pry"))
         Using f As Principal = Abrir()
-            ' A plain folder shows no picture.
-            SeleccionarEnLaLista(f, "Obras")
-            f.CambiarNombre.PerformClick()
-            Escribir(f, "Bodegas")
+            ' A plain folder shows no picture; renamed to a name shorter than four characters, then from it.
+            Renombrar(f, "Obras", "B2")
+            Assert.True(IO.Directory.Exists(Local(inicio & "\B2")))
+            Renombrar(f, "B2", "Bodegas")
             Assert.False(IO.Directory.Exists(Local(inicio & "\Obras")))
+            Assert.False(IO.Directory.Exists(Local(inicio & "\B2")))
             Assert.True(IO.Directory.Exists(Local(inicio & "\Bodegas")))
 
-            SeleccionarEnLaLista(f, "Caja")
-            f.CambiarNombre.PerformClick()
-            Escribir(f, "Cajon")
+            ' A project is shown with its ".pry": renamed with it or without it, it keeps one.
+            Renombrar(f, "Casa.pry", "Casa2.pry")
+            Assert.True(IO.Directory.Exists(Local(inicio & "\Casa2.pry")))
+            Renombrar(f, "Casa2.pry", "Casa3")
+            Assert.True(IO.Directory.Exists(Local(inicio & "\Casa3.pry")))
+            Assert.Equal(inicio & "\Casa3.pry", FilaDeLaLista(f, "Casa3.pry").GetDisplayText("FullName2"))
+
+            Renombrar(f, "Caja", "Cajon")
             Assert.False(IO.Directory.Exists(Local(inicio & "\Caja.mat")))
             Assert.True(IO.File.Exists(Local(inicio & "\Cajon.mat\" & sqlFileName)))
             ' Its spreadsheet follows the new name.

@@ -204,6 +204,8 @@ Public Class ProyectosTests
                 ' The template's item used first (the "…" of its "Abrir"): filled in, generated and sent, into the item's folder.
                 Responder(Uso.GenerarYEnviar("MURO-01"))
                 Abrir_item(g, 0)
+                ' The grid shows the description its summary gave it.
+                Assert.Equal("Muro de block de 10 m", DirectCast(g.GridEnsamblados.DataSource, DataTable).Rows(0)("ColDescripcion"))
                 Crear_obra(g, "Prueba")
                 Assert.True(g.GridAgrupadores.Enabled)
                 ' The assembly with its chapters, and the template, dropped on the budget's level 0.

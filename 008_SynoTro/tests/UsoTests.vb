@@ -495,12 +495,13 @@ Public Class UsoTests
 
     ''' <summary>
     ''' The subsidiary's button opens its template; generated, its price (and description) go back to the parent, whose
-    ''' summary shows it as a row of its own (a "Matriz", its quantity by the button's formula); sent to OPUS, the
-    ''' subsidiary goes with its own analysis.
+    ''' summary shows it as a row of its own (a "Matriz", its quantity by the button's formula); sent to OPUS (once a key
+    ''' the obra holds is refused), the subsidiary goes with its own analysis.
     ''' </summary>
     Public Sub MatrizSubsidiaria()
         Dim plantilla As String = Uso.Preparar()
         Dim fila As String = ""
+        Dim aviso As String = ""
         Using f As Principal = Abrir()
             Uso.ComoLoIniciaOpus("MURO-01", "Muro")
             Responder(Uso.EnLaPlantilla(Sub(r)
@@ -513,6 +514,13 @@ Public Class UsoTests
                                             Responder(Sub(s)
                                                           Dim resumen As ResumenMatriz = CType(s, ResumenMatriz)
                                                           fila = Uso.Fila(resumen, "Cimiento")
+                                                          ' A key the obra holds, typed in another case, is refused.
+                                                          Responder(Sub(m)
+                                                                        aviso = DisenoTests.TextoDelMensaje(m)
+                                                                        m.DialogResult = DialogResult.OK
+                                                                    End Sub)
+                                                          resumen.txtClave.Text = "cemento"
+                                                          resumen.btnOPUS.PerformClick()
                                                           resumen.txtClave.Text = "MURO-01"
                                                           resumen.btnOPUS.PerformClick()
                                                       End Sub)
@@ -522,6 +530,7 @@ Public Class UsoTests
             f.Close()
         End Using
         File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
+        Assert.Equal("Ya existe la clave en la obra", aviso)
         ' Cimiento of 0.6 m: 0.21 ton of cement (672) and 0.3 m3 of sand (105) per metre, 10 m.
         Assert.Equal("3 Cimiento de 0.6 m M 777 10", fila)
         Dim p As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGP")
