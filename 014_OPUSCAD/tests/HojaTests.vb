@@ -65,7 +65,7 @@ Public Class HojaTests
     End Sub
 
     <Fact>
-    Public Sub FormulaErroneaSeRechazaYLaCeldaQueda()
+    Public Sub FormulaErroneaSeRechazaYLaCeldaQuedaYUnApostrofoHaceTexto()
         Using s As New Sesion
             s.AbrirHoja("generadora.xls")
             s.Opus.SeteaValorCelda("B4", "8")
@@ -78,6 +78,11 @@ Public Class HojaTests
 
             Assert.Equal(0, s.Pendientes)
             Assert.Equal("8", s.Celda("B4"))
+
+            ' A leading apostrophe makes the entry text and is not part of it.
+            caja.Text = "'0042"
+            Sesion.Llamar(caja, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            Assert.Equal("0042", s.Celda("B4"))
         End Using
     End Sub
 

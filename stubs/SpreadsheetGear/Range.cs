@@ -391,14 +391,14 @@ namespace SpreadsheetGear.Advanced.Cells
             }
         }
 
-        /// <summary>What the user typed: "=..." is a formula, a number or TRUE/FALSE in the culture is one, else text.</summary>
+        /// <summary>What the user typed: "=..." is a formula, a number or TRUE/FALSE in the culture is one, else text (a leading apostrophe, the mark of text, dropped).</summary>
         internal static void Enter(ICell cell, string text, CultureInfo culture)
         {
             if (string.IsNullOrEmpty(text)) cell.SetBlank();
             else if (text.Length > 1 && text.StartsWith("=")) cell.SetCellFormula(text.Substring(1));
             else if (double.TryParse(text, NumberStyles.Float | NumberStyles.AllowThousands, culture, out double n)) cell.SetCellValue(n);
             else if (bool.TryParse(text, out bool b)) cell.SetCellValue(b);
-            else cell.SetCellValue(text);
+            else Set(cell, text);
         }
 
         /// <summary>The cell as the user would type it again: its formula, or its value.</summary>
