@@ -83,6 +83,12 @@ Public Class HojaTests
             caja.Text = "'0042"
             Sesion.Llamar(caja, "OnKeyDown", New KeyEventArgs(Keys.Enter))
             Assert.Equal("0042", s.Celda("B4"))
+            ' Entered again unchanged, it stays text.
+            s.IrA("B4")
+            Application.DoEvents()
+            Assert.Equal("'0042", caja.Text)
+            Sesion.Llamar(caja, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            Assert.Equal("0042", s.Celda("B4"))
         End Using
     End Sub
 

@@ -401,7 +401,7 @@ namespace SpreadsheetGear.Advanced.Cells
             else Set(cell, text);
         }
 
-        /// <summary>The cell as the user would type it again: its formula, or its value.</summary>
+        /// <summary>The cell as the user would type it again: its formula, or its value (text that Enter would not read as text behind an apostrophe).</summary>
         internal static string Entry(ICell cell, CultureInfo culture)
         {
             if (cell == null) return "";
@@ -409,7 +409,7 @@ namespace SpreadsheetGear.Advanced.Cells
             {
                 case CellType.Formula: return "=" + cell.CellFormula;
                 case CellType.Numeric: return cell.NumericCellValue.ToString(culture);
-                case CellType.String: return cell.StringCellValue;
+                case CellType.String: string s = cell.StringCellValue; return s.StartsWith("'") || s.Length > 1 && s.StartsWith("=") || double.TryParse(s, NumberStyles.Float | NumberStyles.AllowThousands, culture, out _) || bool.TryParse(s, out _) ? "'" + s : s;
                 case CellType.Boolean: return cell.BooleanCellValue ? "TRUE" : "FALSE";
                 default: return Text(cell, null, culture);
             }
