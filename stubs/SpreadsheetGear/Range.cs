@@ -391,17 +391,17 @@ namespace SpreadsheetGear.Advanced.Cells
             }
         }
 
-        /// <summary>What the user typed: "=..." is a formula, a number or TRUE/FALSE in the culture is one, else text.</summary>
+        /// <summary>What the user typed: "=..." is a formula, a number or TRUE/FALSE in the culture is one, else text (a leading apostrophe, the mark of text, dropped).</summary>
         internal static void Enter(ICell cell, string text, CultureInfo culture)
         {
             if (string.IsNullOrEmpty(text)) cell.SetBlank();
             else if (text.Length > 1 && text.StartsWith("=")) cell.SetCellFormula(text.Substring(1));
             else if (double.TryParse(text, NumberStyles.Float | NumberStyles.AllowThousands, culture, out double n)) cell.SetCellValue(n);
             else if (bool.TryParse(text, out bool b)) cell.SetCellValue(b);
-            else cell.SetCellValue(text);
+            else Set(cell, text);
         }
 
-        /// <summary>The cell as the user would type it again: its formula, or its value.</summary>
+        /// <summary>The cell as the user would type it again: its formula, or its value (text that Enter would not read as text behind an apostrophe).</summary>
         internal static string Entry(ICell cell, CultureInfo culture)
         {
             if (cell == null) return "";
@@ -409,7 +409,7 @@ namespace SpreadsheetGear.Advanced.Cells
             {
                 case CellType.Formula: return "=" + cell.CellFormula;
                 case CellType.Numeric: return cell.NumericCellValue.ToString(culture);
-                case CellType.String: return cell.StringCellValue;
+                case CellType.String: string s = cell.StringCellValue; return s.StartsWith("'") || s.Length > 1 && s.StartsWith("=") || double.TryParse(s, NumberStyles.Float | NumberStyles.AllowThousands, culture, out _) || bool.TryParse(s, out _) ? "'" + s : s;
                 case CellType.Boolean: return cell.BooleanCellValue ? "TRUE" : "FALSE";
                 default: return Text(cell, null, culture);
             }
