@@ -4,9 +4,11 @@ using System.Globalization;
 using System.IO;
 using System.IO.Compression;
 using System.Linq;
+using System.Reflection;
 using System.Text;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
+using DevExpress.XtraReports.UI;
 using JalreRex.Commons.Data.Programacion;
 using JalreRex.Commons.Services.Reporting;
 using Opus.BusinessComponents.Repositories;
@@ -73,12 +75,9 @@ namespace Opus.Planet.AdministradorReportes.Tests
         [Fact]
         public void ImprimeElReporteEnLaImpresora()
         {
-            var carpeta = new DirectoryInfo(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF"));
             var desde = DateTime.Now.AddSeconds(-1);
             Proyecto.Responde(() => new Servicio().Ejecuta(Proyecto.Layout("Programa de suministros por concepto"), AccionReporte.Imprimir));
-            FileInfo pdf = null;
-            for (int i = 0; i < 120 && pdf == null; i++, System.Threading.Thread.Sleep(500))
-                pdf = carpeta.Exists ? carpeta.GetFiles("Programa*.pdf").FirstOrDefault(f => f.LastWriteTime >= desde && f.Length > 0) : null;
+            var pdf = Impreso("Programa*.pdf", desde);
             Assert.NotNull(pdf);
             var paginas = Regex.Matches(File.ReadAllText(pdf.FullName, Encoding.GetEncoding(28591)), @"/MediaBox \[0 0 (\d+) (\d+)\]\s*/Rotate (\d+)").Cast<Match>().ToList();
             Assert.Equal(2, paginas.Count);
@@ -86,6 +85,16 @@ namespace Opus.Planet.AdministradorReportes.Tests
             string texto = TextoDePdf(File.ReadAllBytes(pdf.FullName));
             Assert.Equal(2, Regex.Matches(texto, "Clave").Count);
             pdf.Delete();
+        }
+
+        /// <summary>The PDF that a job printed since then on the default printer (CUPS-PDF, .ci/printer) leaves in ~/PDF, named after the report.</summary>
+        private static FileInfo Impreso(string patron, DateTime desde)
+        {
+            var carpeta = new DirectoryInfo(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF"));
+            FileInfo pdf = null;
+            for (int i = 0; i < 120 && pdf == null; i++, System.Threading.Thread.Sleep(500))
+                pdf = carpeta.Exists ? carpeta.GetFiles(patron).FirstOrDefault(f => f.LastWriteTime >= desde && f.Length > 0) : null;
+            return pdf;
         }
 
         /// <summary>The text a PDF shows: the strings of its deflated streams, run together.</summary>
@@ -121,7 +130,7 @@ namespace Opus.Planet.AdministradorReportes.Tests
             return Regex.Matches(contenido, @"stream\n(.*?)\nendstream", RegexOptions.Singleline).Cast<Match>().Select(m => m.Groups[1].Value).ToList();
         }
 
-        /// <summary>A programme of ten months (Entre fechas, Hasta October in the options) goes on to a second page across, each month printed once; a report of two pages has its column titles on both.</summary>
+        /// <summary>A programme of ten months (Entre fechas, Hasta October in the options) goes on to a second page across, each month printed once; a report of two pages has its column titles on both, and a description wrapped on two lines pushes the row below it down (the supplies' ManoDeObra below EXC-01).</summary>
         [Fact]
         public void ExportaAPdf()
         {
@@ -141,14 +150,32 @@ namespace Opus.Planet.AdministradorReportes.Tests
             var suministros = PaginasEnPdf("Programa de suministros por concepto", new Servicio());
             Assert.Equal(2, suministros.Count);
             Assert.All(suministros, pagina => Assert.Contains("(Clave)", pagina));
+            Assert.True(Arriba(suministros[0], "EXC-01") - Arriba(suministros[0], "ManoDeObra") >= 16);   // two lines of 8 points
         }
 
+        /// <summary>Where the first line of a text stands on an exported page (points from the foot).</summary>
+        private static float Arriba(string pagina, string texto)
+        {
+            return float.Parse(Regex.Match(pagina, @"(\S+) Td \(" + Regex.Escape(texto) + @"\)").Groups[1].Value, CultureInfo.InvariantCulture);
+        }
+
+        /// <summary>A weekly programme opened with its parameters has a column per week, goes on to a second page across, and prints from its preview's Print (OK in the print dialog).</summary>
         [Fact]
         public void LosParametrosCambianElReporte()
         {
             var servicio = new Servicio { Parametros = r => r.Parameters["Escala"].Value = Periodicidad.Semanal };
-            var reporte = servicio.Ejecuta(Proyecto.Layout("Programa de obra"), AccionReporte.Parametros);
+            var desde = DateTime.Now.AddSeconds(-1);
+            XtraReport reporte = null;
+            Proyecto.Responde(() =>
+            {
+                reporte = servicio.Ejecuta(Proyecto.Layout("Programa de obra"), AccionReporte.Parametros);
+                var barra = Application.OpenForms.OfType<PrintPreviewDialog>().Last().Controls.OfType<ToolBar>().Single();
+                typeof(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(barra, new object[] { new ToolBarButtonClickEventArgs(barra.Buttons[0]) });
+            });
             Application.OpenForms.OfType<PrintPreviewDialog>().ToList().ForEach(v => v.Close());
+            var impreso = Impreso("Programa_de_obra_*.pdf", desde);
+            Assert.NotNull(impreso);
+            impreso.Delete();
             var titulos = Renglon(Servicio.Renglones(reporte), "Clave\t");
             Assert.Equal("06/01-12/01", titulos[6]);
             Assert.Equal(12, titulos.Length - 6);

@@ -260,12 +260,14 @@ namespace DevExpress.XtraPrinting
                 if (dlg.ShowDialog() == DialogResult.OK) doc.Print();
         }
 
-        /// <summary>Shows the document in a print preview window.</summary>
+        /// <summary>Shows the document in a print preview window; its Print button (Mono's toolbar button tagged 0, which
+        /// Mono leaves undone) asks for a printer and prints the document.</summary>
         internal void Preview(bool modal)
         {
             var doc = CreatePrintDocument();
             var dlg = new PrintPreviewDialog { Document = doc, Width = 800, Height = 600 };
             dlg.FormClosed += (s, e) => doc.Dispose();
+            foreach (var bar in dlg.Controls.OfType<ToolBar>()) bar.ButtonClick += (s, e) => { if (Equals(e.Button.Tag, 0)) PrintDlg(); };
             if (modal) { dlg.ShowDialog(); dlg.Dispose(); }
             else dlg.Show();
         }

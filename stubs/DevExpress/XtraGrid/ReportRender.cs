@@ -128,7 +128,7 @@ namespace DevExpress.XtraReports.UI
             {
                 float bottom = band.HeightF * Unit, top = y;
                 int placedFrom = bricks.Count;
-                foreach (XRControl c in band.Controls.ToList()) bottom = Math.Max(bottom, Place(c, row, 0, y));
+                bottom = PlaceAll(band, row, 0, y, bottom);
                 if ((y % pageHeight + bottom > pageHeight || y % pageHeight == 0) && band != pageHeader)
                 {
                     var placed = bricks.GetRange(placedFrom, bricks.Count - placedFrom);
@@ -142,7 +142,23 @@ namespace DevExpress.XtraReports.UI
             report.CurrentRow = previous;
         }
 
-        /// <summary>Places a control (and its children) below a band's top; the height it takes.</summary>
+        /// <summary>Places a control's children below a top, each moved down by what grew above it (the rows of a table, what
+        /// is below a label that grows); the height they take, at least the height given.</summary>
+        float PlaceAll(XRControl c, object row, float left, float top, float height)
+        {
+            var grown = new List<Tuple<float, float>>();   // a child's designed bottom, and how far what is below it moves
+            foreach (XRControl child in c.Controls.OrderBy(k => k.TopF).ToList())
+            {
+                float by = grown.Where(g => g.Item1 <= child.TopF * Unit + 0.01f).Select(g => g.Item2).DefaultIfEmpty(0).Max(), bottom = (child.TopF + child.HeightF) * Unit;
+                float h = Place(child, row, left, top + by);
+                grown.Add(Tuple.Create(bottom, Math.Max(by, by + h - bottom)));
+                height = Math.Max(height, by + h);
+            }
+            return height;
+        }
+
+        /// <summary>Places a control (and its children) below a band's top; the height it takes. A label grows to hold its
+        /// wrapped text, and the cells of a table's row grow with the tallest.</summary>
         float Place(XRControl c, object row, float left, float top)
         {
             if (!c.Visible) return 0;
@@ -152,21 +168,23 @@ namespace DevExpress.XtraReports.UI
             float x = left + c.LeftF * Unit, yy = top + c.TopF * Unit, w = c.WidthF * Unit, h = c.HeightF * Unit;
             if (c is XRTable || c is XRTableRow)
             {
-                float bottom = yy + h;
-                foreach (XRControl child in c.Controls.ToList()) bottom = Math.Max(bottom, Place(child, row, x, yy) + yy);
+                int from = bricks.Count;
+                float bottom = yy + PlaceAll(c, row, x, yy, h);
+                if (c is XRTableRow) foreach (var b in bricks.Skip(from).Where(b => b.Rect.Top == yy)) b.Rect = new RectangleF(b.Rect.X, yy, b.Rect.Width, bottom - yy);
                 return bottom - top;
             }
             string text = c is XRLabel label ? TextOf(label) : c.Text;
+            h = Math.Max(h, Measurer.MeasureString(text ?? "", c.Font, new SizeF(w, 0)).Height);
             bricks.Add(new TextBrick
                 {
                     Text = text ?? "", Font = c.Font, Rect = new RectangleF(x, yy, w, h), Sides = c.Borders,
                     ForeColor = c.ForeColor.IsEmpty ? Color.Black : c.ForeColor, BackColor = c.BackColor.IsEmpty ? Color.Transparent : c.BackColor,
                     BorderColor = c.BorderColor, StringFormat = Format(c.TextAlignment)
                 });
-            float most = yy + h;
-            foreach (XRControl child in c.Controls.ToList()) most = Math.Max(most, Place(child, row, x, yy) + yy);
-            return most - top;
+            return yy + PlaceAll(c, row, x, yy, h) - top;
         }
+
+        static readonly Graphics Measurer = Graphics.FromImage(new Bitmap(1, 1));
 
         static BrickStringFormat Format(TextAlignment a)
         {
