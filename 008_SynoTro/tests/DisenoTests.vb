@@ -103,9 +103,9 @@ Public Class DisenoTests
 
     ''' <summary>
     ''' The whole design of a template as a user does it: quantities, a list and a frame dropped from the toolbox, the
-    ''' list's items written, one resource of a second obra and two of the obra assigned to an item (the picker), a
-    ''' formula written and checked, the template saved with its resources, and reopened with the same controls, items,
-    ''' formula and resources.
+    ''' list's items written, one resource of a second obra and two of the obra assigned to an item and seven to the
+    ''' other (the picker), a formula written and checked, the template saved with its resources, and reopened with the
+    ''' same controls, items, formula and resources.
     ''' </summary>
     Public Sub DisenarDePuntaAPunta()
         Dim plantilla As String = Entorno.Preparar()
@@ -160,10 +160,14 @@ Public Class DisenoTests
                           ' two resources of CASA picked (the picker, on CASA chosen in its list of obras, searching by key).
                           Asignar(m, CType(lista, ComboBox), 0, "OTRA", "VAR")
                           Asignar(m, CType(lista, ComboBox), 0, "", "TAB", "CEM")
-                          ' One of CASA for the second item, in a row with no obra; another, dropped again with the menu's
-                          ' Eliminar while its obra's editor is open.
-                          Asignar(m, CType(lista, ComboBox), 1, "", "ARE")
+                          ' Seven of CASA for the second item, in a row with no obra (the template now holds more rows than the
+                          ' grid shows); another, dropped again with the menu's Eliminar while its obra's editor is open. After
+                          ' the picks and after Agregar, the item's first row is the grid's top row, in view.
+                          Dim grilla As DataGridView = m.Conceptos1.gridControl1.Controls.OfType(Of DataGridView)().First()
+                          Asignar(m, CType(lista, ComboBox), 1, "", "ARE", "CEM", "TAB", "PEON", "ALB", "HERR", "MORT")
+                          Assert.Equal(0, grilla.HitTest(30, grilla.ColumnHeadersHeight + 3).RowIndex)
                           Asignar(m, CType(lista, ComboBox), 1, "OTRA", "VAR")
+                          Assert.Equal(0, grilla.HitTest(30, grilla.ColumnHeadersHeight + 3).RowIndex)
                           Clic(m, "Obra")
                           Menu(m, "Eliminar")
 
@@ -202,7 +206,8 @@ Public Class DisenoTests
             Assert.Equal(disenados, reabiertos)
             Assert.Equal({"Tabique", "Muro"}, items)
             Assert.Equal("LARGO*ANCHO", formula)
-            Assert.Equal({"CASA CEM01 8/0", "CASA TAB01 8/0", "CASA ARE01 8/1", "OTRA VAR01 8/0"}, recursos)
+            Assert.Equal({"CASA CEM01 8/0", "CASA TAB01 8/0", "CASA ALB 8/1", "CASA ARE01 8/1", "CASA CEM01 8/1", "CASA HERR 8/1",
+                          "CASA MORT 8/1", "CASA PEON 8/1", "CASA TAB01 8/1", "OTRA VAR01 8/0"}, recursos)
             f.Close()
         End Using
     End Sub

@@ -629,7 +629,11 @@ namespace DevExpress.XtraGrid.Views.Base
                 if (g.RowCount != want)
                 {
                     if (g.IsCurrentCellInEditMode) g.CancelEdit();
+                    bool fewer = want < g.RowCount;
                     if (want == 0) g.Rows.Clear(); else g.RowCount = want;
+                    // Mono's grid keeps its first shown row as rows go, hiding those above it with no scroll bar: the
+                    // first row made current scrolls back to the top (ShowFocus then scrolls to the focused row).
+                    if (fewer && want > 0) g.CurrentCell = g.Rows[0].Cells[InnerGrid.FirstShownColumn(g)];
                 }
             }
             catch (Exception) { }
