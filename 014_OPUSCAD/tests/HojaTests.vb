@@ -89,6 +89,16 @@ Public Class HojaTests
             Assert.Equal("'0042", caja.Text)
             Sesion.Llamar(caja, "OnKeyDown", New KeyEventArgs(Keys.Enter))
             Assert.Equal("0042", s.Celda("B4"))
+
+            ' F2 then Escape: the cell shows its value again, not its entry.
+            caja.Text = "=1+2"
+            Sesion.Llamar(caja, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            Application.DoEvents()
+            Dim hoja = Sesion.Controles(s.Opus.SpreadSheet).OfType(Of DataGridView).Single()
+            Sesion.Llamar(hoja, "OnKeyDown", New KeyEventArgs(Keys.F2))
+            Assert.Equal("=1+2", hoja.EditingControl.Text)
+            Sesion.Llamar(hoja, "ProcessDialogKey", Keys.Escape)
+            Assert.Equal("3", hoja.CurrentCell.FormattedValue)
         End Using
     End Sub
 

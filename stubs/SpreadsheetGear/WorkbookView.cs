@@ -46,7 +46,7 @@ namespace SpreadsheetGear.Windows.Forms
             grid.CellValueNeeded += (s, e) =>
             {
                 ICell cell = CellAt(e.RowIndex, e.ColumnIndex, false);
-                e.Value = e.RowIndex == editRow && e.ColumnIndex == editCol ? Cell.Entry(cell, Culture)
+                e.Value = e.RowIndex == editRow && e.ColumnIndex == editCol && grid.IsCurrentCellInEditMode ? Cell.Entry(cell, Culture)
                     : Cell.Text(cell, evaluator, Culture);
             };
             grid.CellBeginEdit += (s, e) => { editRow = e.RowIndex; editCol = e.ColumnIndex; };
