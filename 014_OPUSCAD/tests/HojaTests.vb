@@ -90,7 +90,7 @@ Public Class HojaTests
             Sesion.Llamar(caja, "OnKeyDown", New KeyEventArgs(Keys.Enter))
             Assert.Equal("0042", s.Celda("B4"))
 
-            ' F2 then Escape: the cell shows its value again, not its entry.
+            ' F2 then Escape: the cell shows its value again, not its entry, and the sheet has the keyboard back.
             caja.Text = "=1+2"
             Sesion.Llamar(caja, "OnKeyDown", New KeyEventArgs(Keys.Enter))
             Application.DoEvents()
@@ -99,6 +99,7 @@ Public Class HojaTests
             Assert.Equal("=1+2", hoja.EditingControl.Text)
             Sesion.Llamar(hoja, "ProcessDialogKey", Keys.Escape)
             Assert.Equal("3", hoja.CurrentCell.FormattedValue)
+            Assert.True(hoja.Focused)
         End Using
     End Sub
 

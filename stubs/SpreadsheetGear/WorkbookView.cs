@@ -279,6 +279,14 @@ namespace SpreadsheetGear.Windows.Forms
             // A click gives the sheet the keyboard, also when it was the active control before a dialog took the focus.
             protected override void OnMouseDown(MouseEventArgs e) { Focus(); base.OnMouseDown(e); }
 
+            // Escape cancels an edit and Mono's grid leaves the keyboard with the editor it takes away: the sheet takes it back.
+            protected override bool ProcessDialogKey(Keys keyData)
+            {
+                bool cancels = keyData == Keys.Escape && IsCurrentCellInEditMode, done = base.ProcessDialogKey(keyData);
+                if (cancels) Focus();
+                return done;
+            }
+
             protected override void OnHandleCreated(EventArgs e) => view.Quietly(() => base.OnHandleCreated(e));
 
             protected override void OnBindingContextChanged(EventArgs e) => view.Quietly(() => base.OnBindingContextChanged(e));
