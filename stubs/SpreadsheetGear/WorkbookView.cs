@@ -46,7 +46,7 @@ namespace SpreadsheetGear.Windows.Forms
             grid.CellValueNeeded += (s, e) =>
             {
                 ICell cell = CellAt(e.RowIndex, e.ColumnIndex, false);
-                e.Value = e.RowIndex == editRow && e.ColumnIndex == editCol ? Cell.Entry(cell, Culture)
+                e.Value = e.RowIndex == editRow && e.ColumnIndex == editCol && grid.IsCurrentCellInEditMode ? Cell.Entry(cell, Culture)
                     : Cell.Text(cell, evaluator, Culture);
             };
             grid.CellBeginEdit += (s, e) => { editRow = e.RowIndex; editCol = e.ColumnIndex; };
@@ -278,6 +278,14 @@ namespace SpreadsheetGear.Windows.Forms
 
             // A click gives the sheet the keyboard, also when it was the active control before a dialog took the focus.
             protected override void OnMouseDown(MouseEventArgs e) { Focus(); base.OnMouseDown(e); }
+
+            // Escape cancels an edit and Mono's grid leaves the keyboard with the editor it takes away: the sheet takes it back.
+            protected override bool ProcessDialogKey(Keys keyData)
+            {
+                bool cancels = keyData == Keys.Escape && IsCurrentCellInEditMode, done = base.ProcessDialogKey(keyData);
+                if (cancels) Focus();
+                return done;
+            }
 
             protected override void OnHandleCreated(EventArgs e) => view.Quietly(() => base.OnHandleCreated(e));
 
