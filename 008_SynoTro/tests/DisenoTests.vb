@@ -161,15 +161,18 @@ Public Class DisenoTests
                           Asignar(m, CType(lista, ComboBox), 0, "OTRA", "VAR")
                           Asignar(m, CType(lista, ComboBox), 0, "", "TAB", "CEM")
                           ' Seven of CASA for the second item, in a row with no obra (the template now holds more rows than the
-                          ' grid shows); another, dropped again with the menu's Eliminar while its obra's editor is open. After
-                          ' the picks and after Agregar, the item's first row is the grid's top row, in view.
+                          ' grid shows); another, added with the menu of a right-click on the item's first row's Obra cell, which
+                          ' leaves that row as it was, and dropped again with the menu's Eliminar while its obra's editor is open.
+                          ' After the picks (the key's column still the current one) and after Agregar, the item's first row is
+                          ' the grid's top row, in view.
                           Dim grilla As DataGridView = m.Conceptos1.gridControl1.Controls.OfType(Of DataGridView)().First()
                           Asignar(m, CType(lista, ComboBox), 1, "", "ARE", "CEM", "TAB", "PEON", "ALB", "HERR", "MORT")
                           Assert.Equal(0, grilla.HitTest(30, grilla.ColumnHeadersHeight + 3).RowIndex)
+                          Assert.Equal("Clave", grilla.CurrentCell.OwningColumn.HeaderText)
                           Asignar(m, CType(lista, ComboBox), 1, "OTRA", "VAR")
                           Assert.Equal(0, grilla.HitTest(30, grilla.ColumnHeadersHeight + 3).RowIndex)
                           Clic(m, "Obra")
-                          Menu(m, "Eliminar")
+                          Menu(m, "Eliminar", m.Conceptos1.gridView1.FocusedRowHandle)
 
                           ' The area's formula, checked by the formula editor.
                           Seleccionar(m, cantidades(2))
@@ -919,7 +922,7 @@ Public Class DisenoTests
     End Sub
 
     ''' <summary>
-    ''' Chooses the item of the list, adds a resource to it (the grid's right-click menu, Agregar), chooses its obra in the
+    ''' Chooses the item of the list, adds a resource to it (Agregar, on the grid's first row), chooses its obra in the
     ''' drop-down of its Obra cell (none when empty: the picker's own list of obras is then set to CASA) and picks resources
     ''' with the picker, opened by the "…" of the key's cell in the Recursos tab (the cell's editor open): for each key, the
     ''' first resource whose key starts with it.
@@ -964,10 +967,15 @@ Public Class DisenoTests
         Return grid.Controls.OfType(Of DevExpress.XtraEditors.BaseEdit)().First()
     End Function
 
-    ''' <summary>Right-clicks the Recursos grid and clicks the option of the menu it shows.</summary>
-    Friend Shared Sub Menu(ByVal m As Matriz, ByVal opcion As String)
+    ''' <summary>
+    ''' Right-clicks the Recursos grid on the row's Obra cell (the first row's by default; under the column titles when
+    ''' the grid has no rows), as the X server gives a mouse's button 3, and clicks the option of the menu it shows.
+    ''' </summary>
+    Friend Shared Sub Menu(ByVal m As Matriz, ByVal opcion As String, Optional ByVal fila As Integer = 0)
         Dim celdas As DataGridView = m.Conceptos1.gridControl1.Controls.OfType(Of DataGridView)().First()
-        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(celdas, New Object() {New MouseEventArgs(MouseButtons.Right, 1, 5, celdas.ColumnHeadersHeight + 5, 0)})
+        Dim obra As Integer = celdas.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.HeaderText = "Obra").Index
+        Dim y As Integer = If(fila < celdas.RowCount, celdas.GetRowDisplayRectangle(fila, False).Y, celdas.ColumnHeadersHeight)
+        ClicX(celdas, celdas.GetColumnDisplayRectangle(obra, False).X + 5, y + 5, 3)
         Dim menu As ContextMenuStrip = CType(GetType(DevExpress.XtraBars.PopupMenu).GetField("menu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m.Conceptos1.PopupMenu2), ContextMenuStrip)
         menu.Items.OfType(Of ToolStripItem)().First(Function(i) i.Text = opcion).PerformClick()
         Application.DoEvents()

@@ -630,10 +630,12 @@ namespace DevExpress.XtraGrid.Views.Base
                 {
                     if (g.IsCurrentCellInEditMode) g.CancelEdit();
                     bool fewer = want < g.RowCount;
+                    int col = g.CurrentCell?.ColumnIndex ?? InnerGrid.FirstShownColumn(g);
                     if (want == 0) g.Rows.Clear(); else g.RowCount = want;
                     // Mono's grid keeps its first shown row as rows go, hiding those above it with no scroll bar: the
-                    // first row made current scrolls back to the top (ShowFocus then scrolls to the focused row).
-                    if (fewer && want > 0) g.CurrentCell = g.Rows[0].Cells[InnerGrid.FirstShownColumn(g)];
+                    // first row made current, in the current column, scrolls back to the top (ShowFocus then scrolls to
+                    // the focused row).
+                    if (fewer && want > 0) g.CurrentCell = g.Rows[0].Cells[col];
                 }
             }
             catch (Exception) { }

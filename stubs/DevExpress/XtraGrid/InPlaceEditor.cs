@@ -25,12 +25,11 @@ namespace DevExpress.XtraGrid.Internal
         public void Show(RepositoryItem item, Rectangle bounds, object value, Action<object> onPost, Action<object> onChanging, Action onClosed)
         {
             Hide(false);
-            editor = item.CreateEditor();
+            editor = item.CreateEditor(value);
             post = onPost;
             changing = onChanging;
             closed = onClosed;
             editor.Bounds = bounds;
-            editor.EditValue = value;
             editor.EditValueChanged += OnChanged;
             editor.KeyDown += OnKeyDown;
             editor.Leave += OnLeave;

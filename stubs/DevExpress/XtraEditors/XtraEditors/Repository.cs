@@ -43,6 +43,20 @@ namespace DevExpress.XtraEditors.Repository
             return e;
         }
 
+        /// <summary>
+        /// Makes the editor of a grid or tree list cell, opening on the cell's value: taking it raises none of the change
+        /// events below (held), which tell of a value changed once the editor is open.
+        /// </summary>
+        public BaseEdit CreateEditor(object value)
+        {
+            var e = CreateEditor();
+            held++;
+            try { e.EditValue = value; } finally { held--; }
+            return e;
+        }
+
+        internal int held;
+
         protected virtual BaseEdit CreateEditorInstance() => new TextEdit();
 
         /// <summary>The text a cell shows for a value.</summary>
@@ -56,7 +70,8 @@ namespace DevExpress.XtraEditors.Repository
         internal event EventHandler PropertiesChanged;
         protected internal void OnPropertiesChanged() => PropertiesChanged?.Invoke(this, EventArgs.Empty);
 
-        // Events that handlers may attach to the settings; every editor using them raises them with itself as sender.
+        // Events that handlers may attach to the settings; every editor using them raises them with itself as sender (the
+        // change events not while held).
         public event EventHandler EditValueChanged;
         public event ChangingEventHandler EditValueChanging;
         public event EventHandler Click;
@@ -68,8 +83,8 @@ namespace DevExpress.XtraEditors.Repository
         public event KeyPressEventHandler KeyPress;
         public event MouseEventHandler MouseDown;
 
-        internal void RaiseEditValueChanged(object s, EventArgs e) => EditValueChanged?.Invoke(s, e);
-        internal void RaiseEditValueChanging(object s, ChangingEventArgs e) => EditValueChanging?.Invoke(s, e);
+        internal void RaiseEditValueChanged(object s, EventArgs e) { if (held == 0) EditValueChanged?.Invoke(s, e); }
+        internal void RaiseEditValueChanging(object s, ChangingEventArgs e) { if (held == 0) EditValueChanging?.Invoke(s, e); }
         internal void RaiseClick(object s, EventArgs e) => Click?.Invoke(s, e);
         internal void RaiseDoubleClick(object s, EventArgs e) => DoubleClick?.Invoke(s, e);
         internal void RaiseEnter(object s, EventArgs e) => Enter?.Invoke(s, e);
@@ -145,8 +160,8 @@ namespace DevExpress.XtraEditors.Repository
         public bool Sorted { get; set; }
         public event EventHandler SelectedIndexChanged;
         public event EventHandler SelectedValueChanged;
-        internal void RaiseSelectedIndexChanged(object s, EventArgs e) => SelectedIndexChanged?.Invoke(s, e);
-        internal void RaiseSelectedValueChanged(object s, EventArgs e) => SelectedValueChanged?.Invoke(s, e);
+        internal void RaiseSelectedIndexChanged(object s, EventArgs e) { if (held == 0) SelectedIndexChanged?.Invoke(s, e); }
+        internal void RaiseSelectedValueChanged(object s, EventArgs e) { if (held == 0) SelectedValueChanged?.Invoke(s, e); }
         protected override BaseEdit CreateEditorInstance() => new ComboBoxEdit();
     }
 
@@ -233,7 +248,7 @@ namespace DevExpress.XtraEditors.Repository
         public object ValueChecked { get; set; } = true;
         public object ValueUnchecked { get; set; } = false;
         public event EventHandler CheckedChanged;
-        internal void RaiseCheckedChanged(object s, EventArgs e) => CheckedChanged?.Invoke(s, e);
+        internal void RaiseCheckedChanged(object s, EventArgs e) { if (held == 0) CheckedChanged?.Invoke(s, e); }
         public override string GetDisplayText(object value)
         {
             if (value == null || value is DBNull) return "";
@@ -249,7 +264,7 @@ namespace DevExpress.XtraEditors.Repository
         public RadioGroupItemCollection Items { get; } = new RadioGroupItemCollection();
         public int Columns { get => columns; set { columns = value; OnPropertiesChanged(); } }
         public event EventHandler SelectedIndexChanged;
-        internal void RaiseSelectedIndexChanged(object s, EventArgs e) => SelectedIndexChanged?.Invoke(s, e);
+        internal void RaiseSelectedIndexChanged(object s, EventArgs e) { if (held == 0) SelectedIndexChanged?.Invoke(s, e); }
         public override string GetDisplayText(object value)
         {
             foreach (var i in Items) if (Equals(i.Value, value)) return i.Description;
