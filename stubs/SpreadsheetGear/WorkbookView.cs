@@ -32,7 +32,6 @@ namespace SpreadsheetGear.Windows.Forms
         FormulaBar formulaBar;
         IFormulaEvaluator evaluator;
         bool loading, reloadPending;
-        int editRow = -1, editCol = -1;
 
         public WorkbookView()
         {
@@ -46,11 +45,10 @@ namespace SpreadsheetGear.Windows.Forms
             grid.CellValueNeeded += (s, e) =>
             {
                 ICell cell = CellAt(e.RowIndex, e.ColumnIndex, false);
-                e.Value = e.RowIndex == editRow && e.ColumnIndex == editCol && grid.IsCurrentCellInEditMode ? Cell.Entry(cell, Culture)
+                e.Value = grid.IsCurrentCellInEditMode && grid.CurrentCell.RowIndex == e.RowIndex && grid.CurrentCell.ColumnIndex == e.ColumnIndex
+                    ? Cell.Entry(cell, Culture)
                     : Cell.Text(cell, evaluator, Culture);
             };
-            grid.CellBeginEdit += (s, e) => { editRow = e.RowIndex; editCol = e.ColumnIndex; };
-            grid.CellEndEdit += (s, e) => { editRow = editCol = -1; };
             grid.CellValuePushed += (s, e) => Enter(new[] { (e.RowIndex, e.ColumnIndex, Convert.ToString(e.Value)) });
             grid.SelectionChanged += (s, e) => SelectionChangedByUser();
             grid.RowPostPaint += (s, e) => TextRenderer.DrawText(e.Graphics, (e.RowIndex + 1).ToString(), grid.Font,
