@@ -112,6 +112,7 @@ namespace VfpDataAccess
             try
             {
                 DA.Update(DS, Sentencia);
+                DS.Tables.Clear();
             }
             catch (Exception)
             {
@@ -119,7 +120,7 @@ namespace VfpDataAccess
                 DS.Tables.Clear();
                 CB.Dispose();
                 DA.Dispose();
-                this.RefreshTable(Tabla, Sentencia);
+                throw;
             }
             CB.Dispose();
 
