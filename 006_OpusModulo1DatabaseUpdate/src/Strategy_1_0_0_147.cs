@@ -109,10 +109,6 @@ namespace Opus.Modulo1.DatabaseUpdate
                     config.SobrecostoFinanciamiento,
                     config.SobrecostoUtilidad
                 FROM ModuloUno.ConfigHpInsumo config
-                WHERE
-                    config.SobrecostoIndirecto = 0 or
-                    config.SobrecostoFinanciamiento = 0 or
-                    config.SobrecostoUtilidad = 0
             ";
             var dt = new DataTable("Sobrecostos");
             cmd.CommandText = QUERY_HP;
@@ -166,10 +162,6 @@ namespace Opus.Modulo1.DatabaseUpdate
                     SobrecostoFinanciamiento,
                     SobrecostoUtilidad
                 FROM ModuloUno.CatalogoGeneralDesglose
-                WHERE
-                    SobrecostoIndirecto = 0 or
-                    SobrecostoFinanciamiento = 0 or
-                    SobrecostoUtilidad = 0
             ";
             cmd.CommandText = QUERY_RENGLONES;
             var dt = new DataTable("Sobrecostos");
