@@ -55,8 +55,8 @@ namespace Opus.Modulo1.DatabaseUpdate
                     importePresupuestoC19 = importePresupuestoC19.Redondear(decimalesCantidad);
 
                     decimal cambio;
-                    // Distributions are written only when the Oid appears a second time. The first
-                    // occurrence only records its values.
+                    // Distributions are written on every occurrence. The first occurrence records
+                    // its values; a repeated Oid updates them.
                     if(nuevos.ContainsKey(Oid))
                     {
                         var valor = nuevos[Oid];
@@ -94,6 +94,8 @@ namespace Opus.Modulo1.DatabaseUpdate
                             PrecioUnitarioReportePresupuesto = precioUnitarioReportePresupuesto
                         };
                         nuevos.Add(Oid, valor);
+
+                        UpdateDistribuciones(Oid, diarioNuevo, semanalNuevo, quincenalNuevo, mensualNuevo);
                     }
 
                 }
