@@ -16,12 +16,15 @@ namespace Opus.Modulo1.DatabaseUpdate
         public override void Update(string version)
         {
             var DTConsulta = ObtenerDT($"SELECT {Circuito} FROM {Tables.CIRCUITO_OBRA_AVFIS} GROUP BY {Circuito}", Tables.CIRCUITO_OBRA_AVFIS);
+            var circuitos = new System.Collections.Generic.List<string>();
             foreach (DataRow dr in DTConsulta.Rows)
             {
                 // NULL circuits would produce an empty NOT IN list, so they are skipped.
-                if (dr[Circuito].GetType() != typeof(DBNull))
-                    EjecutaDeleteSimple($"DELETE FROM {Rel_ActividadesObraAvanceFisico_Circuitos} WHERE {ActividadObraAvanceFisico} NOT IN({dr[Circuito]})");
+                if (dr[Circuito].GetType() != typeof(DBNull) && dr[Circuito].ToString().Length > 0)
+                    circuitos.Add(dr[Circuito].ToString());
             }
+            if (circuitos.Count > 0)
+                EjecutaDeleteSimple($"DELETE FROM {Rel_ActividadesObraAvanceFisico_Circuitos} WHERE {ActividadObraAvanceFisico} NOT IN({string.Join(",", circuitos)})");
             AsignarConsecutivos($"SELECT * FROM {Rel_ActividadesObraAvanceFisico_Circuitos} ORDER BY {ActividadObraAvanceFisico}", Rel_ActividadesObraAvanceFisico_Circuitos);
         }
 

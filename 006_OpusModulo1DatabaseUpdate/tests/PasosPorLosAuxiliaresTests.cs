@@ -61,6 +61,19 @@ namespace Opus.Modulo1.DatabaseUpdate.Tests
             Assert.Equal(DBNull.Value, renglones[1]["FontSerialized"]);
         }
 
+        [Fact]
+        public void CircuitLinksKeepTheActivitiesOfEveryCircuitOfTheWork()
+        {
+            baseDeDatos.Consulta("INSERT INTO CircuitoObraAvanceFisico (Oid, Circuito) VALUES (1, '1,2'), (2, '3'), (3, NULL); " +
+                "INSERT INTO Rel_ActividadesObraAvanceFisico_Circuitos (Oid, ActividadObraAvanceFisico) VALUES (10, 4), (11, 3), (12, 1), (13, 2)");
+
+            updater.Run(new Strategy_3_0_0_77());
+
+            var enlaces = baseDeDatos.Consulta("SELECT * FROM Rel_ActividadesObraAvanceFisico_Circuitos ORDER BY Consecutivo").Rows.Cast<DataRow>().ToList();
+            Assert.Equal(new[] { 1, 2, 3 }, enlaces.Select(e => (int)e["ActividadObraAvanceFisico"]));
+            Assert.Equal(new[] { 1, 2, 3 }, enlaces.Select(e => (int)e["Consecutivo"]));
+        }
+
         private static Font Fuente(object bytes)
         {
             using (var stream = new MemoryStream((byte[])bytes))
