@@ -53,9 +53,9 @@ namespace Opus.Modulo1.DatabaseUpdate
             // Both spellings, with and without the accent, are accepted for the sheet name.
             if (ExisteHoja("PORCENTAJE SOBRE NOMINA") || ExisteHoja("PORCENTAJE SOBRE NÓMINA"))
             {
-                // The value is read from B5 of the active sheet, not from the matched sheet. This
-                // assumes the payroll sheet is the active one.
-                var porcentaje = Convert.ToDecimal(Document.Workbook.ActiveSheet.Cells["B5"].Value);
+                // The value is read from B5 of the matched payroll sheet.
+                var hojaNomina = Document.Workbook.Worksheets["PORCENTAJE SOBRE NOMINA"] ?? Document.Workbook.Worksheets["PORCENTAJE SOBRE NÓMINA"];
+                var porcentaje = Convert.ToDecimal(hojaNomina.Cells["B5"].Value);
                 UpdatePorcentajeSobreNomina(porcentaje);
             }
         }
