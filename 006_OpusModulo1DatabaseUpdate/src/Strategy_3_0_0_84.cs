@@ -12,12 +12,12 @@ namespace Opus.Modulo1.DatabaseUpdate
         [MethodImpl(MethodImplOptions.NoInlining)]
         public override void Update(string version)
         {
-            // INSTEAD OF UPDATE: only the issuer name and RFC are written. If the RFC is null, the
+            // AFTER UPDATE: the issuer name and RFC are rewritten from the new row. If the RFC is null, the
             // name is also forced to null.
             const string TRIGGER_COMANDO =
 @"CREATE OR ALTER TRIGGER [Finanzas].[FacturasDatosProveedorUpdate]
    ON  [Finanzas].[CFDIRecibido]
-   Instead OF Update
+   AFTER Update
 AS 
 BEGIN
 	SET NOCOUNT ON;
