@@ -29,6 +29,7 @@ namespace Opus.Modulo1.DatabaseUpdate
             const string CMD =
                 "UPDATE ModuloUno.ConfigDecimales SET DecimalesCantidadRebCarg = 6, DecimalesCampoPotencia = 2 WHERE Oid = 2";
             var conn = UniqueConn;
+            var abiertaAlEntrar = conn.Connection.State == ConnectionState.Open;
             try
             {
                 if (conn.Connection.State == ConnectionState.Closed)
@@ -40,9 +41,9 @@ namespace Opus.Modulo1.DatabaseUpdate
             }
             finally
             {
-                // Closes the connection only if this method opened it or left it open, so the
-                // later fills open it again themselves.
-                if (conn.Connection.State == ConnectionState.Open)
+                // Closes the connection only if this method opened it; the later fills and
+                // updates open it again themselves.
+                if (!abiertaAlEntrar && conn.Connection.State == ConnectionState.Open)
                     conn.Connection.Close();
             }
         }
@@ -82,6 +83,8 @@ namespace Opus.Modulo1.DatabaseUpdate
         {
             const string UPDATE_CMD = "UPDATE ModuloUno.Posicion SET CapacidadProducto = @CapacidadProducto, ProduccionEstimadaHora = @ProduccionEstimadaHora WHERE Oid = @Oid";
             var cmd = UniqueConn.CreateCommand();
+            if (UniqueConn.Connection.State == ConnectionState.Closed)
+                UniqueConn.Connection.Open();
             cmd.CommandText = UPDATE_CMD;
 
             cmd.Parameters.AddWithValue("CapacidadProducto", datos.CapacidadProducto);
