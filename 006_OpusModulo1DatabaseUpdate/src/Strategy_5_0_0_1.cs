@@ -84,11 +84,20 @@ namespace Opus.Modulo1.DatabaseUpdate
                 var x =  expresionSplit[0];
                 var y = x.TrimEnd(')');
                 // Takes the six characters before "*X" after trimming closing parentheses; for
-                // example "(1.5000)*X" gives "1.5000". This requires at least six characters
-                // before the factor.
+                // example "(1.5000)*X" gives "1.5000". Expressions with fewer than six characters
+                // before the factor, or without a readable number there, are skipped.
+                if (y.Length < 6)
+                {
+                    continue;
+                }
+
                 var numero = y.Substring(y.Length - 6);
 
-                var numeroDecimal = Convert.ToDecimal(numero, CultureInfo.InvariantCulture);
+                decimal numeroDecimal;
+                if (!decimal.TryParse(numero, NumberStyles.Number, CultureInfo.InvariantCulture, out numeroDecimal))
+                {
+                    continue;
+                }
             }
 
             return resultado;

@@ -74,6 +74,16 @@ namespace Opus.Modulo1.DatabaseUpdate.Tests
             Assert.Equal(new[] { 1, 2, 3 }, enlaces.Select(e => (int)e["Consecutivo"]));
         }
 
+        [Fact]
+        public void ExpressionsWithAShortExchangeRateFactorLetTheStepEnd()
+        {
+            baseDeDatos.Consulta("INSERT INTO MonedaUtilizada (Oid, AliasSuperMoneda1) VALUES (1, 'USD'); " +
+                "INSERT INTO AtributoProyecto (Oid, Clave) VALUES (1, '" + AtributoProyecto.Expresion_Formula + "'); " +
+                "INSERT INTO ExpresionFormula (Oid, AtributoProyecto, Descripcion) VALUES (1, 1, '2*X'), (2, 1, 'A+10.5*X'), (3, 1, '(1.5000)*X')");
+
+            Assert.Null(Record.Exception(() => updater.Run(new Strategy_5_0_0_1())));
+        }
+
         private static Font Fuente(object bytes)
         {
             using (var stream = new MemoryStream((byte[])bytes))
