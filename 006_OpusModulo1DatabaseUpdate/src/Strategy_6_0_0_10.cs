@@ -29,7 +29,7 @@ namespace Opus.Modulo1.DatabaseUpdate
                 decimal impuesto = ObtenerImpuesto();
                 // Every row receives the first non-null VAT value found, or 0 when every value is
                 // null.
-                string query = $@"UPDATE {DatosGeneralesCierre} SET {IVA} = {impuesto}";
+                string query = $@"UPDATE {DatosGeneralesCierre} SET {IVA} = {impuesto.ToString(System.Globalization.CultureInfo.InvariantCulture)}";
                 EjecutarQuery(query, impuesto);
             }
         }
