@@ -11,6 +11,7 @@ using Opus.BusinessDomain.Windows.Services;
 using System;
 using System.Data;
 using System.Data.SqlClient;
+using System.Globalization;
 using System.Windows.Forms;
 using omp = Opus.BusinessDomain.MetaDataConstraint.MensajesOpusMotoresConstraint;
 using Opus.BusinessDomain.ManejadorReportes.Comunicacion;
@@ -39,8 +40,8 @@ namespace Opus.Modulo1.DatabaseUpdate
         #region Private Methods
         private void LimpiarEquipoOtrosConsumos()
         {
-            // Both date columns receive the same fixed placeholder pair.
-            const string fechas = "2000-01-01 00:00:00.0, 2000-01-01 00:00:00.0";
+            // Both date columns receive the same fixed placeholder date.
+            const string fechas = "2000-01-01 00:00:00.0";
             var query = $@"UPDATE {EquipoPresupuestoOtrosRecursos} SET {FechaInicial} = '{fechas}', {FechaFinal} = '{fechas}' WHERE {OtrosRecursos} IS NULL";
 
             this.ExecuteCustomProcedure(query);
@@ -48,7 +49,7 @@ namespace Opus.Modulo1.DatabaseUpdate
 
         private void LimpiarEquipoOperacion()
         {
-            const string fechas = "2000-01-01 00:00:00.0, 2000-01-01 00:00:00.0";
+            const string fechas = "2000-01-01 00:00:00.0";
             var query = $@"UPDATE {EquipoPresupuestoOperacionMaquina} SET {FechaInicial} = '{fechas}', {FechaFinal} = '{fechas}' WHERE {Operador} IS NULL";
 
             this.ExecuteCustomProcedure(query);
@@ -97,7 +98,7 @@ namespace Opus.Modulo1.DatabaseUpdate
                 var tipoCambio = Convert.ToInt32(equipo[TipoCambio]);
 
                 query = $@"INSERT INTO {Tables.HA_EQUIPO_PRESUPUESTO_CATALOGO} VALUES ({hi}," +
-                        $"1, {consecutivo}, {costoHorario}, {precioHorario}, {tipoCambio})";
+                        $"1, {consecutivo}, {costoHorario.ToString(CultureInfo.InvariantCulture)}, {precioHorario.ToString(CultureInfo.InvariantCulture)}, {tipoCambio})";
 
                 this.ExecuteCustomProcedure(query);
 
