@@ -31,11 +31,12 @@ namespace Opus.Modulo1.DatabaseUpdate
         private void RevisaLogicalName(SqlConnection connection, int tipo, string sufijo)
         {
             string logicalName= String.Empty;
-            string sql;sql = $@"SELECT  fileproperty(a.name , 'IsLogFile') as ESLOG, b.name  AS LOGICALNAME
+            string sql;sql = $@"SELECT  b.type + 1 as ESLOG, b.name  AS LOGICALNAME
                                 FROM sys.databases a
                                 INNER JOIN sys.master_files  b 
-                                ON a.database_id = b.database_id AND b.type = 0
-                                WHERE a.name = '{connection.Database.Replace("'", "''")}'";
+                                ON a.database_id = b.database_id AND b.type IN (0, 1)
+                                WHERE a.name = '{connection.Database.Replace("'", "''")}'
+                                ORDER BY CASE WHEN b.type + 1 = {tipo} THEN 0 ELSE 1 END, b.file_id";
 
             var logicalNames = this.GetCustomDataTable(sql, "LogicalNames");
             // Needs at least two file rows; with fewer, no rename is attempted.
