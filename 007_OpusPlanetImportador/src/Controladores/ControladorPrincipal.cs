@@ -95,9 +95,11 @@ namespace Opus.Planet.Importador.Controladores
                 // this key.
                 this.RegistrarSessionProviderDestino(idSesionDestino, parametrosImportacion.NombreObra);
                 contextoDeImportacion = new ContextoDeImportacion(idSesionDestino);
-                // This returns null on cancellation or failed validation, and the returned value
-                // is not checked here, so the following steps still run.
+                // This returns null on cancellation or failed validation, and then no later step
+                // runs.
                 var obra = this.CrearTablasDeImportacion(parametrosImportacion.UbicacionArchivosDbf);
+                if (obra == null)
+                    return Guid.Empty;
                 this.ObtenerInformacionArchivosDbf(parametrosImportacion.UbicacionArchivosDbf);
                 // The database is created only after the files have been read, so a folder that
                 // cannot be read does not leave an empty database behind.
