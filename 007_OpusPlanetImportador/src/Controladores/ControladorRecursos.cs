@@ -49,7 +49,8 @@ namespace Opus.Planet.Importador.Controladores
 
             // A new session is opened for every resource.
             foreach (var recurso in listaDeRecursos)
-                RegistroDeRecursos.RegistrarRecursoDesdeExcel(GlobalArq.SessionFactory.OpenSession(), recurso);
+                using (var sesion = GlobalArq.SessionFactory.OpenSession())
+                    RegistroDeRecursos.RegistrarRecursoDesdeExcel(sesion, recurso);
         }
 
         public void GuardarRecursos(IList<Recurso> listaDeRecursos)
