@@ -63,9 +63,9 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
         }
 
         /// <summary>
-        /// Replaces every whole token found in valoresSi with "1" using plain string replacement.
-        /// Example: "P*K+2" becomes "1*1+2". Replace also hits substrings, so replacing "P" in "Pp"
-        /// before "Pp" is reached alters it.
+        /// Replaces every token found in valoresSi with "1", matching whole runs of letters and digits only.
+        /// Example: "P*K+2" becomes "1*1+2". A longer token that contains a listed one, such as
+        /// "P" inside "Pp", is not altered by that replacement.
         /// </summary>
         public string TraduceFormula(string formula2010)
         {
@@ -89,7 +89,7 @@ namespace Opus.Planet.Importador.DominioOpusPlanet.Servicios
             {
                 if (valoresSi.Contains(formulaValor))
                 {
-                    formula = formula.Replace(formulaValor, "1");
+                    formula = Regex.Replace(formula, "(?<![a-zA-Z0-9])" + Regex.Escape(formulaValor) + "(?![a-zA-Z0-9])", "1");
                 }
             }
             return (formula);
