@@ -50,12 +50,13 @@ namespace Opus.BusinessComponents.Services.Escalatorias
             this.ObtenerTotales(agrupadores, ref rows);
 
             // Existing concepts are read before the table is cleared. Manual mode matches rows
-            // against this in-memory list even though the stored rows are deleted next.
+            // against this list, and the stored rows are kept in that mode.
             IList<EscalatoriaConcepto> escalatoriaConceptos = this.ObtenerEscalatoriaConceptos(escalatoriaMaster);
             this.ProjectSessionInfo = projectSessionInfo;
-            // This deletes every stored concept of this escalation with a direct SQL command
-            // before the new ones are saved.
-            this.LimpiarTablaEscalatoriaConcepto(escalatoriaMaster.Id);
+            // In automatic mode this deletes every stored concept of this escalation with a
+            // direct SQL command before the new ones are saved.
+            if (escalatoriaMaster.Configuracion.CalculoImporteEscalatoria == TipoCalculoImporteEscalatoria.Automatico)
+                this.LimpiarTablaEscalatoriaConcepto(escalatoriaMaster.Id);
             var decInfo = ObtenerInformacionDeCalculoDecimales();
 
             Escalatoria escalatoria;
@@ -63,18 +64,17 @@ namespace Opus.BusinessComponents.Services.Escalatorias
             {
                 
                 case TipoCalculoImporteEscalatoria.Automatico:
-                    // Every selected row is combined with every grouping row, so n selected rows
-                    // and m groupings produce n×m saved concepts.
+                    // ObtenerTotales builds one row per grouping row, in the same order, so every
+                    // selected row is combined with the grouping row at its own position.
+                    // One Escalatoria accumulates IVA and Total across all concepts, so the
+                    // master holds their sum.
+                    escalatoria = new Escalatoria();
+                    escalatoria.Id = escalatoriaMaster.Id;
                     foreach (EscalatoriaConceptoRow row in rows.Where(e => e.Selected))
                     {
-                        foreach (RenglonDePresupuesto r1 in agrupadores)
+                        foreach (RenglonDePresupuesto r1 in agrupadores.Where((a, i) => rows[i] == row))
                         {
                             currentEscalatoriaConcepto = new EscalatoriaConcepto();
-                            // A new Escalatoria is created for each concept, so its IVA and Total
-                            // start at zero each time. The master ends up holding only the last
-                            // concept's values, not a running sum.
-                            escalatoria = new Escalatoria();
-                            escalatoria.Id = escalatoriaMaster.Id;
                             currentEscalatoriaConcepto.Escalatoria = escalatoria;
 
                             Decimal cantidadOriginal = this.ObtenerCantidadPorEjecutar(r1,
@@ -95,9 +95,6 @@ namespace Opus.BusinessComponents.Services.Escalatorias
                             escalatoria.IVA += currentEscalatoriaConcepto.IVA.Value;
                             escalatoria.Total += currentEscalatoriaConcepto.Importe.ToDouble();
 
-                            escalatoriaMaster.IVA = escalatoria.IVA;
-                            escalatoriaMaster.Total = escalatoria.Total;
-
                             currentEscalatoriaConcepto.NumeroConcepto = r1.CodigoDeConcepto;
                             currentEscalatoriaConcepto.Descripcion = r1.Descripcion;
                             currentEscalatoriaConcepto.AreaExterna = r1.AreaEx;
@@ -107,6 +104,9 @@ namespace Opus.BusinessComponents.Services.Escalatorias
                             this.Daos.EscalatoriaConceptoDao.Save(currentEscalatoriaConcepto);
                         }
                     }
+
+                    escalatoriaMaster.IVA = escalatoria.IVA;
+                    escalatoriaMaster.Total = escalatoria.Total;
                     break;
                 case TipoCalculoImporteEscalatoria.Manual:
                 
