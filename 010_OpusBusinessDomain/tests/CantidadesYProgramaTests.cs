@@ -55,6 +55,8 @@ namespace Opus.BusinessDomain.Tests
             Assert.Equal(29.5m.ToString(), conVariables.Expresion);
             conVariables.ExpresionCantidadGeneradores = "#Alto *";
             Assert.Equal(0m, conVariables.EvaluaExpresionGeneradores());
+            conVariables.ExpresionCantidadGeneradores = "Math.Max(#Alto, 100)";
+            Assert.Equal(0m, conVariables.EvaluaExpresionGeneradores());
 
             numeros.Alto = "dos";
             numeros.Expresion = null;

@@ -1,6 +1,7 @@
 using System;
 using Spring.Expressions;
 using System.Collections.Generic;
+using System.Text.RegularExpressions;
 using Opus.BusinessDomain.Propuesta;
 using JalreRex.Commons.Services;
 using Opus.BusinessDomain.Services;
@@ -21,6 +22,12 @@ namespace Opus.BusinessDomain.Presupuesto
         /// Filled lazily through decInfo.
         /// </summary>
         private CalculosDecimalesInfo calculoDecimalesInfo;
+
+        /// <summary>
+        /// Detects method, function, constructor or type invocations and object references in an expression.
+        /// </summary>
+        private static readonly Regex invocacionNoPermitida =
+            new Regex(@"@|\b(?!(?:and|or|not)\b)[A-Za-z_]\w*\s*\(", RegexOptions.IgnoreCase);
 
         /// <summary>
         /// Serie o extremo/Largo. Cadena que expresa la serie o extremo del generador. Expresiones válidas: "5+4", "(1400-1200)/2"
@@ -149,6 +156,9 @@ namespace Opus.BusinessDomain.Presupuesto
         public virtual decimal EvaluaExpresionGeneradores()
         {
             if (string.IsNullOrEmpty(ExpresionCantidadGeneradores))
+                return decimal.Zero;
+
+            if (invocacionNoPermitida.IsMatch(ExpresionCantidadGeneradores))
                 return decimal.Zero;
 
             // The same values are exposed both as the context object and as named variables.
