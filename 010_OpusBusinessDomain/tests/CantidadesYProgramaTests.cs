@@ -116,6 +116,7 @@ namespace Opus.BusinessDomain.Tests
             Assert.Equal("Varilla", familia.QuitarSubfamilia("Varilla").Nombre);
             Assert.Empty(familia.Subfamilias);
             Assert.Equal(new Familia("ACERO "), familia);
+            Assert.Contains(new Familia("ACERO "), new HashSet<Familia> { familia });
         }
 
         [Fact]

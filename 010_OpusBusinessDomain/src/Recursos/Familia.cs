@@ -50,15 +50,15 @@ namespace Opus.BusinessDomain.Recursos
         }
 
         /// <summary>
-        /// The hash mixes the Oid with a case-sensitive name hash, so two families that are equal
-        /// by name can still hash differently.
+        /// The hash uses a case-insensitive name hash, so two families that are equal
+        /// by name hash the same.
         /// </summary>
         public override int GetHashCode()
         {
             if (String.IsNullOrEmpty(Nombre))
-                return Oid.GetHashCode() ^ String.Empty.GetHashCode();
+                return StringComparer.OrdinalIgnoreCase.GetHashCode(String.Empty);
             else
-                return Oid.GetHashCode() ^ Nombre.GetHashCode();
+                return StringComparer.OrdinalIgnoreCase.GetHashCode(Nombre);
         }
 
         #endregion
