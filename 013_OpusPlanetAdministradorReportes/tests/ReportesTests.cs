@@ -247,6 +247,24 @@ namespace Opus.Planet.AdministradorReportes.Tests
             Assert.True(renglones.IndexOf(renglones.Single(r => r.StartsWith("\tIMPORTE DE PRELIMINARES"))) > renglones.FindIndex(r => r.StartsWith("PLA-01")));
         }
 
+        /// <summary>The budget of the rows selected in the sheet, printed as they stand there: the budget's top row (level zero, with no row above it) and a concept print the concept alone.</summary>
+        [Fact]
+        public void PresupuestoDeLosRenglonesSeleccionados()
+        {
+            var servicio = new Servicio
+            {
+                OidsSeleccionados = Presupuesto().Where(r => r.ClaveDeRenglon == "PRES" || r.ClaveDeRenglon == "MUR-01").Select(r => r.Oid).ToList(),
+                Opciones = d =>
+                {
+                    Servicio.Opcion(d, OpcionesReporteTipoPresupuestoBase.OPCPRERANGO, RangoImpresion.Seleccionado);
+                    Servicio.Opcion(d, OpcionesReportePresupuesto.OPCPREIMPRIMIRDESGLOSE, OpcionesReporteTipoPresupuestoBase.ImprimirDesgloseAgrupadores.TalComoEnLaHoja);
+                }
+            };
+            var renglones = Ejecuta("Presupuesto", servicio);
+            Assert.Equal(250m, Numero(Renglon(renglones, "MUR-01\t")[4]));
+            Assert.DoesNotContain(renglones, r => r.StartsWith("LOS-01"));
+        }
+
         [Fact]
         public void ProgramaDeObraPorPeriodo()
         {

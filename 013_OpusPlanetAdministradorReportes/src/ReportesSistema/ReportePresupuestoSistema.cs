@@ -127,14 +127,14 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
           var renglonesSeleccionados = ObtenerSeleccionados();
 
           // When a level-zero row is selected and no grouper is among the selection, its parent
-          // row is added so the selection still has a grouper above it. The parent is added as it
-          // stands and may be null.
+          // row is added so the selection still has a grouper above it. A missing parent is not
+          // added.
           if (renglonesSeleccionados.Any(r => r.Nivel == 0))
           {
             if (!renglonesSeleccionados.Any(r => r.Tipo == TipoDeRenglonPresupuesto.Agrupador))
             {
               var renglonCero = renglonesSeleccionados.FirstOrDefault(r => r.Nivel == 0);
-              if (renglonCero != null)
+              if (renglonCero?.RenglonPadre != null)
                 renglonesSeleccionados.Add(renglonCero.RenglonPadre);
 
             }
