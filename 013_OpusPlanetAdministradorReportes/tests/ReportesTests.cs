@@ -14,6 +14,7 @@ using JalreRex.Commons.Services.Reporting;
 using Opus.BusinessComponents.Repositories;
 using Opus.BusinessDomain.Datos;
 using Opus.BusinessDomain.Presupuesto;
+using Opus.BusinessDomain.Propuesta;
 using Opus.Planet.AdministradorReportes.Opciones;
 using Opus.Planet.AdministradorReportes.Reportes;
 using Xunit;
@@ -291,6 +292,44 @@ namespace Opus.Planet.AdministradorReportes.Tests
             var cimentacion = Renglon(renglones, "A01\t");
             Assert.Equal(Numero(cimentacion[5]), Numero(cimentacion[6]) + Numero(cimentacion[7]));
             Assert.Equal(Numero(Renglon(renglones, "PRES\t")[5]), Numero(cimentacion[5]) + Numero(Renglon(renglones, "A02\t")[5]));
+        }
+
+        /// <summary>In a sheet whose groupers carry no quantity of their own, the programme by grouper laid out with a quantity column leaves the groupers' quantity blank, as the budget's grouper rows do.</summary>
+        [Fact]
+        public void ProgramaDeObraPorAgrupadorSinCantidadesEnAgrupadores()
+        {
+            CantidadesEnAgrupadores(false);
+            try
+            {
+                var conCantidad = new Servicio
+                {
+                    Parametros = r =>
+                    {
+                        var celda = new XRTableCell { Name = "celCantidad", WidthF = 60 };
+                        celda.DataBindings.Add(new XRBinding("Text", null, "AgrDetalle.Cantidad", "{0:n2}"));
+                        ((XRTable)r.Bands[BandKind.Detail].Controls[0]).Rows[0].Cells.Add(celda);
+                    }
+                };
+                var reporte = conCantidad.Ejecuta(Proyecto.Layout("Programa de obra por agrupador"), AccionReporte.Parametros);
+                Application.OpenForms.OfType<PrintPreviewDialog>().ToList().ForEach(v => v.Close());
+                var cimentacion = Renglon(Servicio.Renglones(reporte), "A01\t");
+                Assert.NotEmpty(cimentacion[5]);
+                Assert.Equal(string.Empty, cimentacion[6]);
+            }
+            finally
+            {
+                CantidadesEnAgrupadores(true);
+            }
+        }
+
+        private void CantidadesEnAgrupadores(bool valor)
+        {
+            using (var sesion = proyecto.Contexto.WorkSpaceDataSession.OpenSession())
+            using (var transaccion = sesion.BeginTransaction())
+            {
+                sesion.CreateCriteria<ProyectoPropuesta>().SetMaxResults(1).UniqueResult<ProyectoPropuesta>().HojaDePresupuesto.CantidadesEnAgrupadores = valor;
+                transaccion.Commit();
+            }
         }
 
         [Fact]

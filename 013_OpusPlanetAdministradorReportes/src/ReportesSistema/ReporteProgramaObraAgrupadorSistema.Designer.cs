@@ -168,7 +168,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
                     string[] columnasNoVisibles = ServicioReportesPresupuesto.columnasNoVisibles.ToArray();
                     string[] columnasUnitarias = ServicioReportesPresupuesto.columnasUnitarias.ToArray();
                     if ((dataRowType == TipoDeRenglonPresupuesto.Concepto && columnasNoVisibles.Contains(columna, StringComparer.OrdinalIgnoreCase)) ||
-                        (dataRowType == TipoDeRenglonPresupuesto.Concepto && (!DatosReporte.Proyecto.HojaDePresupuesto.CantidadesEnAgrupadores) && columnasUnitarias.Contains(columna, StringComparer.OrdinalIgnoreCase)))
+                        (dataRowType == TipoDeRenglonPresupuesto.Agrupador && (!DatosReporte.Proyecto.HojaDePresupuesto.CantidadesEnAgrupadores) && columnasUnitarias.Contains(columna, StringComparer.OrdinalIgnoreCase)))
                     {
                         celda.Text = string.Empty;
                     }
