@@ -266,6 +266,24 @@ namespace Opus.Planet.AdministradorReportes.Tests
             Assert.DoesNotContain(renglones, r => r.StartsWith("LOS-01"));
         }
 
+        /// <summary>A budget laid out with a detail cell bound to a field by its name alone (no list before it) prints its concepts.</summary>
+        [Fact]
+        public void PresupuestoConUnaCeldaLigadaSoloAlCampo()
+        {
+            var servicio = new Servicio
+            {
+                Parametros = r =>
+                {
+                    var celda = new XRTableCell { Name = "celCantidadSola", WidthF = 60 };
+                    celda.DataBindings.Add(new XRBinding("Text", null, "Cantidad", "{0:n3}"));
+                    ((XRTable)r.Bands[BandKind.Detail].Controls[0]).Rows[0].Cells.Add(celda);
+                }
+            };
+            var reporte = servicio.Ejecuta(Proyecto.Layout("Presupuesto"), AccionReporte.Parametros);
+            Application.OpenForms.OfType<PrintPreviewDialog>().ToList().ForEach(v => v.Close());
+            Assert.Contains(Servicio.Renglones(reporte), r => r.StartsWith("LOS-01\tLosa de concreto"));
+        }
+
         [Fact]
         public void ProgramaDeObraPorPeriodo()
         {

@@ -179,10 +179,9 @@ namespace Opus.Planet.AdministradorReportes.Services
                 // Se ejecuta independientemente de si cumple las condiciones o no
                 reporte.ProcesaTagsEspeciales(reporte.Bands[BandKind.Detail], new Action<XRControl, XRBinding>((control, binding) =>
                 {
-                    string fieldName = null;
+                    string fieldName = binding.DataMember;
 
-                    // When the DataMember has no '.', fieldName stays null and falls through to
-                    // the final branch. At fieldName.Contains that throws.
+                    // When the DataMember has no '.', fieldName is the whole member.
                     int pos = binding.DataMember.IndexOf('.');
                     if (pos >= 0)
                     {
