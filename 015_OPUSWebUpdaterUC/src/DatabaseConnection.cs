@@ -38,7 +38,7 @@ namespace OPUSWebUpdaterUC
             switch (DbType)
             {
                 case DatabaseTypes.DatabaseType.MSAccess:
-                    return string.Format("Provider=Microsoft.Jet.OLEDB.4.0; Data Source={0};Extended Properties=dBASE IV;", DbLocation);
+                    return string.Format("Provider=Microsoft.Jet.OLEDB.4.0; Data Source={0};", DbLocation);
 
                 case DatabaseTypes.DatabaseType.SQLServerCE:
                     return "";
