@@ -45,9 +45,10 @@ namespace OPUSWebUpdaterUC
         {
             for (var i = 0; i < Names.Length; i++)
             {
-                // Names and Docs are matched by position. Hashtable.Add throws ArgumentException
-                // on a repeated file name, including one already added for an earlier item.
-                this.AttachedDocuments.Add(Names[i], Docs[i]);
+                // Names and Docs are matched by position. A repeated file name, including one
+                // already added for an earlier item, keeps the document stored first.
+                if (!this.AttachedDocuments.ContainsKey(Names[i]))
+                    this.AttachedDocuments.Add(Names[i], Docs[i]);
             }
         }
 

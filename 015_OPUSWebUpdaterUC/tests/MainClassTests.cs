@@ -80,6 +80,20 @@ public class MainClassTests : IDisposable
     }
 
     [Fact]
+    public void ADocumentNameRepeatedByAnotherCodeKeepsTheFirstDocument()
+    {
+        File.WriteAllText(Path.Combine(carpeta, "precios.xml"),
+            Datos.Replace("</Precios>", "<Documento id='9' Clave_Opus='MAT-002' Nombre='ficha.txt'>ficha de la varilla</Documento></Precios>"));
+        var mensajes = new List<string>();
+        var precios = Mensajes.Captura(mensajes, () => new MainClass(new[] { "MAT-001", "MAT-002" }, 1, new string[0], true));
+
+        Assert.Empty(mensajes);
+        Assert.Equal(2, precios.Items.Rows.Count);
+        Assert.Equal("ficha del cemento", System.Text.Encoding.UTF8.GetString((byte[])precios.AttachedDocuments["ficha.txt"]));
+        Assert.Equal(2, precios.AttachedDocuments.Count);
+    }
+
+    [Fact]
     public void MissingCodesAreInsertedOnlyWhenAsked()
     {
         var precios = new MainClass(new[] { "MAT-002", "MAT-003" }, 1, new string[0], false);
