@@ -60,15 +60,18 @@ namespace Opus.Planet.Importador.Controladores
             if (listaDeRecursos == null)
                 return;
 
-            var manejadorDeRecursos = new ManejadorDeRecurso(new BusinessServices.DAO.RecursoValidations(), GlobalArq.SessionFactory.OpenSession());
-            foreach (var recurso in listaDeRecursos)
+            using (var sesion = GlobalArq.SessionFactory.OpenSession())
             {
-                var resultado = manejadorDeRecursos.GuardarRecurso(recurso);
-                // A non-null result marks a repeated resource; only its validation message is
-                // filled in.
-                if (resultado != null)
+                var manejadorDeRecursos = new ManejadorDeRecurso(new BusinessServices.DAO.RecursoValidations(), sesion);
+                foreach (var recurso in listaDeRecursos)
                 {
-                    resultado.ResultadoValidacion = string.Format(msgRepetido, recurso.Codigo);
+                    var resultado = manejadorDeRecursos.GuardarRecurso(recurso);
+                    // A non-null result marks a repeated resource; only its validation message is
+                    // filled in.
+                    if (resultado != null)
+                    {
+                        resultado.ResultadoValidacion = string.Format(msgRepetido, recurso.Codigo);
+                    }
                 }
             }
         }
