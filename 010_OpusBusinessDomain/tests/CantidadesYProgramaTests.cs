@@ -65,6 +65,7 @@ namespace Opus.BusinessDomain.Tests
             var cantidad = new GeneradorCantidad { CantidadExpresion = "2.5*4" };
             Assert.Equal(10m, cantidad.EvaluaExpresion());
             Assert.Equal(0m, cantidad.EvaluaExpresion("2.5*"));
+            Assert.Equal(0m, cantidad.EvaluaExpresion("Math.Max(2.5, 100)"));
         }
 
         [Fact]
