@@ -138,6 +138,7 @@ namespace VfpDataAccess
             try
             {
                 DA.Update(DS, Sentencia);
+                DS.Tables.Clear();
             }
             catch (Exception)
             {
