@@ -452,7 +452,7 @@ Partial Public Class OPUSCad
         SeteaBotones()
     End Sub
 
-    Private Sub btnMedirVolumen_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnMedirArea.ItemClick
+    Private Sub btnMedirArea_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnMedirArea.ItemClick
         tipoMedicion = ControlCad.TipoMedicion.Area
         SeteaBotones()
     End Sub

@@ -427,7 +427,7 @@ Partial Public Class OPUSCad
         cmdImgExcel.Enabled = proyectoAbierto
     End Sub
 
-    Private Sub BarLargeButtonItem1_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnBarSplitter.ItemClick
+    Private Sub btnBarSplitter_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnBarSplitter.ItemClick
         Me.SplitContainerControl1.Horizontal = Not Me.SplitContainerControl1.Horizontal
     End Sub
 
