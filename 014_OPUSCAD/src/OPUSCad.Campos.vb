@@ -39,7 +39,7 @@ Partial Public Class OPUSCad
     ''' <summary>
     ''' VB declares the upper bound, so this array holds 11 entries, indices 0 through 10.
     ''' </summary>
-    Dim ArgArray(10) As String
+    Dim ArgArray(MaxArgs) As String
     Dim pathIntercambioOPUS As String = Application.StartupPath & "\Opus.Cad"
     Dim pathEnvioOPUS As String = Application.StartupPath & "\Mediciones.Cad"
     Dim desdeOpus As Boolean = False
