@@ -305,7 +305,7 @@ Partial Public Class OPUSCad
 
             ' TIPO 0 rows go to tblAsociacionesPlanos, which feeds the drawing grid; TIPO 1 rows
             ' go to tblAsociacionesExcel.
-            Sql = String.Format("SELECT * FROM ASOCIACIONES WHERE TIPO = {0}", 0)
+            Sql = String.Format("SELECT * FROM ASOCIACIONES WHERE TIPO = {0}", CInt(TipoAsociacion.Plano))
             cmd = New SqlServerCe.SqlCeCommand
             cmd.Connection = conexionProyecto
             cmd.CommandText = Sql
@@ -313,7 +313,7 @@ Partial Public Class OPUSCad
             da.SelectCommand = cmd
             da.Fill(tblAsociacionesPlanos)
 
-            Sql = String.Format("SELECT * FROM ASOCIACIONES WHERE TIPO = {0}", 1)
+            Sql = String.Format("SELECT * FROM ASOCIACIONES WHERE TIPO = {0}", CInt(TipoAsociacion.Excel))
             cmd = New SqlServerCe.SqlCeCommand
             cmd.Connection = conexionProyecto
             cmd.CommandText = Sql
