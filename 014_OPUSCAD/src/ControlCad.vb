@@ -103,7 +103,7 @@ Public Class ControlCad
 
         ' This matches the BackColor given to ParametrosCAD1, so the property grid blends with the
         ' panel.
-        Dim colorGris As Color = Color.FromArgb(CType(CType(227, Byte), Integer), CType(CType(241, Byte), Integer), CType(CType(254, Byte), Integer))
+        Dim colorGris As Color = Color.FromArgb(227, 241, 254)
         VdFramedControl1.vdGrid.BackColor = colorGris
         VdFramedControl1.vdGrid.Grid.BackColor = colorGris
         VdFramedControl1.vdGrid.Grid.HelpBackColor = colorGris
