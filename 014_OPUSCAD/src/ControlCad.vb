@@ -1301,8 +1301,7 @@ Public Class ControlCad
                     If conteo <> 0 Then
                         ' This is the same formula as in Etiquetar, so resized labels match new
                         ' ones: escala 1 gives 0.2 and escala 50 gives 10.
-                        Dim textHeigth As Double = escala * 0.2
-                        figText.Height = textHeigth
+                        figText.Height = escala * 0.2
                         figText.Update()
                     End If
                 End If
