@@ -70,7 +70,7 @@ namespace JalreRex.Commons.Services.Reporting.Custom
         {
             get
             {
-                var rutas = tlExplorer.Selection.Cast<TreeListNode>().Select(n => n.Tag as string).Where(r => r != null).ToList();
+                var rutas = tlExplorer.Selection.Select(n => n.Tag as string).Where(r => r != null).ToList();
                 if (rutas.Count == 0 && RutaSeleccionada != null)
                     rutas.Add(RutaSeleccionada);
                 return rutas;
