@@ -334,8 +334,7 @@ namespace AxVDProLib5
             eventParam = null;
             var h = GetOpenFileFilterFormat;
             if (h != null) h(this, new _DVdrawEvents_GetOpenFileFilterFormatEvent());
-            var f = (eventParam as string ?? "DXF (*.dxf)|*.dxf").TrimEnd('|');
-            return f;
+            return (eventParam as string ?? "DXF (*.dxf)|*.dxf").TrimEnd('|');
         }
 
         internal bool RaiseNeedFileConvert(_DVdrawEvents_NeedFileConvertEvent e)

@@ -51,7 +51,6 @@ namespace VectorDraw.Professional
             if (!recs.Any(r => r.Type == "SECTION")) return false;
 
             ulong maxHandle = 0;
-            var handled = new List<KeyValuePair<vdPrimary, ulong>>();
             Action<vdPrimary, Rec> handle = (o, r) =>
             {
                 ulong h;
