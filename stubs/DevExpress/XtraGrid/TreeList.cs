@@ -353,7 +353,6 @@ namespace DevExpress.XtraTreeList
             if (Selection.Contains(node)) Selection.RemoveQuiet(node);
             if (focusedNode == node || (focusedNode != null && focusedNode.HasAsParent(node)))
             {
-                var old = focusedNode;
                 focusedNode = null;
                 OnStructureChanged();
                 var next = shown.FirstOrDefault();
@@ -500,7 +499,6 @@ namespace DevExpress.XtraTreeList
                 EnsureNodes();
                 if (focusedNode == value) return;
                 HideInPlaceEditor(true);
-                var old = focusedNode;
                 focusedNode = value;
                 if (value != null)
                 {
@@ -667,7 +665,6 @@ namespace DevExpress.XtraTreeList
                 Grid.Columns.Clear();
                 foreach (var c in VisibleColumns)
                 {
-                    var type = source?.FieldType(c.FieldName);
                     DataGridViewColumn dc = c.ColumnEdit is RepositoryItemCheckEdit
                         ? (DataGridViewColumn)new DataGridViewCheckBoxColumn { ValueType = typeof(object) }
                         : new DataGridViewTextBoxColumn { ValueType = typeof(object) };
