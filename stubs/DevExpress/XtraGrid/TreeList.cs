@@ -552,8 +552,7 @@ namespace DevExpress.XtraTreeList
             // Asked while the grid is still ending an edit (a StateChanged handler): the editor opens once it has ended.
             if (endingEdit && IsHandleCreated) { BeginInvoke((MethodInvoker)ShowEditor); return; }
             ShowFocus();
-            var cell = Grid.CurrentCell;
-            if (cell != null) Grid.BeginEdit(true);
+            if (Grid.CurrentCell != null) Grid.BeginEdit(true);
         }
 
         public void PostEditor()
