@@ -493,8 +493,7 @@ namespace DevExpress.XtraBars
             if (EditHeight > 0) editor.Height = EditHeight;
             editor.EditValueChanged += (s, e) => EditValue = ((BaseEdit)s).EditValue;
             editor.Click += (s, e) => PerformClick(link);
-            var host = new ToolStripControlHost(editor) { AutoSize = false, Width = w, Height = Math.Max(editor.Height, 20) };
-            yield return host;
+            yield return new ToolStripControlHost(editor) { AutoSize = false, Width = w, Height = Math.Max(editor.Height, 20) };
         }
 
         protected override void Update(ToolStripItem t, BarItemLink link, bool inMenu)

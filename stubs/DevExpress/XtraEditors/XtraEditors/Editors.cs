@@ -528,8 +528,7 @@ namespace DevExpress.XtraEditors
         {
             using (var d = new ColorDialog { Color = Color })
             {
-                var ok = d.ShowDialog(FindForm()) == DialogResult.OK;
-                if (ok) Color = d.Color;
+                if (d.ShowDialog(FindForm()) == DialogResult.OK) Color = d.Color;
             }
             IsPopupOpen = false;
         }
