@@ -292,7 +292,7 @@ namespace DevExpress.XtraBars.Docking
             if (tabbed)
             {
                 var active = activeChild ?? children[0];
-                foreach (var c in children) { c.Visible = c == active; c.base_Dock(DockStyle.Fill); }
+                foreach (var c in children) { c.Visible = c == active; c.SetControlDock(DockStyle.Fill); }
                 DevExpress.XtraEditors.ButtonEdit.ClearControls(tabStrip);
                 foreach (var c in children)
                 {
@@ -304,12 +304,12 @@ namespace DevExpress.XtraBars.Docking
             else
             {
                 int share = Math.Max(1, Height / children.Length);
-                foreach (var c in children) { c.Visible = c.visibility == DockVisibility.Visible; c.base_Dock(DockStyle.Top); c.Height = share; }
-                children.Last().base_Dock(DockStyle.Fill);
+                foreach (var c in children) { c.Visible = c.visibility == DockVisibility.Visible; c.SetControlDock(DockStyle.Top); c.Height = share; }
+                children.Last().SetControlDock(DockStyle.Fill);
             }
         }
 
-        void base_Dock(DockStyle s) => base.Dock = s;
+        void SetControlDock(DockStyle s) => base.Dock = s;
 
         protected override void OnCreateControl() { base.OnCreateControl(); Appearance.ApplyTo(this); RefreshTabs(); }
 

@@ -190,7 +190,7 @@ namespace DevExpress.XtraNavBar
                 {
                     var header = new Button { Text = g.Caption, Width = width, Height = 24, FlatStyle = FlatStyle.Flat, Tag = g, TextAlign = ContentAlignment.MiddleLeft, Margin = new Padding(0, 0, 0, 1) };
                     Appearance.GroupHeader.ApplyTo(header);
-                    header.Click += (s, e) => { var gg = (NavBarGroup)((Control)s).Tag; ActiveGroup = gg; gg.Expanded = !gg.Expanded; };
+                    header.Click += (s, e) => { var clicked = (NavBarGroup)((Control)s).Tag; ActiveGroup = clicked; clicked.Expanded = !clicked.Expanded; };
                     body.Controls.Add(header);
                 }
                 if (!g.Expanded) continue;
