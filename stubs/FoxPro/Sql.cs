@@ -360,11 +360,7 @@ namespace FoxPro
                 s.Items.Add(item);
             } while (Accept(","));
             Expect("FROM");
-            do
-            {
-                var r = Table();
-                s.From.Add(r);
-            } while (Accept(","));
+            do s.From.Add(Table()); while (Accept(","));
             if (Accept("WHERE")) s.Where = Expression();
             if (Accept("UNION"))
             {
