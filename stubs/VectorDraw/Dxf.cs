@@ -165,8 +165,7 @@ namespace VectorDraw.Professional
         static void ReadCommon(vdDocument doc, vdFigure f, Rec r)
         {
             var layerName = r.S(8, "0").Trim();
-            var layer = doc.Layers.FindName(layerName) ?? doc.Layers.Add(layerName);
-            f.Layer = layer;
+            f.Layer = doc.Layers.FindName(layerName) ?? doc.Layers.Add(layerName);
             var c = ReadColor(r, r.I(62, 256));
             if (c != null) f.PenColor = c;
             string app = null;
