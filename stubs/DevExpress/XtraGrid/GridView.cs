@@ -55,8 +55,7 @@ namespace DevExpress.XtraGrid.Views.Grid
 
         void OptionsChanged()
         {
-            var g = Grid;
-            if (g == null || IsInitializing) return;
+            if (Grid == null || IsInitializing) return;
             SyncColumns();
         }
 
