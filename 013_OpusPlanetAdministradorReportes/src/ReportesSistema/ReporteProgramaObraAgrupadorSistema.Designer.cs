@@ -97,12 +97,12 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
                 }
                 var servicioTags = new ServicioManejoDeTags<ReporteModulo1Base>(this);
                 RowPresentation rowPresentation = null;
-                XRTable xrRow = band.Controls[0] as XRTable;
-                if (xrRow == null || xrRow.Rows.Count == 0)
+                XRTable xrTable = band.Controls[0] as XRTable;
+                if (xrTable == null || xrTable.Rows.Count == 0)
                 {
                     return;
                 }
-                XRTableRow xrTableRow = xrRow.Rows.FirstRow;
+                XRTableRow xrTableRow = xrTable.Rows.FirstRow;
                 if (renglon.Tipo == TipoDeRenglonPresupuesto.Precios)
                 {
                     rowPresentation = ViewPresentation.Rows.FirstOrDefault(r => r.Level == 0)?.Clone() as RowPresentation;
