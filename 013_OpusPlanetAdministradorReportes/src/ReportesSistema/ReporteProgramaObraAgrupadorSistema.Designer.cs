@@ -131,7 +131,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
                 if (control.DataBindings.Count > 0)//si tiene bindings
                 {
                     string columna = null;
-                    XRBinding binding = control.DataBindings[0] as XRBinding;
+                    XRBinding binding = control.DataBindings[0];
                     int indexOf = binding.DataMember.IndexOf('.');
                     if (indexOf >= 0)
                     {
@@ -139,7 +139,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
                     }
                     if (columna != "ClaveDeRenglon" && columna != "Descripcion")
                     {
-                        ((XRTableCell)control).BeforePrint += new System.Drawing.Printing.PrintEventHandler(celda_BeforePrint);
+                        control.BeforePrint += new System.Drawing.Printing.PrintEventHandler(celda_BeforePrint);
                     }
                 }
             }
@@ -152,10 +152,10 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
         private void celda_BeforePrint(object sender, System.Drawing.Printing.PrintEventArgs e)
         {
             XRTableCell celda = sender as XRTableCell;
-            object dataRow = (sender as XRTableCell).Report.GetCurrentRow();
+            object dataRow = celda.Report.GetCurrentRow();
             if (dataRow != null)
             {
-                XRBinding binding = (sender as XRControl).DataBindings[0] as XRBinding;
+                XRBinding binding = celda.DataBindings[0];
                 int indexOf = binding.DataMember.IndexOf('.');
                 string columna = null;
                 if (indexOf >= 0)
