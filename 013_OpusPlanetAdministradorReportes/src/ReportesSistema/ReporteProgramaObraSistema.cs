@@ -150,7 +150,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema {
           }
           // Key and description cells never need blanking, so they get no per-row handler.
           if (field != "ClaveDeRenglon" && field != "Descripcion") {
-            ((XRTableCell)control).BeforePrint += celda_BeforePrint;
+            control.BeforePrint += celda_BeforePrint;
           }
         }
       }
@@ -166,9 +166,9 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema {
       // Runs for every bound cell except key and description; on line-item (Partida) rows it
       // blanks hidden columns, and blanks unit columns too when the budget sheet does not carry
       // quantities on group rows. Other row types print unchanged.
-      var renglon = (Opus.BusinessDomain.Presupuesto.RenglonDePresupuesto)(sender as XRTableCell).Report.GetCurrentRow();
+      var renglon = (Opus.BusinessDomain.Presupuesto.RenglonDePresupuesto)celda.Report.GetCurrentRow();
       if (renglon != null) {
-        var binding = (sender as XRControl).DataBindings[0];
+        var binding = celda.DataBindings[0];
         var di = binding.DataMember.IndexOf('.');
         string field = null;
         if (di >= 0) {
