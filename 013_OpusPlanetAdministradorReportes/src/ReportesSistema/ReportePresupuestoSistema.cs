@@ -217,7 +217,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
           columnaEnBD = binding.DataMember.Substring(indicePunto + 1);
         // Key and description cells are never blanked, so no handler is attached to them.
         if (columnaEnBD != "ClaveDeRenglon" && columnaEnBD != "Descripcion")
-          (control as XRTableCell).BeforePrint += new PrintEventHandler(this.celda_BeforePrint);
+          control.BeforePrint += new PrintEventHandler(this.celda_BeforePrint);
       }
       // Recurses through the whole control tree, so cells nested in tables and rows are reached
       // from the detail band.
@@ -228,11 +228,10 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
     private void celda_BeforePrint(object sender, PrintEventArgs e)
     {
       var celda = (sender as XRTableCell);
-      var report = (sender as XRTableCell).Report;
-      var c = report.GetCurrentRow();
+      var c = celda.Report.GetCurrentRow();
       if (c != null)
       {
-        var binding = (sender as XRControl).DataBindings[0];
+        var binding = celda.DataBindings[0];
 
         int indicePunto = binding.DataMember.IndexOf('.');
         string columnaEnBD = null;
