@@ -171,7 +171,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
         DevExpress.XtraReports.UI.Band detalleBand = Bands[BandKind.Detail];
         var rowPresentation = ViewPresentation.Rows.FirstOrDefault(r => r.Level == 0);
         if (rowPresentation != null)
-          servicioManejoTags.ProcesarFormatoRow(detalleBand, (RowPresentation)rowPresentation, Configuracion.AplicarColor == ColorEnImpresion.FormatoDePresentacion);
+          servicioManejoTags.ProcesarFormatoRow(detalleBand, rowPresentation, Configuracion.AplicarColor == ColorEnImpresion.FormatoDePresentacion);
       }
     }
 
@@ -185,7 +185,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
         var rowPresentation = ViewPresentation.Rows.FirstOrDefault(r => r.Level == nivel + 1);
         if (rowPresentation != null)
         {
-          servicioManejoTags.ProcesarFormatoRow(band, (RowPresentation)rowPresentation, Configuracion.AplicarColor == ColorEnImpresion.FormatoDePresentacion);
+          servicioManejoTags.ProcesarFormatoRow(band, rowPresentation, Configuracion.AplicarColor == ColorEnImpresion.FormatoDePresentacion);
         }
       }
       else
@@ -287,7 +287,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
             // table row, so cells keep the report layout.
             rowPresentation.Font = new Font(rowPresentation.Font.FontFamily, xtraTableRow.Font.Size, rowPresentation.Font.Style);
             var servicioManejoTags = new ServicioManejoDeTags<ReporteModulo1Base>(this);
-            servicioManejoTags.ProcesarFormatoRowInControl(((sender as DetailBand).Report).Controls[0], (RowPresentation)rowPresentation, Configuracion.AplicarColor == ColorEnImpresion.FormatoDePresentacion);
+            servicioManejoTags.ProcesarFormatoRowInControl(((sender as DetailBand).Report).Controls[0], rowPresentation, Configuracion.AplicarColor == ColorEnImpresion.FormatoDePresentacion);
           }
         }
       }
