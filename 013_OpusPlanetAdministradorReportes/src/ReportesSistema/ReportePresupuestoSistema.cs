@@ -56,8 +56,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema
       CargaDatosDecimales();
 
       // Decimal settings must be loaded first because DecInfo is passed to the service.
-      var servicioReportesWBS = new ServicioReportesSistemaPresupuesto(this, Configuracion, (ServicioTraduccionVistaAReporte)ServicioTraduccionBaseAReporte, DecInfo);
-      servicioReportesWBS.ProcesaReporteConOpcionesPresupuesto();
+      new ServicioReportesSistemaPresupuesto(this, Configuracion, (ServicioTraduccionVistaAReporte)ServicioTraduccionBaseAReporte, DecInfo).ProcesaReporteConOpcionesPresupuesto();
     }
 
     public override bool PreparaReporte()
