@@ -103,18 +103,18 @@ namespace Opus.Planet.AdministradorReportes.Services
         }
 
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        public void CargarDatosGeneralesDeEscalatorias(Escalatoria estimacion)
+        public void CargarDatosGeneralesDeEscalatorias(Escalatoria escalatoria)
         {
             // Reloads the general header before writing escalation fields, for the same reason as
             // the progress-billing header.
             CargarDatosGeneralesDeObra();
 
-            reporte.DatosObra.Rows[0]["EscalatoriaClave"] = estimacion.Clave;
-            reporte.DatosObra.Rows[0]["EscalatoriaDescripcion"] = estimacion.Descripcion;
-            reporte.DatosObra.Rows[0]["EscalatoriaFecha"] = estimacion.Fecha;
-            reporte.DatosObra.Rows[0]["EscalatoriaFactor"] = estimacion.Factor;
-            reporte.DatosObra.Rows[0]["EscalatoriaImporteDeAjuste"] = estimacion.ImporteDeAjuste;
-            reporte.DatosObra.Rows[0]["EscalatoriaImporteDeContrato"] = estimacion.ImporteDeContrato;
+            reporte.DatosObra.Rows[0]["EscalatoriaClave"] = escalatoria.Clave;
+            reporte.DatosObra.Rows[0]["EscalatoriaDescripcion"] = escalatoria.Descripcion;
+            reporte.DatosObra.Rows[0]["EscalatoriaFecha"] = escalatoria.Fecha;
+            reporte.DatosObra.Rows[0]["EscalatoriaFactor"] = escalatoria.Factor;
+            reporte.DatosObra.Rows[0]["EscalatoriaImporteDeAjuste"] = escalatoria.ImporteDeAjuste;
+            reporte.DatosObra.Rows[0]["EscalatoriaImporteDeContrato"] = escalatoria.ImporteDeContrato;
         }
     }
 }
