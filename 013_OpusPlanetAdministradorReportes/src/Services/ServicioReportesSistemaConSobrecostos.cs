@@ -207,7 +207,7 @@ namespace Opus.Planet.AdministradorReportes.Services
             XRTable tableExpresionEvaluada = new XRTable();
             tableExpresionEvaluada.BeginInit();
 
-            XRTableCell cellNamender = null;
+            XRTableCell cellPorcentaje = null;
             XRTableCell cellResultado = null;
 
             try
@@ -230,11 +230,11 @@ namespace Opus.Planet.AdministradorReportes.Services
                     // rather than the cost precision.
                     var cuantosDecimales = "!n" + this.decInfo.Porcentajes;
 
-                    cellNamender = CreaCeldaEnRow(trow, "", esValor: true);
-                    cellNamender.Controls.Add(tableTotal);
+                    cellPorcentaje = CreaCeldaEnRow(trow, "", esValor: true);
+                    cellPorcentaje.Controls.Add(tableTotal);
 
-                    XRTableRow trowPorcentajeNamender = new XRTableRow();
-                    tableTotal.Rows.Add(trowPorcentajeNamender);
+                    XRTableRow trowPorcentaje = new XRTableRow();
+                    tableTotal.Rows.Add(trowPorcentaje);
 
                     if (controlesTotal.Any())
                     {
@@ -244,18 +244,18 @@ namespace Opus.Planet.AdministradorReportes.Services
                             // is tested before "me", so a name containing both is treated as
                             // national currency.
                             if (control.Key.ToLower().Contains("mn") || control.Key.ToLower().Contains("totalmonedanacional"))
-                                CreaCeldaEnRow(trowPorcentajeNamender, "[calculatedFieldPorcentajeMN" + cuantosDecimales + "]", esValor: false);
+                                CreaCeldaEnRow(trowPorcentaje, "[calculatedFieldPorcentajeMN" + cuantosDecimales + "]", esValor: false);
                             else if (control.Key.ToLower().Contains("me") || control.Key.ToLower().Contains("totalmonedaextranjera"))
-                                CreaCeldaEnRow(trowPorcentajeNamender, "[calculatedFieldPorcentajeME" + cuantosDecimales + "]", esValor: false);
+                                CreaCeldaEnRow(trowPorcentaje, "[calculatedFieldPorcentajeME" + cuantosDecimales + "]", esValor: false);
                             else
-                                CreaCeldaEnRow(trowPorcentajeNamender, "[calculatedFieldPorcentaje" + cuantosDecimales + "]", esValor: false);
+                                CreaCeldaEnRow(trowPorcentaje, "[calculatedFieldPorcentaje" + cuantosDecimales + "]", esValor: false);
                         }
                     }
                     else
                     {
                         // With no total cells the percentage defaults to the national-currency
                         // field.
-                        CreaCeldaEnRow(trowPorcentajeNamender, "[calculatedFieldPorcentajeMN" + cuantosDecimales + "]", esValor: false);
+                        CreaCeldaEnRow(trowPorcentaje, "[calculatedFieldPorcentajeMN" + cuantosDecimales + "]", esValor: false);
                     }
                 }
 
@@ -305,8 +305,8 @@ namespace Opus.Planet.AdministradorReportes.Services
                 table.EndInit();
 
                 tableTotal.AdjustSize();
-                if (cellNamender != null)
-                    tableTotal.Width = cellNamender.Width;
+                if (cellPorcentaje != null)
+                    tableTotal.Width = cellPorcentaje.Width;
                 tableTotal.EndInit();
 
                 tableExpresionEvaluada.AdjustSize();
