@@ -61,8 +61,6 @@ namespace Opus.Planet.AdministradorReportes.Services
             tableDestino.Rows.Add(tbRow);
             tbRow.Name = "tbRow" + bandDestino.Name;
 
-            string cuantosDecimales = "!n" + this.decInfo.Costos;
-
             XRTableCell descripcion = null;
             string prefijo = "s_";
 
