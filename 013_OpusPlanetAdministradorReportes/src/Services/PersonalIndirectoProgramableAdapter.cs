@@ -96,7 +96,7 @@ namespace Opus.Planet.AdministradorReportes.Services
                         this.personalIndirecto.SalarioRealUnidad, this.personalIndirecto.Jornadas, (int)this.decInfo.CantidadesEnMatrices);
                 }
                 else {
-                    return (IDictionary<DateTime, decimal>)ServicioConversionDistribucion.ConvertirANumeroPersonas(this.distribuciones, this.personalIndirecto.Personas);
+                    return ServicioConversionDistribucion.ConvertirANumeroPersonas(this.distribuciones, this.personalIndirecto.Personas);
                 }
             }
         }
