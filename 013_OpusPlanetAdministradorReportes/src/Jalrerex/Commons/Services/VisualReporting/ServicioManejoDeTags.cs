@@ -275,7 +275,7 @@ namespace Jalrerex.Commons.Services.VisualReporting
 
         private static XRTableCell Copia(XRControl plantilla, string nombre, bool negrita)
         {
-            var celda = new XRTableCell
+            return new XRTableCell
             {
                 Name = nombre ?? string.Empty,
                 WidthF = plantilla.WidthF,
@@ -286,7 +286,6 @@ namespace Jalrerex.Commons.Services.VisualReporting
                 ForeColor = plantilla.ForeColor,
                 Font = negrita ? new Font(plantilla.Font, plantilla.Font.Style | FontStyle.Bold) : plantilla.Font
             };
-            return celda;
         }
 
         /// <summary>A text "[Member]" or "before [Member!format] after" becomes a binding of the member in that format.</summary>
