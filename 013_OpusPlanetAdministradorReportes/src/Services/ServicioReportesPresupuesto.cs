@@ -211,7 +211,6 @@ namespace Opus.Planet.AdministradorReportes.Services
 			{
 				ParametrosDeExplosionArgs parametrosConceptoPrimerNivel = new ParametrosDeExplosionArgs(NivelDeExplosion.PrimerNivel);
 				ParametrosDeExplosionArgs parametrosRecursoPrimerNivel = new ParametrosDeExplosionArgs(NivelDeExplosion.RecursosBasicos);
-				Dictionary<RenglonDePresupuesto, List<RenglonDePresupuesto>> explotacionConceptoAConceptoMaterial = new Dictionary<RenglonDePresupuesto, List<RenglonDePresupuesto>>();
 
 				servicioPrimerNivel = new ServicioExplosionPorConcepto(reporte.ProjectContext.ProjectSessionId, parametrosConceptoPrimerNivel);
 				explosionXConceptoPrimerNivel = servicioPrimerNivel.ExplotarConceptosParaAcumuladores(new List<int>(), calcularConCantidadExtra);
