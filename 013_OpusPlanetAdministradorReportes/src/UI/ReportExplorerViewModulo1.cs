@@ -31,11 +31,7 @@ namespace Opus.Planet.AdministradorReportes.UI
         {
             SettingsModulo1 settings = new SettingsModulo1();
 
-            String currentFolder;
-
-            currentFolder = settings.ExplorerReportParams.PathCarpetaRaiz;
-
-            base.Init(currentFolder, ".rm1x");
+            base.Init(settings.ExplorerReportParams.PathCarpetaRaiz, ".rm1x");
 
             ApplicationModel applicationModel =
             IocContainer.Instance.GetContainer().Resolve<ApplicationModel>();
