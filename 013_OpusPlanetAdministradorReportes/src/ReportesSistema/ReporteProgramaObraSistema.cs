@@ -190,9 +190,9 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema {
 
       if (row != null) {
 
-        var tabla = ((Band)sender).AllControls<XRTableRow>().FirstOrDefault();
+        var xtraTableRow = ((Band)sender).AllControls<XRTableRow>().FirstOrDefault();
         // A detail band without a table row has nothing to format.
-        if (tabla == null) {
+        if (xtraTableRow == null) {
           return;
         }
 
@@ -213,7 +213,7 @@ namespace Opus.Planet.AdministradorReportes.ReportesSistema {
             if (prw != null) {
               // Keeps the family and style from the view but the size of the band's table, so the
               // copied format does not resize the printed layout.
-              prw.Font = new System.Drawing.Font(prw.Font.FontFamily, tabla.Font.Size, prw.Font.Style);
+              prw.Font = new System.Drawing.Font(prw.Font.FontFamily, xtraTableRow.Font.Size, prw.Font.Style);
               (new ServicioManejoDeTags<ReporteModulo1Base>(this)).ProcesarFormatoRowInControl(((sender as DetailBand).Report).Controls[0], prw, Configuracion.AplicarColor == ColorEnImpresion.FormatoDePresentacion, OnProcessControlToFormatRow);
             }
           }
