@@ -130,8 +130,8 @@ namespace OPUSWebUpdaterUC
         {
             // The first row of the table serves as a sample for the column layout. If the table is
             // empty, nothing is inserted and the item is silently skipped.
-            string insertString = string.Format("SELECT TOP 1 * FROM {0} ORDER BY prefijo ASC", dbname);
-            OleDbDataAdapter adapter = new OleDbDataAdapter(insertString, (OleDbConnection)conexion);
+            string selectString = string.Format("SELECT TOP 1 * FROM {0} ORDER BY prefijo ASC", dbname);
+            OleDbDataAdapter adapter = new OleDbDataAdapter(selectString, (OleDbConnection)conexion);
             if (((OleDbConnection)conexion).State != ConnectionState.Open)
                 ((OleDbConnection)conexion).Open();
             DataTable dt = new DataTable();
@@ -149,12 +149,12 @@ namespace OPUSWebUpdaterUC
 
                 // Parameters are positional. They must be added in the order of the placeholders:
                 // description (item[1]), price (item[2]), then key (item[0]).
-                string insertString2 = string.Format("INSERT INTO {0} (Descripcio, precio, CLV_BDOPUS, {1}) VALUES (?,?,?, {2})",
+                string insertString = string.Format("INSERT INTO {0} (Descripcio, precio, CLV_BDOPUS, {1}) VALUES (?,?,?, {2})",
                     dbname,
                     columnNames,
                     defaultValues
                     );
-                OleDbCommand command = new OleDbCommand(insertString2, (OleDbConnection)conexion);
+                OleDbCommand command = new OleDbCommand(insertString, (OleDbConnection)conexion);
                 command.Parameters.AddWithValue("?", item[1]);
                 command.Parameters.AddWithValue("?", item[2]);
                 command.Parameters.AddWithValue("?", item[0]);
