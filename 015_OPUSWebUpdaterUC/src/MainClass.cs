@@ -63,8 +63,7 @@ namespace OPUSWebUpdaterUC
                 index++;
             }
             // The ids go out in the same order as the matching document rows.
-            byte[][] files = this.EcoServer.FileTransferById(IDArray, out Names);
-            return files;
+            return this.EcoServer.FileTransferById(IDArray, out Names);
         }
 
         private DataSet GetInsumosData(string[] thisCodes, int CountryId, string[] RegionsArr)
