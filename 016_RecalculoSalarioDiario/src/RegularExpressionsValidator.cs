@@ -25,14 +25,12 @@ namespace RecalculoSalarioDiario
 
         public static bool ValidaRegEx(string expresion, string RegEx)
         {
-            var valido = ValidaExpresion(expresion, RegEx);
-            return valido;
+            return ValidaExpresion(expresion, RegEx);
         }
 
         public static bool ValidaEMail(string expresion)
         {
-            var valido = ValidaExpresion(expresion, ExpresionEMail);
-            return valido;
+            return ValidaExpresion(expresion, ExpresionEMail);
         }
 
         /// <summary>
