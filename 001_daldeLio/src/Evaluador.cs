@@ -43,8 +43,7 @@ namespace daldeLio
                 throw new Exception( errores.ToString() );
             }
             Object evaluadorObj = resultado.CompiledAssembly.CreateInstance("daldeLio.ClaseComodin");
-            object obj = evaluadorObj.GetType().GetMethod( "MetodoComodin" ).Invoke(evaluadorObj,null);
-            return obj;
+            return evaluadorObj.GetType().GetMethod( "MetodoComodin" ).Invoke(evaluadorObj,null);
         }
         public static object evalVB(string Expresion)
         {
@@ -81,8 +80,7 @@ namespace daldeLio
                 throw new Exception( errores.ToString() );
             }
             Object evaluadorObj = resultado.CompiledAssembly.CreateInstance("daldeLio.ClaseComodin");
-            object obj = evaluadorObj.GetType().GetMethod( "MetodoComodin" ).Invoke(evaluadorObj,null);
-            return obj;
+            return evaluadorObj.GetType().GetMethod( "MetodoComodin" ).Invoke(evaluadorObj,null);
         }
     }
 }
