@@ -24,12 +24,12 @@ namespace Opus.BusinessDomain.Escalatorias
         { 
             // Quantity is rounded to matrix places before multiplying, so the amount can differ
             // from rounding the raw product once.
-            get { return (Cantidad.Precision((int)DecInfo.CantidadesEnMatrices) * CostoDeContrato).Precision((int)DecInfo.Costos); }
+            get { return (Cantidad.Precision(DecInfo.CantidadesEnMatrices) * CostoDeContrato).Precision(DecInfo.Costos); }
         }
        
         public virtual decimal ImporteDeAjuste
         {
-            get { return (Cantidad.Precision((int)DecInfo.CantidadesEnMatrices) * CostoDeAjuste).Precision((int)DecInfo.Costos); }
+            get { return (Cantidad.Precision(DecInfo.CantidadesEnMatrices) * CostoDeAjuste).Precision(DecInfo.Costos); }
         }
 
         public virtual decimal FactorDeParticipacion

@@ -1287,13 +1287,13 @@ namespace Opus.BusinessDomain.Recursos
             // quantity decimals, and the result is rounded to the cost decimals. For example,
             // labour of 1000.00 with a Rendimiento of 8 gives 125.00. A Rendimiento that rounds to
             // zero makes the decimal division throw DivideByZeroException.
-            Matriz.TotalDeManoDeObraMn = (Matriz.TotalDeManoDeObraMn / (Rendimiento.Precision((int)decimalesInfo.CantidadesEnMatrices))).Precision((int)decimalesInfo.Costos);
-            Matriz.TotalDeManoDeObraMe = (Matriz.TotalDeManoDeObraMe / (Rendimiento.Precision((int)decimalesInfo.CantidadesEnMatrices))).Precision((int)decimalesInfo.Costos);
-            Matriz.TotalDeManoDeObra = (Matriz.TotalDeManoDeObra / (Rendimiento.Precision((int)decimalesInfo.CantidadesEnMatrices))).Precision((int)decimalesInfo.Costos);
+            Matriz.TotalDeManoDeObraMn = (Matriz.TotalDeManoDeObraMn / (Rendimiento.Precision(decimalesInfo.CantidadesEnMatrices))).Precision(decimalesInfo.Costos);
+            Matriz.TotalDeManoDeObraMe = (Matriz.TotalDeManoDeObraMe / (Rendimiento.Precision(decimalesInfo.CantidadesEnMatrices))).Precision(decimalesInfo.Costos);
+            Matriz.TotalDeManoDeObra = (Matriz.TotalDeManoDeObra / (Rendimiento.Precision(decimalesInfo.CantidadesEnMatrices))).Precision(decimalesInfo.Costos);
 
-            Matriz.TotalDeEquipoMn = (Matriz.TotalDeEquipoMn / (Rendimiento.Precision((int)decimalesInfo.CantidadesEnMatrices))).Precision((int)decimalesInfo.Costos);
-            Matriz.TotalDeEquipoMe = (Matriz.TotalDeEquipoMe / (Rendimiento.Precision((int)decimalesInfo.CantidadesEnMatrices))).Precision((int)decimalesInfo.Costos);
-            Matriz.TotalDeEquipo = (Matriz.TotalDeEquipo / (Rendimiento.Precision((int)decimalesInfo.CantidadesEnMatrices))).Precision((int)decimalesInfo.Costos);
+            Matriz.TotalDeEquipoMn = (Matriz.TotalDeEquipoMn / (Rendimiento.Precision(decimalesInfo.CantidadesEnMatrices))).Precision(decimalesInfo.Costos);
+            Matriz.TotalDeEquipoMe = (Matriz.TotalDeEquipoMe / (Rendimiento.Precision(decimalesInfo.CantidadesEnMatrices))).Precision(decimalesInfo.Costos);
+            Matriz.TotalDeEquipo = (Matriz.TotalDeEquipo / (Rendimiento.Precision(decimalesInfo.CantidadesEnMatrices))).Precision(decimalesInfo.Costos);
             // The grand totals are summed again after the division, so they include the adjusted
             // labour and equipment amounts. The material, tool, auxiliary, concept, contract and
             // freight totals are not divided.
