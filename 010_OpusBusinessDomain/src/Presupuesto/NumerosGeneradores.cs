@@ -95,9 +95,9 @@ namespace Opus.BusinessDomain.Presupuesto
                                 Ancho == "0" ? 1 : Convert.ToDecimal(Ancho)),
                             Piezas == 0 ? 1 : Piezas),
                         1,
-                        (int)decInfo.CantidadesEnPresupuesto,
-                        (int)decInfo.CantidadesEnPresupuesto,
-                        (int)decInfo.CantidadesEnPresupuesto);
+                        decInfo.CantidadesEnPresupuesto,
+                        decInfo.CantidadesEnPresupuesto,
+                        decInfo.CantidadesEnPresupuesto);
                 }
                 else
                 {
