@@ -99,7 +99,7 @@ namespace Opus.BusinessDomain
                     distConvertida = ServicioConversionDistribucion.ConvertirAMontos(distOrdenada,
                                                                                             salario,
                                                                                             total,
-                                                                                            (int)decimalesInfo.Costos,
+                                                                                            decimalesInfo.Costos,
                                                                                             0);
                     masc = mascaraParaMontos;
                     break;
@@ -109,7 +109,7 @@ namespace Opus.BusinessDomain
                     distConvertida = ServicioConversionDistribucion.ConvertirCantidades(distOrdenada,
                                                                                                salario,
                                                                                                numeroJornadas,
-                                                                                               (int)decimalesInfo.CantidadesEnMatrices);
+                                                                                               decimalesInfo.CantidadesEnMatrices);
                     masc = mascaraParaCantidades;
                     break;
 
