@@ -128,12 +128,12 @@ namespace Opus.BusinessDomain
             RevisaPeriodicidadActual(unaPeriodicidad);
             // Monthly headers show only month and year; other periodicities show the full start
             // date. Each header ends in '|', matching one value cell.
-            string sfi = (unaPeriodicidad == Periodicidad.Mensual ? "{0:MMM-yyyy}|" : "{0:dd-MMM-yyyy}|");
+            string formatoDeEncabezado = (unaPeriodicidad == Periodicidad.Mensual ? "{0:MMM-yyyy}|" : "{0:dd-MMM-yyyy}|");
 
             StringBuilder periodosProg = new StringBuilder();
             foreach (Periodo periodo in periodosProgramados)
             {
-                periodosProg.AppendFormat(sfi, periodo.Inicio);
+                periodosProg.AppendFormat(formatoDeEncabezado, periodo.Inicio);
             }
 
             return periodosProg.ToString();
@@ -162,7 +162,7 @@ namespace Opus.BusinessDomain
             DateTime menor = new DateTime(1900, 1, 1);
             DateTime mayor = new DateTime(1900, 1, 1);
 
-            StringBuilder sfi = new StringBuilder();
+            StringBuilder celdas = new StringBuilder();
 
             foreach (KeyValuePair<DateTime, decimal> kv in distribuciones)
             {
@@ -184,7 +184,7 @@ namespace Opus.BusinessDomain
                 foreach (Periodo periodo in periodosProgramados)
                 {
                    if (periodo.Inicio < rangoDist.Inferior)
-                        sfi.Append(string.Format("{0}|", -1m));
+                        celdas.Append(string.Format("{0}|", -1m));
                 }
             }
 
@@ -196,10 +196,10 @@ namespace Opus.BusinessDomain
                 // mascaraParaPorcentajes is not used here.
                 formato = esPorcentaje ? "{0:#0.000000}|  " : formato;
 
-                sfi.AppendFormat(formato, valor);
+                celdas.AppendFormat(formato, valor);
             }
             // Returns null rather than an empty string when no cell was written.
-            return sfi.Length != 0 ? sfi.ToString() : null;
+            return celdas.Length != 0 ? celdas.ToString() : null;
         }
 
         private void InicializarMascaras()
