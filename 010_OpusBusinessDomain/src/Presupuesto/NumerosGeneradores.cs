@@ -162,8 +162,8 @@ namespace Opus.BusinessDomain.Presupuesto
                 return decimal.Zero;
 
             // The same values are exposed both as the context object and as named variables.
-            f<decimal, decimal, decimal, int, int> funcion =
-                new f<decimal, decimal, decimal, int, int>(
+            DimensionesDeGenerador<decimal, decimal, decimal, int, int> dimensiones =
+                new DimensionesDeGenerador<decimal, decimal, decimal, int, int>(
                     !string.IsNullOrEmpty(Alto) ? Convert.ToDecimal(Alto) : decimal.Zero,
                     !string.IsNullOrEmpty(Largo) ? Convert.ToDecimal(Largo) : decimal.Zero,
                     !string.IsNullOrEmpty(Ancho) ? Convert.ToDecimal(Ancho) : decimal.Zero,
@@ -182,7 +182,7 @@ namespace Opus.BusinessDomain.Presupuesto
 
             try
             {
-                var result = ExpressionEvaluator.GetValue(funcion, ExpresionCantidadGeneradores, variables);
+                var result = ExpressionEvaluator.GetValue(dimensiones, ExpresionCantidadGeneradores, variables);
 
                 decimal resultado=0;
                 // A result that does not parse as decimal becomes zero; parsing uses the current

@@ -8,9 +8,9 @@ namespace Opus.BusinessDomain.Services
     }
 
     /// <summary>The dimensions of a quantity generator as the context an expression is evaluated on.</summary>
-    public class f<T1, T2, T3, T4, T5>
+    public class DimensionesDeGenerador<T1, T2, T3, T4, T5>
     {
-        public f(T1 alto, T2 largo, T3 ancho, T4 piezas, T5 peso)
+        public DimensionesDeGenerador(T1 alto, T2 largo, T3 ancho, T4 piezas, T5 peso)
         {
             Alto = alto;
             Largo = largo;
