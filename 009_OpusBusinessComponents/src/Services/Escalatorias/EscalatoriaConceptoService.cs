@@ -493,7 +493,7 @@ namespace Opus.BusinessComponents.Services.Escalatorias
             PresupuestoObra presupuesto = renglon.PresupuestoBase;
             // The type of the row decides whether the execution query targets an auxiliary
             // movement.
-            Boolean concepto1 = renglon is RenglonMovimientoAuxiliarDePresupuesto;
+            Boolean esMovimientoAuxiliar = renglon is RenglonMovimientoAuxiliarDePresupuesto;
 
             // With declared periods, the quantity comes from the execution query up to the
             // escalation date. Without them, it is quantity × percentage to execute / 100; for
@@ -525,7 +525,7 @@ namespace Opus.BusinessComponents.Services.Escalatorias
                 predicate.StaffDocumentGroupId = (Int32)TipoDocumentoDeObra.PeriodosDeclarados;
                 //Se modifico para que no filtrara por porcentaje ejecución
                 predicate.FiltrarPorPorcentajeEjecucion = false;
-                predicate.EsMovimientoAuxiliarDestino = concepto1;
+                predicate.EsMovimientoAuxiliarDestino = esMovimientoAuxiliar;
                 predicate.FromWithPrefix = "ConceptoEjecucion";
                 predicate.WherePrefix = "ConceptoEjecucion";
                 predicate.SelectThisWithPrefix = "ConceptoEjecucion";
