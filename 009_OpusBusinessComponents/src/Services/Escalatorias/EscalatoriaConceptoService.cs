@@ -72,34 +72,34 @@ namespace Opus.BusinessComponents.Services.Escalatorias
                     escalatoria.Id = escalatoriaMaster.Id;
                     foreach (EscalatoriaConceptoRow row in rows.Where(e => e.Selected))
                     {
-                        foreach (RenglonDePresupuesto r1 in agrupadores.Where((a, i) => rows[i] == row))
+                        foreach (RenglonDePresupuesto agrupador in agrupadores.Where((a, i) => rows[i] == row))
                         {
                             currentEscalatoriaConcepto = new EscalatoriaConcepto();
                             currentEscalatoriaConcepto.Escalatoria = escalatoria;
 
-                            Decimal cantidadOriginal = this.ObtenerCantidadPorEjecutar(r1,
+                            Decimal cantidadOriginal = this.ObtenerCantidadPorEjecutar(agrupador,
                                 Opus.BusinessDomain.Utils.GetDateFromString(escalatoriaMaster.FechaEscalatoria));
 
                             currentEscalatoriaConcepto.Porcentaje = row.PorcentajeEscalatoria;
                             // Importe = quantity × insumos / 100 × percentage. For example, 10 ×
                             // 500 / 100 × 4 = 200.
-                            currentEscalatoriaConcepto.Importe = (cantidadOriginal * r1.Insumos / 100) * row.PorcentajeEscalatoria;
+                            currentEscalatoriaConcepto.Importe = (cantidadOriginal * agrupador.Insumos / 100) * row.PorcentajeEscalatoria;
 
                             // The number of decimals depends on the concept's detailed insumos.
                             // IVA is computed from the rounded amount and is rounded only after
                             // the totals have been accumulated.
-                            Decimal decimales = decInfo.ObtenerDecimalesImporte(r1.InsumosDetalle);
+                            Decimal decimales = decInfo.ObtenerDecimalesImporte(agrupador.InsumosDetalle);
                             currentEscalatoriaConcepto.Importe = currentEscalatoriaConcepto.Importe.ToDecimal(decimales);
-                            currentEscalatoriaConcepto.IVA = (currentEscalatoriaConcepto.Importe.Value) * (r1.Iva / 100);
+                            currentEscalatoriaConcepto.IVA = (currentEscalatoriaConcepto.Importe.Value) * (agrupador.Iva / 100);
 
                             escalatoria.IVA += currentEscalatoriaConcepto.IVA.Value;
                             escalatoria.Total += currentEscalatoriaConcepto.Importe.ToDouble();
 
-                            currentEscalatoriaConcepto.NumeroConcepto = r1.CodigoDeConcepto;
-                            currentEscalatoriaConcepto.Descripcion = r1.Descripcion;
-                            currentEscalatoriaConcepto.AreaExterna = r1.AreaEx;
+                            currentEscalatoriaConcepto.NumeroConcepto = agrupador.CodigoDeConcepto;
+                            currentEscalatoriaConcepto.Descripcion = agrupador.Descripcion;
+                            currentEscalatoriaConcepto.AreaExterna = agrupador.AreaEx;
                             currentEscalatoriaConcepto.IVA = currentEscalatoriaConcepto.IVA.ToDecimal(decimales);
-                            currentEscalatoriaConcepto.RenglonPresupuesto = r1;
+                            currentEscalatoriaConcepto.RenglonPresupuesto = agrupador;
 
                             this.Daos.EscalatoriaConceptoDao.Save(currentEscalatoriaConcepto);
                         }
