@@ -26,7 +26,7 @@ namespace BudgetExport
             }
             // One component is produced for each matching price item, so a single row can yield
             // several components or none.
-            foreach (DataRow row in ((DataAccess)connection).akd(query).Rows)
+            foreach (DataRow row in ((DataAccess)connection).GetDataTable(query).Rows)
             {
                 foreach (TablaP matrix in FindPriceItemsById(Convert.ToInt32(row["MatrizDeRecursosId"])))
                 {
@@ -96,7 +96,7 @@ namespace BudgetExport
             // Only type-3 rows are used as starting points. They are not exported themselves, only
             // their children.
             String query = "SELECT * FROM RenglonDePresupuesto WHERE TipoRenglonPresupuesto = 3 order by Indice";
-            foreach (DataRow row in ((DataAccess)connection).akd(query).Rows)
+            foreach (DataRow row in ((DataAccess)connection).GetDataTable(query).Rows)
             {
                 ExportChildLines(row, ref index, nuevosRegistros, controlIndex);
             }
@@ -107,7 +107,7 @@ namespace BudgetExport
         private void ExportChildLines(DataRow parentRow, ref int index, IDictionary<string, TablaP> nuevosRegistros, IDictionary<string, int> controlIndex)
         {
             String query = String.Format("SELECT * FROM RenglonDePresupuesto WHERE RenglonPadreId = {0} order by Indice", Convert.ToInt32(parentRow["RenglonDePresupuestoId"]));
-            foreach (DataRow row in ((DataAccess)connection).akd(query).Rows)
+            foreach (DataRow row in ((DataAccess)connection).GetDataTable(query).Rows)
             {
                 ExportBudgetLine(row, ref index, nuevosRegistros, controlIndex);
             }
@@ -212,7 +212,7 @@ namespace BudgetExport
                     if (original.Descripcio.Trim() != row["Descripcion"].ToString().Trim())
                     {
                         String query = String.Format("SELECT * FROM RenglonDePresupuesto WHERE RecursoConceptoId = {0}  ORDER BY Indice", Convert.ToInt32(row["RecursoConceptoId"]));
-                        DataTable rows = ((DataAccess)connection).akd(query);
+                        DataTable rows = ((DataAccess)connection).GetDataTable(query);
                         // When several lines share the resource, each differing description gets
                         // its own copy so the shared original stays unchanged.
                         if (rows.Rows.Count > 1)
@@ -373,7 +373,7 @@ namespace BudgetExport
         private void ApplyMatrixYields()
         {
             String query = "SELECT * FROM MatrizDeRecursos";
-            foreach (DataRow row in ((DataAccess)connection).akd(query).Rows)
+            foreach (DataRow row in ((DataAccess)connection).GetDataTable(query).Rows)
             {
                 TablaN section = FindSectionById(Convert.ToInt32(row["MatrizDeRecursosId"]));
                 if (section == null)

@@ -13,7 +13,7 @@ namespace BudgetExport
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static DataTable ReadRecordField(object connection, string sql)
         {
-            return ((DataAccess)connection).akd(sql);
+            return ((DataAccess)connection).GetDataTable(sql);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

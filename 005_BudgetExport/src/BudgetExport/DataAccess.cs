@@ -24,7 +24,7 @@ namespace h
         }
 
         /// <summary>The rows a query returns.</summary>
-        public DataTable akd(string sql)
+        public DataTable GetDataTable(string sql)
         {
             var table = new DataTable();
             using (var adapter = new NpgsqlDataAdapter(sql, connection))
