@@ -11,7 +11,7 @@ namespace BudgetExport
     public partial class BudgetExporter
     {
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static DataTable ReadRecordField(object connection, string sql)
+        internal static DataTable QueryTable(object connection, string sql)
         {
             return ((DataAccess)connection).GetDataTable(sql);
         }

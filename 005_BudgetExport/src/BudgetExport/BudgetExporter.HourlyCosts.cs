@@ -121,7 +121,7 @@ namespace BudgetExport
             DataTable dtRelacion;
 
             cComando = "SELECT * FROM CostoHorario WHERE RecursoId = " + hojaId;
-            dtRelacion = (DataTable)ReadRecordField(connection, cComando);
+            dtRelacion = (DataTable)QueryTable(connection, cComando);
             AddRowsFromTable(hojaId, dtRelacion);
         }
 
@@ -206,7 +206,7 @@ namespace BudgetExport
             // back empty.
             cComando = "SELECT * FROM Recurso LEFT OUTER JOIN ManoDeObra ON Recurso.RecursoId = ManoDeObra.RecursoId WHERE Recurso.RecursoId = " + recursoId;
 
-            dt = (DataTable)ReadRecordField(connection, cComando);
+            dt = (DataTable)QueryTable(connection, cComando);
             LoadResources(dt);
         }
 

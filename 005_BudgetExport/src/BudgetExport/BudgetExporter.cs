@@ -168,9 +168,9 @@ namespace BudgetExport
         {
             if (this.projectTable == null)
             {
-                this.projectTable = ReadRecordField(connection, "SELECT Autor, FechaCreacion, FechaFinProyecto, FechaFinProyecto, Descripcion, ConcursoFechaDeConcurso, ConcursoNumero, CalculosDecimalesEnCantidadesMatrices, CalculosDecimalesEnCantidadesPresupuesto, CalculosDecimalesEnCostos, CalculosDecimalesEnPorcentajes, CalculosNombreImpuesto, CalculosPorcentajeImpuesto, Calle, Ciudad, IndirectoOficina, IndirectoCampo, Financiamiento, Utilidad, CargosAdicionales, OtrosPorcentajes FROM ProyectoPropuesta");
+                this.projectTable = QueryTable(connection, "SELECT Autor, FechaCreacion, FechaFinProyecto, FechaFinProyecto, Descripcion, ConcursoFechaDeConcurso, ConcursoNumero, CalculosDecimalesEnCantidadesMatrices, CalculosDecimalesEnCantidadesPresupuesto, CalculosDecimalesEnCostos, CalculosDecimalesEnPorcentajes, CalculosNombreImpuesto, CalculosPorcentajeImpuesto, Calle, Ciudad, IndirectoOficina, IndirectoCampo, Financiamiento, Utilidad, CargosAdicionales, OtrosPorcentajes FROM ProyectoPropuesta");
             }
-            // The cache field is typed object, so this cast relies on ReadRecordField returning a
+            // The cache field is typed object, so this cast relies on QueryTable returning a
             // DataTable.
             return (DataTable)this.projectTable;
         }
@@ -179,7 +179,7 @@ namespace BudgetExport
         {
             if (this.clientTable == null)
             {
-                this.clientTable = ReadRecordField(connection, "SELECT Nombre, Division1, Division2, Division3, Division4 FROM Cliente");
+                this.clientTable = QueryTable(connection, "SELECT Nombre, Division1, Division2, Division3, Division4 FROM Cliente");
             }
             return (DataTable)this.clientTable;
         }
@@ -188,7 +188,7 @@ namespace BudgetExport
         {
             if (this.contactTable == null)
             {
-                this.contactTable = ReadRecordField(connection, "SELECT Nombre, Cargo FROM ResponsableCliente");
+                this.contactTable = QueryTable(connection, "SELECT Nombre, Cargo FROM ResponsableCliente");
             }
             return (DataTable)this.contactTable;
         }
@@ -197,7 +197,7 @@ namespace BudgetExport
         {
             if (this.equipmentTable == null)
             {
-                this.equipmentTable = ReadRecordField(connection, "SELECT TipoDeCalculoCargosFijos, PrimaSeguroAnualMoneda1, PermitirAnalisisEnRentaEquipo FROM ConfiguracionEquipo");
+                this.equipmentTable = QueryTable(connection, "SELECT TipoDeCalculoCargosFijos, PrimaSeguroAnualMoneda1, PermitirAnalisisEnRentaEquipo FROM ConfiguracionEquipo");
             }
             return (DataTable)this.equipmentTable;
         }
@@ -206,7 +206,7 @@ namespace BudgetExport
         {
             if (this.equipmentFactorTable == null)
             {
-                this.equipmentFactorTable = ReadRecordField(connection, "SELECT FactorEquipoCHId, ConfiguracionEquipoId, PorcentajeEnEspera, PorcentajeInactivo, Formula, FormulaAlias FROM ConfiguracionFactorEquipoCH");
+                this.equipmentFactorTable = QueryTable(connection, "SELECT FactorEquipoCHId, ConfiguracionEquipoId, PorcentajeEnEspera, PorcentajeInactivo, Formula, FormulaAlias FROM ConfiguracionFactorEquipoCH");
             }
             return (DataTable)this.equipmentFactorTable;
         }
@@ -215,7 +215,7 @@ namespace BudgetExport
         {
             if (this.currencyTable == null)
             {
-                this.currencyTable = ReadRecordField(connection, "SELECT Indice,Nombre,Abreviacion,Simbolo,Fraccion,TipoDeCambio FROM MonedaPropuesta");
+                this.currencyTable = QueryTable(connection, "SELECT Indice,Nombre,Abreviacion,Simbolo,Fraccion,TipoDeCambio FROM MonedaPropuesta");
             }
             return (DataTable)this.currencyTable;
         }
@@ -224,7 +224,7 @@ namespace BudgetExport
         {
             if (this.budgetSheetTable == null)
             {
-                this.budgetSheetTable = ReadRecordField(connection, "SELECT CantidadesEnAgrupadores FROM HojaDePresupuesto");
+                this.budgetSheetTable = QueryTable(connection, "SELECT CantidadesEnAgrupadores FROM HojaDePresupuesto");
             }
             return (DataTable)this.budgetSheetTable;
         }
