@@ -112,7 +112,7 @@ namespace BudgetExport
         DataRow LoadHourlyCostRow(int n)
         {
             string n2 = "SELECT r.CostoUnitarioMn ValorDeAdquisicionMn, r.CostoUnitarioMe ValorDeAdquisicionMe, c.* FROM CostoHorario c LEFT OUTER JOIN Recurso r ON c.InsumoValorDeAdquisicionId = r.RecursoId WHERE c.RecursoId = " + n;
-            DataTable table = (DataTable)QueryTable(connection, n2);
+            DataTable table = QueryTable(connection, n2);
             // Returns null when the resource has no hourly cost row; callers must check for it.
             if (table.Rows.Count == 0)
             {
@@ -159,7 +159,7 @@ namespace BudgetExport
         void LoadCurrencyId()
         {
             string n = "SELECT MonedaPropuestaId FROM MonedaPropuesta WHERE Indice = 1";
-            DataTable table = (DataTable)QueryTable(connection, n);
+            DataTable table = QueryTable(connection, n);
             if (table.Rows.Count != 0)
             {
                 currencyId = Convert.ToInt32(table.Rows[0]["MonedaPropuestaId"]);
@@ -173,7 +173,7 @@ namespace BudgetExport
         {
             string n2 = "select Nombre, ValorMn from Sobrecosto where RenglonDePresupuestoId = {0}";
             n2 = string.Format(n2, n);
-            DataTable table = (DataTable)QueryTable(connection, n2);
+            DataTable table = QueryTable(connection, n2);
             return ReadOverheads(table);
         }
 
@@ -284,7 +284,7 @@ namespace BudgetExport
             // then drops those null rows, so only general overheads of type 0 remain.
             string currentSql = "select Nombre, ValorMn from Sobrecosto SC right join HojaDePresupuesto HP on SC.HojaDePresupuestoId = HP.HojaDeP" +
                 "resupuestoId where SC.Tipo = 0";
-            DataTable table = (DataTable)QueryTable(connection, currentSql);
+            DataTable table = QueryTable(connection, currentSql);
             return ReadOverheads(table);
         }
 
@@ -297,7 +297,7 @@ namespace BudgetExport
             LoadCurrencyId();
 
             var currentSql = "SELECT * FROM Recurso LEFT OUTER JOIN ManoDeObra ON Recurso.RecursoId = ManoDeObra.RecursoId";
-            DataTable table = (DataTable)QueryTable(connection, currentSql);
+            DataTable table = QueryTable(connection, currentSql);
             LoadResources(table);
             // Budget lines come after resources, and component passes follow them. The false pass
             // runs before the true pass, and yields and tables are applied last once all rows

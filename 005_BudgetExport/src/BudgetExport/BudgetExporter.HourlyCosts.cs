@@ -121,7 +121,7 @@ namespace BudgetExport
             DataTable dtRelacion;
 
             cComando = "SELECT * FROM CostoHorario WHERE RecursoId = " + hojaId;
-            dtRelacion = (DataTable)QueryTable(connection, cComando);
+            dtRelacion = QueryTable(connection, cComando);
             AddRowsFromTable(hojaId, dtRelacion);
         }
 
@@ -206,7 +206,7 @@ namespace BudgetExport
             // back empty.
             cComando = "SELECT * FROM Recurso LEFT OUTER JOIN ManoDeObra ON Recurso.RecursoId = ManoDeObra.RecursoId WHERE Recurso.RecursoId = " + recursoId;
 
-            dt = (DataTable)QueryTable(connection, cComando);
+            dt = QueryTable(connection, cComando);
             LoadResources(dt);
         }
 
