@@ -336,15 +336,15 @@ namespace BudgetExport
             // with a "P" suffix.
             String connectionString = String.Format((string)connectionKey, connectionSettings);
             VfpRepository repository = new VfpRepository();
-            ApplyHelperText(repository, connectionString);
-            OleDbCommand command = (OleDbCommand)ReadHelperValue(repository);
+            ConnectRepository(repository, connectionString);
+            OleDbCommand command = (OleDbCommand)CreateRepositoryCommand(repository);
             // Values are passed as OLE DB positional parameters. Their order must match the two
             // "?" marks, because the names are ignored.
             command.CommandText = String.Format("UPDATE '{0}P' SET Descripcio = ? WHERE Nombre = ?", connectionSettings);
             command.Parameters.AddWithValue("@descripcio", description);
             command.Parameters.AddWithValue("@nombre", key);
-            ApplyHelperCommand(repository, command);
-            InvokeHelperStep(repository);
+            RunRepositoryCommand(repository, command);
+            DisconnectRepository(repository);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

@@ -232,16 +232,16 @@ namespace BudgetExport
 
         /// <summary>
         /// connection must be a string, and it goes to Connect on the same repository that
-        /// InvokeHelperStep later disconnects.
+        /// DisconnectRepository later disconnects.
         /// </summary>
-        internal static void ApplyHelperText(object repository, object connection)
+        internal static void ConnectRepository(object repository, object connection)
         {
             ((VfpRepository)repository).Connect((string)connection);
         }
 
-        internal static object ReadHelperValue(object repository)
+        internal static object CreateRepositoryCommand(object repository)
         {
-            // GetCommandParameters and ApplyHelperCommand later cast the result to OleDbCommand,
+            // GetCommandParameters and RunRepositoryCommand later cast the result to OleDbCommand,
             // so it must be an OleDbCommand for those calls to succeed.
             return ((VfpRepository)repository).CreateCommand2();
         }
@@ -266,15 +266,15 @@ namespace BudgetExport
             return ((OleDbParameterCollection)parameters).AddWithValue((string)name, value);
         }
 
-        internal static void ApplyHelperCommand(object repository, object command)
+        internal static void RunRepositoryCommand(object repository, object command)
         {
             ((VfpRepository)repository).RunCommand((OleDbCommand)command);
         }
 
         /// <summary>
-        /// Pairs with ApplyHelperText on the same repository.
+        /// Pairs with ConnectRepository on the same repository.
         /// </summary>
-        internal static void InvokeHelperStep(object repository)
+        internal static void DisconnectRepository(object repository)
         {
             ((VfpRepository)repository).Disconnect();
         }
