@@ -568,7 +568,7 @@ namespace BudgetExport
         /// null throws NullReferenceException.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static decimal ReadAjl(object totals)
+        internal static decimal ReadOfficeIndirect(object totals)
         {
             return ((CostTotals)totals).IndirectoOficina;
         }
@@ -580,7 +580,7 @@ namespace BudgetExport
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static decimal ReadAjn(object totals)
+        internal static decimal ReadFinancing(object totals)
         {
             return ((CostTotals)totals).Financiamiento;
         }
@@ -604,7 +604,7 @@ namespace BudgetExport
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static decimal ReadAjr(object totals)
+        internal static decimal ReadAdditionalCharges(object totals)
         {
             return ((CostTotals)totals).CargosAdicionales;
         }
@@ -616,7 +616,7 @@ namespace BudgetExport
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static decimal ReadAjt(object totals)
+        internal static decimal ReadFieldIndirect(object totals)
         {
             return ((CostTotals)totals).IndirectoCampo;
         }

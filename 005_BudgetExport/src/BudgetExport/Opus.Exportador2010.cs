@@ -661,19 +661,19 @@ namespace BudgetExport
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void AccumulateFirst(object totals, decimal amount)
+        internal static void SetIndirectoOficina(object totals, decimal amount)
         {
             ((CostTotals)totals).IndirectoOficina = amount;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void AccumulateSecond(object totals, decimal amount)
+        internal static void SetIndirectoCampo(object totals, decimal amount)
         {
             ((CostTotals)totals).IndirectoCampo = amount;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void AccumulateThird(object totals, decimal amount)
+        internal static void SetFinanciamiento(object totals, decimal amount)
         {
             ((CostTotals)totals).Financiamiento = amount;
         }
@@ -685,7 +685,7 @@ namespace BudgetExport
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void AccumulateFourth(object totals, decimal amount)
+        internal static void SetCargosAdicionales(object totals, decimal amount)
         {
             ((CostTotals)totals).CargosAdicionales = amount;
         }
