@@ -703,15 +703,15 @@ namespace BudgetExport
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void WriteText(object writer, object text)
+        internal static void OpenDataAccess(object dataAccess, object connectionString)
         {
-            ((DataAccess)writer).Open((string)text);
+            ((DataAccess)dataAccess).Open((string)connectionString);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void Flush(object writer)
+        internal static void CloseDataAccess(object dataAccess)
         {
-            ((DataAccess)writer).Close();
+            ((DataAccess)dataAccess).Close();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
