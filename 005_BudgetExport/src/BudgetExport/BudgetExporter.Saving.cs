@@ -126,7 +126,7 @@ namespace BudgetExport
             LoadBudgetLine(task, row);
             SetStatusText("Programación: " + task.Descripcio);
             // Rows only collect here; they reach the table later through ExportTaskRecords.
-            budgetLines2.Add(task);
+            taskRows.Add(task);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -149,7 +149,7 @@ namespace BudgetExport
             ExportNRecords(repository);
             SetStatusText("Guardando programa de obra...                  ");
             // Schedule rows are written after the budget sheet and its groups, and read from
-            // budgetLines2, so FillTaskRow must have run for every schedule row before this call
+            // taskRows, so FillTaskRow must have run for every schedule row before this call
             // or the table is written empty.
             ExportTaskRecords(repository);
             SetStatusText("Actualizando equipos...                                 ");
@@ -332,7 +332,7 @@ namespace BudgetExport
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void ExportTaskRecords(VfpRepository openOpusOleDbConnection)
         {
-            ExportSheet(connectionSettings + "3", budgetLines2, openOpusOleDbConnection);
+            ExportSheet(connectionSettings + "3", taskRows, openOpusOleDbConnection);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

@@ -29,7 +29,7 @@ namespace BudgetExport
         List<Tabla1> budgetLines = null;
         List<TablaA> areaRecords = null;
         List<TablaN> nRecords = null;
-        List<Tabla3> budgetLines2 = null;
+        List<Tabla3> taskRows = null;
         List<TablaJ> costRows = null;
 
         DistributionSerializer distributionSerializer;
@@ -57,7 +57,7 @@ namespace BudgetExport
             budgetLines = new List<Tabla1>();
             areaRecords = new List<TablaA>();
             nRecords = new List<TablaN>();
-            budgetLines2 = new List<Tabla3>();
+            taskRows = new List<Tabla3>();
             costRows = new List<TablaJ>();
             distributionSerializer = new DistributionSerializer();
 
@@ -142,12 +142,12 @@ namespace BudgetExport
 
         public List<Tabla3> GetBudgetLines()
         {
-            return this.budgetLines2;
+            return this.taskRows;
         }
 
         public void SetBudgetLines(List<Tabla3> value)
         {
-            this.budgetLines2 = value;
+            this.taskRows = value;
         }
 
         public List<TablaJ> GetJournalEntries()
