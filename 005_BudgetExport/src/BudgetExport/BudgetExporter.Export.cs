@@ -8,111 +8,111 @@ namespace BudgetExport
 {
     public partial class BudgetExporter
     {
-        private void BuildItemRows(TablaP n)
+        private void BuildItemRows(TablaP item)
         {
             // Builds a type 8 resource whose key is the item's key prefixed with "C.F.". It copies
             // the item's price, FSR, date and totals in each currency, and leaves every other
             // amount at zero.
-            TablaP o = new TablaP();
-            o.Oid = 0;
-            o.Prefijo = 8;
-            o.Nombre = "C.F. " + n.Nombre;
-            o.Unidad = string.Empty;
-            o.Basico = "S";
-            o.Fsr_minimo = string.Empty;
-            o.Precio = n.Precio;
-            o.Fsr = n.Fsr;
-            o.Fecha = n.Fecha;
-            o.Materiales = 0m;
-            o.Mano_deo = 0m;
-            o.Herramient = 0m;
-            o.Equipo = 0m;
-            o.Marca1 = string.Empty;
-            o.Marca2 = string.Empty;
-            o.Marca3 = string.Empty;
-            o.Marca4 = string.Empty;
-            o.Marca5 = "S";
-            o.Marca6 = string.Empty;
-            o.Descripcio = string.Empty;
-            o.Comentario = string.Empty;
-            o.Claveusuar = string.Empty;
-            o.Archifoto = string.Empty;
-            o.Acumulador = 0m;
-            o.Sal_base = 0m;
-            o.Punit = 0m;
-            o.Auxiliares = 0m;
-            o.Desccorta = string.Empty;
-            o.Totalmn = n.Totalmn;
-            o.Totalme = n.Totalme;
-            o.Catfsr = "FSROTR";
-            o.Ele_grupo = string.Empty;
-            o.Ele_refbas = string.Empty;
-            o.Ele_relbas = 0m;
-            o.Punitmn = 0m;
-            o.Punitme = 0m;
-            o.Sal_gra = 0m;
-            o.Pbasemn = n.Pbasemn;
-            o.A = 0m;
-            o.B = 0m;
-            o.C = 0m;
-            o.Pbaseme = n.Pbaseme;
-            o.D = 0m;
-            o.E = 0m;
-            o.F = 0m;
-            o.Peso = 0m;
-            o.Ctd_mob = 0m;
-            o.Wbs = string.Empty;
-            o.Wbs1 = string.Empty;
-            o.Clv_bdopus = "C.F. " + n.Nombre;
-            o.Clv_provee = string.Empty;
-            o.Perse = false;
-            o.Porgen = false;
+            TablaP resource = new TablaP();
+            resource.Oid = 0;
+            resource.Prefijo = 8;
+            resource.Nombre = "C.F. " + item.Nombre;
+            resource.Unidad = string.Empty;
+            resource.Basico = "S";
+            resource.Fsr_minimo = string.Empty;
+            resource.Precio = item.Precio;
+            resource.Fsr = item.Fsr;
+            resource.Fecha = item.Fecha;
+            resource.Materiales = 0m;
+            resource.Mano_deo = 0m;
+            resource.Herramient = 0m;
+            resource.Equipo = 0m;
+            resource.Marca1 = string.Empty;
+            resource.Marca2 = string.Empty;
+            resource.Marca3 = string.Empty;
+            resource.Marca4 = string.Empty;
+            resource.Marca5 = "S";
+            resource.Marca6 = string.Empty;
+            resource.Descripcio = string.Empty;
+            resource.Comentario = string.Empty;
+            resource.Claveusuar = string.Empty;
+            resource.Archifoto = string.Empty;
+            resource.Acumulador = 0m;
+            resource.Sal_base = 0m;
+            resource.Punit = 0m;
+            resource.Auxiliares = 0m;
+            resource.Desccorta = string.Empty;
+            resource.Totalmn = item.Totalmn;
+            resource.Totalme = item.Totalme;
+            resource.Catfsr = "FSROTR";
+            resource.Ele_grupo = string.Empty;
+            resource.Ele_refbas = string.Empty;
+            resource.Ele_relbas = 0m;
+            resource.Punitmn = 0m;
+            resource.Punitme = 0m;
+            resource.Sal_gra = 0m;
+            resource.Pbasemn = item.Pbasemn;
+            resource.A = 0m;
+            resource.B = 0m;
+            resource.C = 0m;
+            resource.Pbaseme = item.Pbaseme;
+            resource.D = 0m;
+            resource.E = 0m;
+            resource.F = 0m;
+            resource.Peso = 0m;
+            resource.Ctd_mob = 0m;
+            resource.Wbs = string.Empty;
+            resource.Wbs1 = string.Empty;
+            resource.Clv_bdopus = "C.F. " + item.Nombre;
+            resource.Clv_provee = string.Empty;
+            resource.Perse = false;
+            resource.Porgen = false;
             // The resource is added before the component line is built, because the line takes its
             // prefix, key, price and totals from it.
-            resources.Add(o);
+            resources.Add(resource);
 
-            TablaF n2 = new TablaF();
+            TablaF component = new TablaF();
             // The component belongs to the item's analysis; the item is looked up again by its id,
             // so it must already be loaded or its fields cannot be read.
-            TablaP source = FindPriceItemById(n.Oid);
-            n2.Pref = 8;
-            n2.Nombre = source.Nombre;
-            n2.Prefcomp = o.Prefijo;
-            n2.Componente = o.Nombre;
+            TablaP source = FindPriceItemById(item.Oid);
+            component.Pref = 8;
+            component.Nombre = source.Nombre;
+            component.Prefcomp = resource.Prefijo;
+            component.Componente = resource.Nombre;
             // The row number comes from the shared row counter as it stands now; this method does
             // not advance it.
-            n2.Clavenum = rowCounter;
+            component.Clavenum = rowCounter;
             // Quantity, factor and yield of 1 make the component carry exactly one unit of the new
             // resource.
-            n2.Noele = 1m;
-            n2.Costo = o.Precio;
-            n2.Totalmn = o.Totalmn;
-            n2.Totalme = o.Totalme;
-            n2.Camporend = string.Empty;
-            n2.Tipoch = "5";
-            n2.Importe = source.Precio;
-            n2.Importemn = source.Totalmn;
-            n2.Importeme = source.Totalme;
-            n2.Cantidad = 1m;
-            n2.Rendto = 1m;
-            n2.Expresion = "1";
-            n2.Expresionm = string.Empty;
-            n2.Expresiono = string.Empty;
-            n2.Tiporend = string.Empty;
-            n2.Camporendm = string.Empty;
-            n2.Camporendo = string.Empty;
-            n2.Darendim = false;
-            n2.Memocad = string.Empty;
-            n2.Marcaaju = false;
+            component.Noele = 1m;
+            component.Costo = resource.Precio;
+            component.Totalmn = resource.Totalmn;
+            component.Totalme = resource.Totalme;
+            component.Camporend = string.Empty;
+            component.Tipoch = "5";
+            component.Importe = source.Precio;
+            component.Importemn = source.Totalmn;
+            component.Importeme = source.Totalme;
+            component.Cantidad = 1m;
+            component.Rendto = 1m;
+            component.Expresion = "1";
+            component.Expresionm = string.Empty;
+            component.Expresiono = string.Empty;
+            component.Tiporend = string.Empty;
+            component.Camporendm = string.Empty;
+            component.Camporendo = string.Empty;
+            component.Darendim = false;
+            component.Memocad = string.Empty;
+            component.Marcaaju = false;
 
-            SetStatusText("Componente: " + n2.Componente);
-            componentLines.Add(n2);
+            SetStatusText("Componente: " + component.Componente);
+            componentLines.Add(component);
         }
 
-        DataRow LoadHourlyCostRow(int n)
+        DataRow LoadHourlyCostRow(int resourceId)
         {
-            string n2 = "SELECT r.CostoUnitarioMn ValorDeAdquisicionMn, r.CostoUnitarioMe ValorDeAdquisicionMe, c.* FROM CostoHorario c LEFT OUTER JOIN Recurso r ON c.InsumoValorDeAdquisicionId = r.RecursoId WHERE c.RecursoId = " + n;
-            DataTable table = QueryTable(connection, n2);
+            string sql = "SELECT r.CostoUnitarioMn ValorDeAdquisicionMn, r.CostoUnitarioMe ValorDeAdquisicionMe, c.* FROM CostoHorario c LEFT OUTER JOIN Recurso r ON c.InsumoValorDeAdquisicionId = r.RecursoId WHERE c.RecursoId = " + resourceId;
+            DataTable table = QueryTable(connection, sql);
             // Returns null when the resource has no hourly cost row; callers must check for it.
             if (table.Rows.Count == 0)
             {
@@ -125,9 +125,9 @@ namespace BudgetExport
         /// Codes 1 and 2 pass through unchanged, and every other value, including 0 and negatives,
         /// maps to 3.
         /// </summary>
-        int MapCategoryCode(int n)
+        int MapCategoryCode(int code)
         {
-            switch (n)
+            switch (code)
             {
                 case 1:
                     return 1;
@@ -138,14 +138,14 @@ namespace BudgetExport
             }
         }
 
-        string GetVehicleTypeName(int n)
+        string GetVehicleTypeName(int code)
         {
             // Only codes 0, 3 and 4 have names; any other code yields an empty string.
-            if (n != 0)
+            if (code != 0)
             {
-                if (n != 3)
+                if (code != 3)
                 {
-                    if (n != 4)
+                    if (code != 4)
                     {
                         return string.Empty;
                     }
@@ -158,8 +158,8 @@ namespace BudgetExport
 
         void LoadCurrencyId()
         {
-            string n = "SELECT MonedaPropuestaId FROM MonedaPropuesta WHERE Indice = 1";
-            DataTable table = QueryTable(connection, n);
+            string sql = "SELECT MonedaPropuestaId FROM MonedaPropuesta WHERE Indice = 1";
+            DataTable table = QueryTable(connection, sql);
             if (table.Rows.Count != 0)
             {
                 currencyId = Convert.ToInt32(table.Rows[0]["MonedaPropuestaId"]);
@@ -169,80 +169,80 @@ namespace BudgetExport
             currencyId = -1;
         }
 
-        CostTotals LoadOverheadsForItem(int n)
+        CostTotals LoadOverheadsForItem(int budgetLineId)
         {
-            string n2 = "select Nombre, ValorMn from Sobrecosto where RenglonDePresupuestoId = {0}";
-            n2 = string.Format(n2, n);
-            DataTable table = QueryTable(connection, n2);
+            string sql = "select Nombre, ValorMn from Sobrecosto where RenglonDePresupuestoId = {0}";
+            sql = string.Format(sql, budgetLineId);
+            DataTable table = QueryTable(connection, sql);
             return ReadOverheads(table);
         }
 
         /// <summary>
         /// Reads the first row only; an empty table throws, so callers need at least one row.
         /// </summary>
-        string GetStringValue(DataTable n, string o)
+        string GetStringValue(DataTable table, string column)
         {
             // DBNull.Value is not null, so a database null passes this check and becomes an empty
             // string through ToString.
-            if (n.Rows[0][o] != null)
+            if (table.Rows[0][column] != null)
             {
-                return n.Rows[0][o].ToString();
+                return table.Rows[0][column].ToString();
             }
             return string.Empty;
         }
 
-        DateTime GetDateValue(DataTable n, string o)
+        DateTime GetDateValue(DataTable table, string column)
         {
             // Unparseable text and database nulls both end as DateTime.MinValue, because TryParse
             // sets its output to the default on failure.
-            DateTime DateTime = default(DateTime);
-            if (n.Rows[0][o] != null)
+            DateTime date = default(DateTime);
+            if (table.Rows[0][column] != null)
             {
-                DateTime.TryParse(n.Rows[0][o].ToString(), out DateTime);
+                DateTime.TryParse(table.Rows[0][column].ToString(), out date);
             }
             else
             {
-                DateTime = DateTime.MinValue;
+                date = DateTime.MinValue;
             }
-            return DateTime;
+            return date;
         }
 
-        int GetIntValue(DataTable n, string o)
+        int GetIntValue(DataTable table, string column)
         {
-            int n2 = 0;
-            if (n.Rows[0][o] != null)
+            int value = 0;
+            if (table.Rows[0][column] != null)
             {
                 // A failed parse leaves 0, so "12.5", an empty value or a database null all read
                 // as 0.
-                int.TryParse(n.Rows[0][o].ToString(), out n2);
+                int.TryParse(table.Rows[0][column].ToString(), out value);
             }
             else
             {
-                n2 = 0;
+                value = 0;
             }
-            return n2;
+            return value;
         }
 
-        decimal GetDecimalValue(DataTable n, string o)
+        decimal GetDecimalValue(DataTable table, string column)
         {
-            decimal n2 = default(decimal);
-            if (n.Rows[0][o] != null)
+            decimal value = default(decimal);
+            if (table.Rows[0][column] != null)
             {
                 // A failed parse yields 0, so a missing tax percentage exports as 0 rather than
                 // raising an error.
-                decimal.TryParse(n.Rows[0][o].ToString(), out n2);
+                decimal.TryParse(table.Rows[0][column].ToString(), out value);
             }
             else
             {
-                n2 = default(decimal);
+                value = default(decimal);
             }
-            return n2;
+            return value;
         }
 
-        CostTotals ReadOverheads(DataTable n)
+        CostTotals ReadOverheads(DataTable table)
         {
             CostTotals obj = new CostTotals();
-            foreach (DataRow item in n.Rows)
+            foreach (DataRow item in table.Rows)
             {
                 // Column order follows the select lists in the overhead queries, with Nombre first
                 // and ValorMn second.
@@ -313,44 +313,44 @@ namespace BudgetExport
 
         void BuildTables()
         {
-            TablaC n = new TablaC();
-            TablaZ n2 = new TablaZ();
-            FillCostHeader(n);
-            LoadHeaders(n, n2);
-            LoadInsuranceRates(n, n2);
-            LoadCurrencies(n);
-            WriteGroupingFlag(n);
-            costEntries.Add(n);
-            auxRows.Add(n2);
+            TablaC tablaC = new TablaC();
+            TablaZ tablaZ = new TablaZ();
+            FillCostHeader(tablaC);
+            LoadHeaders(tablaC, tablaZ);
+            LoadInsuranceRates(tablaC, tablaZ);
+            LoadCurrencies(tablaC);
+            WriteGroupingFlag(tablaC);
+            costEntries.Add(tablaC);
+            auxRows.Add(tablaZ);
         }
 
-        void FillCostHeader(TablaC n)
+        void FillCostHeader(TablaC tablaC)
         {
             // The header starts from fixed values; the exchange rate is copied only when it is
             // non-zero, so a zero rate keeps the model's default.
-            n.VERSION = 2000m;
-            n.PONOTR = false;
+            tablaC.VERSION = 2000m;
+            tablaC.PONOTR = false;
             if (exchangeRate != 0m)
             {
-                n.OBRPOTR = exchangeRate;
+                tablaC.OBRPOTR = exchangeRate;
             }
             // Every field calls LoadProjectTable again, so each read goes back to the project
             // table.
-            n.AUTOR = GetStringValue(LoadProjectTable(), "Autor");
-            n.OBRFEC = GetDateValue(LoadProjectTable(), "FechaCreacion");
-            n.OBRFINI = GetDateValue(LoadProjectTable(), "FechaFinProyecto");
-            n.OBRFTER = GetDateValue(LoadProjectTable(), "FechaFinProyecto");
-            n.OBRDES = GetStringValue(LoadProjectTable(), "Descripcion");
-            n.CONFEC = GetDateValue(LoadProjectTable(), "ConcursoFechaDeConcurso");
-            n.CONNUM = GetStringValue(LoadProjectTable(), "ConcursoNumero");
-            n.DECCAND = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCantidadesMatrices");
-            n.DECCANP = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCantidadesPresupuesto");
-            n.DECPRE = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCostos");
-            n.DECPORCE = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnPorcentajes");
-            n.TITIVA = GetStringValue(LoadProjectTable(), "CalculosNombreImpuesto");
-            n.Impuesto = GetDecimalValue(LoadProjectTable(), "CalculosPorcentajeImpuesto");
-            n.OBRUBI = GetStringValue(LoadProjectTable(), "Calle");
-            n.OBRUBI = GetStringValue(LoadProjectTable(), "Ciudad");
+            tablaC.AUTOR = GetStringValue(LoadProjectTable(), "Autor");
+            tablaC.OBRFEC = GetDateValue(LoadProjectTable(), "FechaCreacion");
+            tablaC.OBRFINI = GetDateValue(LoadProjectTable(), "FechaFinProyecto");
+            tablaC.OBRFTER = GetDateValue(LoadProjectTable(), "FechaFinProyecto");
+            tablaC.OBRDES = GetStringValue(LoadProjectTable(), "Descripcion");
+            tablaC.CONFEC = GetDateValue(LoadProjectTable(), "ConcursoFechaDeConcurso");
+            tablaC.CONNUM = GetStringValue(LoadProjectTable(), "ConcursoNumero");
+            tablaC.DECCAND = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCantidadesMatrices");
+            tablaC.DECCANP = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCantidadesPresupuesto");
+            tablaC.DECPRE = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnCostos");
+            tablaC.DECPORCE = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnPorcentajes");
+            tablaC.TITIVA = GetStringValue(LoadProjectTable(), "CalculosNombreImpuesto");
+            tablaC.Impuesto = GetDecimalValue(LoadProjectTable(), "CalculosPorcentajeImpuesto");
+            tablaC.OBRUBI = GetStringValue(LoadProjectTable(), "Calle");
+            tablaC.OBRUBI = GetStringValue(LoadProjectTable(), "Ciudad");
         }
     }
 }
