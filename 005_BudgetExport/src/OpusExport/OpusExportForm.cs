@@ -204,23 +204,23 @@ namespace OpusExport
 
         public string GetOpusPath()
         {
-            string versionOpus;
+            string rutaOpus;
             // The OPUSCMS key takes precedence over OPUSAEC10. If the key exists but has no "Ruta"
             // value, ToString throws on null.
             if ((Registry.LocalMachine.OpenSubKey(@"Software\JalreRex\OPUSCMS") != null))
             {
-                versionOpus = Registry.LocalMachine.OpenSubKey(@"Software\JalreRex\OPUSCMS").GetValue("Ruta").ToString();
+                rutaOpus = Registry.LocalMachine.OpenSubKey(@"Software\JalreRex\OPUSCMS").GetValue("Ruta").ToString();
             }
             else if ((Registry.LocalMachine.OpenSubKey(@"Software\JalreRex\OPUSAEC10") != null))
             {
-                versionOpus = Registry.LocalMachine.OpenSubKey(@"Software\JalreRex\OPUSAEC10").GetValue("Ruta").ToString();
+                rutaOpus = Registry.LocalMachine.OpenSubKey(@"Software\JalreRex\OPUSAEC10").GetValue("Ruta").ToString();
             }
             else
             {
-                versionOpus = string.Empty;
+                rutaOpus = string.Empty;
             }
 
-            return versionOpus;
+            return rutaOpus;
         }
 
         private void CopiarPlantillas(string dbName, string directorio)
@@ -228,11 +228,11 @@ namespace OpusExport
             Directory.CreateDirectory(directorio);
             // Every file in the CONV template folder is copied, so adding a file there adds it to
             // every exported work.
-            var directorios = new DirectoryInfo(_pathProvider.CommonApplicationPath + @"\Importadores\OPUS2010\CONV").GetFiles();
+            var archivos = new DirectoryInfo(_pathProvider.CommonApplicationPath + @"\Importadores\OPUS2010\CONV").GetFiles();
             int i = 0;
-            while (i < directorios.Length)
+            while (i < archivos.Length)
             {
-                var file = directorios[i];
+                var file = archivos[i];
                 // Each template file name has the folder name "CONV" replaced by the upper-cased
                 // database name, so "CONVP.dbf" becomes "OBRA_1P.dbf" for the name "Obra_1". Files
                 // whose names lack "CONV" keep their name. Existing files are overwritten.
@@ -246,7 +246,7 @@ namespace OpusExport
         {
             try
             {
-                var existeconstructora = false;
+                var existeObra = false;
                 foreach (DataRow row in LoadProjectTable().Rows)
                 {
                     // Rows are compared against the work folder, so this flag is true when the
@@ -254,23 +254,23 @@ namespace OpusExport
                     // runs before the INSERT.
                     if (row["DIRECTORIO"].ToString().ToUpper().Trim() == directorioObra.ToUpper().Trim())
                     {
-                        existeconstructora = true;
+                        existeObra = true;
                         break;
                     }
                 }
 
                 var db = new VfpRepository();
                 db.Connect(directorioOpus);
-                if (existeconstructora)
+                if (existeObra)
                 {
                     // Names and paths are upper-cased here and in the INSERT, so a DELETE only
                     // matches rows written the same way. Values are spliced into the SQL text, so
                     // a quote in the folder path changes the statement.
-                    var Generaro2 = string.Format("DELETE FROM CUCB WHERE DIRECTORIO = '{0}' AND NOMBRE = '{1}'", directorioObra.Trim().ToUpper(), nombre.ToUpper());
-                    db.ExecuteCommand(Generaro2);
+                    var deleteSql = string.Format("DELETE FROM CUCB WHERE DIRECTORIO = '{0}' AND NOMBRE = '{1}'", directorioObra.Trim().ToUpper(), nombre.ToUpper());
+                    db.ExecuteCommand(deleteSql);
                 }
-                var Generar22 = string.Format("INSERT INTO CUCB (NOMBRE, CLIENTE, AUTOR, DIRECTORIO, RECALCULAR, INDIRECTOS, FINANCIA, UTILIDAD, OTROS) VALUES ('{0}', '','','{1}',0,0,0,0,0)", nombre.ToUpper(), directorioObra.ToUpper());
-                db.ExecuteCommand(Generar22);
+                var insertSql = string.Format("INSERT INTO CUCB (NOMBRE, CLIENTE, AUTOR, DIRECTORIO, RECALCULAR, INDIRECTOS, FINANCIA, UTILIDAD, OTROS) VALUES ('{0}', '','','{1}',0,0,0,0,0)", nombre.ToUpper(), directorioObra.ToUpper());
+                db.ExecuteCommand(insertSql);
                 db.Disconnect();
             }
             catch (System.Exception)
@@ -283,7 +283,7 @@ namespace OpusExport
         {
             DataTable dt = new DataTable();
 
-            var GenvarFileName = "SELECT NOMBRE,DIRECTORIO FROM CUCB ORDER BY NOMBRE";
+            var query = "SELECT NOMBRE,DIRECTORIO FROM CUCB ORDER BY NOMBRE";
 
             var db = new VfpRepository();
             var directory = GetOpusPath();
@@ -295,7 +295,7 @@ namespace OpusExport
             }
 
             db.Connect(directory);
-            dt = db.LoadTable(GenvarFileName, "CUCB");
+            dt = db.LoadTable(query, "CUCB");
             db.Disconnect();
 
             // The VFP character fields come back space-padded, so they are trimmed before callers
@@ -311,7 +311,7 @@ namespace OpusExport
 
         private void ObraNameBox_ButtonClick(object sender, ButtonPressedEventArgs e)
         {
-            string selectProjectDestinyDialogResult;
+            string directorio;
             var opcionesProyectos = new ProjectSelectionDialog();
             opcionesProyectos.SetDataSource(Projects);
 
@@ -323,15 +323,15 @@ namespace OpusExport
             _projectSessionInfo = opcionesProyectos.SelectedProject;
             ObraNameBox.Text = _projectSessionInfo.ShortName;
 
-            selectProjectDestinyDialogResult = GetSourcePath();
+            directorio = GetSourcePath();
             if (!string.IsNullOrEmpty(GetSourcePath()))
             {
                 // Same default as in the constructor, rebuilt so the target folder follows the
                 // newly chosen project.
-                selectProjectDestinyDialogResult = Path.GetDirectoryName(GetSourcePath()) + @"\Obras\" + ObraNameBox.Text;
+                directorio = Path.GetDirectoryName(GetSourcePath()) + @"\Obras\" + ObraNameBox.Text;
             }
 
-            txtDirectorio.Text = selectProjectDestinyDialogResult;
+            txtDirectorio.Text = directorio;
         }
 
         private string SanitizeString(string fileDestiny)
