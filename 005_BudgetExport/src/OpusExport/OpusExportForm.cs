@@ -169,10 +169,10 @@ namespace OpusExport
                 string obra = GetWorkName();
                 string nameFile = SanitizeString(ObraNameBox.Text.Trim());
                 string directorio = txtDirectorio.Text;
-                // The cast assumes a project was chosen. If _projectSessionInfo is still null,
+                // This assumes a project was chosen. If _projectSessionInfo is still null,
                 // because no id was given and nothing was picked, the connection string has no
                 // project to build from.
-                string connectionString = SQLServerConnectionStringFactory.CreateForDataBase((IDataRepositoryInfo)_projectSessionInfo, false);
+                string connectionString = SQLServerConnectionStringFactory.CreateForDataBase(_projectSessionInfo, false);
 
                 // Passing a new, unattached label means the exporter's progress text is not shown
                 // on this dialog.
