@@ -61,7 +61,7 @@ namespace VfpDataAccess
             // The caller can still reach it through the returned DataSet or through the reference
             // it passed in.
             DS.Tables.Add(Tabla);
-            OleDbCommand IC = new OleDbCommand(Sentencia, ((OleDbConnection)(this.cnx)));
+            OleDbCommand IC = new OleDbCommand(Sentencia, this.cnx);
             OleDbDataAdapter DA = new OleDbDataAdapter(IC);
             DA.Fill(Tabla);
             IC.Dispose();
@@ -104,7 +104,7 @@ namespace VfpDataAccess
             // Sentencia, because Update looks the table up by that name.
             DS.Tables.Add(Tabla);
 
-            DA = new OleDbDataAdapter(string.Format("SELECT * FROM \'{0}\'", Sentencia), ((OleDbConnection)(this.cnx)));
+            DA = new OleDbDataAdapter(string.Format("SELECT * FROM \'{0}\'", Sentencia), this.cnx);
             // The command builder derives the INSERT, UPDATE and DELETE commands from the SELECT.
             // The adapter then sends only the rows whose RowState is Added, Modified or Deleted,
             // and accepts their changes.
@@ -131,7 +131,7 @@ namespace VfpDataAccess
         {
             // The builder derives the write commands from this text in the same way as in
             // RefreshTable. Tabla's TableName must equal Sentencia.
-            OleDbDataAdapter DA = new OleDbDataAdapter(string.Format("UPDATE \'{0}\' ", Sentencia), ((OleDbConnection)(this.cnx)));
+            OleDbDataAdapter DA = new OleDbDataAdapter(string.Format("UPDATE \'{0}\' ", Sentencia), this.cnx);
             DataSet DS = new DataSet();
             DS.Tables.Add(Tabla);
             OleDbCommandBuilder CB = new OleDbCommandBuilder(DA);
@@ -254,7 +254,7 @@ namespace VfpDataAccess
         public void ExecuteCommand(string Sentencia)
         {
             // Runs on the shared connection, which must already be open.
-            OleDbCommand Comando = new OleDbCommand(Sentencia, ((OleDbConnection)(this.cnx)));
+            OleDbCommand Comando = new OleDbCommand(Sentencia, this.cnx);
             Comando.ExecuteNonQuery();
             Comando.Dispose();
         }
@@ -269,7 +269,7 @@ namespace VfpDataAccess
         public OleDbCommand CreateCommand2()
         {
             // The command comes from the connection, so it already has cnx set as its Connection.
-            return ((OleDbCommand)(this.cnx.CreateCommand()));
+            return this.cnx.CreateCommand();
         }
 
         /// <summary>
@@ -279,7 +279,7 @@ namespace VfpDataAccess
         {
             // Any connection already set on the command is replaced by this repository's
             // connection.
-            command.Connection = ((OleDbConnection)(this.cnx));
+            command.Connection = this.cnx;
             command.ExecuteNonQuery();
         }
         #endregion
