@@ -485,10 +485,10 @@ namespace BudgetExport
             {
                 // Each public property with a same-named column in dataTable becomes its own
                 // one-column UPDATE. Properties with no such column are skipped.
-                PropertyInfo[] typeArray = p.GetType().GetProperties();
-                for (int num = 0; num < typeArray.Length; num++)
+                PropertyInfo[] properties = p.GetType().GetProperties();
+                for (int num = 0; num < properties.Length; num++)
                 {
-                    PropertyInfo propInfo = typeArray[num];
+                    PropertyInfo propInfo = properties[num];
                     if (!ColumnExists(GetColumns(this.dataTable), GetName(propInfo)))
                     {
                         continue;
