@@ -6,8 +6,6 @@ using System.Data.OleDb;
 using System.Reflection;
 using System.Runtime.CompilerServices;
 using VfpDataAccess;
-using g;
-using h;
 
 namespace BudgetExport
 {

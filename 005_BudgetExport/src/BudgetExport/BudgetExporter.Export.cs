@@ -1,7 +1,5 @@
 using System;
 using System.Data;
-using g;
-using h;
 using Opus.Exportador2010.Cms.Domain;
 
 namespace BudgetExport

@@ -217,7 +217,7 @@ namespace BudgetExport
 			// Overhead totals are read once before the loop; every composite resource's overhead
 			// record copies these same values, and their additional charges are stored on the
 			// exporter after the loop (the obra's OBRPOTR).
-			g.CostTotals totals = LoadGeneralOverheads();
+			CostTotals totals = LoadGeneralOverheads();
 			foreach (DataRow row in table.Rows)
 			{
 				// A resource already present in the price list is skipped, so a repeated RecursoId

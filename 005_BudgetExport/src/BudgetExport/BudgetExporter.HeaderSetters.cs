@@ -1,4 +1,3 @@
-using g;
 using Microsoft.VisualBasic;
 using Opus.Exportador2010.Cms.Domain;
 using System;

@@ -3,7 +3,6 @@ using System.Data;
 using System.Globalization;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
-using h;
 
 namespace BudgetExport
 {

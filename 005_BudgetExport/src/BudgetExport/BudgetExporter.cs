@@ -6,7 +6,6 @@ using System.IO;
 using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 using DevExpress.XtraEditors;
-using b;
 
 using Opus.Exportador2010.Cms.Domain;
 

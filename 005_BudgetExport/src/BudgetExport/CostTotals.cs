@@ -1,4 +1,4 @@
-namespace g
+namespace BudgetExport
 {
     /// <summary>The overhead percentages of a project (general, or of one budget line), as Sobrecosto names them.</summary>
     public class CostTotals

@@ -1,7 +1,7 @@
 using System.Data;
 using Npgsql;
 
-namespace h
+namespace BudgetExport
 {
     /// <summary>
     /// Reads the project's database (the exporter's source): a connection opened on the connection string that

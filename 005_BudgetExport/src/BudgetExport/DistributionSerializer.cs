@@ -2,7 +2,7 @@ using System.Collections.Generic;
 using System.Globalization;
 using System.Linq;
 
-namespace b
+namespace BudgetExport
 {
     /// <summary>
     /// The text a schedule activity (Tabla3.Discan) keeps its daily quantities in: the quantity of each day in order,

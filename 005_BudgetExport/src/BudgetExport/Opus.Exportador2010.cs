@@ -6,8 +6,6 @@ namespace BudgetExport
     using System.IO;
     using System.Runtime.CompilerServices;
     using System.Runtime.Serialization.Formatters.Binary;
-    using g;
-    using h;
     using Opus.Exportador2010.Cms.Domain;
 
     public partial class BudgetExporter
