@@ -228,7 +228,7 @@ namespace BudgetExport
 				}
 				TablaP item = new TablaP();
 				item.Oid = Convert.ToInt32(row["RecursoId"]);
-				item.Prefijo = GetTypeSize(Convert.ToInt32(row["TipoRecurso"]));
+				item.Prefijo = MapTypeToPrefix(Convert.ToInt32(row["TipoRecurso"]));
 				item.Nombre = row["Clave"].ToString();
 				item.Unidad = row["UnidadMedida"].ToString();
 				// Type 5 resources are always written as not composite, whatever their Composicion

@@ -252,10 +252,10 @@ namespace BudgetExport
         }
 
         /// <summary>
-        /// Maps a code to a size; codes 8 to 10 and anything outside 1 to 10, including 0 and
+        /// Maps a type to its prefix; codes 8 to 10 and anything outside 1 to 10, including 0 and
         /// negatives, all give 1.
         /// </summary>
-        int GetTypeSize(int valor)
+        int MapTypeToPrefix(int valor)
         {
             switch (valor)
             {
