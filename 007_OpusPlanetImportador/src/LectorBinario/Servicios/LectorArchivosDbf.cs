@@ -66,7 +66,7 @@ namespace Opus.Planet.Importador.LectorBinario.Servicios
             CampoDbf campodbf,
             byte[] bytesDelCampo,
             DataRow nuevoRegistro,
-            bool esRegistroEliminado,
+            bool estaActivo,
             string tableName,
             int renglon)
         {
@@ -133,7 +133,7 @@ namespace Opus.Planet.Importador.LectorBinario.Servicios
                             {
                                 if(campodbf.Nombre == "ACTIVO")
                                 {
-                                    nuevoRegistro["B_ACTIVO"] = esRegistroEliminado;
+                                    nuevoRegistro["B_ACTIVO"] = estaActivo;
                                     break;
                                 }
                             }
@@ -155,7 +155,7 @@ namespace Opus.Planet.Importador.LectorBinario.Servicios
                         {
                             if (campodbf.Nombre == "ACTIVO")
                             {
-                                nuevoRegistro["B_ACTIVO"] = esRegistroEliminado;
+                                nuevoRegistro["B_ACTIVO"] = estaActivo;
                                 nuevoRegistro["B_NUM_LINEA"] = renglon;
                                 break;
                             }
