@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 Imports Xunit
 Imports SynoTro.Tests.Escenarios
 
-' The main window's jobs (issue 6), run through Principal and the modules it calls as a user's clicks run them, on a
+' The main window's jobs, run through Principal and the modules it calls as a user's clicks run them, on a
 ' start folder made for each test (Escenarios.CarpetaDeInicio: "Obras" and the template "Caja"); each runs in a
 ' process of its own (Escenarios).
 Public Class ExploradorTests

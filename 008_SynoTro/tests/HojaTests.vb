@@ -5,7 +5,7 @@ Imports DevExpress.XtraTreeList.Nodes
 Imports Xunit
 Imports SynoTro.Tests.Escenarios
 
-' Issue 8's drawing, OPUS CAD and assembly budget sheet jobs, run from the main window (Utilizar on a template) through
+' The drawing, OPUS CAD and assembly budget sheet jobs, run from the main window (Utilizar on a template) through
 ' the program's own classes, each in a process of its own (see Escenarios). The templates, the drawing (a DXF) and the
 ' OPUS obra are made for each scenario.
 Public Class HojaTests

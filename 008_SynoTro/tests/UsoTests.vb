@@ -5,7 +5,7 @@ Imports FoxPro
 Imports Xunit
 Imports SynoTro.Tests.Escenarios
 
-' Using a template (issue 8): Utilizar opens its window (ReplicaToolBar), the user fills it in and generates; the summary
+' Using a template: Utilizar opens its window (ReplicaToolBar), the user fills it in and generates; the summary
 ' (ResumenMatriz) sends the concept to OPUS, to EBook or to the Planet host, prints and exports it. Each job runs through
 ' the program's own classes in a scenario process of its own (Escenarios), on an OPUS obra and a template made for it
 ' (Uso): the obra CASA with its resources, and the template "Muro" whose lists, tree, checks, options and multiple
