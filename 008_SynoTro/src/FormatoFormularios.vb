@@ -47,89 +47,89 @@ Module FormatoFormularios
             Case "ItemsCombo"
                 ' Top and Left are relative to the parent, which for a top-level form means screen
                 ' coordinates.
-                archivoIni.WriteString("ITEMSCOMBONEW", "Top", CType(DirectCast(form, ItemsCombo), Control).Top)
-                archivoIni.WriteString("ITEMSCOMBONEW", "Left", CType(DirectCast(form, ItemsCombo), Control).Left)
-                archivoIni.WriteString("ITEMSCOMBONEW", "Ancho", CType(DirectCast(form, ItemsCombo), Control).Width)
-                archivoIni.WriteString("ITEMSCOMBONEW", "Alto", CType(DirectCast(form, ItemsCombo), Control).Height)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Top", DirectCast(form, ItemsCombo).Top)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Left", DirectCast(form, ItemsCombo).Left)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Ancho", DirectCast(form, ItemsCombo).Width)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Alto", DirectCast(form, ItemsCombo).Height)
 
                 ' Each splitter is stored as both X and Y, because the reader rebuilds it with New
                 ' Point and needs both keys.
-                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter1X", CType(DirectCast(form, ItemsCombo), ItemsCombo).Splitter1.Location.X)
-                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter1Y", CType(DirectCast(form, ItemsCombo), ItemsCombo).Splitter1.Location.Y)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter1X", DirectCast(form, ItemsCombo).Splitter1.Location.X)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter1Y", DirectCast(form, ItemsCombo).Splitter1.Location.Y)
 
-                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter2X", CType(DirectCast(form, ItemsCombo), ItemsCombo).Splitter2.Location.X)
-                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter2Y", CType(DirectCast(form, ItemsCombo), ItemsCombo).Splitter2.Location.Y)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter2X", DirectCast(form, ItemsCombo).Splitter2.Location.X)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter2Y", DirectCast(form, ItemsCombo).Splitter2.Location.Y)
 
-                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter3X", CType(DirectCast(form, ItemsCombo), ItemsCombo).Splitter3.Location.X)
-                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter3Y", CType(DirectCast(form, ItemsCombo), ItemsCombo).Splitter3.Location.Y)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter3X", DirectCast(form, ItemsCombo).Splitter3.Location.X)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Spliter3Y", DirectCast(form, ItemsCombo).Splitter3.Location.Y)
 
                 ' Columns are stored by position 0 to 4, so the grid needs at least five columns.
                 ' Reordering them in the designer makes the saved widths land on different
                 ' columns.
-                archivoIni.WriteString("ITEMSCOMBONEW", "AnchoObra", CType(DirectCast(form, ItemsCombo), ItemsCombo).Conceptos1.gridView1.Columns.Item(0).Width)
-                archivoIni.WriteString("ITEMSCOMBONEW", "AnchoUnidad", CType(DirectCast(form, ItemsCombo), ItemsCombo).Conceptos1.gridView1.Columns.Item(1).Width)
-                archivoIni.WriteString("ITEMSCOMBONEW", "AnchoClave", CType(DirectCast(form, ItemsCombo), ItemsCombo).Conceptos1.gridView1.Columns.Item(2).Width)
-                archivoIni.WriteString("ITEMSCOMBONEW", "AnchoDescrip", CType(DirectCast(form, ItemsCombo), ItemsCombo).Conceptos1.gridView1.Columns.Item(3).Width)
-                archivoIni.WriteString("ITEMSCOMBONEW", "AnchoFormula", CType(DirectCast(form, ItemsCombo), ItemsCombo).Conceptos1.gridView1.Columns.Item(4).Width)
+                archivoIni.WriteString("ITEMSCOMBONEW", "AnchoObra", DirectCast(form, ItemsCombo).Conceptos1.gridView1.Columns.Item(0).Width)
+                archivoIni.WriteString("ITEMSCOMBONEW", "AnchoUnidad", DirectCast(form, ItemsCombo).Conceptos1.gridView1.Columns.Item(1).Width)
+                archivoIni.WriteString("ITEMSCOMBONEW", "AnchoClave", DirectCast(form, ItemsCombo).Conceptos1.gridView1.Columns.Item(2).Width)
+                archivoIni.WriteString("ITEMSCOMBONEW", "AnchoDescrip", DirectCast(form, ItemsCombo).Conceptos1.gridView1.Columns.Item(3).Width)
+                archivoIni.WriteString("ITEMSCOMBONEW", "AnchoFormula", DirectCast(form, ItemsCombo).Conceptos1.gridView1.Columns.Item(4).Width)
 
-                archivoIni.WriteString("ITEMSCOMBONEW", "Panel1H", CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel1.Height)
-                archivoIni.WriteString("ITEMSCOMBONEW", "Panel1W", CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel1.Width)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Panel1H", DirectCast(form, ItemsCombo).Panel1.Height)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Panel1W", DirectCast(form, ItemsCombo).Panel1.Width)
 
-                archivoIni.WriteString("ITEMSCOMBONEW", "Panel2H", CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel2.Height)
-                archivoIni.WriteString("ITEMSCOMBONEW", "Panel2W", CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel2.Width)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Panel2H", DirectCast(form, ItemsCombo).Panel2.Height)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Panel2W", DirectCast(form, ItemsCombo).Panel2.Width)
 
-                archivoIni.WriteString("ITEMSCOMBONEW", "Panel3H", CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel3.Height)
-                archivoIni.WriteString("ITEMSCOMBONEW", "Panel3W", CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel3.Width)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Panel3H", DirectCast(form, ItemsCombo).Panel3.Height)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Panel3W", DirectCast(form, ItemsCombo).Panel3.Width)
 
-                archivoIni.WriteString("ITEMSCOMBONEW", "Panel4H", CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel4.Height)
-                archivoIni.WriteString("ITEMSCOMBONEW", "Panel4W", CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel4.Width)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Panel4H", DirectCast(form, ItemsCombo).Panel4.Height)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Panel4W", DirectCast(form, ItemsCombo).Panel4.Width)
 
 
-                archivoIni.WriteString("ITEMSCOMBONEW", "Panel5H", CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel5.Height)
-                archivoIni.WriteString("ITEMSCOMBONEW", "Panel5W", CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel5.Width)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Panel5H", DirectCast(form, ItemsCombo).Panel5.Height)
+                archivoIni.WriteString("ITEMSCOMBONEW", "Panel5W", DirectCast(form, ItemsCombo).Panel5.Width)
 
             ' ItemsTree has no Panel4, so Panel4 keys are neither written nor read for this
             ' section.
             Case "ItemsTree"
 
-                archivoIni.WriteString("ITEMSTREENEW", "Ancho", CType(DirectCast(form, ItemsTree), Control).Width)
-                archivoIni.WriteString("ITEMSTREENEW", "Alto", CType(DirectCast(form, ItemsTree), Control).Height)
+                archivoIni.WriteString("ITEMSTREENEW", "Ancho", DirectCast(form, ItemsTree).Width)
+                archivoIni.WriteString("ITEMSTREENEW", "Alto", DirectCast(form, ItemsTree).Height)
 
-                archivoIni.WriteString("ITEMSTREENEW", "Top", CType(DirectCast(form, ItemsTree), Control).Top)
-                archivoIni.WriteString("ITEMSTREENEW", "Left", CType(DirectCast(form, ItemsTree), Control).Left)
+                archivoIni.WriteString("ITEMSTREENEW", "Top", DirectCast(form, ItemsTree).Top)
+                archivoIni.WriteString("ITEMSTREENEW", "Left", DirectCast(form, ItemsTree).Left)
 
-                archivoIni.WriteString("ITEMSTREENEW", "Spliter1X", CType(DirectCast(form, ItemsTree), ItemsTree).Splitter1.Location.X)
-                archivoIni.WriteString("ITEMSTREENEW", "Spliter1Y", CType(DirectCast(form, ItemsTree), ItemsTree).Splitter1.Location.Y)
+                archivoIni.WriteString("ITEMSTREENEW", "Spliter1X", DirectCast(form, ItemsTree).Splitter1.Location.X)
+                archivoIni.WriteString("ITEMSTREENEW", "Spliter1Y", DirectCast(form, ItemsTree).Splitter1.Location.Y)
 
-                archivoIni.WriteString("ITEMSTREENEW", "Spliter2X", CType(DirectCast(form, ItemsTree), ItemsTree).Splitter2.Location.X)
-                archivoIni.WriteString("ITEMSTREENEW", "Spliter2Y", CType(DirectCast(form, ItemsTree), ItemsTree).Splitter2.Location.Y)
+                archivoIni.WriteString("ITEMSTREENEW", "Spliter2X", DirectCast(form, ItemsTree).Splitter2.Location.X)
+                archivoIni.WriteString("ITEMSTREENEW", "Spliter2Y", DirectCast(form, ItemsTree).Splitter2.Location.Y)
 
-                archivoIni.WriteString("ITEMSTREENEW", "Spliter3X", CType(DirectCast(form, ItemsTree), ItemsTree).Splitter3.Location.X)
-                archivoIni.WriteString("ITEMSTREENEW", "Spliter3Y", CType(DirectCast(form, ItemsTree), ItemsTree).Splitter3.Location.Y)
+                archivoIni.WriteString("ITEMSTREENEW", "Spliter3X", DirectCast(form, ItemsTree).Splitter3.Location.X)
+                archivoIni.WriteString("ITEMSTREENEW", "Spliter3Y", DirectCast(form, ItemsTree).Splitter3.Location.Y)
 
-                archivoIni.WriteString("ITEMSTREENEW", "AnchoObra", CType(DirectCast(form, ItemsTree), ItemsTree).Conceptos1.gridView1.Columns.Item(0).Width)
-                archivoIni.WriteString("ITEMSTREENEW", "AnchoUnidad", CType(DirectCast(form, ItemsTree), ItemsTree).Conceptos1.gridView1.Columns.Item(1).Width)
-                archivoIni.WriteString("ITEMSTREENEW", "AnchoClave", CType(DirectCast(form, ItemsTree), ItemsTree).Conceptos1.gridView1.Columns.Item(2).Width)
-                archivoIni.WriteString("ITEMSTREENEW", "AnchoDescrip", CType(DirectCast(form, ItemsTree), ItemsTree).Conceptos1.gridView1.Columns.Item(3).Width)
-                archivoIni.WriteString("ITEMSTREENEW", "AnchoFormula", CType(DirectCast(form, ItemsTree), ItemsTree).Conceptos1.gridView1.Columns.Item(4).Width)
+                archivoIni.WriteString("ITEMSTREENEW", "AnchoObra", DirectCast(form, ItemsTree).Conceptos1.gridView1.Columns.Item(0).Width)
+                archivoIni.WriteString("ITEMSTREENEW", "AnchoUnidad", DirectCast(form, ItemsTree).Conceptos1.gridView1.Columns.Item(1).Width)
+                archivoIni.WriteString("ITEMSTREENEW", "AnchoClave", DirectCast(form, ItemsTree).Conceptos1.gridView1.Columns.Item(2).Width)
+                archivoIni.WriteString("ITEMSTREENEW", "AnchoDescrip", DirectCast(form, ItemsTree).Conceptos1.gridView1.Columns.Item(3).Width)
+                archivoIni.WriteString("ITEMSTREENEW", "AnchoFormula", DirectCast(form, ItemsTree).Conceptos1.gridView1.Columns.Item(4).Width)
 
-                archivoIni.WriteString("ITEMSTREENEW", "Panel1H", CType(DirectCast(form, ItemsTree), ItemsTree).Panel1.Height)
-                archivoIni.WriteString("ITEMSTREENEW", "Panel1W", CType(DirectCast(form, ItemsTree), ItemsTree).Panel1.Width)
+                archivoIni.WriteString("ITEMSTREENEW", "Panel1H", DirectCast(form, ItemsTree).Panel1.Height)
+                archivoIni.WriteString("ITEMSTREENEW", "Panel1W", DirectCast(form, ItemsTree).Panel1.Width)
 
-                archivoIni.WriteString("ITEMSTREENEW", "Panel2H", CType(DirectCast(form, ItemsTree), ItemsTree).Panel2.Height)
-                archivoIni.WriteString("ITEMSTREENEW", "Panel2W", CType(DirectCast(form, ItemsTree), ItemsTree).Panel2.Width)
+                archivoIni.WriteString("ITEMSTREENEW", "Panel2H", DirectCast(form, ItemsTree).Panel2.Height)
+                archivoIni.WriteString("ITEMSTREENEW", "Panel2W", DirectCast(form, ItemsTree).Panel2.Width)
 
-                archivoIni.WriteString("ITEMSTREENEW", "Panel3H", CType(DirectCast(form, ItemsTree), ItemsTree).Panel3.Height)
-                archivoIni.WriteString("ITEMSTREENEW", "Panel3W", CType(DirectCast(form, ItemsTree), ItemsTree).Panel3.Width)
+                archivoIni.WriteString("ITEMSTREENEW", "Panel3H", DirectCast(form, ItemsTree).Panel3.Height)
+                archivoIni.WriteString("ITEMSTREENEW", "Panel3W", DirectCast(form, ItemsTree).Panel3.Width)
 
 
 
-                archivoIni.WriteString("ITEMSTREENEW", "Panel5H", CType(DirectCast(form, ItemsTree), ItemsTree).Panel5.Height)
-                archivoIni.WriteString("ITEMSTREENEW", "Panel5W", CType(DirectCast(form, ItemsTree), ItemsTree).Panel5.Width)
+                archivoIni.WriteString("ITEMSTREENEW", "Panel5H", DirectCast(form, ItemsTree).Panel5.Height)
+                archivoIni.WriteString("ITEMSTREENEW", "Panel5W", DirectCast(form, ItemsTree).Panel5.Width)
 
             Case "Expresion"
-                archivoIni.WriteString("EXPRESION", "Ancho", CType(DirectCast(form, Expresion), Control).Width)
-                archivoIni.WriteString("EXPRESION", "Alto", CType(DirectCast(form, Expresion), Control).Height)
+                archivoIni.WriteString("EXPRESION", "Ancho", DirectCast(form, Expresion).Width)
+                archivoIni.WriteString("EXPRESION", "Alto", DirectCast(form, Expresion).Height)
 
             Case "ReplicaToolBar"
 
@@ -145,19 +145,19 @@ Module FormatoFormularios
                 archivoIni.WriteString("HP", "Matriz", arbolHP.Columns.Item("Matriz").Width)
 
 
-                archivoIni.WriteString("REPLICATOOLBAR", "Top", CType(DirectCast(form, ReplicaToolBar), Control).Top)
-                archivoIni.WriteString("REPLICATOOLBAR", "Left", CType(DirectCast(form, ReplicaToolBar), Control).Left)
-                archivoIni.WriteString("REPLICATOOLBAR", "Ancho", CType(DirectCast(form, ReplicaToolBar), Control).Width)
-                archivoIni.WriteString("REPLICATOOLBAR", "Alto", CType(DirectCast(form, ReplicaToolBar), Control).Height)
+                archivoIni.WriteString("REPLICATOOLBAR", "Top", DirectCast(form, ReplicaToolBar).Top)
+                archivoIni.WriteString("REPLICATOOLBAR", "Left", DirectCast(form, ReplicaToolBar).Left)
+                archivoIni.WriteString("REPLICATOOLBAR", "Ancho", DirectCast(form, ReplicaToolBar).Width)
+                archivoIni.WriteString("REPLICATOOLBAR", "Alto", DirectCast(form, ReplicaToolBar).Height)
 
             Case "ResumenMatriz"
-                archivoIni.WriteString("RESUMENMATRIZ", "Descripcion", CType(DirectCast(form, ResumenMatriz), ResumenMatriz).gridViewResumen.Columns.Item("Descripcion").Width)
+                archivoIni.WriteString("RESUMENMATRIZ", "Descripcion", DirectCast(form, ResumenMatriz).gridViewResumen.Columns.Item("Descripcion").Width)
 
 
             Case "Principal"
                 ' Only the tree width is kept for the main window. Its size and position are not
                 ' stored here.
-                archivoIni.WriteString("PRINCIPAL", "TreeList1", CType(DirectCast(form, Principal), Principal).treeList1.Width)
+                archivoIni.WriteString("PRINCIPAL", "TreeList1", DirectCast(form, Principal).treeList1.Width)
 
         End Select
     End Sub
@@ -175,74 +175,74 @@ Module FormatoFormularios
                 ' No "Ancho" means this file has no saved layout for the screen yet, so the
                 ' designer layout is left untouched.
                 If archivoIni.GetString("ITEMSCOMBONEW", "Ancho", "") = "" Then Exit Sub
-                CType(DirectCast(form, ItemsCombo), Control).Top = archivoIni.GetString("ITEMSCOMBONEW", "Top", "")
-                CType(DirectCast(form, ItemsCombo), Control).Left = archivoIni.GetString("ITEMSCOMBONEW", "Left", "")
-                CType(DirectCast(form, ItemsCombo), Control).Width = archivoIni.GetString("ITEMSCOMBONEW", "Ancho", "")
-                CType(DirectCast(form, ItemsCombo), Control).Height = archivoIni.GetString("ITEMSCOMBONEW", "Alto", "")
+                DirectCast(form, ItemsCombo).Top = archivoIni.GetString("ITEMSCOMBONEW", "Top", "")
+                DirectCast(form, ItemsCombo).Left = archivoIni.GetString("ITEMSCOMBONEW", "Left", "")
+                DirectCast(form, ItemsCombo).Width = archivoIni.GetString("ITEMSCOMBONEW", "Ancho", "")
+                DirectCast(form, ItemsCombo).Height = archivoIni.GetString("ITEMSCOMBONEW", "Alto", "")
 
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Splitter1.Location = New Point(archivoIni.GetString("ITEMSCOMBONEW", "Spliter1X", ""), archivoIni.GetString("ITEMSCOMBONEW", "Spliter1Y", ""))
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Splitter2.Location = New Point(archivoIni.GetString("ITEMSCOMBONEW", "Spliter2X", ""), archivoIni.GetString("ITEMSCOMBONEW", "Spliter2Y", ""))
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Splitter3.Location = New Point(archivoIni.GetString("ITEMSCOMBONEW", "Spliter3X", ""), archivoIni.GetString("ITEMSCOMBONEW", "Spliter3Y", ""))
+                DirectCast(form, ItemsCombo).Splitter1.Location = New Point(archivoIni.GetString("ITEMSCOMBONEW", "Spliter1X", ""), archivoIni.GetString("ITEMSCOMBONEW", "Spliter1Y", ""))
+                DirectCast(form, ItemsCombo).Splitter2.Location = New Point(archivoIni.GetString("ITEMSCOMBONEW", "Spliter2X", ""), archivoIni.GetString("ITEMSCOMBONEW", "Spliter2Y", ""))
+                DirectCast(form, ItemsCombo).Splitter3.Location = New Point(archivoIni.GetString("ITEMSCOMBONEW", "Spliter3X", ""), archivoIni.GetString("ITEMSCOMBONEW", "Spliter3Y", ""))
 
                 ' Same positional column order as the writer. Index 0 must be AnchoObra, and so on
                 ' through 4.
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Conceptos1.gridView1.Columns.Item(0).Width = archivoIni.GetString("ITEMSCOMBONEW", "AnchoObra", "")
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Conceptos1.gridView1.Columns.Item(1).Width = archivoIni.GetString("ITEMSCOMBONEW", "AnchoUnidad", "")
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Conceptos1.gridView1.Columns.Item(2).Width = archivoIni.GetString("ITEMSCOMBONEW", "AnchoClave", "")
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Conceptos1.gridView1.Columns.Item(3).Width = archivoIni.GetString("ITEMSCOMBONEW", "AnchoDescrip", "")
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Conceptos1.gridView1.Columns.Item(4).Width = archivoIni.GetString("ITEMSCOMBONEW", "AnchoFormula", "")
+                DirectCast(form, ItemsCombo).Conceptos1.gridView1.Columns.Item(0).Width = archivoIni.GetString("ITEMSCOMBONEW", "AnchoObra", "")
+                DirectCast(form, ItemsCombo).Conceptos1.gridView1.Columns.Item(1).Width = archivoIni.GetString("ITEMSCOMBONEW", "AnchoUnidad", "")
+                DirectCast(form, ItemsCombo).Conceptos1.gridView1.Columns.Item(2).Width = archivoIni.GetString("ITEMSCOMBONEW", "AnchoClave", "")
+                DirectCast(form, ItemsCombo).Conceptos1.gridView1.Columns.Item(3).Width = archivoIni.GetString("ITEMSCOMBONEW", "AnchoDescrip", "")
+                DirectCast(form, ItemsCombo).Conceptos1.gridView1.Columns.Item(4).Width = archivoIni.GetString("ITEMSCOMBONEW", "AnchoFormula", "")
 
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel1.Height = archivoIni.GetString("ITEMSCOMBONEW", "Panel1H", "")
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel1.Width = archivoIni.GetString("ITEMSCOMBONEW", "Panel1W", "")
+                DirectCast(form, ItemsCombo).Panel1.Height = archivoIni.GetString("ITEMSCOMBONEW", "Panel1H", "")
+                DirectCast(form, ItemsCombo).Panel1.Width = archivoIni.GetString("ITEMSCOMBONEW", "Panel1W", "")
 
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel2.Height = archivoIni.GetString("ITEMSCOMBONEW", "Panel2H", "")
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel2.Width = archivoIni.GetString("ITEMSCOMBONEW", "Panel2W", "")
+                DirectCast(form, ItemsCombo).Panel2.Height = archivoIni.GetString("ITEMSCOMBONEW", "Panel2H", "")
+                DirectCast(form, ItemsCombo).Panel2.Width = archivoIni.GetString("ITEMSCOMBONEW", "Panel2W", "")
 
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel3.Height = archivoIni.GetString("ITEMSCOMBONEW", "Panel3H", "")
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel3.Width = archivoIni.GetString("ITEMSCOMBONEW", "Panel3W", "")
+                DirectCast(form, ItemsCombo).Panel3.Height = archivoIni.GetString("ITEMSCOMBONEW", "Panel3H", "")
+                DirectCast(form, ItemsCombo).Panel3.Width = archivoIni.GetString("ITEMSCOMBONEW", "Panel3W", "")
 
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel4.Height = archivoIni.GetString("ITEMSCOMBONEW", "Panel4H", "")
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel4.Width = archivoIni.GetString("ITEMSCOMBONEW", "Panel4W", "")
+                DirectCast(form, ItemsCombo).Panel4.Height = archivoIni.GetString("ITEMSCOMBONEW", "Panel4H", "")
+                DirectCast(form, ItemsCombo).Panel4.Width = archivoIni.GetString("ITEMSCOMBONEW", "Panel4W", "")
 
 
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel5.Height = archivoIni.GetString("ITEMSCOMBONEW", "Panel5H", "")
-                CType(DirectCast(form, ItemsCombo), ItemsCombo).Panel5.Width = archivoIni.GetString("ITEMSCOMBONEW", "Panel5W", "")
+                DirectCast(form, ItemsCombo).Panel5.Height = archivoIni.GetString("ITEMSCOMBONEW", "Panel5H", "")
+                DirectCast(form, ItemsCombo).Panel5.Width = archivoIni.GetString("ITEMSCOMBONEW", "Panel5W", "")
 
             Case "ItemsTree"
                 ' Same guard as ItemsCombo. A missing "Ancho" leaves the screen as designed.
                 If archivoIni.GetString("ITEMSTREENEW", "Ancho", "") = "" Then Exit Sub
-                CType(DirectCast(form, ItemsTree), Control).Width = archivoIni.GetString("ITEMSTREENEW", "Ancho", "")
-                CType(DirectCast(form, ItemsTree), Control).Height = archivoIni.GetString("ITEMSTREENEW", "Alto", "")
+                DirectCast(form, ItemsTree).Width = archivoIni.GetString("ITEMSTREENEW", "Ancho", "")
+                DirectCast(form, ItemsTree).Height = archivoIni.GetString("ITEMSTREENEW", "Alto", "")
 
-                CType(DirectCast(form, ItemsTree), Control).Top = archivoIni.GetString("ITEMSTREENEW", "Top", "")
-                CType(DirectCast(form, ItemsTree), Control).Left = archivoIni.GetString("ITEMSTREENEW", "Left", "")
+                DirectCast(form, ItemsTree).Top = archivoIni.GetString("ITEMSTREENEW", "Top", "")
+                DirectCast(form, ItemsTree).Left = archivoIni.GetString("ITEMSTREENEW", "Left", "")
 
-                CType(DirectCast(form, ItemsTree), ItemsTree).Conceptos1.gridView1.Columns.Item(0).Width = archivoIni.GetString("ITEMSTREENEW", "AnchoObra", "")
-                CType(DirectCast(form, ItemsTree), ItemsTree).Conceptos1.gridView1.Columns.Item(1).Width = archivoIni.GetString("ITEMSTREENEW", "AnchoUnidad", "")
-                CType(DirectCast(form, ItemsTree), ItemsTree).Conceptos1.gridView1.Columns.Item(2).Width = archivoIni.GetString("ITEMSTREENEW", "AnchoClave", "")
-                CType(DirectCast(form, ItemsTree), ItemsTree).Conceptos1.gridView1.Columns.Item(3).Width = archivoIni.GetString("ITEMSTREENEW", "AnchoDescrip", "")
-                CType(DirectCast(form, ItemsTree), ItemsTree).Conceptos1.gridView1.Columns.Item(4).Width = archivoIni.GetString("ITEMSTREENEW", "AnchoFormula", "")
+                DirectCast(form, ItemsTree).Conceptos1.gridView1.Columns.Item(0).Width = archivoIni.GetString("ITEMSTREENEW", "AnchoObra", "")
+                DirectCast(form, ItemsTree).Conceptos1.gridView1.Columns.Item(1).Width = archivoIni.GetString("ITEMSTREENEW", "AnchoUnidad", "")
+                DirectCast(form, ItemsTree).Conceptos1.gridView1.Columns.Item(2).Width = archivoIni.GetString("ITEMSTREENEW", "AnchoClave", "")
+                DirectCast(form, ItemsTree).Conceptos1.gridView1.Columns.Item(3).Width = archivoIni.GetString("ITEMSTREENEW", "AnchoDescrip", "")
+                DirectCast(form, ItemsTree).Conceptos1.gridView1.Columns.Item(4).Width = archivoIni.GetString("ITEMSTREENEW", "AnchoFormula", "")
 
-                CType(DirectCast(form, ItemsTree), ItemsTree).Panel1.Height = archivoIni.GetString("ITEMSTREENEW", "Panel1H", "")
-                CType(DirectCast(form, ItemsTree), ItemsTree).Panel1.Width = archivoIni.GetString("ITEMSTREENEW", "Panel1W", "")
+                DirectCast(form, ItemsTree).Panel1.Height = archivoIni.GetString("ITEMSTREENEW", "Panel1H", "")
+                DirectCast(form, ItemsTree).Panel1.Width = archivoIni.GetString("ITEMSTREENEW", "Panel1W", "")
 
-                CType(DirectCast(form, ItemsTree), ItemsTree).Panel2.Height = archivoIni.GetString("ITEMSTREENEW", "Panel2H", "")
-                CType(DirectCast(form, ItemsTree), ItemsTree).Panel2.Width = archivoIni.GetString("ITEMSTREENEW", "Panel2W", "")
+                DirectCast(form, ItemsTree).Panel2.Height = archivoIni.GetString("ITEMSTREENEW", "Panel2H", "")
+                DirectCast(form, ItemsTree).Panel2.Width = archivoIni.GetString("ITEMSTREENEW", "Panel2W", "")
 
-                CType(DirectCast(form, ItemsTree), ItemsTree).Panel3.Height = archivoIni.GetString("ITEMSTREENEW", "Panel3H", "")
-                CType(DirectCast(form, ItemsTree), ItemsTree).Panel3.Width = archivoIni.GetString("ITEMSTREENEW", "Panel3W", "")
+                DirectCast(form, ItemsTree).Panel3.Height = archivoIni.GetString("ITEMSTREENEW", "Panel3H", "")
+                DirectCast(form, ItemsTree).Panel3.Width = archivoIni.GetString("ITEMSTREENEW", "Panel3W", "")
 
-                CType(DirectCast(form, ItemsTree), ItemsTree).Panel5.Height = archivoIni.GetString("ITEMSTREENEW", "Panel5H", "")
-                CType(DirectCast(form, ItemsTree), ItemsTree).Panel5.Width = archivoIni.GetString("ITEMSTREENEW", "Panel5W", "")
+                DirectCast(form, ItemsTree).Panel5.Height = archivoIni.GetString("ITEMSTREENEW", "Panel5H", "")
+                DirectCast(form, ItemsTree).Panel5.Width = archivoIni.GetString("ITEMSTREENEW", "Panel5W", "")
 
-                CType(DirectCast(form, ItemsTree), ItemsTree).Splitter1.Location = New Point(archivoIni.GetString("ITEMSTREENEW", "Spliter1X", ""), archivoIni.GetString("ITEMSTREENEW", "Spliter1Y", ""))
-                CType(DirectCast(form, ItemsTree), ItemsTree).Splitter2.Location = New Point(archivoIni.GetString("ITEMSTREENEW", "Spliter2X", ""), archivoIni.GetString("ITEMSTREENEW", "Spliter2Y", ""))
-                CType(DirectCast(form, ItemsTree), ItemsTree).Splitter3.Location = New Point(archivoIni.GetString("ITEMSTREENEW", "Spliter3X", ""), archivoIni.GetString("ITEMSTREENEW", "Spliter3Y", ""))
+                DirectCast(form, ItemsTree).Splitter1.Location = New Point(archivoIni.GetString("ITEMSTREENEW", "Spliter1X", ""), archivoIni.GetString("ITEMSTREENEW", "Spliter1Y", ""))
+                DirectCast(form, ItemsTree).Splitter2.Location = New Point(archivoIni.GetString("ITEMSTREENEW", "Spliter2X", ""), archivoIni.GetString("ITEMSTREENEW", "Spliter2Y", ""))
+                DirectCast(form, ItemsTree).Splitter3.Location = New Point(archivoIni.GetString("ITEMSTREENEW", "Spliter3X", ""), archivoIni.GetString("ITEMSTREENEW", "Spliter3Y", ""))
 
             Case "Expresion"
                 If archivoIni.GetString("EXPRESION", "Ancho", "") = "" Then Exit Sub
-                CType(DirectCast(form, Expresion), Control).Width = archivoIni.GetString("EXPRESION", "Ancho", "")
-                CType(DirectCast(form, Expresion), Control).Height = archivoIni.GetString("EXPRESION", "Alto", "")
+                DirectCast(form, Expresion).Width = archivoIni.GetString("EXPRESION", "Ancho", "")
+                DirectCast(form, Expresion).Height = archivoIni.GetString("EXPRESION", "Alto", "")
 
             Case "ReplicaToolBar"
                 ' The HP column widths act as the guard here. The window geometry below has its
@@ -263,15 +263,15 @@ Module FormatoFormularios
                 ' A stored height of 0 or less leaves the window at its designer size and position
                 ' rather than shrinking it to nothing.
                 If alto > 0 Then
-                    CType(DirectCast(form, ReplicaToolBar), Control).Top = archivoIni.GetString("REPLICATOOLBAR", "Top", "")
-                    CType(DirectCast(form, ReplicaToolBar), Control).Left = archivoIni.GetString("REPLICATOOLBAR", "Left", "")
-                    CType(DirectCast(form, ReplicaToolBar), Control).Width = archivoIni.GetString("REPLICATOOLBAR", "Ancho", "")
-                    CType(DirectCast(form, ReplicaToolBar), Control).Height = archivoIni.GetString("REPLICATOOLBAR", "Alto", "")
+                    DirectCast(form, ReplicaToolBar).Top = archivoIni.GetString("REPLICATOOLBAR", "Top", "")
+                    DirectCast(form, ReplicaToolBar).Left = archivoIni.GetString("REPLICATOOLBAR", "Left", "")
+                    DirectCast(form, ReplicaToolBar).Width = archivoIni.GetString("REPLICATOOLBAR", "Ancho", "")
+                    DirectCast(form, ReplicaToolBar).Height = archivoIni.GetString("REPLICATOOLBAR", "Alto", "")
                 End If
 
             Case "ResumenMatriz"
                 ' A template whose summary was never closed has no stored width: the column keeps its own.
-                CType(DirectCast(form, ResumenMatriz), ResumenMatriz).gridViewResumen.Columns.Item("Descripcion").Width = archivoIni.GetString("RESUMENMATRIZ", "Descripcion", CStr(CType(DirectCast(form, ResumenMatriz), ResumenMatriz).gridViewResumen.Columns.Item("Descripcion").Width))
+                DirectCast(form, ResumenMatriz).gridViewResumen.Columns.Item("Descripcion").Width = archivoIni.GetString("RESUMENMATRIZ", "Descripcion", CStr(DirectCast(form, ResumenMatriz).gridViewResumen.Columns.Item("Descripcion").Width))
 
 
             Case "Principal"
@@ -281,7 +281,7 @@ Module FormatoFormularios
                 ' A stored width of 0 would hide the tree completely, so 540 pixels is used
                 ' instead.
                 If width = 0 Then width = 540
-                CType(DirectCast(form, Principal), Principal).treeList1.Width = width
+                DirectCast(form, Principal).treeList1.Width = width
 
         End Select
     End Sub
