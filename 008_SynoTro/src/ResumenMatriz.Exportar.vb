@@ -327,20 +327,20 @@ Partial Public Class ResumenMatriz
     Private Sub gridViewResumen_ShowGridMenu(ByVal sender As System.Object, ByVal e As DevExpress.XtraGrid.Views.Grid.GridMenuEventArgs) Handles gridViewResumen.ShowGridMenu
         Try
             ' The item indexes assume the grid's default column menu layout. Any failure here,
-            ' such as a bad cast or a missing index, suppresses the menu altogether.
-            If CType(e, PopupMenuShowingEventArgs).MenuType = GridMenuType.Column Then
-                CType(CType(e, PopupMenuShowingEventArgs).Menu, DevExpress.Utils.Menu.DXSubMenuItem).Items(0).Caption = "Orden ascendente"
-                CType(CType(e, PopupMenuShowingEventArgs).Menu, DevExpress.Utils.Menu.DXSubMenuItem).Items(1).Caption = "Orden descendente"
-                CType(CType(e, PopupMenuShowingEventArgs).Menu, DevExpress.Utils.Menu.DXSubMenuItem).Items(2).Caption = "Agrupar por esta columna"
-                CType(CType(e, PopupMenuShowingEventArgs).Menu, DevExpress.Utils.Menu.DXSubMenuItem).Items(3).Caption = "Mostrar cuadro de agrupamiento"
-                CType(CType(e, PopupMenuShowingEventArgs).Menu, DevExpress.Utils.Menu.DXSubMenuItem).Items(3).Visible = False
-                CType(CType(e, PopupMenuShowingEventArgs).Menu, DevExpress.Utils.Menu.DXSubMenuItem).Items(4).Visible = False
-                CType(CType(e, PopupMenuShowingEventArgs).Menu, DevExpress.Utils.Menu.DXSubMenuItem).Items(5).Caption = "Autoajustar ancho de columna"
-                CType(CType(e, PopupMenuShowingEventArgs).Menu, DevExpress.Utils.Menu.DXSubMenuItem).Items(6).Visible = False
-                CType(CType(e, PopupMenuShowingEventArgs).Menu, DevExpress.Utils.Menu.DXSubMenuItem).Items(7).Caption = "Autoajustar ancho de todas las columnas"
+            ' such as a missing index, suppresses the menu altogether.
+            If e.MenuType = GridMenuType.Column Then
+                e.Menu.Items(0).Caption = "Orden ascendente"
+                e.Menu.Items(1).Caption = "Orden descendente"
+                e.Menu.Items(2).Caption = "Agrupar por esta columna"
+                e.Menu.Items(3).Caption = "Mostrar cuadro de agrupamiento"
+                e.Menu.Items(3).Visible = False
+                e.Menu.Items(4).Visible = False
+                e.Menu.Items(5).Caption = "Autoajustar ancho de columna"
+                e.Menu.Items(6).Visible = False
+                e.Menu.Items(7).Caption = "Autoajustar ancho de todas las columnas"
             End If
         Catch
-            CType(e, PopupMenuShowingEventArgs).Allow = False
+            e.Allow = False
         End Try
     End Sub
 
