@@ -14,7 +14,7 @@ Imports FoxPro
 ' may end with the "')" that closes the writer's INSERT statement.
 Partial Module GeneradorMatrices
 
-    Private ogSeparador As Char = Chr(230)
+    Private ogSeparador As Char = charSep
     Private ogConexion As OleDbConnection
     Private ogTabla As String
     Private ogConexionObra As OleDbConnection
