@@ -594,7 +594,7 @@ ErrorFuncion:
             dragNode.SetValue("FullName", newPath)
 
         End If
-        If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose()
+        If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose() : PictureBox2.Image = Nothing
         treeList2.Columns(3).SortOrder = SortOrder.Ascending
         Exit Sub
 ErroresIn:

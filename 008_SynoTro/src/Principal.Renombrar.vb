@@ -41,7 +41,7 @@ Partial Public Class Principal
             Copiar_Carpeta(oldFullPathDir, newFullPathDir, True)
             ' The preview image is disposed before the old folder is deleted, so whatever it holds
             ' is released first.
-            If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose()
+            If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose() : PictureBox2.Image = Nothing
             Directory.Delete(oldFullPathDir, True)
             Dim varNodo As TreeListNode
             treeList2.FocusedNode.SetValue("FullName2", oldFullPathDir.Replace(oldNameDir, newNameDir))
@@ -110,7 +110,7 @@ Partial Public Class Principal
             GC.WaitForPendingFinalizers()
             MkDir(newFullPathDir)
             Copiar_Carpeta(oldFullPathDir, newFullPathDir, True)
-            If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose()
+            If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose() : PictureBox2.Image = Nothing
             Directory.Delete(oldFullPathDir, True)
             treeList1.FocusedNode.SetValue("FullName", oldFullPathDir.Replace(oldNameDir, newNameDir))
             Dim varNodo As TreeListNode
