@@ -26,7 +26,7 @@ namespace Opus.BusinessDomain.Presupuesto
         /// <summary>
         /// Detects method, function, constructor or type invocations and object references in an expression.
         /// </summary>
-        private static readonly Regex invocacionNoPermitida =
+        internal static readonly Regex invocacionNoPermitida =
             new Regex(@"@|\b(?!(?:and|or|not)\b)[A-Za-z_]\w*\s*\(", RegexOptions.IgnoreCase);
 
         /// <summary>

@@ -28,7 +28,7 @@ namespace Opus.BusinessDomain.Services
         public decimal EvaluaExpresion(string expresion)
         {
             // Method, function, constructor or type invocations and object references are refused.
-            if (Regex.IsMatch(expresion, @"@|\b(?!(?:and|or|not)\b)[A-Za-z_]\w*\s*\(", RegexOptions.IgnoreCase))
+            if (Presupuesto.NumerosGeneradores.invocacionNoPermitida.IsMatch(expresion))
                 throw new ArgumentException(expresion);
             string decimales = Regex.Replace(expresion, @"(?<![\w.])\d+(\.\d+)?(?![\w.])", "$0m");
             return Convert.ToDecimal(ExpressionEvaluator.GetValue(null, decimales));
