@@ -75,7 +75,7 @@ Public Class Constantes
                 Case "~"
                     'Paso la variable a la tabla
                     Datarow = Tbl.NewRow()
-                    MsgBox(vari & "   " & Vali)
+                    Debug.WriteLine(vari & "   " & Vali)
                     Datarow(0) = vari
                     Datarow(1) = Vali
                     Datarow(2) = ""
