@@ -439,11 +439,11 @@ err:
 
     Private Sub Lista_Resultado_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Lista_Resultado.DoubleClick
 		' In control mode a double click inserts the control. Otherwise it opens the item for use
-		' only when Ejecucion_full is set.
+		' only when Ejecucion_full is set and use is permitted.
 		If UCase(Extencion) = "CTR" Then
-			MenuObtenerControl_Click(sender, e)
+			If Matriz IsNot Nothing Then MenuObtenerControl_Click(sender, e)
 		Else
-			If Variables_Globales.Ejecucion_full Then MenuUtilizar_Click(sender, e)
+			If Variables_Globales.Ejecucion_full AndAlso Permitir_Usar Then MenuUtilizar_Click(sender, e)
 		End If
 	End Sub
 
