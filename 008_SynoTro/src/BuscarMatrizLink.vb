@@ -64,6 +64,7 @@ Public Class BuscarMatrizLink
         ' once the trailing separator is removed.
         Dim nom As String = ObtenerNombreMatriz(ItControles.LinkMatriz)
         Dim Carpeta As String = ItControles.LinkMatriz.Replace(nom, "")
+        If Carpeta = "" Then Carpeta = DirectorioMatrices & "\"
         Carpeta = Carpeta.Remove(Carpeta.Length - 1, 1)
 
         ' Inicio stays True while the name box is filled in code, so TextoABuscar_TextChanged does
@@ -88,7 +89,7 @@ Public Class BuscarMatrizLink
                     ' The loop stops at the first entry with this name that is not a matrix, and
                     ' nothing more is selected.
                     If maux <> ".mat" And maux <> ".ens" And maux <> ".wiz" Then
-                        Exit Sub
+                        Exit For
                     End If
 
                     Lista_Resultado.Items.Item(x).Selected = True
@@ -575,6 +576,11 @@ fError:
 
     Private Sub ComboUnidades_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboUnidades.SelectedValueChanged
         Dim I As Integer
+        PathActual = ComboUnidades.Value
+        ComboUnidades.ToolTip = PathActual
+        Array.Clear(Niveles, 0, UltimoNivel)
+        UltimoNivel = 0
+        NivelActual = 0
         Lista_Resultado.Items.Clear()
         Buscar_Directorios(TextoABuscar.Text & "*", ComboUnidades.Value, True, Lista_Resultado, I, False)
     End Sub
@@ -603,6 +609,7 @@ fError:
                 PathActual = Niveles(NivelActual - 1)
                 ComboUnidades.ToolTip = PathActual
                 NivelActual = NivelActual - 1
+                UltimoNivel = NivelActual + 1
             End If
         End If
     End Sub
