@@ -48,7 +48,7 @@ Public Class CeldaExcel
         ' "Cancelar", so the caller treats it as a cancel; No leaves the dialog open.
         If Verifica_Formula_Excel(TxtResultado.Text, Hojas) Then
 
-            Dim Respuesta = MsgBox(TxtResultado.Text & " No es Una Celda Válida de Excel. Continua ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "Celda Excel")
+            Dim Respuesta = MsgBox(TxtResultado.Text & " No es Una Celda Válida de Excel. Continua ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Celda Excel")
 
             If Respuesta = MsgBoxResult.Yes Then
                 Orden = "Cancelar"
