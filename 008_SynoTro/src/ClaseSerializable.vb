@@ -378,7 +378,7 @@ L0:
         Dim NombreTabla As String
         NombreTabla = Nombre & "CTL" ' ARCHIVO DE CONTROLES
         SqlConexionNueva(NombreArchivo, Cn, True)
-        SqlDeleteTable(Cn, "GenioCTL")
+        SqlDeleteTable(Cn, NombreTabla)
         ' Update(Ds, NombreTabla) finds the DataTable by this name, so it must match the target
         ' table.
         DTControles.TableName = NombreTabla
@@ -399,6 +399,7 @@ L0:
 
 L0:
         MsgBox("Guardar DTControles: " & Err.Number & "  " & Err.Description, MsgBoxStyle.Critical, "ERROR INESPERADO")
+        If Cn IsNot Nothing Then SqlCerrarConexion(Cn)
         estado = False
     End Sub
     ''' <summary>
@@ -566,7 +567,7 @@ L0:
 
 ' Error 5 switches to the fallback query, and Resume Next continues after the failing statement.
 ' Inside the loop that leaves Wn False, so the query runs again. Other errors only show a message
-' and leave TBL as far as it was filled.
+' and leave TBL as far as it was filled, with Estado set to False.
 L0:
         If Err.Number = 5 Then
             Wn = False
@@ -575,6 +576,7 @@ L0:
         End If
 
         MsgBox("LLenar_DataSet_DTControles" & vbCr & Err.Number & "  " & Err.Description, MsgBoxStyle.Critical, "ERROR INESPERADO")
+        Estado = False
     End Sub
     ''' <summary>
     ''' Replaces DTControles with a new table loaded from Nombre &amp; "CTL" in archivo.
