@@ -11,7 +11,7 @@ Partial Public Class ComboTree
     End Sub
 
     Dim IndiceSubItem As Integer = 0
-    Public nodSelected As New TreeNode
+    Public nodSelected As TreeNode
 
     Private Sub cbxCombo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxCombo.Click
         Tree.Visible = True
@@ -43,15 +43,17 @@ Partial Public Class ComboTree
     Private Sub MIEliminar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MIEliminar.Click
         If Not IsNothing(nodSelected) Then ' Si hay nodo seleccionado
             nodSelected.Remove() 'Borrar el item seleccionado
+            nodSelected = Nothing
         End If
     End Sub
 
     Private Sub MICambiarNombre_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MICambiarNombre.Click
         If Not IsNothing(nodSelected) Then
-            Dim cbo As New DialogGroupBox 'Cuadro de diálogo que nos va a servir para el ingreso de diálogos
-            cbo.ShowDialog()
-            If cbo.operacion = "Aceptar" Then _
-                nodSelected.Text = cbo.txtNombre.Text
+            Using cbo As New DialogGroupBox 'Cuadro de diálogo que nos va a servir para el ingreso de diálogos
+                cbo.ShowDialog()
+                If cbo.operacion = "Aceptar" Then _
+                    nodSelected.Text = cbo.txtNombre.Text
+            End Using
         Else
             MsgBox("Seleccione el item al que le quiere modificar el nombre")
         End If
@@ -67,6 +69,7 @@ Partial Public Class ComboTree
 
     Private Sub MIEliminarTodos_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MIEliminarTodos.Click
         Tree.Nodes.Clear()
+        nodSelected = Nothing
     End Sub
 
 End Class
