@@ -39,7 +39,6 @@ Partial Public Class Conceptos
             gridView1.SetRowCellValue(IndiceConceptos, "UnidItems", UnidItems)
             gridView1.SetRowCellValue(IndiceConceptos, "CeldaXLS", CeldaXLS)
             gridView1.SetRowCellValue(IndiceConceptos, "TextoXLS", TextoXLS)
-            gridView1.SetRowCellValue(IndiceConceptos, "CeldaXLS", Formula1)
             gridControl1.ResumeLayout()
             Filtrar()
 
@@ -290,7 +289,8 @@ Partial Public Class Conceptos
 
             ' The work is only known after the dialog closes, so the connection is opened here
             ' rather than before ShowDialog.
-            Obra = Form_Sel_Conc.Obra
+            Obra = Form_Sel_Conc.Obra & ""
+            If IsNothing(Busqueda(Obra)) Then Exit Sub
             Dir = Busqueda(Obra).Trim
             Fox_Conexion_Nueva(Dir, Conexion_Insumos, True)
             Variables_Globales.Obra_Insumos = Obra
