@@ -253,7 +253,7 @@ err_:
         ' Button states are set from the position before the move. A row at index 1 ends at the
         ' top, so Subir is disabled.
         If selectedRows(0) = 1 Then btnSubir.Enabled = False Else btnSubir.Enabled = True
-        If selectedRows(0) = gridView1.RowCount - 2 Then btnBajar.Enabled = False Else btnBajar.Enabled = True
+        If selectedRows(0) - 1 = gridView1.RowCount - 1 Then btnBajar.Enabled = False Else btnBajar.Enabled = True
 
         ' The upper row's values are saved before it is overwritten, because the swap is done
         ' field by field.
@@ -326,6 +326,7 @@ err_:
         MsgBox("btnSubir_Click" & vbCr & Err.Description, vbCritical, "ERROR INESPERADO")
         ' The handler is reattached on the error path too, so later edits still reach
         ' gridView1_CellValueChanged.
+        RemoveHandler gridView1.CellValueChanged, AddressOf gridView1_CellValueChanged
         AddHandler gridView1.CellValueChanged, AddressOf gridView1_CellValueChanged
     End Sub
 
