@@ -11,7 +11,7 @@ Partial Public Class Conceptos
         ' swap from re-running the duplicate check and the project lookup on the two moved rows.
         RemoveHandler gridView1.CellValueChanged, AddressOf gridView1_CellValueChanged
 
-        If selection(0) = 1 Then
+        If selection(0) + 1 = 0 Then
             btnSubir.Enabled = False
         Else
             btnSubir.Enabled = True
@@ -99,6 +99,7 @@ L0:
         MsgBox("btnBajar_Click" & Chr(13) & Err.Description, MsgBoxStyle.Critical, "ERROR INESPERADO")
         ' Reattached here so that a failed swap does not leave the grid ignoring later Concepto
         ' edits.
+        RemoveHandler gridView1.CellValueChanged, AddressOf gridView1_CellValueChanged
         AddHandler gridView1.CellValueChanged, AddressOf gridView1_CellValueChanged
 
     End Sub
