@@ -60,15 +60,18 @@ Partial Public Class Conceptos
         ' Rows are sized from the reader's RecordsAffected before any Read, and each record read
         ' fills row i, so that count must cover every record the reader returns.
         ReDim Lista_Obras(0 To drObras.RecordsAffected - 1, 2)
-        Dim i As Integer = 0
-        Do While drObras.Read()
-            Lista_Obras(i, 0) = drObras("nombre")
-            Lista_Obras(i, 1) = drObras("directorio")
-            i = i + 1
-        Loop
-        ' The reader is closed before the controls are built, so the project list is already in
-        ' memory when the combo is filled below.
-        Conexiones_Fox.Cerrar_DataReader(drObras, True)
+        Try
+            Dim i As Integer = 0
+            Do While drObras.Read()
+                Lista_Obras(i, 0) = drObras("nombre")
+                Lista_Obras(i, 1) = drObras("directorio")
+                i = i + 1
+            Loop
+        Finally
+            ' The reader is closed before the controls are built, so the project list is already in
+            ' memory when the combo is filled below.
+            Conexiones_Fox.Cerrar_DataReader(drObras, True)
+        End Try
         InitializeComponent()
         InitData()
         ' This must run after InitializeComponent, because the combo repository item it fills is
