@@ -200,6 +200,7 @@ Module Conexiones_Fox
                 End Try
             End If
         End If
+        If Dr IsNot Nothing Then Dr.Close()
     End Sub
     Public Sub Leer_Formatos_Numericos(ByVal Directorio As String, ByVal Obra As String, ByRef Cant As Integer, ByRef Imp As Integer)
         Dim Cn As OleDb.OleDbConnection
@@ -237,7 +238,18 @@ Module Conexiones_Fox
         directorio = Obtener_Directorio_Opus()
         Fox_Conexion_Nueva(directorio, cn, Estado)
         sqlstmt = "SELECT nombre,directorio FROM cucb ORDER BY nombre"
-        Llenar_DataReader(Dr, cn, sqlstmt)
+        Try
+            Dim CmdDR As New OleDb.OleDbCommand(sqlstmt, cn)
+            ' Closing the returned reader also closes cn.
+            Dr = CmdDR.ExecuteReader(CommandBehavior.CloseConnection)
+            CmdDR.Dispose()
+        Catch ex As Exception
+            cn.Close()
+            Titulo(1) = "Llenar DataReader"
+            Titulo(2) = ex.ToString
+            mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
+        End Try
         Return Dr
     End Function
     Public Sub Crear_Tabla_Nueva(ByRef cn As OleDb.OleDbConnection, ByVal Nombre_Tabla As String)
@@ -317,7 +329,7 @@ L0:
             mensaje = Centrar_MsgBox(Titulo, 2)
             Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
         End Try
-        CmdTbl.Dispose()
+        If CmdTbl IsNot Nothing Then CmdTbl.Dispose()
     End Sub
 
     Public Sub Buscar_DescripcionUnidad_Insumo(ByVal Concepto As String, ByVal Prefijo As Integer, ByVal Obra As String, ByRef descripcion As String, ByRef Unidad As String, ByVal CnObra As OleDb.OleDbConnection, Optional ByRef Estado As Boolean = True)
@@ -446,8 +458,8 @@ L0:
         End Try
     End Sub
     Public Sub Compactar(ByVal Directorio As String)
+        Dim conn As New OleDb.OleDbConnection
         Try
-            Dim conn As New OleDb.OleDbConnection
             Dim Cmd As OleDb.OleDbCommand
             Fox_Conexion_Nueva(Directorio, conn, True)
             ' PACK physically removes the rows marked as deleted in Genio.dbf. Passing the literal
@@ -457,6 +469,7 @@ L0:
             Cmd.ExecuteNonQuery()
             conn.Close()
         Catch ex As Exception
+            conn.Close()
             Titulo(1) = "Compactar"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
@@ -477,8 +490,8 @@ L0:
         Dim dr As OleDb.OleDbDataReader
 
         sqlstmt = "SELECT descripcio, prefijo, unidad FROM `" & obra & "P` WHERE nombre = ?"
-        Llenar_DataReader(dr, conn, sqlstmt, New Object() {concepto}, True)
-        If dr.Read() Then
+        Llenar_DataReader(dr, conn, sqlstmt, New Object() {concepto}, Estado)
+        If Estado AndAlso dr.Read() Then
             descripcion = dr.Item("descripcio")
             prefijo = dr.Item("prefijo")
             unidad = dr.Item("unidad")
@@ -676,7 +689,7 @@ L0:
             mensaje = Centrar_MsgBox(Titulo, 2)
             Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
         End Try
-        CmdTbl.Dispose()
+        If CmdTbl IsNot Nothing Then CmdTbl.Dispose()
     End Sub
 
     Public Sub CopiarVacio(directorioDestino As String)
@@ -719,6 +732,9 @@ L0:
         sqlstmt = "SELECT * FROM CONFIG"
         Try
             SqlLLenarDataSet(Ds, "Config", sqlstmt, cn, TBLConfig, False, estado, False)
+            If Not estado Then
+                Throw New InvalidOperationException("CONFIG")
+            End If
             ' The table is detached from Ds so it can later be handed to SqlGuardarTabla, which
             ' attaches it to its own DataSet.
             Ds.Tables.Remove("Config")
@@ -738,8 +754,12 @@ L0:
         ' HP is checked and created only when Ensamblado is set.
         If Ensamblado Then
             sqlstmt = "SELECT * FROM HP"
+            estado = True
             Try
                 SqlLLenarDataSet(Ds, "Hp", sqlstmt, cn, TblHP, False, estado, False)
+                If Not estado Then
+                    Throw New InvalidOperationException("HP")
+                End If
                 Ds.Tables.Remove("Hp")
                 Ds.Dispose()
                 ' CrearTablaHp builds 19 columns, so fewer means an older layout.
@@ -764,7 +784,7 @@ L0:
         Dim i As Integer
         Try
             ' The old CONFIG is dropped before anything is copied. If any later step throws, the
-            ' empty catch ends the method and only the default row from CrearTablaConfig remains.
+            ' error is shown and only the default row from CrearTablaConfig remains.
             SqlDropTable(conexion, "CONFIG")
             CrearTablaConfig(conexion)
             Dim tbl As New DataTable
@@ -774,9 +794,8 @@ L0:
             SqlLLenarDataSet(ds, "Config", sqlstmt, conexion, tbl, False, estado, True)
             ds.Tables.Remove("Config")
             ' Values are copied by column position, so the old columns must be a leading prefix of
-            ' the new layout in the same order. If tblOrigen has no rows, Rows(0) throws and the
-            ' catch below ends the method.
-            If tblOrigen.Rows(0)("Id") <> Nothing Then
+            ' the new layout in the same order. If tblOrigen has no rows, the default row is kept.
+            If tblOrigen.Rows.Count > 0 AndAlso tblOrigen.Rows(0)("Id") <> Nothing Then
                 For i = 0 To tblOrigen.Columns.Count - 1
                     tbl.Rows(0)(i) = tblOrigen.Rows(0)(i)
                 Next
@@ -797,6 +816,10 @@ L0:
             End If
             VerificaPassword(tbl.Rows(0)("Tipo"), tbl.Rows(0)("Calculo"))
         Catch ex As Exception
+            Titulo(1) = "Reestructura Config"
+            Titulo(2) = ex.ToString
+            mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
         End Try
     End Sub
 
@@ -805,7 +828,7 @@ L0:
         Dim j As Integer
         Try
             ' HP is dropped and recreated before the old rows are copied back. A failure while
-            ' copying is swallowed, which can leave HP empty.
+            ' copying is shown, and can leave HP empty.
             SqlDropTable(conexion, "HP")
             CrearTablaHp(conexion)
             Dim tbl As New DataTable
@@ -825,6 +848,10 @@ L0:
             Next
             SqlGuardarTabla(tbl, "Hp", conexion)
         Catch ex As Exception
+            Titulo(1) = "Reestructura HP"
+            Titulo(2) = ex.ToString
+            mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
         End Try
     End Sub
 
