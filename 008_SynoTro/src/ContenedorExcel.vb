@@ -110,10 +110,14 @@ Public Class ContenedorExcel
 
 		' Get all the processes of "Excel".
 		For Each loopProcess In Process.GetProcessesByName("Excel")
-			If (loopProcess.StartTime >= matchStartTime) Then
-				matchStartTime = loopProcess.StartTime
-				excelMatchProcess = loopProcess
-			End If
+			If (loopProcess.SessionId <> Process.GetCurrentProcess().SessionId) Then Continue For
+			Try
+				If (loopProcess.StartTime >= matchStartTime) Then
+					matchStartTime = loopProcess.StartTime
+					excelMatchProcess = loopProcess
+				End If
+			Catch ex As System.ComponentModel.Win32Exception
+			End Try
 		Next
 
 		Return excelMatchProcess.Id
