@@ -13,8 +13,6 @@ Public Class EditorSelect
     ''' </summary>
     Private err As Boolean = False
 
-    Dim CeldaActual As String
-
     Public Sub New()
         InitializeComponent()
         InitData()
@@ -35,7 +33,7 @@ Public Class EditorSelect
     Private Sub btnAceptar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAceptar.Click
         Try
             Dim ok As Boolean
-            Operacion = "Aceptar"
+            Operacion = ""
             If txtCondicion.Text = "" Then
                 MsgBox("Debe ingresar la condición", MsgBoxStyle.Critical, "Condición")
                 Exit Sub
@@ -82,6 +80,7 @@ Public Class EditorSelect
 
                 'SELECT(B1 = "Suma":A1 + A2; (ELSE); A1 - A2)
             End If
+            Operacion = "Aceptar"
             Me.Close()
 
         Catch ex As Exception
@@ -148,10 +147,6 @@ Public Class EditorSelect
         If e.Column.Name = "colEntonces" Then
             ' Entonces holds the fixed ";" separator. Sending Escape cancels any edit to it.
             SendKeys.Send("{ESC}")
-
-        ElseIf e.Column.Name = "colPrimera" Then
-            ' This keeps the text being typed so the operator buttons can append to it.
-            CeldaActual = e.Value
         End If
 
     End Sub
@@ -182,10 +177,15 @@ Public Class EditorSelect
         End Try
     End Sub
 
+    Private Function ValorPrimera(fila As Integer) As String
+        gridView1.PostEditor()
+        Return gridView1.GetRowCellValue(fila, "Primera") & ""
+    End Function
+
     Private Sub Armar_select(ByRef celda As String, ubi As Integer)
+        Dim editor As New EditorSelect
         Try
 
-            Dim editor As New EditorSelect
             Dim lleno As Boolean
             ' The nested editor validates through the same owner, so nesting can go to any depth.
             editor.Owner = Me.Owner
@@ -232,8 +232,6 @@ Public Class EditorSelect
             If editor.Operacion = "Aceptar" Then
                 celda = editor.Sentencia
             End If
-            ' A dialog shown with ShowDialog is only hidden: disposed here, before Mono's finalizer disposes it with its owner.
-            editor.Dispose()
 
         Catch ex As Exception
             Titulo(1) = "Armar_select"
@@ -241,6 +239,9 @@ Public Class EditorSelect
             mensaje = Centrar_MsgBox(Titulo, 2)
             Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
             Estado = False
+        Finally
+            ' A dialog shown with ShowDialog is only hidden: disposed here, before Mono's finalizer disposes it with its owner.
+            editor.Dispose()
         End Try
     End Sub
 
@@ -280,9 +281,9 @@ Public Class EditorSelect
             Exit Sub
         End If
 
-        ' The operator is appended to the last text typed in a Primera cell, not to the selected
-        ' row's stored value. For example, "5" becomes "5 to ".
-        Dim celda As String = CeldaActual
+        ' The operator is appended to the selected row's Primera value, including any text still
+        ' being typed. For example, "5" becomes "5 to ".
+        Dim celda As String = ValorPrimera(rowsSelected(0))
 
         gridView1.SetRowCellValue(rowsSelected(0), "Primera", celda & " to ")
 
@@ -299,7 +300,7 @@ Public Class EditorSelect
             Exit Sub
         End If
 
-        Dim celda As String = CeldaActual
+        Dim celda As String = ValorPrimera(rowsSelected(0))
 
         gridView1.SetRowCellValue(rowsSelected(0), "Primera", celda & "|")
 
@@ -316,7 +317,7 @@ Public Class EditorSelect
             Exit Sub
         End If
 
-        Dim celda As String = CeldaActual
+        Dim celda As String = ValorPrimera(rowsSelected(0))
 
         gridView1.SetRowCellValue(rowsSelected(0), "Primera", celda & " > ")
 
@@ -333,7 +334,7 @@ Public Class EditorSelect
             Exit Sub
         End If
 
-        Dim celda As String = CeldaActual
+        Dim celda As String = ValorPrimera(rowsSelected(0))
 
         gridView1.SetRowCellValue(rowsSelected(0), "Primera", celda & " >= ")
 
@@ -350,7 +351,7 @@ Public Class EditorSelect
             Exit Sub
         End If
 
-        Dim celda As String = CeldaActual
+        Dim celda As String = ValorPrimera(rowsSelected(0))
 
         gridView1.SetRowCellValue(rowsSelected(0), "Primera", celda & " < ")
 
@@ -367,7 +368,7 @@ Public Class EditorSelect
             Exit Sub
         End If
 
-        Dim celda As String = CeldaActual
+        Dim celda As String = ValorPrimera(rowsSelected(0))
 
         gridView1.SetRowCellValue(rowsSelected(0), "Primera", celda & " <= ")
 
@@ -384,8 +385,6 @@ Public Class EditorSelect
         ' its own.
         gridView1.SetRowCellValue(numFila, "Entonces", ";")
         gridView1.SetRowCellValue(numFila, "Tercera", "")
-        ' This is cleared so operator buttons on the new row start from empty text.
-        CeldaActual = ""
     End Sub
 
     Private Sub Eliminar_Condicion()

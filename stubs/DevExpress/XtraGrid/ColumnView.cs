@@ -123,6 +123,7 @@ namespace DevExpress.XtraGrid.Views.Base
         }
 
         internal object GetRowCellValue(int rowHandle, GridColumn column) => column == null ? null : ValueOf(GetRow(rowHandle), column, column.FieldName);
+        public object GetRowCellValue(int rowHandle, string fieldName) => GetRowCellValue(rowHandle, Columns.ColumnByFieldName(fieldName));
 
         internal string GetRowCellDisplayText(int rowHandle, GridColumn column) =>
             column == null ? "" : DisplayText(rowHandle, column, GetRowCellValue(rowHandle, column));
