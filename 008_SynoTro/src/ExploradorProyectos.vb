@@ -55,6 +55,7 @@ Public Class ExploradorProyectos
     ''' </summary>
     Dim UltId As Integer
     Dim UltIdUni As Integer
+    Dim GuardadoOk As Boolean
 #End Region
 
 
@@ -355,6 +356,7 @@ ErrManejador:
     Private Sub Agregar_Nivel(ByVal fullpath As String)
         ' Past 20 levels the folder is still listed but not recorded, so Subir cannot step back
         ' through it.
+        If UltimoNivel > 0 Then UltimoNivel = NivelActual + 1
         If UltimoNivel < 20 Then
             ' NivelActual points at the entry just stored, so the parent of the shown folder is at
             ' NivelActual - 1.
@@ -366,6 +368,9 @@ ErrManejador:
 
     Private Sub ComboUnidades_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboUnidades.SelectedValueChanged
         Lista_Resultado.Items.Clear()
+        Array.Clear(Niveles, 0, UltimoNivel)
+        UltimoNivel = 0
+        NivelActual = 0
         Dim Imagen As Integer
         Call Buscar_Directorios("*", ComboUnidades.Value, True, Lista_Resultado, Imagen, False)
     End Sub
@@ -525,8 +530,9 @@ ErrManejador:
     End Sub
 
     Private Sub BtnGuardar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnGuardar.Click
-        Orden = "Guardar"
         Call Guardar_Proyecto()
+        If Not GuardadoOk Then Exit Sub
+        Orden = "Guardar"
         Me.Close()
     End Sub
     ''' <summary>
@@ -543,15 +549,18 @@ ErrManejador:
         Dim adaptador As OleDb.OleDbDataAdapter
         Dim comand As OleDb.OleDbCommandBuilder
 
+        GuardadoOk = False
         Try
+            If Not TBLSave.DataSet Is Nothing Then TBLSave.DataSet.Tables.Remove(TBLSave)
+            TBLSave.Clear()
             ' The .fpt is the memo file paired with the .dbf and must be copied with it.
             System.IO.File.Copy(Path + "\ENSEMP.dbf", PathProy + "\\" + "ENSEMP.dbf", True)
             System.IO.File.Copy(Path + "\ENSEMP.fpt", PathProy + "\\" + "ENSEMP.fpt", True)
             Fox_Conexion_Nueva(PathProy, Con, Estado)
             For i = 0 To GridViewEns.RowCount - 1
-                idFila = GridViewEns.GetDataRow(i)("ColID")
+                idFila = GridViewEns.GetDataRow(i)("ColIDUni")
 
-                ' Each item gets a data folder named after its ColID. It is created only when
+                ' Each item gets a data folder named after its ColIDUni. It is created only when
                 ' missing, so existing data is kept.
                 If Dir(PathProy + "\" + CStr(idFila), vbDirectory) = "" Then
                     Crea_y_Copia_Dir_Vacio(CStr(idFila))
@@ -581,19 +590,21 @@ ErrManejador:
             ' The command builder derives from the SELECT the INSERT that Update needs.
             comand = New OleDb.OleDbCommandBuilder(adaptador)
             adaptador.Update(DS, dbtable)
-            Conexion_Cerrar(Con, Estado)
 
             ' A DataTable can belong to only one DataSet. Removing it lets the next save add
             ' TBLSave to a new one.
             DS.Tables.Remove(TBLSave)
 
             Cerrar_DataSet(DS, True)
+            GuardadoOk = True
 
         Catch ex As Exception
             Titulo(1) = "GuardarProyecto"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
             Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
+        Finally
+            If Not Con Is Nothing Then Conexion_Cerrar(Con, Estado)
         End Try
     End Sub
     ''' <summary>
@@ -675,13 +686,14 @@ ErrManejador:
 
 
             Cerrar_DataSet(DsLoad, True)
-            Conexion_Cerrar(con, True)
 
         Catch ex As Exception
             Titulo(1) = "Cargar_Ensamblados"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
             Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
+        Finally
+            If Not con Is Nothing Then Conexion_Cerrar(con, True)
         End Try
 
     End Sub
