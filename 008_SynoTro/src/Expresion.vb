@@ -1254,8 +1254,8 @@ Error_Comentario:
         Dim Parametros As FontStyle = FontStyle.Regular
         If Negrita = 1 Then Parametros += FontStyle.Bold
         If Cursiva = 1 Then Parametros += FontStyle.Italic
-        If Tachada = 1 Then Parametros += FontStyle.Underline
-        If Subrayada = 1 Then Parametros += FontStyle.Strikeout
+        If Tachada = 1 Then Parametros += FontStyle.Strikeout
+        If Subrayada = 1 Then Parametros += FontStyle.Underline
         Dim Parametro2 As System.Drawing.GraphicsUnit
         ' An unknown or missing unit falls back to points.
         Select Case Escala
@@ -1281,7 +1281,7 @@ Error_Comentario:
         If Estilo & "" <> "" Then PEstilo = CByte(Estilo)
         Dim PStrikeout As Boolean = False
         If StrikeOut & "" <> "" Then PStrikeout = CBool(StrikeOut)
-        txtComentario.ForeColor = Color.FromArgb(ColorRojo, ColorVerde, ColorAzul, ColorTexto)
+        txtComentario.ForeColor = Color.FromArgb(ColorTexto, ColorRojo, ColorVerde, ColorAzul)
         txtComentario.Font = New Font(NombreLetra, TamañoLetra, Parametros, Parametro2, PEstilo, PStrikeout)
 
     End Sub
