@@ -446,17 +446,17 @@ L0:
             sql = sql & "importemn,importeme,expresionm,expresiono,tiporend,camporendm,camporendo,darendim,marcaaju) "
             sql = sql & " values ('"
             sql = sql & r("Pref") & "'" & ","
-            sql = sql & "'" & r("Nombre") & "'" & ","
+            sql = sql & "'" & r("Nombre").ToString.Replace("'", "''") & "'" & ","
 
             sql = sql & "'" & r("Prefcomp") & "'" & ","
-            sql = sql & "'" & r("Componente") & "'" & ","
+            sql = sql & "'" & r("Componente").ToString.Replace("'", "''") & "'" & ","
 
             sql = sql & "'" & r("Clavenum") & "'" & ","
             sql = sql & "'" & r("Noele") & "'" & ","
             sql = sql & "'" & r("Rendto") & "'" & ","
             sql = sql & "'" & r("Cantidad") & "'" & ","
 
-            sql = sql & "'" & r("Expresion") & "'" & ","
+            sql = sql & "'" & r("Expresion").ToString.Replace("'", "''") & "'" & ","
             sql = sql & "'" & r("Costo") & "'" & ","
             sql = sql & "'" & r("TotalMN") & "'" & ","
             sql = sql & "'" & r("TotalME") & "'" & ","
@@ -467,8 +467,8 @@ L0:
             sql = sql & "'" & r("ImporteMN") & "'" & ","
 
             sql = sql & "'" & r("ImporteME") & "'" & ","
-            sql = sql & "'" & r("ExpresionM") & "'" & ","
-            sql = sql & "'" & r("ExpresionO") & "'" & ","
+            sql = sql & "'" & r("ExpresionM").ToString.Replace("'", "''") & "'" & ","
+            sql = sql & "'" & r("ExpresionO").ToString.Replace("'", "''") & "'" & ","
             sql = sql & "'" & r("TipoRend") & "'" & ","
 
             sql = sql & "'" & r("Camporendm") & "'" & ","
@@ -764,7 +764,7 @@ L0:
                 unidad = CStr(resumenMatriz.gridViewResumen.GetDataRow(i)("Unidad"))
                 precio2 = CDbl(resumenMatriz.gridViewResumen.GetDataRow(i)("Precio"))
                 descripcion = CStr(resumenMatriz.gridViewResumen.GetDataRow(i)("Descripcio"))
-                fecha = Now.ToShortDateString
+                fecha = "'" & Now.ToString("yyyy-MM-dd") & "'"
 
                 InsertaEnEBookP(conexion, componente, unidad, precio2, fecha, descripcion)
 
@@ -818,6 +818,7 @@ L0:
             Try
                 sqlSentenciaEbook.ExecuteNonQuery()
             Catch ex As Exception
+                MsgBox(ex.ToString)
             End Try
             sqlSentenciaEbook.Dispose()
         End While
@@ -844,11 +845,10 @@ L0:
         sql = String.Format("SELECT * FROM EBOOKP WHERE NOMBRE = '{0}'", nombre.Replace("'", "''"))
         SqlLlenarDataReader(dr, conexion, sql, False, False)
 
-        If dr.Read Then
-            Return True
-        End If
+        Dim existe As Boolean = dr.Read
+        dr.Close()
 
-        Return False
+        Return existe
 
     End Function
 
