@@ -28,6 +28,7 @@ Partial Public Class GeneradorProyectos
         Dim Term As Boolean = False
         Dim Repetidos As Integer, Flg As Integer
         Dim Si_a_Todo1 As New Si_a_Todo
+        Dim Ordenando As Boolean = False
         Try
 
             GridViewAgrupa.ClearColumnsFilter()  ' LIMPIA CUALQUIER FILTRADO
@@ -35,6 +36,7 @@ Partial Public Class GeneradorProyectos
             If GridViewAgrupa.RowCount = 0 Then Exit Sub
 
             GridViewAgrupa.BeginSort()
+            Ordenando = True
             GridViewAgrupa.ClearSorting()  ' LIMPIA CUALQUIER ORDENADO
             GridViewAgrupa.Columns(0).SortOrder = ColumnSortOrder.Ascending ' ORDENA ASCENDENTE
 
@@ -175,7 +177,7 @@ Partial Public Class GeneradorProyectos
                                 ' Items become siblings of Fila, so one level is removed. Assembly
                                 ' level 1 under Fila level 2 stays at level 2.
                                 L = DtE.Rows(i).Item("PRE_NIVEL") + GridViewAgrupa.GetDataRow(Fila).Item("Pre_Nivel") - 1
-                                If L = 1 Then
+                                If DtE.Rows(i).Item("PRE_NIVEL") = 1 Then
                                     GridViewAgrupa.GetDataRow(k).Item("PRE_IDPAD") = GridViewAgrupa.GetDataRow(Fila).Item("Pre_IdPad")
                                 Else
                                     GridViewAgrupa.GetDataRow(k).Item("PRE_IDPAD") = DtE.Rows(i).Item("PRE_IDPAD") + u
@@ -250,7 +252,7 @@ Partial Public Class GeneradorProyectos
                                 Else
                                     GridViewAgrupa.GetDataRow(k).Item("PRE_NIVEL") = GridViewAgrupa.GetDataRow(Fila).Item("Pre_Nivel")
                                     GridViewAgrupa.GetDataRow(k).Item("PRE_IDPAD") = GridViewAgrupa.GetDataRow(Fila).Item("Pre_IdPad")
-                                    Donde = GridViewAgrupa.GetDataRow(k).Item("PRE_IDUNI")
+                                    Donde = GridViewAgrupa.GetDataRow(k).Item("PRE_IDPAD")
                                 End If
 
                             End If
@@ -287,6 +289,7 @@ Partial Public Class GeneradorProyectos
             Next
 
             GridViewAgrupa.EndSort()
+            Ordenando = False
 
             ' Posts the last added row before the final renumbering.
             GridViewAgrupa.MovePrev()
@@ -303,6 +306,12 @@ Partial Public Class GeneradorProyectos
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
             Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
+
+        Finally
+
+            If Ordenando Then GridViewAgrupa.EndSort()
+            If Db IsNot Nothing AndAlso Db.State <> ConnectionState.Closed Then Conexion_Cerrar(Db, True)
+            Si_a_Todo1.Dispose()
 
         End Try
 
