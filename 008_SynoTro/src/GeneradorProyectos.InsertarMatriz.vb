@@ -109,12 +109,13 @@ Partial Public Class GeneradorProyectos
                             ' added before it is renumbered.
                             GridViewAgrupa.MovePrev()
                             GridViewAgrupa.MoveNext()
-                            ' There is no gap, so a placeholder id is used. Redetermina_ID below
-                            ' gives this row a real number together with all the others.
+                            ' There is no gap, so a placeholder id is used while Redetermina_ID
+                            ' renumbers the others. The row then takes the number after Fila.
                             GridViewAgrupa.GetDataRow(ult_fila)("PRE_ID") = 999999
                             Redetermina_ID()
                             Fila_Inicial = GridViewAgrupa.GetDataRow(Fila)("Pre_Id")
                             Fila_Inicial = Fila_Inicial + 1
+                            GridViewAgrupa.GetDataRow(ult_fila)("PRE_ID") = Fila_Inicial
                             Try
                                 Fila_Final = GridViewAgrupa.GetDataRow(Fila + 1)("Pre_Id")
                             Catch ex As Exception
@@ -140,7 +141,7 @@ Partial Public Class GeneradorProyectos
 
                         Else
                             Nivel = (GridViewEns.GetDataRow(FilSel)("ColNivel") + GridViewAgrupa.GetDataRow(Fila)("Pre_Nivel") - 1)
-                            If Nivel = 1 Then
+                            If GridViewEns.GetDataRow(FilSel)("ColNivel") = 1 Then
                                 GridViewAgrupa.GetDataRow(ult_fila)("PRE_IDPAD") = GridViewAgrupa.GetDataRow(Fila)("Pre_IdPad")
                             Else
                                 GridViewAgrupa.GetDataRow(ult_fila)("PRE_IDPAD") = GridViewEns.GetDataRow(FilSel)("ColIdPad") + IDAgrupa
@@ -225,6 +226,7 @@ Partial Public Class GeneradorProyectos
             Conexion_Cerrar(Cnx_Fox_Agr, True)
 
         Catch ex As Exception
+            If Cnx_Fox_Agr IsNot Nothing Then Conexion_Cerrar(Cnx_Fox_Agr, True)
             Titulo(1) = "Inserta_Ensamblado_en_Grid"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
