@@ -157,7 +157,7 @@ Private Sub Inserta_Nivel_0()
             ' The FilSel test forces the first pass. After that, following rows are copied while
             ' they are deeper than FilSel, so the loop stops at the first row of the same or lower
             ' level: FilSel and its subtree are copied.
-            Do While (nivel < GridViewEns.GetDataRow(FilaUltima).Item("ColNivel") Or FilaUltima = FilSel)
+            Do While FilaUltima < GridViewEns.RowCount AndAlso (nivel < GridViewEns.GetDataRow(FilaUltima).Item("ColNivel") Or FilaUltima = FilSel)
                 If GridViewEns.GetDataRow(FilaUltima).Item("ColTip") = 1 Then
                     j = Fila + 1
                     id = GridViewAgrupa.GetDataRow(Fila).Item("Pre_Id")
@@ -205,9 +205,9 @@ Private Sub Inserta_Nivel_0()
                         End If
                     Else
                         ' Under a non-grouping Fila the copy sits one level shallower, beside
-                        ' Fila; only rows landing at level 1 take Fila's parent.
+                        ' Fila; only level-1 assembly rows take Fila's parent.
                         nivel2 = GridViewEns.GetDataRow(FilaUltima).Item("ColNivel") + GridViewAgrupa.GetDataRow(Fila).Item("Pre_Nivel") - 1
-                        If nivel2 = 1 Then
+                        If GridViewEns.GetDataRow(FilaUltima).Item("ColNivel") = 1 Then
                             GridViewAgrupa.GetDataRow(k).Item("PRE_IDPAD") = GridViewAgrupa.GetDataRow(Fila).Item("Pre_IdPad")
                         Else
                             GridViewAgrupa.GetDataRow(k).Item("PRE_IDPAD") = GridViewEns.GetDataRow(FilaUltima).Item("ColIdPad") + Ultimoid
