@@ -486,6 +486,7 @@ Module HP
         'Esta función cambia el numero de Version OGF a versión OG
         Cambiar_Version_Opus(obraDestino, cnOPP)
 
+        Conexion_Cerrar(cnOPP, True)
         Conexion_Cerrar(conexionSub, True)
 
         muestraAvance.Close()
@@ -595,6 +596,7 @@ Module HP
             If nodo.Item("Nombre") & "" <> "" Then
                 Com = nodo.Item("Nombre")
             Else
+                clavesTemp += 1
                 Com = "TEMP*" & clavesTemp
             End If
             If nodo.Item("Cantidad") & "" <> "" Then
@@ -960,14 +962,14 @@ Module HP
                     muestraAvance.CI.Text = nombre.ToString.Trim.Replace(charSep, "")
                     muestraAvance.Refresh()
                     ResumenMatriz.InsertaRegistroP(tblMSCP.Rows(0))
-                    prefijo = tblMSCP.Rows(0).Item("Prefijo").ToString = "8"
+                    If tblMSCP.Rows(0).Item("Prefijo").ToString = "8" Then prefijo = 8
                 End If
             End If
 
             If prefijo = 8 Then
                 'Copia en J
                 Dim selCom1 As String = "Nombre" & charSep
-                Dim valCom1 As String = tblMSCJ.Rows(i).Item("Nombre") & "" & charSep
+                Dim valCom1 As String = nombre & charSep
                 Dim tbl1 As String = obra & "J.DBF" & charSep
                 If Existe1(selCom1.ToCharArray, valCom1.ToCharArray, tbl1.ToCharArray) = 1 Then
                 Else
@@ -1040,6 +1042,7 @@ Module HP
             showRecalculo.Hide()
             Return suma
         Catch ex As Exception
+            showRecalculo.Hide()
             Titulo(1) = "Recalcular"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
@@ -1277,9 +1280,9 @@ Module HP
         Dim tbl As DataTable
         tbl = arbol.DataSource
         For i = 0 To nodos.Count - 1
-            tbl.Rows(arbol.Nodes(i).Id).Item("Posicion") = posicion
-            tbl.Rows(arbol.Nodes(i).Id).Item("IdPadre") = nodoDestino.Item("IdPadre")
-            tbl.Rows(arbol.Nodes(i).Id).Item("Nivel") = nodoDestino.Item("Nivel")
+            tbl.Rows(nodos.Item(i).Id).Item("Posicion") = posicion
+            tbl.Rows(nodos.Item(i).Id).Item("IdPadre") = nodoDestino.Item("IdPadre")
+            tbl.Rows(nodos.Item(i).Id).Item("Nivel") = nodoDestino.Item("Nivel")
             nodos.Item(i).Item("Posicion") = posicion
             nodos.Item(i).Item("IdPadre") = nodoDestino.Item("IdPadre")
             nodos.Item(i).Item("Nivel") = nodoDestino.Item("Nivel")
@@ -1342,29 +1345,33 @@ Module HP
                 tabla = IO.Path.Combine(Application.StartupPath, "Genio.ptj")
             End If
 
-            Dim fs As Stream = File.OpenRead(tabla)
-            Dim rdr As StreamReader = New StreamReader(fs)
-            Dim linea As String
-            Dim pos As Integer
-            Dim porc As Double
-            Dim desc As String
-            Dim sValor As String
+            Using fs As Stream = File.OpenRead(tabla), rdr As StreamReader = New StreamReader(fs)
+                Dim linea As String
+                Dim pos As Integer
+                Dim porc As Double
+                Dim desc As String
+                Dim sValor As String
 
-            linea = rdr.ReadLine()
-
-            While IsNothing(linea) = False
-                pos = linea.IndexOf("\")
-                desc = Mid(linea, 1, pos)
-                sValor = Mid(linea, pos + 2, linea.Length)
-                Try
-                    porc = CDbl(sValor)
-                Catch ex As Exception
-                    porc = 0
-                End Try
-
-                prcVta = prcVta + (prcVta * porc / 100)
                 linea = rdr.ReadLine()
-            End While
+
+                While IsNothing(linea) = False
+                    pos = linea.IndexOf("\")
+                    If pos < 0 Then
+                        sValor = ""
+                    Else
+                        desc = Mid(linea, 1, pos)
+                        sValor = Mid(linea, pos + 2, linea.Length)
+                    End If
+                    Try
+                        porc = CDbl(sValor)
+                    Catch ex As Exception
+                        porc = 0
+                    End Try
+
+                    prcVta = prcVta + (prcVta * porc / 100)
+                    linea = rdr.ReadLine()
+                End While
+            End Using
 
         Catch
             prcVta = costoTotal
@@ -1576,6 +1583,7 @@ Module HP
             If nodo.Item("Nombre") & "" <> "" Then
                 Com = nodo.Item("Nombre")
             Else
+                clavesTemp += 1
                 Com = "TEMP*" & clavesTemp
             End If
             If nodo.Item("Cantidad") & "" <> "" Then
