@@ -31,6 +31,8 @@ Public Class IconosDefaul
     ''' </summary>
     Private Declare Ansi Function SHGetFileInfo Lib "shell32.dll" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     Dim nIndex = 0
 
     ''' <summary>
@@ -72,6 +74,7 @@ Public Class IconosDefaul
             ic = Icon.FromHandle(oShellinfo.hIcon)
 
             Obtener_IconoDefaul = ic.ToBitmap
+            DestroyIcon(oShellinfo.hIcon)
 
         Else
         End If
