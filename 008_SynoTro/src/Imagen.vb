@@ -8,6 +8,8 @@ Public Class Imagen
     Dim AnchoInicial As Integer
     Dim LargoInicial As Integer
 
+    Dim CursorImagen As System.Windows.Forms.Cursor
+
     ''' <summary>
     ''' Outer size is the image plus 3 and 26 pixels; a 200x100 image gives a 203x126 window.
     ''' </summary>
@@ -42,8 +44,17 @@ Public Class Imagen
     End Sub
 
     Private Sub Imagen_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        PictureBox1.Cursor = New System.Windows.Forms.Cursor(Variables_Globales.Path & "\Imagen.ico")
+        If CursorImagen IsNot Nothing Then CursorImagen.Dispose()
+        CursorImagen = New System.Windows.Forms.Cursor(Variables_Globales.Path & "\Imagen.ico")
+        PictureBox1.Cursor = CursorImagen
 
+    End Sub
+
+    Private Sub Imagen_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If CursorImagen IsNot Nothing Then
+            CursorImagen.Dispose()
+            CursorImagen = Nothing
+        End If
     End Sub
 
     Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
