@@ -1,6 +1,7 @@
 Imports DevExpress.XtraGrid.Views.Base
 Partial Public Class ItemsCombo
     Inherits DevExpress.XtraEditors.XtraForm
+    Private cursorImagenItem As Cursor
 
     ''' <summary>
     ''' The column names are used as strings throughout this form, so renaming one breaks those
@@ -152,14 +153,17 @@ Partial Public Class ItemsCombo
                 ' The extension is the last four characters of the path, dot included for
                 ' three-letter ones: "clip.avi" gives ".avi" but "foto.jpeg" gives "jpeg". The
                 ' fallback ImgNull.gif path means there are always at least four characters.
+                Dim cursorAnterior As Cursor = cursorImagenItem
                 Select Case Tipo_Archivo(PathImagenActual.Substring(PathImagenActual.Length - 4, 4))
                     Case "Video"
-                        Me.PictureBox1.Cursor = New Cursor(Path & "\video.ico")
+                        cursorImagenItem = New Cursor(Path & "\video.ico")
                     Case "Audio"
-                        Me.PictureBox1.Cursor = New Cursor(Path & "\Sonido.ico")
+                        cursorImagenItem = New Cursor(Path & "\Sonido.ico")
                     Case Else
-                        Me.PictureBox1.Cursor = New Cursor(Path & "\imagen.ico")
+                        cursorImagenItem = New Cursor(Path & "\imagen.ico")
                 End Select
+                Me.PictureBox1.Cursor = cursorImagenItem
+                If Not IsNothing(cursorAnterior) AndAlso cursorAnterior IsNot cursorImagenItem Then cursorAnterior.Dispose()
             End If
         End If
 
@@ -375,7 +379,7 @@ falla:
 
                 Const_Item.Copiar_Constantes(Me.GridView3)
 
-                Me.GridView3.FocusedRowHandle = Me.GridView3.RowCount
+                Me.GridView3.FocusedRowHandle = Me.GridView3.RowCount - 1
 
             End If
         End If
