@@ -543,6 +543,7 @@ VerError:
         ' Renumbers the remaining items so they stay contiguous with the rows of gridView1.
         ' Example: deleting item 1 out of 0,1,2 turns the rows of item 2 into item 1.
         For i = 0 To Conceptos1.gridView1.RowCount - 1
+            If IsDBNull(Conceptos1.gridView1.GetDataRow(i).Item(4)) OrElse IsDBNull(Conceptos1.gridView1.GetDataRow(i).Item("Control")) Then Continue For
             Dim itemins As Integer = CInt(Conceptos1.gridView1.GetDataRow(i).Item(4))
             If Conceptos1.gridView1.GetDataRow(i).Item("Control") = control Then
 
@@ -569,9 +570,9 @@ VerError:
         Dim Filas() As Integer = gridView1.GetSelectedRows()
         If IsNothing(Filas) Then Exit Sub
         If Filas.Length = 0 Then Exit Sub
-        If IsNothing(Conceptos1.gridView1.GetDataRow(Filas(0))) Then Exit Sub
+        If IsNothing(Conceptos1.gridView1.GetDataRow(0)) Then Exit Sub
 
-        gridView1.SetRowCellValue(Filas(0), "Formula", Conceptos1.gridView1.GetDataRow(Filas(0))("Formula") & "")
+        gridView1.SetRowCellValue(Filas(0), "Formula", Conceptos1.gridView1.GetDataRow(0)("Formula") & "")
 
     End Sub
     Private Sub PictureBox1_Click(sender As Object, e As EventArgs) Handles PictureBox1.Click
