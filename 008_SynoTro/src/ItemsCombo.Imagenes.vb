@@ -34,10 +34,13 @@ Partial Public Class ItemsCombo
                     rowhandle = gridView1.FocusedRowHandle.ToString.Trim
                     ItEliminados.clave = rowhandle
                     ItEliminados.Imagen = DirectorioMatrices & "\" & MatrizName
-                    ' The key is the focused row handle as text. Removing a second image under the
-                    ' same key raises a duplicate-key error, which reaches the message box because
-                    ' only error 5 is resumed.
-                    Coleccion_Eliminados.Add(ItEliminados, rowhandle)
+                    ' The key is the focused row handle as text. A second removal on the same row
+                    ' is recorded without a key, so both removals are kept.
+                    If Coleccion_Eliminados.Contains(rowhandle) Then
+                        Coleccion_Eliminados.Add(ItEliminados)
+                    Else
+                        Coleccion_Eliminados.Add(ItEliminados, rowhandle)
+                    End If
                     Dim ImgNull As String
                     ImgNull = Application.StartupPath & "\ImgNull.gif"
                     PictureBox1.Image = Image.FromFile(ImgNull)
