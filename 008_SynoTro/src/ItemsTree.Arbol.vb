@@ -20,6 +20,8 @@ Imports DevExpress.XtraTreeList.Data
 Partial Public Class ItemsTree
     Inherits DevExpress.XtraEditors.XtraForm
 
+    Private CursorImagen As Cursor
+
     ''' <summary>
     ''' InsumosAux must already hold a DataTable. A second call would add duplicate column names and
     ''' throw.
@@ -150,19 +152,19 @@ Partial Public Class ItemsTree
                 ' Selecting the hovered node is how the drop target is passed on. DragDrop takes
                 ' SelectedNode as the new parent.
                 newSelected.SelectedNode = targetNode
-                Dim draggedNode As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
-                ' Walk up from the target through its ancestors. Dropping a node onto itself or
-                ' one of its own descendants would make the tree cycle, so that move is refused.
-                While targetNode IsNot Nothing
-                    If targetNode Is draggedNode Then
-                        e.Effect = DragDropEffects.None
-                        Exit Sub
-                    End If
-
-                    targetNode = targetNode.Parent
-
-                End While
             End If
+            Dim draggedNode As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
+            ' Walk up from the target through its ancestors. Dropping a node onto itself or
+            ' one of its own descendants would make the tree cycle, so that move is refused.
+            While targetNode IsNot Nothing
+                If targetNode Is draggedNode Then
+                    e.Effect = DragDropEffects.None
+                    Exit Sub
+                End If
+
+                targetNode = targetNode.Parent
+
+            End While
             e.Effect = DragDropEffects.Move
         End If
     End Sub
@@ -375,12 +377,10 @@ SalirAfterSelect:
                     ' control named P with tag 8 gives "P-8".
                     Dim Key As String = CType(Me.Owner, Matriz).control.Name.Trim & "-" + CType(nodSelected.Tag, String).Trim
                     Dim Datos As DatosImagenesItems = DatosImagenes(Key)
-                    ImagenNull = Datos.imagen
-
-                    ' NoImage is set only in the error handler; when it is set, the matrix
-                    ' directory is not prefixed.
+                    ' NoImage is set only in the error handler; when it is set, the fallback
+                    ' path set there is kept.
                     If NoImage = False Then
-                        ImagenNull = DirectorioMatrices & "\" & ImagenNull
+                        ImagenNull = DirectorioMatrices & "\" & Datos.imagen
                     End If
 
                 Else
@@ -409,14 +409,17 @@ SalirAfterSelect:
         End If
 
 
+        Dim CursorAnterior As Cursor = CursorImagen
         Select Case pic
             Case "Video"
-                PictureBox1.Cursor = New Cursor(Path & "\video.ico")
+                CursorImagen = New Cursor(Path & "\video.ico")
             Case "Audio"
-                PictureBox1.Cursor = New Cursor(Path & "\Sonido.ico")
+                CursorImagen = New Cursor(Path & "\Sonido.ico")
             Case Else
-                PictureBox1.Cursor = New Cursor(Path & "\imagen.ico")
+                CursorImagen = New Cursor(Path & "\imagen.ico")
         End Select
+        PictureBox1.Cursor = CursorImagen
+        If CursorAnterior IsNot Nothing Then CursorAnterior.Dispose()
 
         Exit Sub
 SalirClick:
@@ -556,7 +559,7 @@ SalirAsignarFormula:
                 Conceptos1.gridView1.SetRowCellValue(0, "comentario", comentario)
                 Conceptos1.gridView1.SetRowCellValue(0, "UnidadFor", unidadFor)
                 Conceptos1.gridView1.SetRowCellValue(0, "FormatoCo", FormatoCo)
-                Conceptos1.gridView1.SetRowCellValue(0, "UnidItems", UnidItems)
+                Conceptos1.gridView1.SetRowCellValue(0, "UnidItems", UnidItemsExis)
             End If
         End If
         Exit Sub
