@@ -47,7 +47,7 @@ Partial Public Class ItemsTree
             If frmConst.Orden = "Aceptar" Then
                 AgregarConstantes(CStr(TreeView1.SelectedNode.Tag), frmConst.CadConst)
                 frmConst.Copiar_Constantes(GridView3)
-                GridView3.FocusedRowHandle = GridView3.RowCount
+                GridView3.FocusedRowHandle = GridView3.RowCount - 1
 
             End If
         End If
@@ -245,8 +245,8 @@ Salir:
                 ' position, not by key.
                 desc_concepto = CStr(Insumos.TablaSeleccionMapeo.Rows(i).Item(4))
 
-                fil = 0
                 Conceptos1.gridView1.AddNewRow()
+                fil = Conceptos1.gridView1.FocusedRowHandle
                 Conceptos1.gridView1.SetRowCellValue(fil, "Obra", Insumos.Obra)
                 Conceptos1.gridView1.SetRowCellValue(fil, "Concepto", Insumos.TablaSeleccionMapeo.Rows(i).Item("Nombre"))
                 Conceptos1.gridView1.SetRowCellValue(fil, "Descripcio", Insumos.TablaSeleccionMapeo.Rows(i).Item("Descripcion"))
