@@ -170,7 +170,7 @@ Error1:
         End Try
     End Sub
 
-    Private Sub TxtSalidaXLS_Leave(sender As Object, e As EventArgs) Handles TxtUnidItems.Leave
+    Private Sub TxtSalidaXLS_Leave(sender As Object, e As EventArgs) Handles TxtSalidaXLS.Leave
         Dim Opcion As Integer
         Dim tag As String
         Try
