@@ -141,11 +141,15 @@ ErrHandler:
 
         End If
 
+        Frm.Dispose()
+
         Exit Sub
 
 ErrWhitBook:
 
         MsgBox("MenuCDefinirVariables_ItemClick-ItemsTree " & vbCr & Err.Number & "   " & Err.Description, MsgBoxStyle.Critical, " ERROR INSEPERADO")
+
+        If Not IsNothing(Frm) Then Frm.Dispose()
 
     End Sub
 
@@ -203,7 +207,11 @@ ErrWhitBook:
         ' The placeholder image shows that the item no longer has an image.
         Archiverror = Application.StartupPath & "\ImgNull.gif"
 
+        Dim ImagenAnterior As System.Drawing.Image = Me.PictureBox1.Image
+
         Me.PictureBox1.Image = System.Drawing.Bitmap.FromFile(Archiverror)
+
+        If Not IsNothing(ImagenAnterior) AndAlso Not ImagenAnterior Is Me.PictureBox1.Image Then ImagenAnterior.Dispose()
 
         Me.PictureBox1.SizeMode = PictureBoxSizeMode.StretchImage
 
