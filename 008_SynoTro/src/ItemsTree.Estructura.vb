@@ -204,6 +204,7 @@ ErrorHandler:
 ErrorHandler:
         Dim elError As Integer = Err.Number
 
+        Conceptos1.Habilita_gridView1_CellValueChanged()
         Titulo(1) = "Pegar_Estructura"
         Titulo(2) = CStr(Err.Number) & "   " & Err.Description
 
@@ -277,6 +278,10 @@ ErrorHandler:
             End If
 
         Catch Excep As Exception
+            Titulo(1) = "BtnSalidaXls_Click"
+            Titulo(2) = Excep.Message
+            mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "ERROR INESPERADO")
         End Try
 
     End Sub
@@ -308,6 +313,10 @@ ErrorHandler:
             End If
 
         Catch Excep As Exception
+            Titulo(1) = "TxtSalidaXLS_TextChanged"
+            Titulo(2) = Excep.Message
+            mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "ERROR INESPERADO")
         End Try
 
     End Sub
@@ -329,7 +338,7 @@ ErrorHandler:
         Me.TreeView1.Height = Me.Panel2.Height - Me.TextEdit1.Height
     End Sub
 
-    Private Sub Splitter2_SplitterMoved(sender As Object, e As SplitterEventArgs) Handles Splitter1.SplitterMoved
+    Private Sub Splitter2_SplitterMoved(sender As Object, e As SplitterEventArgs) Handles Splitter2.SplitterMoved
         Me.TreeView1.Width = Panel2.Width
         Me.TreeView1.Height = Me.Panel2.Height - Me.TextEdit1.Height
         ' The buttons sit 64 and 40 pixels left of the splitter, 24 pixels apart.
