@@ -19,7 +19,7 @@ Public Class Matrices
                 Nombre_Archivo = ObtenerNombreMatriz(OpenFileDialog1.FileName)
                 ' Removing the name from the full path keeps its folder, which is stored so the
                 ' next dialog opens there.
-                DirectorioMatrices = OpenFileDialog1.FileName.Replace(Nombre_Archivo, "")
+                DirectorioMatrices = OpenFileDialog1.FileName.Substring(0, OpenFileDialog1.FileName.LastIndexOf(Nombre_Archivo))
 
                 Fox_Conexion_Nueva(DirectorioMatrices, Conexion, True)
                 ' A name of "m1.bin" empties table "m1".
