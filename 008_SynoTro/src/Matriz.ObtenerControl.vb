@@ -129,7 +129,7 @@ Partial Public Class Matriz
                         End If
                         ItControles.Visible = Sc.DTControles.Rows(0).Item("Visible")
                         ItControles.Variables = ""
-                        ItControles.Comentario = Sc.DTControles.Rows(0).Item("Comentario")
+                        ItControles.Comentario = Sc.DTControles.Rows(0).Item("Comentario") & ""
                         ItControles.Max = Sc.DTControles.Rows(0).Item("Maximo") & ""
                         ItControles.Min = Sc.DTControles.Rows(0).Item("Minimo") & ""
                         ' DatosControles is keyed by the control name; a name already present
@@ -204,6 +204,8 @@ Partial Public Class Matriz
                         Else
                             ItControles.NombreUser = Texto.Name
                         End If
+                        ItControles.FormulaExp = ""
+                        ItControles.Orden = 0
                         ItControles.Visible = Sc.DTControles.Rows(0).Item("Visible")
                         ItControles.Variables = ""
                         ItControles.Comentario = ""
@@ -334,7 +336,7 @@ Partial Public Class Matriz
                         ItControles.AlinearImagen = ""
                         ItControles.Unidad = Sc.DTControles.Rows(0).Item("Unidad") & ""
                         ItControles.LinkMatriz = ""
-                        ItControles.Alinear = Sc.DTControles.Rows(0).Item("Reserv4")
+                        ItControles.Alinear = Sc.DTControles.Rows(0).Item("Reserv4") & ""
                         ItControles.Habilitado = Sc.DTControles.Rows(0).Item("Habilitado") & ""
                         ItControles.ImgCtrl = Sc.DTControles.Rows(0).Item("ImgCtrl") & ""
                         ItControles.ImgItems = Sc.DTControles.Rows(0).Item("ImgItems") & ""
@@ -792,7 +794,7 @@ Partial Public Class Matriz
         Dibujando = False
         Return
 ' Only error numbers 457, 5 and 53 are resumed. Any other error ends the method from here,
-' skipping both the IndiceNombre increment and the reset of Dibujando.
+' after advancing IndiceNombre, clearing Dibujando and showing the error to the user.
 Eror:
         Select Case Err.Number
             ' 457 is raised when a key is already in a collection, as when DatosControles
@@ -824,6 +826,10 @@ Eror:
             ' from the .con folder; the copy is skipped and loading carries on.
             Case 53
                 Resume Next
+            Case Else
+                IndiceNombre = IndiceNombre + 1
+                Dibujando = False
+                MsgBox(Err.Description, MsgBoxStyle.Exclamation)
         End Select
 
     End Sub
