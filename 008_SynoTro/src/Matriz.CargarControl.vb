@@ -132,7 +132,7 @@ Partial Public Class Matriz
 
                     ItControles.Visible = SQL.DTControles.Rows(0).Item("Visible")
                     ItControles.Variables = ""
-                    ItControles.Comentario = SQL.DTControles.Rows(0).Item("Comentario")
+                    ItControles.Comentario = SQL.DTControles.Rows(0).Item("Comentario") & ""
                     ItControles.Max = SQL.DTControles.Rows(0).Item("Maximo") & ""
                     ItControles.Min = SQL.DTControles.Rows(0).Item("Minimo") & ""
 
@@ -208,6 +208,8 @@ Partial Public Class Matriz
                     Else
                         ItControles.NombreUser = lbL.Name
                     End If
+                    ItControles.FormulaExp = ""
+                    ItControles.Orden = 0
 
                     ItControles.Visible = SQL.DTControles.Rows(0).Item("Visible")
                     ItControles.Variables = ""
@@ -794,7 +796,7 @@ Partial Public Class Matriz
                     ' The stored TabIndex is kept in Orden and used as the list entry's Indice,
                     ' instead of the control's own TabIndex as in the other types.
                     ItControles.Orden = SQL.DTControles.Rows(0).Item("TabIndex")
-                    ItControles.Habilitado = SQL.DTControles.Rows(0).Item("Habilitado")
+                    ItControles.Habilitado = SQL.DTControles.Rows(0).Item("Habilitado") & ""
                     ItControles.ImgCtrl = ""
                     ItControles.ImgItems = ""
                     ItControles.ToolTip = ""
@@ -903,17 +905,18 @@ Partial Public Class Matriz
 
 
             End Select
-            ' Runs for every non-empty NameControl, whatever the Tag was. It is skipped if an
-            ' unhandled error ends the method.
+            ' Runs for every non-empty NameControl, whatever the Tag was. If an error the handler
+            ' does not resume ends the method, the handler raises IndiceNombre instead.
             IndiceNombre = IndiceNombre + 1
         End If
-        ' Reached only on the normal path, including when NameControl is empty.
+        ' Reached on the normal path, including when NameControl is empty; the handler resets
+        ' dibujando after any other error.
         dibujando = False
         Exit Sub
 errores:
-        ' Only three error numbers are handled, and each resumes at the statement after the one
-        ' that failed. Any other error falls through to End Sub, so the rest of the method is
-        ' skipped, including the IndiceNombre increment and the dibujando reset.
+        ' Only three error numbers are resumed, and each resumes at the statement after the one
+        ' that failed. Any other error skips the rest of the method; the handler then raises
+        ' IndiceNombre, resets dibujando and shows the error message.
         Select Case Err.Number
             ' A duplicate key in a VB Collection raises 457. Resuming here leaves the entry
             ' already stored under that name in DatosControles and carries on building the
@@ -942,6 +945,10 @@ errores:
             ' control is kept without that image.
             Case 53  ' The file doesn't exist.
                 Resume Next
+            Case Else
+                IndiceNombre = IndiceNombre + 1
+                dibujando = False
+                MsgBox(Err.Description, MsgBoxStyle.Exclamation)
         End Select
 
     End Sub
