@@ -261,6 +261,8 @@ Partial Public Class Matriz
                 Else
                     ItControles.NombreUser = Etiqueta.Name
                 End If
+                ItControles.FormulaExp = ""
+                ItControles.Orden = 0
                 ItControles.Visible = fila("Visible")
                 ItControles.Variables = ""
                 ItControles.Comentario = ""
@@ -995,9 +997,9 @@ Partial Public Class Matriz
 errHandler:
         ' Errors 5, 53, 57 and 457 resume at the statement after the one that failed. A bad
         ' argument, a missing file, an I/O failure or a duplicate collection key therefore
-        ' skips only that step, and the control is still built. Any other error falls through
-        ' to Exit Sub and silently abandons the row, leaving in place whatever was already
-        ' added to DatosControles or to a container.
+        ' skips only that step, and the control is still built. Any other error is raised
+        ' again to the caller, leaving in place whatever was already added to DatosControles
+        ' or to a container.
         Select Case Err.Number
             Case 5
 
@@ -1020,6 +1022,8 @@ errHandler:
                 Resume Next
             Case 457, 57
                 Resume Next
+            Case Else
+                Err.Raise(Err.Number, Err.Source, Err.Description)
         End Select
 
         Exit Sub
