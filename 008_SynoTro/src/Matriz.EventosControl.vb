@@ -119,6 +119,7 @@ Err_Evento:
 Err_:
 
         MsgBox("Err Guardar_Tabla_Control: " & Err.Number & "  " & Err.Description)
+        If dbConSql IsNot Nothing Then Call SqlCerrarConexion(dbConSql)
 
     End Sub
 
@@ -176,18 +177,18 @@ Err_:
             ' CtrlNameViejo are loaded. For example, " 12 " matches 12.
             If CDbl(Trim(DtControles.Rows(Registro)("control"))) = CtrlNameViejo Then
 
-                If Not IsDBNull(DtControles.Rows(Registro)("TextoXLS") & "") Then
+                If Not IsDBNull(DtControles.Rows(Registro)("TextoXLS")) Then
                     CorrimientoXLS = Trim(DtControles.Rows(Registro)("TextoXLS"))
                 Else
                     CorrimientoXLS = ""
                 End If
-                If Not IsDBNull(DtControles.Rows(Registro)("CeldaXLS") & "") Then
+                If Not IsDBNull(DtControles.Rows(Registro)("CeldaXLS")) Then
                     Instruccion = Trim(DtControles.Rows(Registro)("CeldaXLS"))
                 Else
                     Instruccion = ""
                 End If
 
-                If Not IsDBNull(DtControles.Rows(Registro)("UnidItems") & "") Then
+                If Not IsDBNull(DtControles.Rows(Registro)("UnidItems")) Then
                     UnidAdNoMostada = Trim(DtControles.Rows(Registro)("UnidItems"))
                 Else
                     UnidAdNoMostada = ""
@@ -206,10 +207,15 @@ Err_:
                 If Not IsDBNull(DtControles.Rows(Registro)("Formula")) Then
                     Formula = Trim(DtControles.Rows(Registro)("Formula"))
                     Formula1 = Trim(DtControles.Rows(Registro)("Formula1"))
+                Else
+                    Formula = ""
+                    Formula1 = ""
                 End If
 
                 If Not IsDBNull(DtControles.Rows(Registro)("Descripcio")) Then
                     Descripcion = Trim(DtControles.Rows(Registro)("Descripcio"))
+                Else
+                    Descripcion = ""
                 End If
 
                 Unidad = Trim(DtControles.Rows(Registro)("Unidad"))
@@ -280,6 +286,10 @@ Err_Eeevento:
         End If
 
         MsgBox("err Cargar_Tabla_Control_en_Grid: " & Err.Number & "  " & Err.Description)
+        If DatSet IsNot Nothing Then Call Cerrar_DataSet(DatSet, True)
+        If dbcon IsNot Nothing Then Call SqlCerrarConexion(dbcon)
+        If dd IsNot Nothing Then Call Conexion_Cerrar(dd, True)
+        Conceptos1.Filtrar()
 
 
     End Sub
