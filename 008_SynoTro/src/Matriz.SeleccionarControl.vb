@@ -97,8 +97,9 @@ Partial Public Class Matriz
             ' Every context item is hidden and every popup and toolbar item disabled, then the
             ' Select Case below turns back on only what fits the kind. A new menu item must be
             ' reset here as well, or it keeps its state from the previously clicked control.
-            ' Rename is the one item left visible for every kind. MenuCUnidadesDinamicas is not in
-            ' this list, so only the kinds that set it change it.
+            ' Rename is the one item left visible for every kind. MenuCUnidadesDinamicas is hidden
+            ' here too, and only the list kinds show it again. Its check mark is left as it is:
+            ' unchecking it would clear CtrlUnDin through CheckedChanged.
             MenuCCambiarNombre.Visibility = BarItemVisibility.Always
 
             MenuCVisible.Visibility = BarItemVisibility.Never
@@ -154,6 +155,7 @@ Partial Public Class Matriz
             MenuCDescripcionXLS.Visibility = BarItemVisibility.Never
             MenuCHPExcel.Visibility = BarItemVisibility.Never
             MenuCAsociaClave.Visibility = BarItemVisibility.Never
+            MenuCUnidadesDinamicas.Visibility = BarItemVisibility.Never
 
             ' Popup and toolbar items are greyed out rather than hidden, so they keep their place
             ' in the bar.
@@ -466,7 +468,7 @@ Partial Public Class Matriz
                     MenuCAlinearTextoButton.Visibility = BarItemVisibility.Always
                     MenuCAlinearImagen.Visibility = BarItemVisibility.Always
                     MenuCCopiarControl.Visibility = BarItemVisibility.Always
-                    ' Hidden explicitly because the reset block above never hides this item.
+                    ' Hidden explicitly, as the reset block above also does.
                     MenuCUnidadesDinamicas.Visibility = BarItemVisibility.Never
                     MenuCAsociarCelda.Visibility = BarItemVisibility.Always
                     MenuCHabilitar.Visibility = BarItemVisibility.Always
