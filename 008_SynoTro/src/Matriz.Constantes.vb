@@ -24,8 +24,7 @@ Partial Public Class Matriz
                                                     ByVal NombreAnt As String,
                                                     ByVal NombreNuevo As String)
 
-        ' Without an old name there is nothing to match, and String.Replace throws on an empty
-        ' search string.
+        ' Without an old name there is nothing to match.
         If NombreAnt Is Nothing OrElse NombreAnt = "" Then Exit Sub
 
         ' The Try covers the whole loop, so one failing control stops the rest of its siblings. A
@@ -38,7 +37,7 @@ Partial Public Class Matriz
                 If CadenaAnt Is Nothing Then CadenaAnt = ""
                 If substring(NombreAnt.Trim.ToUpper, CadenaAnt.Trim.ToUpper) _
                   Or NombreAnt.Trim.ToUpper = CadenaAnt.Trim.ToUpper Then
-                    CadenaAnt = CadenaAnt.Replace(NombreAnt, NombreNuevo)
+                    CadenaAnt = Replace(CadenaAnt, NombreAnt, NombreNuevo, 1, -1, CompareMethod.Text)
                     C1.AccessibleDescription = CadenaAnt
                     ' Selecting the control in the combo lets the lookup below match the list item
                     ' by its name and load that item's property object into the grid.
@@ -218,6 +217,7 @@ End Sub
             ' Only an accepted dialog replaces the description. Closing or cancelling leaves it as
             ' it was.
             If fDescripcion.Operacion = "Aceptar" Then DescripcionGeneral = fDescripcion.txtDescripcion.Text
+            fDescripcion.Dispose()
         Catch ex As Exception
             Titulo(1) = "EditarDescripcion"
             Titulo(2) = ex.ToString
@@ -253,7 +253,7 @@ End Sub
         For r = 0 To Me.Conceptos1.gridView1.RowCount - 1
             ' Rows without a concept are skipped. Only rows of the current control get their
             ' constants merged.
-            If IsNothing(Me.Conceptos1.gridView1.GetDataRow(r).Item("concepto")) Then
+            If IsNothing(Me.Conceptos1.gridView1.GetDataRow(r).Item("concepto")) OrElse IsDBNull(Me.Conceptos1.gridView1.GetDataRow(r).Item("concepto")) Then
             ElseIf Me.Conceptos1.gridView1.GetDataRow(r).Item("control") & "" = Me.control.Name Then
                 Dim item As String
                 item = Me.Conceptos1.gridView1.GetDataRow(r).Item("Item")
