@@ -69,8 +69,10 @@ Partial Public Class Matriz
                     End If
                 End If
             Else
-                ' When the grid has no row, salidaXLS and TextoSalidaXLS still hold the previous
-                ' node's values, or are empty for the first node.
+                ' When the grid has no row, salidaXLS and TextoSalidaXLS start empty for this
+                ' node.
+                salidaXLS = ""
+                TextoSalidaXLS = ""
                 itemsTree.AgregarDescCorta(XNodoTagUltim, node.Text)
                 ItControles = DatosControles(control.Name)
                 itemsTree.AgregarCelda(XNodoTagUltim, salidaXLS)
@@ -127,9 +129,9 @@ Partial Public Class Matriz
             For Each DatMod In itemsTree.DatosFormulas
                 If DatMod.UnidItems = "" Then
                 Else
-                    ' Format is tag, Chr(207), units, Chr(206). The value is assigned, not
-                    ' appended, so only the last item with units is kept.
-                    CadenaUnidades = (DatMod.tag & Chr(207) & DatMod.UnidItems & Chr(206))
+                    ' Format is tag, Chr(207), units, Chr(206), appended for each item with
+                    ' units.
+                    CadenaUnidades = CadenaUnidades & (DatMod.tag & Chr(207) & DatMod.UnidItems & Chr(206))
                 End If
                 ' Every item adds tag, Chr(205), cell, Chr(206), text, Chr(207), even when the
                 ' cell and text are empty.
@@ -164,6 +166,7 @@ ErrorHandler:
                 Resume Next
             Case Else
                 MsgBox("AbrirItemsTree " & Err.Number & "   " & Err.Description, MsgBoxStyle.Critical, " ERROR INSEPERADO")
+                If itemsTree IsNot Nothing Then itemsTree.Dispose()
         End Select
     End Sub
 
@@ -232,19 +235,27 @@ ErrorHandler:
 
     ''' <summary>
     ''' Each name is swapped for its Panel1 index, e.g. "Largo*Ancho" with Largo at 3 and Ancho at 5
-    ''' becomes "3*5". The lookup ignores case, but Replace matches the exact text anywhere in the
-    ''' string, including inside a longer name.
+    ''' becomes "3*5". The lookup ignores case, only whole tokens are swapped, and tokens with no
+    ''' entry are kept as written.
     ''' </summary>
     Public Sub Reemplaza_Tokens_Formula(ByRef Formula As String)
+        If Formula Is Nothing Then Exit Sub
         Dim TokensFm As New ArrayList
         Recuperar_Tokens_Formula(Formula, TokensFm)
         Dim token, Itoken As String
         Dim i As Integer
+        Dim Resultado As String = ""
+        Dim pos As Integer = 0
+        Dim inicio As Integer
         For i = 0 To TokensFm.Count - 1
             token = TokensFm.Item(i)
             Itoken = TokensFormula(UCase(token))
-            Formula = Formula.Replace(token, Itoken)
+            If Itoken Is Nothing Then Itoken = token
+            inicio = Formula.IndexOf(token, pos, StringComparison.Ordinal)
+            Resultado = Resultado & Formula.Substring(pos, inicio - pos) & Itoken
+            pos = inicio + token.Length
         Next
+        Formula = Resultado & Formula.Substring(pos)
     End Sub
 
     ''' <summary>
