@@ -219,9 +219,12 @@ L0:
         CType(Item.Tag, PropiedadesTabPage).colorLetra = TabPage.ForeColor
         CType(Item.Tag, PropiedadesTabPage).Texto = TabPage.Text : CType(Item.Tag, PropiedadesTabPage).Fórmula = ""
 
-        ' ItControles is shared. Fields not set here keep whatever values were last assigned to
-        ' it.
+        ' ItControles is shared, so every text field is set here; Orden keeps the value last
+        ' assigned to it.
         ItControles.FormulaExp = ""
+        ItControles.Unidad = "" : ItControles.FormatoCo = "" : ItControles.ImgCtrl = "" : ItControles.ImgItems = ""
+        ItControles.Alinear = "" : ItControles.Habilitado = "" : ItControles.ToolTip = "" : ItControles.LinkMatriz = ""
+        ItControles.AlinearImagen = "" : ItControles.MultiSelect = "" : ItControles.UnidItems = "" : ItControles.SalidaXLS = ""
         ItControles.NombreUser = IndiceNombre : ItControles.Visible = True : ItControles.Variables = "" : ItControles.Comentario = ""
         ItControles.Max = "" : ItControles.Min = ""
 
@@ -317,6 +320,7 @@ L0:
                         ' The picture shows the copy from the startup folder.
                         ' AccessibleDescription keeps only the file name.
                         If File.Exists(nombredefecto) Then
+                            If Not IsNothing(CType(control, PictureBox).Image) Then CType(control, PictureBox).Image.Dispose()
                             CType(control, PictureBox).Image = Image.FromFile(nombredefecto)
                             CType(control, PictureBox).SizeMode = PictureBoxSizeMode.StretchImage
                             CType(control, PictureBox).AccessibleDescription = "Imagenesdinamicas.gif"
@@ -345,6 +349,8 @@ L0:
         Dim figura As New PictureBox
         IndiceNombre = IndiceNombre + 1
 
+        ' The increment above takes the number the calling combo or tree is named with; the
+        ' picture gets the next one, which the caller's own increment afterwards takes.
         figura.Name = IndiceNombre + 1 : nameimagen = figura.Name
 
         figura.Tag = "PictureBox"
@@ -414,6 +420,7 @@ L0:
             If Not Directory.Exists(path) Then
                 Titulo(1) = "No Existe el Directorio del Control" : Titulo(2) = path
                 mensaje = Centrar_MsgBox(Titulo, 2)
+                Opcion = MsgBox(mensaje, MsgBoxStyle.Exclamation, "ADVERTENCIA")
             End If
 
             ' This is the reverse of CopiarImagenes: images go from the working folder into the
@@ -457,6 +464,7 @@ L0:
         If Not Directory.Exists(matway) Then
             Titulo(1) = "No Existe el Directorio de la Matriz" : Titulo(2) = matway
             mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, MsgBoxStyle.Exclamation, "ADVERTENCIA")
         End If
         ' Only images registered in DatosImagenes for this control are copied. Existing files in
         ' the working folder are overwritten, and missing sources are skipped.
