@@ -243,11 +243,11 @@ fin:
         Variables_Globales.DatosControles.Add(Variables_Globales.ItControles, nombre)
         Exit Sub
 fin:
-        ' Error 5, such as a missing entry for this name, resumes at the next statement. Any other
+        ' Error 5, such as a missing entry for this name, ends the handler without storing. Any other
         ' error is reported and ends the handler.
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
         Titulo(1) = "Izquierda_ItemClick"
         Titulo(2) = Err.Description
@@ -274,7 +274,7 @@ fin:
 fin:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
         Titulo(1) = "Centro_ItemClick"
         Titulo(2) = Err.Description
@@ -367,8 +367,14 @@ fin:
             g.DrawString(s, DirectCast(sender, ComboBox).Font, FcBrush, rect2, sf)
 
         End If
+        FcBrush.Dispose()
+        BkColorBrush.Dispose()
+        sf.Dispose()
         Exit Sub
 fin:
+        If FcBrush IsNot Nothing Then FcBrush.Dispose()
+        If BkColorBrush IsNot Nothing Then BkColorBrush.Dispose()
+        If sf IsNot Nothing Then sf.Dispose()
         ' Error 5 ends drawing silently. Other errors show a message on every failing draw.
         Select Case Err.Number
             Case 5
@@ -399,7 +405,7 @@ fin:
 fin:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
         Titulo(1) = "Derecha_ItemClick"
         Titulo(2) = Err.Description
@@ -520,7 +526,7 @@ fin:
                 CType(control, CheckBox).TextAlign = ContentAlignment.TopLeft
             Case "Radio"
                 CType(control, RadioButton).TextAlign = ContentAlignment.TopLeft
-            Case "ButnExcel"
+            Case "BtnExcel"
                 CType(control, Button).TextAlign = ContentAlignment.TopLeft
         End Select
         Dim nombre As String
@@ -533,7 +539,7 @@ fin:
 fin:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
         Titulo(1) = "MenuCArribaIzq_ItemClick"
         Titulo(2) = Err.Description
