@@ -32,12 +32,11 @@ Partial Public Class Matriz
         DatosControles.Add(ItControles, nombre)
         Exit Sub
 ManejoError:
-        ' Error 5 is skipped with Resume Next, and execution carries on at the statement after the
-        ' one that failed. Any other error drops out of the Select to the message below and ends
-        ' the handler.
+        ' Error 5, such as a missing record for this name, ends the handler without storing. Any
+        ' other error drops out of the Select to the message below and ends the handler.
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
             Case Else
 
 
@@ -74,7 +73,7 @@ ManejoError:
 ManejoError:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
             Case Else
 
 
@@ -109,7 +108,7 @@ ManejoError:
 ManejoError:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
             Case Else
 
 
@@ -144,7 +143,7 @@ ManejoError:
 ManejoError:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
             Case Else
 
 
@@ -179,7 +178,7 @@ ManejoError:
 ManejoError:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
             Case Else
 
 
@@ -265,7 +264,7 @@ ManejoError:
 ManejoError:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
             Case Else
 
 
@@ -295,7 +294,7 @@ ManejoError:
 ManejoError:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
             Case Else
 
 
@@ -325,7 +324,7 @@ ManejoError:
 ManejoError:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
             Case Else
 
 
@@ -355,7 +354,7 @@ ManejoError:
 ManejoError:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
             Case Else
 
 
@@ -386,6 +385,7 @@ ManejoError:
             DatosControles.Remove(control.Name)
             DatosControles.Add(ItControles, control.Name)
         End If
+        Dato.Dispose()
     End Sub
 
     ''' <summary>
@@ -506,9 +506,9 @@ ManejoError:
                 ' starts at 6 and gives "CC.con", which becomes "CC.ctr".
                 Dim Nombre_Copia_Matriz As String = Mid(dConex2, dConex2.LastIndexOf("\") + 2, dConex2.Length)
                 Nombre_Copia_Matriz = Nombre_Copia_Matriz.Replace(".con", ".ctr")
-                ' The name has no folder part, so this file is opened relative to the current
-                ' working directory, not inside dConex2.
-                FicheroXML = System.IO.File.OpenWrite(Nombre_Copia_Matriz)
+                ' The file is created beside dConex2, in its parent folder, and any earlier
+                ' content is discarded.
+                FicheroXML = System.IO.File.Create(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(dConex2), Nombre_Copia_Matriz))
                 ficheroStreamWriterXML = New System.IO.StreamWriter(FicheroXML, System.Text.Encoding.UTF8)
 
                 ficheroStreamWriterXML.Close()
