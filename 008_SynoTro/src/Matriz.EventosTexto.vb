@@ -150,6 +150,8 @@ ErrorHandler:   ' Custom error handler.
                 Titulo(1) = "No Existe el Directorio de la Matriz"
                 Titulo(2) = directorio
                 mensaje = Centrar_MsgBox(Titulo, 2)
+                Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
+                Exit Sub
             End If
             Dim nombreImagen As String = ObtenerNombreMatriz(imagen)
             IO.File.Copy(imagen, directorio & "\" & nombreImagen, True) 'Copio la Imagen en el Archivo del Proyecto
@@ -196,6 +198,7 @@ ErrorHandler:
                 Titulo(1) = "Insertar Imagen Item"
                 Titulo(2) = Err.Number & "   " & Err.Description
                 mensaje = Centrar_MsgBox(Titulo, 2)
+                Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
         End Select
     End Sub
 
@@ -215,7 +218,7 @@ ErrorHandler:
         GrillaD.ClearColumnsFilter()
         ' Removes the destination's Control rows first, so copying again does not duplicate them.
         Borrar_Insumos_Grilla(GrillaD)
-        Dim Fila As Integer = 0
+        Dim Fila As Integer = GrillaD.RowCount
         Conceptos1.gridView1.ClearColumnsFilter()
         ' The grid's CellValueChanged handling is off during the bulk writes and must be turned
         ' back on at the end, after CrearConcepto.
