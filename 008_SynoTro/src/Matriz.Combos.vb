@@ -153,6 +153,7 @@ err_:
                 Resume Next
         End Select
         MsgBox("AbrirItemCombo: " & vbCr & Err.Number & "  " & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "ERROR INESPERADO")
+        If FormItemCombo IsNot Nothing Then FormItemCombo.Dispose()
     End Sub
     ''' <summary>
     ''' Source row Fila is taken as item Fila. Only the first filtered concept row gets the
