@@ -193,6 +193,7 @@ Partial Public Class Matriz
                 MenuCProtegerMatriz.Caption = "Cambiar contraseña"
             Else
                 MenuCDesprotegerMatriz.Enabled = False
+                MenuCProtegerMatriz.Caption = "Proteger Matriz"
             End If
             MenuCEsPlano.Visibility = BarItemVisibility.Never
 
