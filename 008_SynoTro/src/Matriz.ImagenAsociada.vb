@@ -20,13 +20,16 @@ Partial Public Class Matriz
         On Error GoTo falloColeccion
         Dim Items As Variables_Globales.DatosControlesItems
         Dim Col As Boolean
+        Dim Usa As Boolean
         Dim Key As String, Com As String, Exp As String, ImgIt As String, Max As String
         Dim Min As String, Nom As String, Vi As Boolean
         Dim Var As String, TT As String, Hab As String
         Dim Ctrl As Control
         For Each Ctrl In group.Controls
             Key = Ctrl.Name
-            If CType(Variables_Globales.DatosControles(Key), Variables_Globales.DatosControlesItems).imgctrl = viejo Then
+            Usa = False
+            Usa = CType(Variables_Globales.DatosControles(Key), Variables_Globales.DatosControlesItems).imgctrl = viejo
+            If Usa Then
                 Com = CType(Variables_Globales.DatosControles(Key), Variables_Globales.DatosControlesItems).Comentario
                 Exp = CType(Variables_Globales.DatosControles(Key), Variables_Globales.DatosControlesItems).FormulaExp
                 ImgIt = CType(Variables_Globales.DatosControles(Key), Variables_Globales.DatosControlesItems).imgItems
