@@ -8,7 +8,7 @@ Public Class Obras_Opus
     ''' </summary>
     Dim Lista_Dir() As String
     ''' <summary>
-    ''' Indices 0 to 4 hold the paths ruta1 to ruta5.
+    ''' Holds the path of each Combo_Obra item at the same index.
     ''' </summary>
     Dim Dir_Recientes(5) As String
     Private Sub Obras_Opus_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -19,51 +19,55 @@ Public Class Obras_Opus
         Dim seleccion As String
         Dim i As Integer
         Fox_Conexion_Nueva(Dir_System, conex, True)
+        Try
 
-        '       LLENAR LISTA DE OBRAS
-        '      -------------------------------------------
-        seleccion = "SELECT nombre,directorio FROM cucb"
-        Llenar_DataReader(reader, conex, seleccion, True)
-        i = 0
-        ReDim Lista_Dir(reader.RecordsAffected - 1)
-        While reader.Read
-            Lista_Obras.Items.Add(reader("nombre"))
-            Lista_Dir(i) = reader("directorio")
-            i = i + 1
-        End While
-        Cerrar_DataReader(reader, True)
+            '       LLENAR LISTA DE OBRAS
+            '      -------------------------------------------
+            seleccion = "SELECT nombre,directorio FROM cucb"
+            Llenar_DataReader(reader, conex, seleccion, True)
+            i = 0
+            ReDim Lista_Dir(reader.RecordsAffected - 1)
+            While reader.Read
+                Lista_Obras.Items.Add(reader("nombre"))
+                Lista_Dir(i) = reader("directorio")
+                i = i + 1
+            End While
+            Cerrar_DataReader(reader, True)
 
-        '       LLENAR OBRAS RECIENTES
-        '      -------------------------------------------
-        seleccion = "SELECT * FROM configg"
-        Llenar_DataReader(reader, conex, seleccion, True)
-        ' Only the first row of configg is read.
-        reader.Read()
-        If reader.RecordsAffected > 0 Then
-            ' Concatenating "" turns a DBNull into an empty string, so null and blank slots are
-            ' both skipped.
-            If reader("obra1") & "" <> "" Then
-                Combo_Obra.Items.Add(reader("obra1"))
-                Dir_Recientes(0) = reader("ruta1")
+            '       LLENAR OBRAS RECIENTES
+            '      -------------------------------------------
+            seleccion = "SELECT * FROM configg"
+            Llenar_DataReader(reader, conex, seleccion, True)
+            ' Only the first row of configg is read.
+            reader.Read()
+            If reader.RecordsAffected > 0 Then
+                ' Concatenating "" turns a DBNull into an empty string, so null and blank slots are
+                ' both skipped.
+                If reader("obra1") & "" <> "" Then
+                    Combo_Obra.Items.Add(reader("obra1"))
+                    Dir_Recientes(Combo_Obra.Items.Count - 1) = reader("ruta1")
+                End If
+                If reader("obra2") & "" <> "" Then
+                    Combo_Obra.Items.Add(reader("obra2"))
+                    Dir_Recientes(Combo_Obra.Items.Count - 1) = reader("ruta2")
+                End If
+                If reader("obra3") & "" <> "" Then
+                    Combo_Obra.Items.Add(reader("obra3"))
+                    Dir_Recientes(Combo_Obra.Items.Count - 1) = reader("ruta3")
+                End If
+                If reader("obra4") & "" <> "" Then
+                    Combo_Obra.Items.Add(reader("obra4"))
+                    Dir_Recientes(Combo_Obra.Items.Count - 1) = reader("ruta4")
+                End If
+                If reader("obra5") & "" <> "" Then
+                    Combo_Obra.Items.Add(reader("obra5"))
+                    Dir_Recientes(Combo_Obra.Items.Count - 1) = reader("ruta5")
+                End If
             End If
-            If reader("obra2") & "" <> "" Then
-                Combo_Obra.Items.Add(reader("obra2"))
-                Dir_Recientes(1) = reader("ruta2")
-            End If
-            If reader("obra3") & "" <> "" Then
-                Combo_Obra.Items.Add(reader("obra3"))
-                Dir_Recientes(2) = reader("ruta3")
-            End If
-            If reader("obra4") & "" <> "" Then
-                Combo_Obra.Items.Add(reader("obra4"))
-                Dir_Recientes(3) = reader("ruta4")
-            End If
-            If reader("obra5") & "" <> "" Then
-                Combo_Obra.Items.Add(reader("obra5"))
-                Dir_Recientes(4) = reader("ruta5")
-            End If
-        End If
-        Conexion_Cerrar(conex, True)
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            Conexion_Cerrar(conex, True)
+        End Try
     End Sub
     Private Sub Lista_Obras_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lista_Obras.SelectedIndexChanged
         Dim Sindex As Integer
