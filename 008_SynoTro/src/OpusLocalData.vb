@@ -15,6 +15,7 @@ Module OpusLocalData
 
         Dim oneRow As DataRow
         Dim cn As OleDbConnection
+        Dim cnSQl As SqlServerCe.SqlCeConnection
 
         Dim dir As String = ""
 
@@ -26,54 +27,58 @@ Module OpusLocalData
         CrearTablaPyFLocales(tblP, tblF, tblJ)
 
 
-        For Each oneRow In TblRecursos.Rows
+        Try
+            For Each oneRow In TblRecursos.Rows
 
-            Dim dirIden As Object = oneRow.Item("Directorio") + ""
-            If dirIden & "" <> "" Then
+                Dim dirIden As Object = oneRow.Item("Directorio") + ""
+                If dirIden & "" <> "" Then
 
-                Dim obra As Object = oneRow.Item("Obra") + ""
-                Dim nombre As Object = oneRow.Item("Concepto") + ""
+                    Dim obra As Object = oneRow.Item("Obra") + ""
+                    Dim nombre As Object = oneRow.Item("Concepto") + ""
 
 
 
-                'Si el directorio ya cambio, cerramos la conexion e introducimos una nueva
-                If dirIden <> dir Then
-                    Fox_Conexion_Nueva(dirIden, cn, True)
+                    'Si el directorio ya cambio, cerramos la conexion e introducimos una nueva
+                    If dirIden <> dir Then
+                        If cn IsNot Nothing Then Conexion_Cerrar(cn, True)
+                        Fox_Conexion_Nueva(dirIden, cn, True)
 
-                    dir = dirIden
+                        dir = dirIden
+
+                    End If
+
+                    CopiaDatosP(cn, obra, tblP, tblF, tblJ, nombre, oneRow)
+
 
                 End If
 
-                CopiaDatosP(cn, obra, tblP, tblF, tblJ, nombre, oneRow)
 
 
-            End If
+            Next
+
+            tblP.TableName = "GenioP"
+            tblF.TableName = "GenioF"
+            'Se agrego J
+            tblJ.TableName = "GenioJ"
 
 
+            SqlConexionNueva(DirectorioMatrices & "\" & sqlFileName, cnSQl, True)
+            SqlDeleteTable(cnSQl, "GenioP")
+            SqlDeleteTable(cnSQl, "GenioF")
+            Try
+                SqlDeleteTable(cnSQl, "GenioJ")
+            Catch ex As Exception
 
-        Next
+            End Try
 
-        tblP.TableName = "GenioP"
-        tblF.TableName = "GenioF"
-        'Se agrego J
-        tblJ.TableName = "GenioJ"
-
-
-        Dim cnSQl As SqlServerCe.SqlCeConnection
-
-        SqlConexionNueva(DirectorioMatrices & "\" & sqlFileName, cnSQl, True)
-        SqlDeleteTable(cnSQl, "GenioP")
-        SqlDeleteTable(cnSQl, "GenioF")
-        Try
-            SqlDeleteTable(cnSQl, "GenioJ")
-        Catch ex As Exception
-
+            SqlGuardarTabla(tblP, "GenioP", cnSQl)
+            SqlGuardarTabla(tblF, "GenioF", cnSQl)
+            'se agrego
+            SqlGuardarTabla(tblJ, "GenioJ", cnSQl)
+        Finally
+            If cnSQl IsNot Nothing Then SqlCerrarConexion(cnSQl)
+            If cn IsNot Nothing Then Conexion_Cerrar(cn, True)
         End Try
-
-        SqlGuardarTabla(tblP, "GenioP", cnSQl)
-        SqlGuardarTabla(tblF, "GenioF", cnSQl)
-        'se agrego
-        SqlGuardarTabla(tblJ, "GenioJ", cnSQl)
 
     End Sub
 
@@ -224,11 +229,13 @@ Module OpusLocalData
                 CopiaDatosP(cn, obra, tblP, tblF, tblJ, rdrInF.Item("Componente").ToString, Nothing)
 
             End While
+            rdrInF.Close()
 
 
 
 
         End While
+        rdrIn.Close()
 
 
     End Sub
@@ -343,6 +350,7 @@ Module OpusLocalData
             tblJ.Rows.Add(oneRowJ)
 
         End If
+        rdrInJ.Close()
 
     End Sub
 
