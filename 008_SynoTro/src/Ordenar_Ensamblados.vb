@@ -167,6 +167,7 @@ Public Class Ordenar_Ensamblados
             Titulo(1) = "Ordena En Group"
             Titulo(2) = ex.ToString & "   " & Ctrls.Tag
             mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, CInt(MsgBoxStyle.Critical), "ERROR INESPERADO")
         End Try
 
     End Sub
