@@ -17,16 +17,18 @@ Public Class ParametrosCAD
     End Sub
 
     Private Sub BtnLetra_Click(sender As Object, e As EventArgs) Handles BtnLetra.Click
-        FontDialog1.ShowDialog()
-        LetraTipo = FontDialog1.Font
-        BtnLetra.Text = FontDialog1.Font.ToString
+        If FontDialog1.ShowDialog() = DialogResult.OK Then
+            LetraTipo = FontDialog1.Font
+            BtnLetra.Text = FontDialog1.Font.ToString
+        End If
     End Sub
 
     Private Sub TxtPrefijo_KeyUp(sender As Object, e As KeyEventArgs) Handles TxtPrefijo.KeyUp
         If e.KeyCode = Keys.Subtract Or e.KeyCode = Keys.OemMinus Then
-            ' Strips the last character, taken to be the minus just typed; END moves the caret
+            ' Strips the character before the caret, taken to be the minus just typed; END moves the caret
             ' back to the end.
-            TxtPrefijo.Text = Mid(TxtPrefijo.Text, 1, TxtPrefijo.Text.Length - 1)
+            Dim Pos As Integer = TxtPrefijo.SelectionStart
+            If Pos > 0 Then TxtPrefijo.Text = TxtPrefijo.Text.Remove(Pos - 1, 1)
             System.Windows.Forms.SendKeys.Send("{END}")
         End If
     End Sub
