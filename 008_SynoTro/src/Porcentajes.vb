@@ -129,9 +129,9 @@ Public Class Porcentajes
                 ' File.OpenWrite does not truncate an existing file, so the delete above keeps a
                 ' shorter list from leaving old bytes at the end.
                 objStream = System.IO.File.OpenWrite(rutaPtj)
-                ' ASCII encoding turns every non-ASCII character, such as accented letters in a
-                ' legend, into "?" in the file.
-                StreamWrite = New IO.StreamWriter(objStream, System.Text.Encoding.ASCII)
+                ' The writer's default UTF-8, which the readers of the file also use, keeps
+                ' non-ASCII characters such as accented letters in a legend.
+                StreamWrite = New IO.StreamWriter(objStream)
 
                 Dim PtjLinea As String
                 Dim PtjCostoD As String
@@ -175,7 +175,7 @@ Public Class Porcentajes
         Dim objStream As System.IO.Stream
 
 
-        Dim StreamRead As System.IO.StreamReader
+        Dim StreamRead As System.IO.StreamReader = Nothing
         Dim strLinea As String
         Dim PtjLeyenda As String
         Dim PtjPorcentaje As String
@@ -187,6 +187,8 @@ Public Class Porcentajes
 
 
             Try
+                ' Until the first save there is no file and nothing to load.
+                If Not System.IO.File.Exists(rutaPtj) Then Exit Sub
                 objStream = System.IO.File.OpenRead(rutaPtj)
 
                 StreamRead = New IO.StreamReader(objStream)
@@ -209,7 +211,7 @@ Public Class Porcentajes
                     strLinea = Mid(strLinea, i + 2, strLinea.Length)
                     If strLinea.Length > 0 Then
                         PtjrepositorSalExcel = ""
-                        PtjDeterminadoPor = False
+                        PtjDeterminadoPor = ""
                         i = strLinea.IndexOf("\")
                         If i = -1 Then
                             PtjrepositorSalExcel = strLinea
@@ -242,7 +244,9 @@ Public Class Porcentajes
 
 
             Catch ex As Exception
-                StreamRead.Close()
+                If StreamRead IsNot Nothing Then
+                    StreamRead.Close()
+                End If
                 Titulo(1) = "Actualiza_Porcentajes"
                 Titulo(2) = ex.ToString
                 mensaje = Centrar_MsgBox(Titulo, 2)
@@ -275,7 +279,7 @@ Public Class Porcentajes
             If Opc = MsgBoxResult.Yes Then
                 Dim lstselect() As Integer
                 lstselect = GridViewPorcentajes.GetSelectedRows
-                If Not IsNothing(lstselect) Then
+                If Not IsNothing(lstselect) AndAlso lstselect.Length > 0 Then
                     ' Only the first selected row is deleted.
                     GridViewPorcentajes.DeleteRow(lstselect(0))
                 End If
@@ -401,7 +405,7 @@ Public Class Porcentajes
             ' Errors here are ignored, so a focus change never shows a message.
             If e.PrevFocusedRowHandle >= 0 Then
                 If GridViewPorcentajes.GetDataRow(e.PrevFocusedRowHandle).Item(5) & "" = "" Then
-                    GridViewPorcentajes.SetRowCellValue(e.PrevFocusedRowHandle, "CostoDirecto", "Sumatoria")
+                    GridViewPorcentajes.SetRowCellValue(e.PrevFocusedRowHandle, "ColCostoDirecto", "Sumatoria")
                 End If
             End If
 
