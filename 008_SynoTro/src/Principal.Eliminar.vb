@@ -32,7 +32,11 @@ Partial Public Class Principal
 			If Variables_Globales.Ensamblado = True Then
 				treeList2.selection(0).imageIndex = 15
 			End If
-		Catch
+		Catch ex As Exception
+			Variables_Globales.Titulo(1) = "CrearMatriz"
+			Variables_Globales.Titulo(2) = ex.ToString
+			Variables_Globales.mensaje = Variables_Globales.Centrar_MsgBox(Variables_Globales.Titulo, 2)
+			Variables_Globales.Opcion = MsgBox(Variables_Globales.mensaje, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "ERROR INESPERADO")
 		End Try
 	End Sub
 
@@ -76,7 +80,10 @@ Partial Public Class Principal
 			If Directory.Exists(Variables_Globales.DirectorioMatrices & Matriz.Replace(".mat", "IMG")) Then
 				' Release the shown picture first so a file it holds open does not block deleting
 				' the image folder.
-				PictureBox2.Image.Dispose()
+				If Not IsNothing(PictureBox2.Image) Then
+					PictureBox2.Image.Dispose()
+					PictureBox2.Image = Nothing
+				End If
 				Directory.Delete(Variables_Globales.DirectorioMatrices & Matriz.Replace(".mat", "IMG"), True)
 			End If
 
