@@ -1608,14 +1608,14 @@ Partial Public Class Principal
                     treeHP.AllowDrop = True
 
                     treeHP.OptionsSelection.MultiSelect = True
-                    treeList1.OptionsBehavior.MoveOnEdit = True
-                    treeList1.OptionsBehavior.ShowToolTips = True
-                    treeList1.OptionsBehavior.Editable = True
-                    treeList1.OptionsBehavior.DragNodes = True
-                    treeList1.OptionsBehavior.ExpandNodeOnDrag = True
-                    treeList1.OptionsBehavior.ResizeNodes = True
-                    treeList1.OptionsBehavior.AutoSelectAllInEditor = True
-                    treeList1.OptionsBehavior.AutoNodeHeight = True
+                    treeHP.OptionsBehavior.MoveOnEdit = True
+                    treeHP.OptionsBehavior.ShowToolTips = True
+                    treeHP.OptionsBehavior.Editable = True
+                    treeHP.OptionsBehavior.DragNodes = True
+                    treeHP.OptionsBehavior.ExpandNodeOnDrag = True
+                    treeHP.OptionsBehavior.ResizeNodes = True
+                    treeHP.OptionsBehavior.AutoSelectAllInEditor = True
+                    treeHP.OptionsBehavior.AutoNodeHeight = True
 
 
                     AddHandler treeHP.MouseMove, AddressOf replica.HP_MouseMove
@@ -1738,6 +1738,7 @@ Partial Public Class Principal
                 Me.Close()
             End If
         End If
+        replica.Dispose()
 
     End If
 
@@ -1796,14 +1797,19 @@ pp:
                     utilsXls.QuitXls()
                 End If
                 Resume Next
-            ' Any other error stops the load here. Estado becomes False, the dialog is never shown
-            ' and BorraTemporales does not run.
+            ' Any other error stops the load here. Estado becomes False, the dialog is never shown,
+            ' the loading flags are cleared and a main template's temporary files are removed.
             Case Else
                 MsgBox("Usar Matriz " & vbCr & Err.Number & "  " & Err.Description, MsgBoxStyle.Critical, "ERROR INESPERADO")
                 If Not IsNothing(utilsXls) Then
                     utilsXls.QuitXls()
                 End If
                 Estado = False
+                Sin_Puntos = False
+                isLoading = False
+                If Not Es_Subsidiaria Then
+                    BorraTemporales()
+                End If
         End Select
     End Sub
 
