@@ -66,9 +66,9 @@ Partial Public Class ReplicaToolBar
         idProcesoAux = idProceso
         idProcesoConvertidorAux = idProcesoConvertidor
         utilsXlsAux = utilsXls
-        ' Removes the matrix file name, leaving its directory. Every occurrence of MatrizName in
-        ' the path is removed.
-        PathMatriz = PathMatriz.Replace(MatrizName, "")
+        ' Removes the matrix file name, leaving its directory. Only a trailing MatrizName is
+        ' removed.
+        If PathMatriz.EndsWith("\" & MatrizName, StringComparison.Ordinal) Then PathMatriz = PathMatriz.Remove(PathMatriz.Length - MatrizName.Length)
 
         tblResumenMatrizAux = GeneradorMatrices.ObtenerDataSourceResumen
         tblMatrizAux = GeneradorMatrices.ObtenerDataSourceMatriz
@@ -79,13 +79,16 @@ Partial Public Class ReplicaToolBar
         ' recomputed from it.
         nivelMatriz += 1
         Es_Subsidiaria = nivelMatriz > 1
+        On Error GoTo hellNivel
 
         VolPriNumAux = VolPriNum
         VolPriAux = VolPri
 
         Call formMDI.UsarMatriz(PathMatriz)
         formMDI.Dispose()
+restaurar:
         nivelMatriz -= 1
+        On Error GoTo hell
         objColecciones.Armar_Colecciones(Me, DatosControles, DatosText, DatosCttes, DatosImagenes, DatosHabilitados, DatosUser,
                                           coleccionMatricesConClave, DatosInsumos)
 
@@ -119,6 +122,13 @@ Partial Public Class ReplicaToolBar
 
         GC.Collect()
         Exit Sub
+
+hellNivel:
+        Titulo(1) = "Abrir Matriz"
+        Titulo(2) = Err.Number & "  " & Err.Description
+        mensaje = Centrar_MsgBox(Titulo, 2)
+        Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
+        Resume restaurar
 
 hell:
         Titulo(1) = "Abrir Matriz"
@@ -155,9 +165,11 @@ hell:
         ' written.
         Dim cmdbldr As New OleDb.OleDbCommandBuilder(Adap)
         Adap.Update(DsDestino, NombreSubsidiario)
+        cn.Dispose()
         Exit Sub
 
 Hell:
+        If cn IsNot Nothing Then cn.Dispose()
         Titulo(1) = "Guarda_Tbl_Resumen_Sub"
         Titulo(2) = Err.Number & "  " & Err.Description
         mensaje = Centrar_MsgBox(Titulo, 2)
@@ -206,7 +218,7 @@ Hell:
     Public Sub Borrar_Tabla(ByRef cn As OleDbConnection, ByVal Nombre_Tabla As String)
         On Error GoTo Hell
         Dim Sentencia As String
-        Sentencia = "DROP TABLE " & Nombre_Tabla
+        Sentencia = "DROP TABLE `" & Nombre_Tabla & "`"
         Dim Cta As New OleDb.OleDbCommand
         Cta.Connection = cn
         Cta.CommandText = Sentencia
@@ -247,22 +259,22 @@ Hell:
         'Este procedimiento arma el string, separado por # y ~ con todos los datos necesarios
         'para insertar en una base de datos
         Cadena = "#"
-        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Control")) & "~"
-        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Item")) & "~"
-        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("DescCorta")) & "~"
-        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Concepto")) & "~"
-        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Obra")) & "~"
-        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Directorio")) & "~"
+        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Control") & "") & "~"
+        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Item") & "") & "~"
+        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("DescCorta") & "") & "~"
+        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Concepto") & "") & "~"
+        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Obra") & "") & "~"
+        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Directorio") & "") & "~"
         ' The row's own formula wins. If it is blank, the control's formula is evaluated instead.
-        If Not Microsoft.VisualBasic.Trim(dr("Formula")) = "" Then
-            Cadena = Cadena & Evaluar_Formula(Microsoft.VisualBasic.Trim(dr("Formula"))) & "~"
+        If Not Microsoft.VisualBasic.Trim(dr("Formula") & "") = "" Then
+            Cadena = Cadena & Evaluar_Formula(Microsoft.VisualBasic.Trim(dr("Formula") & "")) & "~"
         Else
             Cadena = Cadena & Evaluar_Formula(Microsoft.VisualBasic.Trim(FormulaControl)) & "~"
         End If
-        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Prefijo")) & "~"
-        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Comentario")) & "~"
-        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Unidad")) & "~"
-        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Descripcio")) & "~"
+        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Prefijo") & "") & "~"
+        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Comentario") & "") & "~"
+        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Unidad") & "") & "~"
+        Cadena = Cadena & Microsoft.VisualBasic.Trim(dr("Descripcio") & "") & "~"
 
     End Sub
 
@@ -318,7 +330,7 @@ Hell:
                     If ConexionLocal = False Then
                         Dir_Destino = Directorio
                         Call BuscarEnCUC(Obra, Dir_Destino, Insumo, CambiaDir)
-                        If Estado = False Then Exit Sub
+                        If Estado = False Then srPrincipal.Close() : Exit Sub
                         Call Conexiones_Fox.Fox_Conexion_Nueva(Dir_Destino, CnOrigen, ConexionLocal)
                     End If
                 End If
@@ -417,6 +429,8 @@ Hell:
 
         Exit Sub
 Hell:
+        If srPrincipal IsNot Nothing Then srPrincipal.Close()
+        If unidadOriginal IsNot Nothing Then Unidad = unidadOriginal
         Titulo(1) = "Error Completar Ensamblado Subsidiario"
         Titulo(2) = Err.Number & "  " & Err.Description
         mensaje = Centrar_MsgBox(Titulo, 2)
@@ -469,7 +483,7 @@ Hell:
                     If ConexionLocal = False Then
                         Dir_Destino = Directorio
                         Call BuscarEnCUC(Obra, Dir_Destino, Insumo, CambiaDir)
-                        If Estado = False Then Exit Sub
+                        If Estado = False Then srPrincipal.Close() : Exit Sub
                         Call Conexiones_Fox.Fox_Conexion_Nueva(Dir_Destino, CnOrigen, ConexionLocal)
                     End If
                 End If
@@ -544,6 +558,7 @@ Hell:
 
         Exit Sub
 Hell:
+        If srPrincipal IsNot Nothing Then srPrincipal.Close()
         Titulo(1) = "Error Completar Matriz Subsidiariz"
         Titulo(2) = Err.Number & "  " & Err.Description
         mensaje = Centrar_MsgBox(Titulo, 2)
