@@ -45,15 +45,15 @@ Partial Public Class ReplicaToolBar
                             If Ctrl.Item(j).Tag = "ComboBox" Then
                                 If ItControles.MultiSelect <> "True" Then
                                     CeldaCombo = "" : TextoCombo = ""
+                                    itemSeleccionado = CType(Ctrl.Item(j), ComboBox).SelectedIndex
                                     If ItControles.SalidaXLS & "" <> "" And Ctrl.Item(j).Enabled Then
                                         ' Both lists get upper bound Items.Count, one slot per
                                         ' combo item plus one. lista1 holds the target cell and
                                         ' lista2 holds the text, at the same index.
                                         ReDim lista1(CType(Ctrl.Item(j), ComboBox).Items.Count), lista2(CType(Ctrl.Item(j), ComboBox).Items.Count)
                                         Determina_SalidaXLS(lista1, lista2, ItControles.SalidaXLS)
-                                        itemSeleccionado = CType(Ctrl.Item(j), ComboBox).SelectedIndex
-                                        If lista1(itemSeleccionado) & "" <> "" Then CeldaCombo = lista1(itemSeleccionado)
-                                        If lista2(itemSeleccionado) & "" <> "" Then TextoCombo = lista2(itemSeleccionado)
+                                        If itemSeleccionado >= 0 AndAlso lista1(itemSeleccionado) & "" <> "" Then CeldaCombo = lista1(itemSeleccionado)
+                                        If itemSeleccionado >= 0 AndAlso lista2(itemSeleccionado) & "" <> "" Then TextoCombo = lista2(itemSeleccionado)
                                         If CeldaCombo & "" <> "" Then
                                             et2 = "" : et1 = ""
                                             UtilidadesExcel.Obtener_Hoja_y_Celda(CeldaCombo, et2, et1)
@@ -90,11 +90,12 @@ Partial Public Class ReplicaToolBar
                             End If
                             If Ctrl.Item(j).Tag = "Tree" Then
                                 If ItControles.MultiSelect <> "True" Then
-                                    If ItControles.SalidaXLS & "" <> "" Then
+                                    ' The selected node's Tag holds the item number used to
+                                    ' look up the matrix rows.
+                                    itemSeleccionado = -1
+                                    If CType(Ctrl.Item(j), Tree).TreeView1.SelectedNode IsNot Nothing Then itemSeleccionado = CType(Ctrl.Item(j), Tree).TreeView1.SelectedNode.Tag
+                                    If ItControles.SalidaXLS & "" <> "" And CType(Ctrl.Item(j), Tree).TreeView1.SelectedNode IsNot Nothing Then
                                         CeldaTree = "" : TextoTree = ""
-                                        ' The selected node's Tag holds the item number used to
-                                        ' look up the matrix rows.
-                                        itemSeleccionado = CType(Ctrl.Item(j), Tree).TreeView1.SelectedNode.Tag
                                         Determina_SalidaXLS_Tree(ItControles.SalidaXLS, itemSeleccionado, CeldaTree, TextoTree)
                                         If CeldaTree & "" <> "" Then
                                             et2 = "" : et1 = ""
@@ -306,7 +307,8 @@ error_handler:
                             ComboMultiSelect = True
                         End If
                     Else
-                        itemSeleccionado = CType(Ctrl.Item(j), Tree).TreeView1.SelectedNode.Tag
+                        itemSeleccionado = -1
+                        If CType(Ctrl.Item(j), Tree).TreeView1.SelectedNode IsNot Nothing Then itemSeleccionado = CType(Ctrl.Item(j), Tree).TreeView1.SelectedNode.Tag
                         itemNombre = CType(Ctrl.Item(j), Tree).Name
                         ComboMultiSelect = False
                     End If
@@ -333,6 +335,7 @@ error_handler:
                 ActualizaSalidasDeVariablesDeItem(Ctrl.Item(j).Controls(), tblConst, Cn)
             End If
         Next
+        Cmd.Dispose()
     End Sub
     ''' <summary>
     ''' Goes through every item, not just the checked ones. Unchecked items write empty strings, so
@@ -370,7 +373,7 @@ error_handler:
         Cmd.CommandText = stSql
         Estado = 1
         Dim orderReader As SqlCeDataReader = Cmd.ExecuteReader()
-        ' When no row matches, tblConst is left exactly as it was before this call.
+        ' When no row matches, tblConst is emptied of its rows.
         If orderReader.Read Then
             ' A NULL column comes back as DBNull, not Nothing, so this test passes. The & "" below
             ' then turns the DBNull into an empty string.
@@ -380,6 +383,8 @@ error_handler:
                 '==================================================
                 Recupera_Constantes(orderReader.Item(0) & "", tblConst)
             End If
+        ElseIf tblConst IsNot Nothing Then
+            tblConst.Clear()
         End If
         orderReader.Close()
     End Sub
