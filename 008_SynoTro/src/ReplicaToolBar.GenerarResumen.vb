@@ -90,8 +90,7 @@ Partial Public Class ReplicaToolBar
                             Cmd.Parameters.AddWithValue("@item", CType(ctrl, ComboBox).SelectedIndex)
                             Estado = True
                             Dim rs As SqlCeDataReader = Cmd.ExecuteReader
-                            If rs.RecordsAffected Then    'Si existe el provedor
-                                rs.Read()
+                            If rs.Read() Then    'Si existe el provedor
 
                                 Seleccion = rs!DESCCORTA & ""
                             End If 'End If rs.RecordsAffected
@@ -111,8 +110,7 @@ Partial Public Class ReplicaToolBar
                             Cmd.Parameters.AddWithValue("@item", CType(ctrl, Tree).TreeView1.SelectedNode.Tag)
                             Estado = True
                             Dim rs As SqlCeDataReader = Cmd.ExecuteReader
-                            If rs.RecordsAffected Then    'Si existe el provedor
-                                rs.Read()
+                            If rs.Read() Then    'Si existe el provedor
                                 Seleccion = rs!DESCCORTA & ""
                             End If 'End If rs.RecordsAffected
                             rs.Close()
@@ -148,6 +146,7 @@ L0:
 
     Private Sub RemplazarDescripcionGeneralNumGen()
 
+        Dim CnFox As SqlCeConnection, CmdFox As SqlCeCommand
         Try
             Dim x, y As Integer
             x = 0
@@ -155,7 +154,6 @@ L0:
             Dim NombreUser, campo As String, corchete As Boolean
 
 
-            Dim CnFox As SqlCeConnection, CmdFox As SqlCeCommand
             CmdFox = New SqlCeCommand()
 
 
@@ -207,6 +205,8 @@ L0:
             End If
             SqlCerrarConexion(CnFox)
         Catch ex As Exception
+            If CmdFox IsNot Nothing Then CmdFox.Dispose()
+            If CnFox IsNot Nothing Then SqlCerrarConexion(CnFox)
             Titulo(1) = "RemplazarDescripcionGeneralNumGen"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
@@ -234,9 +234,8 @@ L0:
         Es_Subsidiaria = False
 
 
-        ' Every occurrence of MatrizName is removed, not only a trailing one, leaving the path
-        ' UsarMatriz receives.
-        PathMatriz = PathMatriz.Replace(MatrizName, "")
+        ' Only a trailing MatrizName is removed, leaving the path UsarMatriz receives.
+        If PathMatriz.EndsWith("\" & MatrizName, StringComparison.Ordinal) Then PathMatriz = PathMatriz.Remove(PathMatriz.Length - MatrizName.Length)
         frmbase.UsarMatriz(PathMatriz)
         frmbase.Dispose()
 
@@ -253,6 +252,14 @@ L0:
         Titulo(2) = Err.Number.ToString & "  " & Err.Description
         mensaje = Centrar_MsgBox(Titulo, 2)
         Opcion = MsgBox(mensaje, vbCritical, "ERROR INESPERADO")
+        If frmbase IsNot Nothing Then
+            frmbase.Dispose()
+            Es_Subsidiaria = False
+            DirectorioMatrices = Directorio
+            Ensamblado = vEnsamblado
+            PathINI = PathINIMain
+            DescripcionGeneral = DescGralMain
+        End If
 
     End Sub
     Public Sub AbrirMatrizProy(PathMatriz As String)
