@@ -47,6 +47,7 @@ Partial Public Class ReplicaToolBar
                 ' The recursive call inserts this child's own row and analysis before its
                 ' children.
                 RecorreTablaImpresion(hijo, tabla)
+                CI.Show()
             Else
                 InsertaFilaEnTablaImpresion(hijo, tabla)
                 If imprimirAnalisis Then
@@ -254,26 +255,29 @@ Partial Public Class ReplicaToolBar
         Dim Cantidad As String
         Dim Total As Double
 
-        ' A .sub file holds five lines in this order: name, description, unit, price, quantity.
-        ' CreaArchivoSub writes the same order.
-        NombreSubSidiario = MatSubReader.ReadLine
-        NuevaDescripcion = MatSubReader.ReadLine
-        Unidad = MatSubReader.ReadLine
-        Precio = MatSubReader.ReadLine
-        Cantidad = MatSubReader.ReadLine
-        ' With no formula the total equals the price, as for a quantity of 1.
-        Total = CDbl(Precio)
-        ' An empty quantity line counts as 1.
-        If Cantidad = "" Then Cantidad = 1
+        Try
+            ' A .sub file holds five lines in this order: name, description, unit, price, quantity.
+            ' CreaArchivoSub writes the same order.
+            NombreSubSidiario = MatSubReader.ReadLine
+            NuevaDescripcion = MatSubReader.ReadLine
+            Unidad = MatSubReader.ReadLine
+            Precio = MatSubReader.ReadLine
+            Cantidad = MatSubReader.ReadLine
+            ' With no formula the total equals the price, as for a quantity of 1.
+            Total = CDbl(Precio)
+            ' An empty quantity line counts as 1.
+            If Cantidad = "" Then Cantidad = 1
 
-        If control.AccessibleDescription & "" <> "" Then
-            ' A formula in AccessibleDescription replaces the stored quantity. For example, price
-            ' 150 and a formula giving 2.5 make a total of 375.
-            Cantidad = Evaluar_Formula(control.AccessibleDescription & "")
-            Total = CDbl(Cantidad) * CDbl(Precio)
-        End If
-        MatSubReader.Close()
-        MatSub.Close()
+            If control.AccessibleDescription & "" <> "" Then
+                ' A formula in AccessibleDescription replaces the stored quantity. For example, price
+                ' 150 and a formula giving 2.5 make a total of 375.
+                Cantidad = Evaluar_Formula(control.AccessibleDescription & "")
+                Total = CDbl(Cantidad) * CDbl(Precio)
+            End If
+        Finally
+            MatSubReader.Close()
+            MatSub.Close()
+        End Try
 
         Dim FilaDiseno As DataRow = datasource.NewRow()
         FilaDiseno("Nombre") = NombreSubSidiario
@@ -456,7 +460,7 @@ ErrorHandler:
         MsgBox("Obtener Ultimos Valores" & vbCr & Err.Number & "   " & Err.Description, vbCritical, "ERROR INSEPERADO")
     End Sub
     Private Function ObtenerValor(controlName As String, conexion As SqlCeConnection, ini As Boolean) As String
-        Dim Reader As SqlCeDataReader
+        Dim Reader As SqlCeDataReader = Nothing
         Dim comando As SqlCeCommand
         Dim TextoSql As String
         Dim ValorRecuperado As String = ""
@@ -477,6 +481,8 @@ ErrorHandler:
             End If
 
         Catch
+        Finally
+            If Reader IsNot Nothing Then Reader.Close()
         End Try
         ' A missing row, a null value or any query error all return "".
         Return ValorRecuperado
