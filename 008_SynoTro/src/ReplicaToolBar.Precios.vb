@@ -37,6 +37,7 @@ Partial Public Class ReplicaToolBar
                     InsertaValorIni(Control.Name, Control.Text, conexion, ini)
 
                 Case "Tree"
+                    Valor = ""
                     Valor = "" & CType(Control, Tree).TreeView1.SelectedNode.Tag
                     InsertaValorIni(Control.Name, Valor, conexion, ini)
 
@@ -360,6 +361,7 @@ L0:
             Sql = "select * from `" & TablaF & "` "
             Cargar_Coleccion_Inicial(coleccionInicial, ObraP)
         End If
+        c.Dispose()
     End Sub
 
     Private Sub ActualizaPreciosWeb()
@@ -392,12 +394,13 @@ L0:
         Dim conexion As OleDb.OleDbConnection
         Call Fox_Conexion_Nueva(directorio, conexion)
         PreciosArbolResumen(arbolHP, "MSC", conexion)
+        conexion.Dispose()
 
     End Sub
 
     Private Sub PreciosArbolResumen(arbol As DevExpress.XtraTreeList.TreeList, obra As String, conexion As OleDb.OleDbConnection)
 
-        muestraAvance.Progreso.Properties.Maximum = arbol.Nodes.Count
+        muestraAvance.Progreso.Properties.Maximum = ContarNodos(arbol.Nodes)
         muestraAvance.CI.Text = "Actualizando precios..."
         muestraAvance.Text = "SynoTro"
         muestraAvance.Progreso.Text = 0
@@ -410,6 +413,14 @@ L0:
         muestraAvance.Hide()
 
     End Sub
+
+    Private Function ContarNodos(nodos As DevExpress.XtraTreeList.Nodes.TreeListNodes) As Integer
+        Dim total As Integer = nodos.Count
+        For Each n As DevExpress.XtraTreeList.Nodes.TreeListNode In nodos
+            total += ContarNodos(n.Nodes)
+        Next
+        Return total
+    End Function
 
     Private Sub RecorrerNodosArbolResumen(nodo As DevExpress.XtraTreeList.Nodes.TreeListNode, obra As String, conexion As OleDb.OleDbConnection)
 
