@@ -76,7 +76,7 @@ Partial Public Class ReplicaToolBar
                         Cmd.CommandText = StrConsutla
                         Estado = True
                         LectorControl = Cmd.ExecuteReader
-                        If LectorControl.RecordsAffected > 0 Then
+                        If LectorControl.HasRows Then
                             Formula_Global = CType(Ctrl(Contador), ComboBox).AccessibleDescription
                             Comentario_Global = ItControles.Comentario & ""
                             UnidadFor_Global = ItControles.Unidad & ""
@@ -117,7 +117,7 @@ Partial Public Class ReplicaToolBar
                             Cmd.CommandText = StrConsutla
                             Estado = True
                             LectorControl = Cmd.ExecuteReader
-                            If LectorControl.RecordsAffected > 0 Then
+                            If LectorControl.HasRows Then
                                 Formula_Global = CType(Ctrl(Contador), ComboBox).AccessibleDescription
                                 Comentario_Global = ItControles.Comentario & ""
                                 UnidadFor_Global = ItControles.Unidad & ""
@@ -148,29 +148,31 @@ Partial Public Class ReplicaToolBar
                     If Not ItControles.MultiSelect = "True" Then
                         ' Trees key their rows on the selected node's Tag converted to Integer,
                         ' not on the node's position.
-                        Item = CInt(CType(Ctrl(Contador), Tree).TreeView1.SelectedNode.Tag)
-                        NombreControl = CType(Ctrl(Contador), Tree).Name
+                        If CType(Ctrl(Contador), Tree).TreeView1.SelectedNode IsNot Nothing Then
+                            Item = CInt(CType(Ctrl(Contador), Tree).TreeView1.SelectedNode.Tag)
+                            NombreControl = CType(Ctrl(Contador), Tree).Name
 
-                        StrConsutla = "SELECT * FROM " & MatrizUsada & " WHERE control = " & NombreControl & " AND " &
-                                     "item = " & Item
+                            StrConsutla = "SELECT * FROM " & MatrizUsada & " WHERE control = " & NombreControl & " AND " &
+                                         "item = " & Item
 
-                        Cmd.CommandText = StrConsutla
-                        Estado = True
-                        LectorControl = Cmd.ExecuteReader
-                        If LectorControl.RecordsAffected > 0 Then
-                            Formula_Global = CType(Ctrl(Contador), Tree).AccessibleDescription
-                            Comentario_Global = ItControles.Comentario & ""
-                            UnidadFor_Global = ItControles.Unidad
-                            FormatoCo_Global = ItControles.FormatoCo & ""
+                            Cmd.CommandText = StrConsutla
+                            Estado = True
+                            LectorControl = Cmd.ExecuteReader
+                            If LectorControl.HasRows Then
+                                Formula_Global = CType(Ctrl(Contador), Tree).AccessibleDescription
+                                Comentario_Global = ItControles.Comentario & ""
+                                UnidadFor_Global = ItControles.Unidad
+                                FormatoCo_Global = ItControles.FormatoCo & ""
+                            End If
+
+                            If Es_Subsidiaria = False Then
+                                Completar_Obra(LectorControl, Contador2, Tbl)
+                            Else
+                                Completar_Texto_Subsidiaria(LectorControl, Formula_Global)
+                            End If
+
+                            LectorControl.Close()
                         End If
-
-                        If Es_Subsidiaria = False Then
-                            Completar_Obra(LectorControl, Contador2, Tbl)
-                        Else
-                            Completar_Texto_Subsidiaria(LectorControl, Formula_Global)
-                        End If
-
-                        LectorControl.Close()
 
                     Else
 
@@ -228,9 +230,10 @@ Partial Public Class ReplicaToolBar
                     Cmd.CommandText = StrConsutla
                     Estado = True
                     LectorControl = Cmd.ExecuteReader
-                    If LectorControl.RecordsAffected > 0 Then
+                    If LectorControl.Read() Then
                         Ctrl(Contador).AccessibleDescription = LectorControl.Item("Formula") & ""
                     End If
+                    LectorControl.Close()
                 End If
 
 
