@@ -24,7 +24,7 @@ Partial Public Class ReplicaToolBar
                 Estado = True
                 lector_Sel = Cmd.ExecuteReader
 
-                If lector_Sel.RecordsAffected > 0 Then
+                If lector_Sel.HasRows Then
 
                     Formula_Global = Arbol.AccessibleDescription
                     ItControles = DatosControles(Arbol.Name)
@@ -86,6 +86,7 @@ ErrFunc:
             R.Item(I) = Dr(I)
 
         Next
+        ChgDir.Rows.Add(R)
 
 
     End Sub
@@ -216,7 +217,7 @@ CopiarInsumos_Err:
     Public Sub Recuperar_Insumo_P(ByRef Insumo As String, ByRef Obra As String, ByVal Cn As OleDb.OleDbConnection, ByRef DsObra As DataSet, ByRef Estado As Boolean)
 
         On Error GoTo errohandler
-        Dim Sel = "SELECT * FROM `" & Obra & "P` WHERE Nombre = '" & Insumo & "'"
+        Dim Sel = "SELECT * FROM `" & Obra & "P` WHERE Nombre = '" & Replace(Insumo, "'", "''") & "'"
 
         LLenar_DataSet(DsObra, "TablaP", Sel, Cn, Nothing, False, Estado)
         Exit Sub
@@ -331,6 +332,7 @@ errohandler:
             Resume Next
         Else
             MsgBox("Error Copiando Insumo: " & Err().Number & "-" & Err().Description, vbCritical, "ERROR INESPERADO")
+            Estado = False
 
         End If
 
