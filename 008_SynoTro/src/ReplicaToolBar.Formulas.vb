@@ -50,7 +50,7 @@ Partial Public Class ReplicaToolBar
                 Case "System.String"
                     NewRow(i) = ""
                 Case "System.Char"
-                    NewRow(i) = ""
+                    NewRow(i) = Char.MinValue
             End Select
         Next
         Exit Sub
