@@ -342,6 +342,7 @@ L0:
                     Texto = Texto + Variables_Globales.DescripcionGeneral.Chars(I).ToString
                     I = I + 1
                 End While
+                SelCtrl = ""
                 ObtenerSeleccionControl(Texto, SelCtrl, Me)
                 Descripcion = Descripcion + SelCtrl
                 Texto = ""
