@@ -352,7 +352,7 @@ SIN_IMAGEN:
                         Asignar_Imagen(Me, DirImagen, ItControles.ImgCtrl)
                     End If
                     If ItControles.UnidItems <> "" Then
-                        Dim Unidad_Tree As String = Determina_UnidItems_Tree(ItControles.UnidItems, ctrl_Matriz.Name)
+                        Dim Unidad_Tree As String = Determina_UnidItems_Tree(ItControles.UnidItems, CStr(XIni.Tag))
                         If Unidad_Tree <> "" Then
                             Unidad = Unidad_Tree
                         Else
