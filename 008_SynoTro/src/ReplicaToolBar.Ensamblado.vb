@@ -22,6 +22,7 @@ Partial Public Class ReplicaToolBar
                 Case "TextBox", "Texto"
                     ArchivoINI.WriteString("VALORES", c.Name, c.Text)
                 Case "Tree"
+                    Valor = ""
                     Valor = "" & CType(c, Tree).TreeView1.SelectedNode.Tag
                     ArchivoINI.WriteString("VALORES", c.Name, Valor)
                 Case "ComboBox"
