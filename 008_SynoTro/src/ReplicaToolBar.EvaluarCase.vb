@@ -283,6 +283,9 @@ err_Verificar_Case:
         Else
             g.DrawString(itemTXT, CType(sender, ComboBox).Font, colorcombo, stringbounds, string_format)
         End If
+        colorcombo.Dispose()
+        colorlista.Dispose()
+        string_format.Dispose()
         Exit Sub
 
 sale:
@@ -338,7 +341,7 @@ sale:
 
         For Each Ctrls In ctrl.Controls
             ' Only controls tagged "Porcentaje" whose NombreUser matches are read. If none matches
-            ' at this level, the result is 0.
+            ' here or in nested containers, the result is 0.
             If Ctrls.Tag = "Porcentaje" Then
                 ItControles = DatosControles(Ctrls.Name)
                 ' Appending "" turns Nothing into an empty string, so the comparison never fails
@@ -348,7 +351,8 @@ sale:
                     Exit For
                 End If
             ElseIf Ctrls.Tag = "GroupBox" Or Ctrls.Tag = "TabPage" Or Ctrls.Tag = "TabControl" Then
-                DeterminaPorcentaje(Ctrls, determinadoPor)
+                valor = DeterminaPorcentaje(Ctrls, determinadoPor)
+                If valor <> 0 Then Exit For
             End If
         Next
 
@@ -442,7 +446,7 @@ sale:
         TipoFila = arrColumnas(2) & ""
         Columna_H = arrColumnas(3) & ""
         TipoItem = arrColumnas(4) & ""
-        Resto_Items = arrColumnas(5).TrimStart & ""
+        Resto_Items = (arrColumnas(5) & "").TrimStart
         ItemRecuHP = arrColumnas(6) & ""
         ' Only Nothing takes the default. An empty string reaches CDbl and raises an error.
         If Not IsNothing(arrColumnas(7)) Then
