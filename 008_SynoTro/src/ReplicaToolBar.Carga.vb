@@ -570,6 +570,7 @@ Err:
 
                 Case "Tree"     'guarda valores arbol
                     ' The tag of the selected node is what Recuperar_Nodo receives on load.
+                    Valor = ""
                     Valor = "" & CType(ctl, Tree).TreeView1.SelectedNode.Tag
                     ArchivoINI.WriteString("VALORES", ctl.Name, Valor)
 
@@ -616,7 +617,7 @@ Err:
     Sub inicializar_ini_valores(ByVal path As String)
         Try
             Dim archivo As Stream
-            archivo = File.OpenWrite(path)
+            archivo = File.Create(path)
 
             Dim sw As New StreamWriter(archivo)
             Dim lineaSW As String
