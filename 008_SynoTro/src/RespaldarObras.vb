@@ -35,10 +35,11 @@ Public Class RespaldarObras
 
         Exit Sub
 err_:
-        ' Error 5 skips only the failing statement and carries on; any other error is reported and
-        ' the load ends.
+        ' Error 5 skips only the failing statement and carries on; any other error is reported, the
+        ' connection closed and the load ends.
         If Err.Number = 5 Then Resume Next
         MsgBox("err Cargar_Obras: " & Err.Number & "  " & Err.Description)
+        SqlCerrarConexion(CnCtl)
 
     End Sub
 
