@@ -208,32 +208,36 @@ Partial Public Class ResumenMatriz
         Dim Insert As String
 
         Insert = "Insert into " + obra + "F.DBF " + "(pref,nombre,prefcomp,componente,clavenum,noele,rendto,cantidad,expresion,costo,totalmn,totalme,camporend,tipoch,importe,importemn,importeme,expresionm,expresiono," + "tiporend,camporendm,camporendo,darendim,marcaaju) "
-        Insert = Insert & " values ('" & filaF!Pref & "',"
-        Insert = Insert & "'" & filaF!Nombre & "',"
-        Insert = Insert & "'" & filaF!Prefcomp & "',"
-        Insert = Insert & "'" & filaF!Componente & "',"
-        Insert = Insert & "'" & filaF!Clavenum & "',"
-        Insert = Insert & "'" & filaF!Noele & "',"
-        Insert = Insert & "'" & filaF!Rendto & "',"
-        Insert = Insert & "'" & filaF!Cantidad & "',"
-        Insert = Insert & "'" & filaF!Expresion & "',"
-        Insert = Insert & "'" & filaF!Costo & "',"
-        Insert = Insert & "'" & filaF!TotalMN & "',"
-        Insert = Insert & "'" & filaF!TotalME & "',"
-        Insert = Insert & "'" & filaF!Camporend & "',"
-        Insert = Insert & "'" & filaF!Tipoch & "',"
-        Insert = Insert & "'" & filaF!Importe & "',"
-        Insert = Insert & "'" & filaF!ImporteMN & "',"
-        Insert = Insert & "'" & filaF!ImporteME & "',"
-        Insert = Insert & "'" & filaF!ExpresionM & "',"
-        Insert = Insert & "'" & filaF!ExpresionO & "',"
-        Insert = Insert & "'" & filaF!TipoRend & "',"
-        Insert = Insert & "'" & filaF!Camporendm & "',"
-        Insert = Insert & "'" & filaF!Camporendo & "',"
-        Insert = Insert & "'" & filaF!Darendim & "',"
-        Insert = Insert & "'" & filaF!Marcaaju & "')" & charSep
+        Insert = Insert & " values ('" & SqlTexto(filaF!Pref) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Nombre) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Prefcomp) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Componente) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Clavenum) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Noele) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Rendto) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Cantidad) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Expresion) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Costo) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!TotalMN) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!TotalME) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Camporend) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Tipoch) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Importe) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!ImporteMN) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!ImporteME) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!ExpresionM) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!ExpresionO) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!TipoRend) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Camporendm) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Camporendo) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Darendim) & "',"
+        Insert = Insert & "'" & SqlTexto(filaF!Marcaaju) & "')" & charSep
 
         ActualizaDatosWideString(Insert.ToCharArray)
     End Sub
+
+    Private Function SqlTexto(ByVal valor As Object) As String
+        Return (valor & "").Replace("'", "''")
+    End Function
 
 End Class
