@@ -78,10 +78,9 @@ Partial Public Class ResumenMatriz
         If Not Ensamblado Then
             Call Guardar_Formato(Me)
         End If
-        ' Only a close with CloseReason.None (value 0) really closes the form. Any other reason, a
-        ' user click included, is cancelled and the form is hidden, so the same instance and its
-        ' grid data are kept for the next Show.
-        If e.CloseReason <> 0 Then
+        ' A user close is cancelled and the form is hidden, so the same instance and its grid data
+        ' are kept for the next Show. Any other reason really closes the form.
+        If e.CloseReason = CloseReason.UserClosing Then
             e.Cancel = True
             Me.Hide()
         End If
@@ -200,8 +199,8 @@ Partial Public Class ResumenMatriz
         gridViewResumen.Columns("Total").DisplayFormat.FormatType = FormatType.Numeric
         gridViewResumen.Columns("Total").DisplayFormat.FormatString = "c"
 
-        ' This runs after the DirectorioOpus check, so in eBook mode btnOPUS always ends up shown.
-        If eBook Then
+        ' This runs after the DirectorioOpus check, so it keeps btnOPUS hidden when that check hid it.
+        If eBook AndAlso (planet OrElse DirectorioOpus <> "") Then
             btnOPUS.Visibility = BarItemVisibility.Always
         End If
 
@@ -437,6 +436,7 @@ Partial Public Class ResumenMatriz
         PrintingSystem1.PrintDlg()
 
         Cursor.Current = tmpCursor
+        Link1.Dispose()
     End Sub
 
     Private Sub btnExcel_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnExcel.ItemClick
