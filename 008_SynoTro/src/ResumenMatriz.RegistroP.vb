@@ -48,19 +48,19 @@ Partial Public Class ResumenMatriz
         'Manejo de fechas de actualizacion
         Try
             ' Fecha is read as day/month/year. The day is everything before the first slash, the
-            ' month is the two characters after it, and the year is the four characters after the
-            ' last slash. For example, "05/03/2021" gives day 5, month 3, year 2021.
+            ' month is everything between the first and last slash, and the year is the four
+            ' characters after the last slash. For example, "05/03/2021" gives day 5, month 3, year 2021.
             Dim cadenafecha As String = CType(filaP("Fecha"), String)
             Dim posdos As String = cadenafecha.IndexOf("/")
             Dim poslastdos As String = cadenafecha.LastIndexOf("/")
 
             Dim dia As Integer = cadenafecha.Substring(0, posdos)
-            Dim mes As Integer = cadenafecha.Substring(posdos + 1, 2)
+            Dim mes As Integer = cadenafecha.Substring(posdos + 1, poslastdos - posdos - 1)
             Dim anio As Integer = cadenafecha.Substring(poslastdos + 1, 4)
 
             ' Any failure falls back to the current date. That includes a null or missing Fecha,
             ' no slash, text that is not a number, or an impossible date such as 31/02. A
-            ' one-digit month, as in "5/3/2021", takes "3/" as the month, so it also falls back.
+            ' one-digit month, as in "5/3/2021", is read as month 3.
             FechaActualiza = New DateTime(anio, mes, dia)
         Catch ex As Exception
             FechaActualiza = Now
@@ -173,6 +173,7 @@ Partial Public Class ResumenMatriz
         GeneradorMatrices.AsignaEnTabla((("descripcio") & GeneradorMatrices.charSep).ToCharArray(), desla.ToCharArray(), "P"c)
         GeneradorMatrices.AsignaEnTabla((("comentario") & GeneradorMatrices.charSep).ToCharArray(), coment.ToCharArray(), "P"c)
         GeneradorMatrices.AsignaEnTabla((("claveusuar") & GeneradorMatrices.charSep).ToCharArray(), usr.ToCharArray(), "P"c)
+        GeneradorMatrices.AsignaEnTabla((("archifoto") & GeneradorMatrices.charSep).ToCharArray(), archifoto.ToCharArray(), "P"c)
 
         GeneradorMatrices.AsignaEnTabla((("acumulador") & GeneradorMatrices.charSep).ToCharArray(), acum.ToCharArray(), "P"c)
         GeneradorMatrices.AsignaEnTabla((("sal_base") & GeneradorMatrices.charSep).ToCharArray(), sbase.ToCharArray(), "P"c)
