@@ -59,7 +59,7 @@ Partial Public Class ResumenMatriz
         GeneradorMatrices.AsignaEnTabla(("costo" & GeneradorMatrices.charSep).ToCharArray, costo.ToCharArray, "F"c)
         GeneradorMatrices.AsignaEnTabla(("totalmn" & GeneradorMatrices.charSep).ToCharArray, totalmn.ToCharArray, "F"c)
         GeneradorMatrices.AsignaEnTabla(("totalme" & GeneradorMatrices.charSep).ToCharArray, totalme.ToCharArray, "F"c)
-        GeneradorMatrices.AsignaEnTabla(("totalme" & GeneradorMatrices.charSep).ToCharArray, totalme.ToCharArray, "F"c)
+        GeneradorMatrices.AsignaEnTabla(("camporend" & GeneradorMatrices.charSep).ToCharArray, camporend.ToCharArray, "F"c)
         GeneradorMatrices.AsignaEnTabla(("tipoch" & GeneradorMatrices.charSep).ToCharArray, tipoch.ToCharArray, "F"c)
         GeneradorMatrices.AsignaEnTabla(("importe" & GeneradorMatrices.charSep).ToCharArray, importe.ToCharArray, "F"c)
         GeneradorMatrices.AsignaEnTabla(("importemn" & GeneradorMatrices.charSep).ToCharArray, importemn.ToCharArray, "F"c)
