@@ -114,7 +114,7 @@ Partial Public Class ResumenMatriz
             muestraAvance.Refresh()
             muestraAvance.Show()
 
-            If filaP("Prefijo").ToString = "8" Then
+            If filaP("Prefijo").ToString = "8" AndAlso Not IsNothing(dataSetGenio.Tables("GenioJ")) Then
                 CopiaJ(dataSetPlanet.Tables("TablaJ"), nombre, dataSetGenio.Tables("GenioJ"))
             End If
 
