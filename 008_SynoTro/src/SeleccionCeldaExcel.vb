@@ -42,7 +42,7 @@ Public Class SeleccionCeldaExcel
             oDoc = AxWebBrowser1.Document
             oHoja = AxWebBrowser1.Document.ActiveSheet
 
-            oRango = oHoja.Range("c3:c8")
+            oRango = oHoja.Range(CelIni)
             oRango.Select()
 
         Catch ex As Exception
