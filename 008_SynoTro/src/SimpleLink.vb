@@ -42,6 +42,10 @@ Public Class SimpleLink
     Public incluirSobrecosto As Boolean = False
 
     Public totalFilas As Integer
+
+    Private imagenCache As Image
+    Private rutaImagenCache As String
+
     Protected Overrides Sub CreateDetail(ByVal e As BrickGraphics)
 
         e.StringFormat = New BrickStringFormat(StringAlignment.Near, StringAlignment.Near)
@@ -51,6 +55,8 @@ Public Class SimpleLink
         Importe_Total = 0
         If Ensamblado Then
             top = 20
+        Else
+            top = 0
         End If
 
         Dim x As Integer
@@ -307,10 +313,14 @@ Public Class SimpleLink
         ' Without an image path the page header stays empty. Image.FromFile throws if the file is
         ' missing.
         If ImagenResumen & "" = "" Then Exit Sub
-        Dim imagen As Image
-        imagen = Image.FromFile(ImagenResumen)
+        If imagenCache Is Nothing OrElse rutaImagenCache <> ImagenResumen Then
+            Using origen As Image = Image.FromFile(ImagenResumen)
+                imagenCache = New Bitmap(origen)
+            End Using
+            rutaImagenCache = ImagenResumen
+        End If
         Dim rec As New RectangleF(0, 0, 50, 50)
-        e.Graph.DrawImage(imagen, rec)
+        e.Graph.DrawImage(imagenCache, rec)
     End Sub
 
     ''' <summary>
@@ -334,65 +344,65 @@ Public Class SimpleLink
             Archivo = Dir(Path)
             If Archivo & "" = "" Then Exit Sub
 
-            Dim ArchivoTexto As System.IO.Stream = IO.File.OpenRead(Path)
-            Dim LectorTexto As New System.IO.StreamReader(ArchivoTexto)
-            Dim TextoLeido As String
-            TextoLeido = LectorTexto.ReadLine
-            Dim Columna As String
-            Dim Porcentaje As String
-            Dim costo As Double
-            costo = Variables_Globales.CostoTotalEnsamblado
-            Dim valor As Double
-            While Not IsNothing(TextoLeido)
-                ' Each settings line is expected as name\percentage\... The name is the text
-                ' before the first backslash. Mid is 1-based, so texto + 2 starts just past the
-                ' backslash.
-                texto = TextoLeido.IndexOf("\")
-                ' A line with no backslash gives IndexOf -1 and Mid throws. The outer Catch then
-                ' skips every remaining line and the sale price.
-                Columna = Mid(TextoLeido, 1, texto)
-                TextoLeido = Mid(TextoLeido, texto + 2, TextoLeido.Length)
+            Using LectorTexto As New System.IO.StreamReader(Path)
+                Dim TextoLeido As String
+                TextoLeido = LectorTexto.ReadLine
+                Dim Columna As String
+                Dim Porcentaje As String
+                Dim costo As Double
+                costo = Variables_Globales.CostoTotalEnsamblado
+                Dim valor As Double
+                While Not IsNothing(TextoLeido)
+                    ' Each settings line is expected as name\percentage\... The name is the text
+                    ' before the first backslash. Mid is 1-based, so texto + 2 starts just past the
+                    ' backslash.
+                    texto = TextoLeido.IndexOf("\")
+                    ' A line with no backslash gives IndexOf -1 and Mid throws. The outer Catch then
+                    ' skips every remaining line and the sale price.
+                    Columna = Mid(TextoLeido, 1, texto)
+                    TextoLeido = Mid(TextoLeido, texto + 2, TextoLeido.Length)
 
-                texto = TextoLeido.IndexOf("\")
-                Porcentaje = Mid(TextoLeido, 1, texto)
+                    texto = TextoLeido.IndexOf("\")
+                    Porcentaje = Mid(TextoLeido, 1, texto)
 
-                texto = TextoLeido.IndexOf("\")
-                Porcentaje = Mid(TextoLeido, 1, texto)
+                    texto = TextoLeido.IndexOf("\")
+                    Porcentaje = Mid(TextoLeido, 1, texto)
 
-                Try
-                    ' A percentage that does not convert to a number counts as 0, and its row
-                    ' still prints with 0.
-                    valor = Porcentaje
-                Catch ex As Exception
-                    valor = 0
-                End Try
+                    Try
+                        ' A percentage that does not convert to a number counts as 0, and its row
+                        ' still prints with 0.
+                        valor = Porcentaje
+                    Catch ex As Exception
+                        valor = 0
+                    End Try
+
+                    top = top + 25
+                    e.StringFormat = New BrickStringFormat(StringAlignment.Far, StringAlignment.Center)
+                    e.BackColor = Color.Transparent
+                    e.DrawString(Columna & ":", Color.Black, New RectangleF(0, top, WLineaCompleta - WTotal, 25), BorderSide.None)
+                    e.StringFormat = New BrickStringFormat(StringAlignment.Far, StringAlignment.Center)
+                    e.BackColor = Color.Silver
+                    Dim valor0 As Double
+                    valor0 = costo * valor / 100
+                    Dim rectanguloX As New System.Drawing.RectangleF(XTotal, top, WTotal, 25)
+                    e.DrawString(FormatNumber(valor0, Decimales_Precio, , TriState.False), Color.Black, rectanguloX, BorderSide.All)
+                    ' Markups compound: each percentage applies to the cost after the previous ones.
+                    ' For example, 1000 with 10% then 5% prints 100 and 55, and a sale price of 1155.
+                    costo = costo + (costo * valor / 100)
+
+                    TextoLeido = LectorTexto.ReadLine
+
+                End While
 
                 top = top + 25
                 e.StringFormat = New BrickStringFormat(StringAlignment.Far, StringAlignment.Center)
                 e.BackColor = Color.Transparent
-                e.DrawString(Columna & ":", Color.Black, New RectangleF(0, top, WLineaCompleta - WTotal, 25), BorderSide.None)
+                e.DrawString("Precio de venta:", Color.Black, New RectangleF(0, top, WLineaCompleta - WTotal, 25), BorderSide.None)
                 e.StringFormat = New BrickStringFormat(StringAlignment.Far, StringAlignment.Center)
                 e.BackColor = Color.Silver
-                Dim valor0 As Double
-                valor0 = costo * valor / 100
-                Dim rectanguloX As New System.Drawing.RectangleF(XTotal, top, WTotal, 25)
-                e.DrawString(FormatNumber(valor0, Decimales_Precio, , TriState.False), Color.Black, rectanguloX, BorderSide.All)
-                ' Markups compound: each percentage applies to the cost after the previous ones.
-                ' For example, 1000 with 10% then 5% prints 100 and 55, and a sale price of 1155.
-                costo = costo + (costo * valor / 100)
-
-                TextoLeido = LectorTexto.ReadLine
-
-            End While
-
-            top = top + 25
-            e.StringFormat = New BrickStringFormat(StringAlignment.Far, StringAlignment.Center)
-            e.BackColor = Color.Transparent
-            e.DrawString("Precio de venta:", Color.Black, New RectangleF(0, top, WLineaCompleta - WTotal, 25), BorderSide.None)
-            e.StringFormat = New BrickStringFormat(StringAlignment.Far, StringAlignment.Center)
-            e.BackColor = Color.Silver
-            Dim rectangulo As New System.Drawing.RectangleF(XTotal, top, WTotal, 25)
-            e.DrawString(FormatNumber(costo, Decimales_Precio, , TriState.False), Color.Black, rectangulo, BorderSide.All)
+                Dim rectangulo As New System.Drawing.RectangleF(XTotal, top, WTotal, 25)
+                e.DrawString(FormatNumber(costo, Decimales_Precio, , TriState.False), Color.Black, rectangulo, BorderSide.All)
+            End Using
         Catch ex As Exception
         End Try
     End Sub
