@@ -34,12 +34,12 @@ Public Class UtilXls
         ' Abre la aplicación Excel, y luego el libro específico
         xlApp = New Microsoft.Office.Interop.Excel.Application
 
-        VerificaIdiomaExcel()
-
         xlApp.Visible = False
 
         xlApp.WindowState = Microsoft.Office.Interop.Excel.XlWindowState.xlMinimized
         xlApp.Workbooks.Open(xlFile)
+
+        VerificaIdiomaExcel()
         xlApp.Visible = False
         xlBook = xlApp.ActiveWorkbook
 
@@ -76,10 +76,10 @@ Public Class UtilXls
             Exit Sub
         End Try
 
-        VerificaIdiomaExcel()
-
         xlApp.Visible = False
         xlApp.Workbooks.Open(Filename:=file, ReadOnly:=True, IgnoreReadOnlyRecommended:=True, Notify:=False, AddToMru:=False, CorruptLoad:=False)
+
+        VerificaIdiomaExcel()
         xlBook = xlApp.ActiveWorkbook
 
         xlApp.Caption = "SynoTro"
@@ -168,16 +168,19 @@ Public Class UtilXls
 
         ' A missing table, no row, or a zero Length leaves the workbook file on disk untouched.
         If IsNothing(dtConfig) Then
+            SqlCerrarConexion(cnx)
             Exit Sub
         End If
 
         If dtConfig.Rows.Count = 0 Then
+            SqlCerrarConexion(cnx)
             Exit Sub
         End If
 
         length = dtConfig.Rows(0)("length")
 
         If length = 0 Then
+            SqlCerrarConexion(cnx)
             Exit Sub
         End If
 
@@ -185,7 +188,7 @@ Public Class UtilXls
 
         oFileInfo = New System.IO.FileInfo(ObtienePathExcel())
 
-        oFileStream = oFileInfo.OpenWrite()
+        oFileStream = oFileInfo.Open(System.IO.FileMode.Create, System.IO.FileAccess.Write)
 
         ' Only the first length bytes of Hoja are written, so the stored Length column decides the
         ' file size, not the array size.
@@ -210,14 +213,16 @@ Public Class UtilXls
 
         SqlConexionNueva(fileSql, cnx, True)
         SqlLlenarDataReader(dr, cnx, sQry, True, False)
+        Dim rutaHoja As String = ""
+        If dr.Read Then
+            ' Appending "" turns a DBNull path into an empty string, so a null path is skipped.
+            rutaHoja = dr("RutaHoja") & ""
+        End If
         SqlCerrarConexion(cnx)
 
 
-        If dr.Read Then
-            ' Appending "" turns a DBNull path into an empty string, so a null path is skipped.
-            If dr("RutaHoja") & "" <> "" Then
-                InsertaXlsEnBD(dr("RutaHoja") & "")
-            End If
+        If rutaHoja <> "" Then
+            InsertaXlsEnBD(rutaHoja)
         End If
 
     End Sub
@@ -294,17 +299,20 @@ Public Class UtilXls
         sQry = "SELECT RUTAHOJA FROM CONFIG"
         SqlLlenarDataReader(dr, cnx, sQry, True, False)
 
+        Dim rutaHoja As String = ""
+        If dr.Read Then
+            ' Appending "" turns a DBNull path into an empty string. When RutaHoja is empty,
+            ' nothing is reinserted.
+            rutaHoja = dr("RutaHoja") & ""
+        End If
+
         SqlCerrarConexion(cnx)
 
 
         'Reinsertando Hoja
-        If dr.Read Then
-            ' Appending "" turns a DBNull path into an empty string. When RutaHoja is empty,
-            ' nothing is reinserted.
-            If dr("RutaHoja") & "" <> "" Then
-                InsertaXlsEnBD(dr("RutaHoja") & "")
+        If rutaHoja <> "" Then
+            InsertaXlsEnBD(rutaHoja)
 
-            End If
         End If
     End Sub
 
@@ -411,6 +419,8 @@ Public Class UtilXls
             Titulo(1) = "QuitXls"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
+            KillXls()
 
         End Try
     End Sub
