@@ -69,7 +69,7 @@ Module UtilidadesExcel
                         Else
                             ' IsNumeric accepts "1.5", so comparing filas with Int(filas) rejects
                             ' fractional rows. The upper bound 65536 matches the IV65536 limit.
-                            If filas < 0 Or filas > 65536 Or filas <> Int(filas) Then
+                            If filas < 1 Or filas > 65536 Or filas <> Int(filas) Then
                                 Celda_Correcta = False
                             End If
                         End If
