@@ -61,7 +61,7 @@ Module UtilidadesOpus
             Titulo(3) = "desea continuar"
             mensaje = Centrar_MsgBox(Titulo, 3)
             Beep()
-            Opcion = MsgBox(mensaje, vbExclamation + vbExclamation + vbQuestion + vbDefaultButton2 + vbYesNo, "Obra Existente")
+            Opcion = MsgBox(mensaje, vbExclamation + vbDefaultButton2 + vbYesNo, "Obra Existente")
             If Opcion = vbNo Then
                 Estado = False
                 Exit Sub
@@ -72,7 +72,7 @@ Module UtilidadesOpus
 
 
         'Determino cuando borrar de atras hacia delante antes del último slash
-        Largo_Cadena_Directorio = Len(Directorio_Nuevo) - Len(Obra_Nueva) - 1
+        Largo_Cadena_Directorio = Ultimo_Slash
         Drive_Disco = CStr(Left(Directorio_Nuevo, Largo_Cadena_Directorio))
         ' A bare drive such as "c:" gets a "\" so that ChDir goes to the root instead of that
         ' drive's current directory.
@@ -159,7 +159,7 @@ Vayase:
                 Titulo(6) = "con el soporte técnico"
                 mensaje = Centrar_MsgBox(Titulo, 6)
                 Beep()
-                Opcion = MsgBox(mensaje, vbCritical + vbExclamation + vbOKOnly, "ERROR Inesperado")
+                Opcion = MsgBox(mensaje, vbCritical + vbOKOnly, "ERROR Inesperado")
                 Exit Sub
         End Select
 
