@@ -83,8 +83,8 @@ Procesar_Error:
 
         Dim objword As Word._Application
         Dim ArchivoDoc As String = "c:\a.doc"
-        objword = New Word.ApplicationClass
         If Not IO.File.Exists(ArchivoDoc) Then Exit Sub
+        objword = New Word.ApplicationClass
 
         Dim strtexto As String
         objword.Documents.Open(ArchivoDoc)
@@ -96,6 +96,7 @@ Procesar_Error:
         strtexto = objword.Selection.Text
         ' Closing without saving leaves the document on disk unchanged for the next call.
         objword.Documents.Close(SaveChanges:=False)
+        objword.Quit()
         objword = Nothing
         Resultado = strtexto
 
@@ -105,6 +106,7 @@ Procesar_Error:
         Titulo(2) = Err.Number & "    " & Err.Description
         mensaje = Centrar_MsgBox(Titulo, 2)
         Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
+        Cerrar_Word(objword)
     End Sub
     Public Sub CorrectorOrtografico(ByVal TxtEntrada As RichTextBox, ByRef TxtSalida As RichTextBox)
         On Error GoTo Procesar_Error
@@ -146,6 +148,7 @@ Procesar_Error:
         Titulo(2) = Err.Number & "    " & Err.Description
         mensaje = Centrar_MsgBox(Titulo, 2)
         Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
+        Cerrar_Word(objword)
 
     End Sub
     Public Sub CorrectorOrtografico_Backup(ByVal Texto As String, ByRef Resultado As String)
@@ -178,6 +181,7 @@ Procesar_Error:
         Titulo(2) = Err.Number & "    " & Err.Description
         mensaje = Centrar_MsgBox(Titulo, 2)
         Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
+        Cerrar_Word(objword)
     End Sub
     Public Class MyApi
         <DllImport("user32.dll", EntryPoint:="FindWindow")>
@@ -208,7 +212,7 @@ Procesar_Error:
 
         'para Pegarlo en el TextBox solo se usa el método de la Clase de Portapapeles
         Dim A As IDataObject = Clipboard.GetDataObject
-        If A.GetDataPresent(DataFormats.Text) Then TxtSalida.Text = A.GetData(DataFormats.Rtf)
+        If A.GetDataPresent(DataFormats.Text) Then TxtSalida.Text = A.GetData(DataFormats.Text)
         'Cierra los Documentos 
         AppWord.ActiveDocument.Close(SaveChanges:=False)
         'Cierra la Aplicación
@@ -216,11 +220,12 @@ Procesar_Error:
         AppWord = Nothing
     End Sub
     Public Sub CorrectorOrtografico3(ByVal TxtEntrada As RichTextBox, ByRef TxtSalida As RichTextBox)
+        Dim objword As Object = Nothing
         Try
             If TxtEntrada.Text = "" Then Exit Sub
 
-            ' This is declared as Object, so the Word members used below are resolved at run time.
-            Dim objword As Object = New Word.ApplicationClass
+            ' objword is declared as Object, so the Word members used below are resolved at run time.
+            objword = New Word.ApplicationClass
             Dim objDoc As Object
             Dim dataObj As IDataObject
 
@@ -255,19 +260,27 @@ Procesar_Error:
             objword.Quit()
 
         Catch ex As COMException
+            Cerrar_Word(objword)
             MessageBox.Show("Microsoft Word must be installed for Spell/Grammar Check to run.", "Spell Checker")
         Catch ex As Exception
+            Cerrar_Word(objword)
             MessageBox.Show("An error has occured.", "Spell Checker")
         End Try
 
+    End Sub
+    Private Sub Cerrar_Word(ByVal objword As Object)
+        Try
+            If objword IsNot Nothing Then objword.Quit(SaveChanges:=False)
+        Catch ex As Exception
+        End Try
     End Sub
     Private Sub Reemplaza_Texto(ByVal Cad1 As String, ByVal Cad2 As String, ByRef Resultado As String)
         Dim longitud, i As Integer
         Dim carac As String
         longitud = Cad1.Length
-        i = 1
+        i = 0
         carac = ""
-        While i <= longitud
+        While i < longitud
             If Not Ch_Sep(Cad1, i) Then
                 carac = carac & Cad1(i)
             Else
@@ -275,11 +288,12 @@ Procesar_Error:
                 End If
                 carac = ""
             End If
+            i = i + 1
         End While
     End Sub
     Private Function Ch_Sep(ByVal Cadena As String, ByVal i As Integer) As Boolean
         'utiliado para detectar fin de palabra
-        If Cadena(i) = " " Or "." Or "," Or ";" Or ":" Or "'" Then Return True Else Return False
+        If Cadena(i) = " " Or Cadena(i) = "." Or Cadena(i) = "," Or Cadena(i) = ";" Or Cadena(i) = ":" Or Cadena(i) = "'" Then Return True Else Return False
     End Function
     Public Sub CorrectorOrtografico4(ByVal TxtEntrada As RichTextBox, ByRef TxtSalida As RichTextBox)
         On Error GoTo Procesar_Error
@@ -296,7 +310,7 @@ Procesar_Error:
 
         objword.Visible = True
         objdoc = objword.Documents.Add()
-        TxtEntrada.SaveFile("c:\a.rtf")
+        TxtEntrada.SaveFile(IO.Path.Combine(IO.Path.GetTempPath(), "a.rtf"))
         Clipboard.SetDataObject(TxtEntrada.Rtf)
         ' Formatting from the RTF is kept inside Word, but the result is read back as plain text,
         ' so it does not reach TxtSalida.
@@ -319,6 +333,7 @@ Procesar_Error:
         Titulo(2) = Err.Number & "    " & Err.Description
         mensaje = Centrar_MsgBox(Titulo, 2)
         Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
+        Cerrar_Word(objword)
 
     End Sub
 End Module
