@@ -14,6 +14,10 @@ Public Class Valores_Tope
         ' Empty counts as zero, so CDbl below never gets an empty box.
         If TxtMax.Text = "" Then TxtMax.Text = "0"
         If TxtMin.Text = "" Then TxtMin.Text = "0"
+        If Not IsNumeric(TxtMin.Text) OrElse Not IsNumeric(TxtMax.Text) Then
+            MsgBox("Valor no numérico", MsgBoxStyle.Critical, "ERROR en Valores Tope")
+            Exit Sub
+        End If
         ' Equal limits pass; only a lower limit above the upper one keeps the dialog open.
         If CDbl(TxtMin.Text) > CDbl(TxtMax.Text) Then
             MsgBox("Tope Inferior mayor que Tope Superior", MsgBoxStyle.Critical, "ERROR en Valores Tope")
