@@ -54,7 +54,7 @@ Partial Public Class Variables
     End Sub
 
     Public Sub CrearVariable(Variable As String)
-        Dim NewRowHandle As Integer = gridView1.RowCount
+        Dim NewRowHandle As Integer = DevExpress.XtraGrid.GridControl.NewItemRowHandle
         gridView1.AddNewRow()
         gridView1.SetRowCellValue(NewRowHandle, gridView1.Columns(0), Variable)
         gridView1.SetRowCellValue(NewRowHandle, gridView1.Columns(1), "")

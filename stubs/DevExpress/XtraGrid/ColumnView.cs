@@ -112,7 +112,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public int RowCount { get { EnsureRows(); return rows.Count + (Grid?.AllowUserToAddRows == true && pendingNew == null ? 1 : 0); } }
 
         bool IsValidRowHandle(int rowHandle) { EnsureRows(); return rowHandle >= 0 && rowHandle < rows.Count; }
-        object GetRow(int rowHandle) => IsValidRowHandle(rowHandle) ? rows[rowHandle] : null;
+        object GetRow(int rowHandle) => rowHandle == GridControl.NewItemRowHandle ? pendingNew : IsValidRowHandle(rowHandle) ? rows[rowHandle] : null;
         public DataRow GetDataRow(int rowHandle) => RowSource.RowOf(GetRow(rowHandle));
         public object GetFocusedRow() => GetRow(FocusedRowHandle);
 
@@ -151,8 +151,11 @@ namespace DevExpress.XtraGrid.Views.Base
             {
                 source.SetValue(item, fieldName, value);
             }
-            if (rowHandle == inPlaceRow && column == inPlaceColumn) inPlace.Refresh(value);
-            Grid?.InvalidateRow(rowHandle);
+            // The new item row (GridControl.NewItemRowHandle) is shown as the grid row of the item being added.
+            int shown = rowHandle == GridControl.NewItemRowHandle ? rows.IndexOf(item) : rowHandle;
+            if (shown == inPlaceRow && column == inPlaceColumn) inPlace.Refresh(value);
+            var g = Grid;
+            if (g != null && shown >= 0 && shown < g.RowCount) g.InvalidateRow(shown);
             if (column != null) CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(rowHandle, column, value));
         }
 

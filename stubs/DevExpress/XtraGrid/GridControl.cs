@@ -14,7 +14,7 @@ namespace DevExpress.XtraGrid
     public class GridControl : Control, ISupportInitialize
     {
         internal const int InvalidRowHandle = int.MinValue;
-        internal const int NewItemRowHandle = int.MinValue + 1;
+        public const int NewItemRowHandle = int.MinValue + 1;
 
         internal readonly InnerGrid Grid;
         object dataSource;
