@@ -92,8 +92,8 @@ Partial Module Variables_Globales
         Dim Hojas As Excel.Sheets
         Dim Hoja As Excel.Worksheet
 
-        m_Excel = New Excel.Application
         If Not File.Exists(ArchivoExcel) Then Exit Sub
+        m_Excel = New Excel.Application
 
         Libro = m_Excel.Workbooks.Open(ArchivoExcel, 0, False, 5, "", "", True,
                                        System.Reflection.Missing.Value, "\t", True, False, 0, True,
@@ -121,9 +121,16 @@ Partial Module Variables_Globales
         m_Excel.Application.DisplayAlerts = False
         m_Excel.ActiveWorkbook.Save()
         m_Excel.Workbooks.Close()
+        m_Excel.Quit()
+        m_Excel = Nothing
         Exit Sub
 
 Salir:
+        If m_Excel IsNot Nothing Then
+            m_Excel.DisplayAlerts = False
+            m_Excel.Quit()
+            m_Excel = Nothing
+        End If
         Titulo(1) = "Agrega Imagen Excel"
         Titulo(2) = CStr(Err.Number) & "  " & Err.Description
         mensaje = Centrar_MsgBox(Titulo, 2)
@@ -135,18 +142,21 @@ Salir:
 
     Public Sub AgregaImagenWord(ByVal ArchivoWord As String, ByVal ImagenResumen As String)
         On Error GoTo Salir
-        Dim AppWord As Word.Application = New Word.ApplicationClass
+        Dim AppWord As Word.Application
 
         If Not File.Exists(ArchivoWord) Then Exit Sub
+        AppWord = New Word.ApplicationClass
 
         AppWord.Documents.Open(ArchivoWord)
         AppWord.Visible = False
         ' The picture is placed at the current selection of the document just opened.
         AppWord.Selection.InlineShapes.AddPicture(ImagenResumen)
         AppWord.ActiveDocument.Save()
+        AppWord.Quit()
         Exit Sub
 
 Salir:
+        If AppWord IsNot Nothing Then AppWord.Quit(Word.WdSaveOptions.wdDoNotSaveChanges)
         Titulo(1) = "Agrega Imagen Word"
         Titulo(2) = CStr(Err.Number) & "  " & Err.Description
         mensaje = Centrar_MsgBox(Titulo, 2)
@@ -158,7 +168,9 @@ Salir:
 
     Public Sub Dispose_Imagen(ByVal ctrl As System.Windows.Forms.Control)
         Try
-            For Each item As System.Windows.Forms.Control In ctrl.Controls
+            Dim hijos(ctrl.Controls.Count - 1) As System.Windows.Forms.Control
+            ctrl.Controls.CopyTo(hijos, 0)
+            For Each item As System.Windows.Forms.Control In hijos
                 ' Controls are recognised by their Tag text, not their type; only containers
                 ' tagged GroupBox, TabControl or TabPage are searched recursively.
                 If item.Tag = "PictureBox" Then
@@ -200,7 +212,8 @@ Salir:
             If maxWidth < Ancho Then maxWidth = Ancho
         Next
 
-        ComboBox1.DropDownWidth = maxWidth + Cantidad
+        Grafico.Dispose()
+        ComboBox1.DropDownWidth = maxWidth
         ComboBox1.Invalidate()
     End Sub
     Public Sub Asociar_Celda_Excel(ByRef Celda As String, Optional ByRef valor As String = "")
@@ -382,45 +395,50 @@ Salir:
         SqlConexionNueva(path, cn, True)
         SqlLlenarDataReader(drGenio, cn, sqlGenio, True, True)
 
-        muestraAvance.Progreso.Properties.Maximum = drGenio.RecordsAffected
+        Dim comCuenta As New SqlCeCommand("SELECT COUNT(*) FROM GENIO", cn)
+        muestraAvance.Progreso.Properties.Maximum = CInt(comCuenta.ExecuteScalar())
+        comCuenta.Dispose()
         muestraAvance.Text = "SynoTro"
         muestraAvance.Progreso.Text = 0
         muestraAvance.BringToFront()
         muestraAvance.Show()
 
-        While drGenio.Read()
-            muestraAvance.CI.Text = drGenio("Concepto") & ""
-            muestraAvance.Progreso.Increment(1)
-            muestraAvance.Refresh()
-            muestraAvance.BringToFront()
+        Try
+            While drGenio.Read()
+                muestraAvance.CI.Text = drGenio("Concepto") & ""
+                muestraAvance.Progreso.Increment(1)
+                muestraAvance.Refresh()
+                muestraAvance.BringToFront()
 
-            ' Rows without a directory are counted in the progress bar but never priced.
-            If drGenio("Directorio") & "" <> "" Then
+                ' Rows without a directory are counted in the progress bar but never priced.
+                If drGenio("Directorio") & "" <> "" Then
 
-                ' The project connection is reopened only when the directory differs from the
-                ' previous row's, so consecutive rows from one directory share it.
-                If drGenio("Directorio") & "" <> obraAnterior Then
-                    Fox_Conexion_Nueva(drGenio("Directorio") & "", cnObras, True)
-                    obraAnterior = drGenio("Directorio") & ""
+                    ' The project connection is reopened only when the directory differs from the
+                    ' previous row's, so consecutive rows from one directory share it.
+                    If drGenio("Directorio") & "" <> obraAnterior Then
+                        Fox_Conexion_Nueva(drGenio("Directorio") & "", cnObras, True)
+                        obraAnterior = drGenio("Directorio") & ""
 
+                    End If
+
+                    ' An ArgumentException for a quoted project name is not caught here and ends the
+                    ' whole run.
+                    ObtienePrecioOpus(cnObras, drGenio("Obra") & "", CStr(drGenio("Concepto")), precio, descripcion)
+
+                    If precio > 0 Then
+                        ActualizaGenioP(cn, drGenio("Concepto") & "", precio, descripcion)
+                    End If
                 End If
 
-                ' An ArgumentException for a quoted project name is not caught here and ends the
-                ' whole run.
-                ObtienePrecioOpus(cnObras, drGenio("Obra") & "", CStr(drGenio("Concepto")), precio, descripcion)
+            End While
 
-                If precio > 0 Then
-                    ActualizaGenioP(cn, drGenio("Concepto") & "", precio, descripcion)
-                End If
-            End If
+        Finally
+            muestraAvance.Hide()
+            drGenio.Close()
+            SqlCerrarConexion(cn)
 
-        End While
-
-
-        muestraAvance.Hide()
-        SqlCerrarConexion(cn)
-
-        Conexion_Cerrar(cnObras, True)
+            Conexion_Cerrar(cnObras, True)
+        End Try
     End Sub
 
     Private Sub ObtienePrecioOpus(cnobras As OleDbConnection, obra As String, nombre As String,
@@ -452,6 +470,8 @@ Salir:
             precio = -1
             MsgBox(String.Format("La clave {0} no existe en la obra {1}. No se actualizará este recurso.", nombre, obra), MsgBoxStyle.Information, "SynoTro")
         End If
+        drObra.Close()
+        comObra.Dispose()
 
     End Sub
 

@@ -12,6 +12,8 @@ namespace Microsoft.Office.Interop.Word
 {
     public enum WdRecoveryType { wdPasteDefault = 0, wdFormatOriginalFormatting = 16, wdFormatPlainText = 22 }
 
+    public enum WdSaveOptions { wdPromptToSaveChanges = -2, wdSaveChanges = -1, wdDoNotSaveChanges = 0 }
+
     public interface _Application
     {
         Documents Documents { get; }
