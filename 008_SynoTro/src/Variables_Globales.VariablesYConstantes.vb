@@ -107,6 +107,16 @@ ErrProcedure:
             Thread.CurrentThread.CurrentCulture = CultureInfo.CreateSpecificCulture("en-US")
             CambioConfReg = True
         End If
+        Liberar_Excel(ObjApp)
+    End Sub
+
+    Private Sub Liberar_Excel(ByRef ObjApp As Microsoft.Office.Interop.Excel.Application)
+        Try
+            If ObjApp IsNot Nothing Then ObjApp.Quit()
+        Catch
+        End Try
+        ObjApp = Nothing
+        GC.Collect()
     End Sub
 
     Public Sub Limpiar_Coleccion(ByRef coleccion As Collection)
@@ -173,14 +183,14 @@ ErrProcedure:
     End Function
 
     Public Sub Mostrar_Mensaje(ByVal Titulo() As String, ByVal Cantidad As Integer)
-        mensaje = Centrar_MsgBox(Titulo, 5)
+        mensaje = Centrar_MsgBox(Titulo, Cantidad)
         Opcion = MsgBox(mensaje, MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "ERROR - Carpetas no Encontradas")
     End Sub
 
 
     Public Sub ArchivoError(ByVal ErrDsc As String)
         Dim Doc As String = System.Windows.Forms.Application.StartupPath & "\Errores.txt"
-        Dim aStream As IO.Stream = IO.File.OpenWrite(Doc)
+        Dim aStream As IO.Stream = IO.File.Open(Doc, IO.FileMode.Append, IO.FileAccess.Write)
         Dim aWriter As New IO.StreamWriter(aStream, System.Text.Encoding.UTF8)
         Dim s As String
 
@@ -198,26 +208,6 @@ ErrProcedure:
 
         aWriter.WriteLine(s)
         aWriter.Close()
-
-        MsgBox("aa", MsgBoxStyle.AbortRetryIgnore)
-        MsgBox("aa", MsgBoxStyle.OkOnly)
-        MsgBox("aa", MsgBoxStyle.Critical)
-        MsgBox("aa", MsgBoxStyle.OkOnly)
-        MsgBox("aa", MsgBoxStyle.DefaultButton2)
-        MsgBox("aa", MsgBoxStyle.DefaultButton3)
-        MsgBox("aa", MsgBoxStyle.Exclamation)
-        MsgBox("aa", MsgBoxStyle.Information)
-        MsgBox("aa", MsgBoxStyle.MsgBoxHelp)
-        MsgBox("aa", MsgBoxStyle.MsgBoxRight)
-        MsgBox("aa", MsgBoxStyle.MsgBoxRtlReading)
-        MsgBox("aa", MsgBoxStyle.MsgBoxSetForeground)
-        MsgBox("aa", MsgBoxStyle.OkCancel)
-        MsgBox("aa", MsgBoxStyle.OkOnly)
-        MsgBox("aa", MsgBoxStyle.Question)
-        MsgBox("aa", MsgBoxStyle.RetryCancel)
-        MsgBox("aa", MsgBoxStyle.SystemModal)
-        MsgBox("aa", MsgBoxStyle.YesNo)
-        MsgBox("aa", MsgBoxStyle.YesNoCancel)
     End Sub
 
 
@@ -392,7 +382,12 @@ ErrProcedure:
                 And CadenaReemplazar <> "" Then
 
                 'NOTE: Los 2 If, son porque estan evaluando valores, ejemplo: "( 1 < 100 )" y "( 100 To 101 )"
-                If CadenaReemplazar.ToUpper <> "TO" Then CadenaReemplazar = CadenaReemplazar & CaracterActual
+                If CadenaReemplazar.ToUpper <> "TO" Then
+                    CadenaReemplazar = CadenaReemplazar & CaracterActual
+                Else
+                    Postfix = Postfix & CadenaReemplazar & CaracterActual
+                    CadenaReemplazar = ""
+                End If
             ElseIf CaracterActual = " " Then
                 ' Spaces are kept inside the current name; they are not delimiters.
                 CadenaReemplazar = CadenaReemplazar & CaracterActual
@@ -408,7 +403,7 @@ ErrProcedure:
                 ' parenthesis, and handed to Reemplazar_Case. CaracterActual is then cleared so
                 ' the closing ")" is not appended a second time below.
                 If CadenaReemplazar = "SELECT" Then
-                    Do While ContadorFor < Formula.Length
+                    Do While ContadorFor < Formula.Length - 1
                         CadenaSeleccionar = CadenaSeleccionar & CaracterActual
                         ContadorFor += 1
                         CaracterActual = Formula(ContadorFor).ToString
