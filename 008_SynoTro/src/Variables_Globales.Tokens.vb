@@ -148,10 +148,10 @@ Err_Rutina:
                     ' ".jpg".
                     tipoarchivo = Tipo_Archivo(Mid(Imagen, Imagen.Length - 3, Imagen.Length))
                     Select Case tipoarchivo
-                        Case "Audio" : ctrlChild.Cursor = New Cursor(Path & "\Sonido.ico")
-                        Case "Video" : ctrlChild.Cursor = New Cursor(Path & "\video.ico")
-                        Case "Imagen" : ctrlChild.Cursor = New Cursor(Path & "\imagen.ico")
-                        Case Else : ctrlChild.Cursor = New Cursor(Path & "\Indefinido.ico")
+                        Case "Audio" : ctrlChild.Cursor = ObtenerCursor("\Sonido.ico")
+                        Case "Video" : ctrlChild.Cursor = ObtenerCursor("\video.ico")
+                        Case "Imagen" : ctrlChild.Cursor = ObtenerCursor("\imagen.ico")
+                        Case Else : ctrlChild.Cursor = ObtenerCursor("\Indefinido.ico")
                     End Select
                     Exit For
 
@@ -170,6 +170,14 @@ Err_Rutina:
 
     End Sub
 
+
+    Private CursoresCargados As New System.Collections.Generic.Dictionary(Of String, Cursor)
+
+    Private Function ObtenerCursor(ByVal Archivo As String) As Cursor
+        Dim Ruta As String = Path & Archivo
+        If Not CursoresCargados.ContainsKey(Ruta) Then CursoresCargados.Add(Ruta, New Cursor(Ruta))
+        Return CursoresCargados(Ruta)
+    End Function
 
     Public Sub Remplazar_Nombre_Control(ByVal cadena As String, ByVal nombrenuevo As String, ByRef cadenanueva As String)
 
@@ -260,6 +268,10 @@ Err_Rutina:
 
             Next
         Catch ex As Exception
+            Titulo(1) = "Actualiza Precios Tipo Ptj"
+            Titulo(2) = ex.ToString
+            mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, 0 + 16, "ERROR INESPERADO")
         End Try
 
     End Sub
@@ -304,6 +316,7 @@ Err_Rutina:
                 Exit For
             Else
                 SeleccionarPrimerHijo(SubNodo, Primerhijo)
+                Exit For
             End If
         Next
     End Sub
