@@ -21,6 +21,7 @@ Partial Public Module Variables_Globales
         ' are 0 and a product is 0 when any term is 0. "1 -" inverts a term.
         Cadena = Cadena.Replace(" AND ", " + ")
         Cadena = Cadena.Replace(" OR ", " * ")
+        Cadena = System.Text.RegularExpressions.Regex.Replace(Cadena, "NOT([^+*()]*[^ +*()])", "(1 -$1)")
         Cadena = Cadena.Replace("NOT", "1 -")
         Dim Caracter As String
         Dim IniVar As Boolean = True
@@ -58,9 +59,9 @@ Partial Public Module Variables_Globales
                                 ' Pregunta is used untrimmed so that its leading space matches the
                                 ' text in CadenaOriginal. Respuesta is trimmed because the space
                                 ' before the next operator was collected into it.
-                                CadenaOriginal = CadenaOriginal.Replace(Pregunta & ":" & Trim(Respuesta), "0")
+                                CadenaOriginal = ReemplazarPrimero(CadenaOriginal, Pregunta & ":" & Trim(Respuesta), "0")
                             Else
-                                CadenaOriginal = CadenaOriginal.Replace(Pregunta & ":" & Trim(Respuesta), "1")
+                                CadenaOriginal = ReemplazarPrimero(CadenaOriginal, Pregunta & ":" & Trim(Respuesta), "1")
                             End If
                         Else
                             If Not IsNothing(CType(ItUser.Control, Tree).TreeView1.SelectedNode) Then
@@ -68,20 +69,20 @@ Partial Public Module Variables_Globales
                                 ' with Search instead of the node currently selected in the tree.
                                 If ItUser.Control.Name <> CtrlReplica Then
                                     If Trim(UCase(CType(ItUser.Control, Tree).TreeView1.SelectedNode.Text)) = Trim(Respuesta.ToUpper) Then
-                                        CadenaOriginal = CadenaOriginal.Replace(Pregunta & ":" & Trim(Respuesta), "0")
+                                        CadenaOriginal = ReemplazarPrimero(CadenaOriginal, Pregunta & ":" & Trim(Respuesta), "0")
                                     Else
-                                        CadenaOriginal = CadenaOriginal.Replace(Pregunta & ":" & Trim(Respuesta), "1")
+                                        CadenaOriginal = ReemplazarPrimero(CadenaOriginal, Pregunta & ":" & Trim(Respuesta), "1")
                                     End If
                                 Else
                                     If Trim(UCase(Search)) = Trim(Respuesta.ToUpper) Then
-                                        CadenaOriginal = CadenaOriginal.Replace(Pregunta & ":" & Trim(Respuesta), "0")
+                                        CadenaOriginal = ReemplazarPrimero(CadenaOriginal, Pregunta & ":" & Trim(Respuesta), "0")
                                     Else
-                                        CadenaOriginal = CadenaOriginal.Replace(Pregunta & ":" & Trim(Respuesta), "1")
+                                        CadenaOriginal = ReemplazarPrimero(CadenaOriginal, Pregunta & ":" & Trim(Respuesta), "1")
                                     End If
                                 End If
                             Else
                                 ' A tree with no selected node counts as not matching.
-                                CadenaOriginal = CadenaOriginal.Replace(Pregunta & ":" & Trim(Respuesta), "1")
+                                CadenaOriginal = ReemplazarPrimero(CadenaOriginal, Pregunta & ":" & Trim(Respuesta), "1")
                             End If
                         End If
                     End If
@@ -100,17 +101,18 @@ Partial Public Module Variables_Globales
         Loop
         ' The last term has no operator after it, so it is resolved here after the loop.
         If Pregunta <> "" Then
+            Valida = True
             Dim Item As DatosUserItems = DatosUser.Item(Trim(Pregunta))
             ItUser = Item
             Respuesta = Trim(Respuesta)
-            If ItUser.Control.Tag = "ComboBox" Then
+            If Valida AndAlso ItUser.Control.Tag = "ComboBox" Then
                 If Trim(UCase(CType(ItUser.Control, ComboBox).SelectedItem)) = Trim(Respuesta.ToUpper) Then
                     CadenaOriginal = CadenaOriginal.Replace(Pregunta & ":" & Respuesta, "0")
                 Else
                     CadenaOriginal = CadenaOriginal.Replace(Pregunta & ":" & Respuesta, "1")
                 End If
             End If
-            If ItUser.Control.Tag = "Tree" Then
+            If Valida AndAlso ItUser.Control.Tag = "Tree" Then
                 If Not IsNothing(CType(ItUser.Control, Tree).TreeView1.SelectedNode) Then
                     If ItUser.Control.Name <> CtrlReplica Then
                         If Trim(UCase(CType(ItUser.Control, Tree).TreeView1.SelectedNode.Text)) = Trim(Respuesta.ToUpper) Then
@@ -169,6 +171,12 @@ ERR_Renamed:
         mensaje = Centrar_MsgBox(Titulo, 2)
         Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
     End Sub
+
+    Private Function ReemplazarPrimero(ByVal Texto As String, ByVal Buscado As String, ByVal Nuevo As String) As String
+        Dim Pos As Integer = Texto.IndexOf(Buscado, StringComparison.Ordinal)
+        If Pos < 0 Then Return Texto
+        Return Texto.Substring(0, Pos) & Nuevo & Texto.Substring(Pos + Buscado.Length)
+    End Function
 
     Public Sub VariablesCuantitativasVolumen(ByVal control As System.Windows.Forms.Control, ByRef ComboBoxVars As DevExpress.XtraEditors.Repository.RepositoryItemComboBox)
 
@@ -292,6 +300,7 @@ ERR_Renamed:
             ' The final value has no ";" after it. It is returned if an (ELSE) option was seen or
             ' the last option matched, and "0" otherwise.
             If caracter = ")" Then
+                RemplazarVariables(Opcion_case, Variables)
                 If OPELSE Then
                     valorcase = Opcion_case
                 Else
