@@ -593,7 +593,7 @@ Partial Public Module Variables_Globales
                 t.AccessibleDescription = fila("formula") & ""
 
                 If IsDBNull(fila("AccName")) = False Then
-                    CType(t, Button).Image = Image.FromFile(DirectorioImagen & "\" & fila("AccName"))
+                    If TypeOf t Is Button Then CType(t, Button).Image = Image.FromFile(DirectorioImagen & "\" & fila("AccName"))
                     t.AccessibleName = ObtenerNombreMatriz(DirectorioImagen & "\" & fila("AccName"))
 
                     If System.IO.File.Exists(DirectorioMatrices & "\" & t.AccessibleName) = False Then
