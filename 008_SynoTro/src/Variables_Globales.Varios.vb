@@ -109,9 +109,11 @@ Partial Public Module Variables_Globales
         SQL = "SELECT Nombre, Directorio FROM cucb WHERE Nombre = '" & Trim(Obra).Replace("'", "") & "'"
         Llenar_DataReader(reader, conex, SQL, EstadoTraer)
         If EstadoTraer = True Then
-            If reader.RecordsAffected = 0 Then
+            If Not reader.HasRows Then
                 MsgBox("No Existe la Obra " & Obra & " Para el Insumo " & Insumo, MsgBoxStyle.Critical, "BUSCAR OPUS CMS")
                 Estado = False
+                reader.Close()
+                Conexion_Cerrar(conex, True)
                 Exit Sub
             Else
                 reader.Read()
@@ -123,6 +125,8 @@ Partial Public Module Variables_Globales
         Else
             MsgBox("No Existe la Obra " & Obra & " Para el Insumo " & Insumo, MsgBoxStyle.Critical, "BUSCAR OPUS CMS")
             Estado = False
+            If reader IsNot Nothing Then reader.Close()
+            Conexion_Cerrar(conex, True)
             Exit Sub
         End If
         Dim estadocerrar As Boolean = True
@@ -350,8 +354,8 @@ ErrP:
                     letra = cadena.Chars(i).ToString : i += 1
                 Loop
                 nueva &= letra
-                Dim prev As String = nueva.Chars(i - 2).ToString
-                Dim X As Integer = i - 2
+                Dim prev As String = nueva.Chars(nueva.Length - 2).ToString
+                Dim X As Integer = nueva.Length - 2
                 Do While prev = "@"
                     nueva = nueva.Remove(X, 1)
                     X -= 1
@@ -370,8 +374,8 @@ ErrP:
                     letra = cadena.Chars(i).ToString : i += 1
                 Loop
                 nueva &= letra
-                Dim prev As String = nueva.Chars(i - 2).ToString
-                Dim X As Integer = i - 2
+                Dim prev As String = nueva.Chars(nueva.Length - 2).ToString
+                Dim X As Integer = nueva.Length - 2
                 Do While prev = "@"
                     nueva = nueva.Remove(X, 1)
                     X -= 1
