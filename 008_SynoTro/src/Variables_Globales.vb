@@ -417,9 +417,9 @@ no_puede_eliminar_archivo_aun_abierto:
         Aux = ""
 
         ' Scans from the end back to the last backslash and returns what follows it, so
-        ' "C:\Obras\Genio.mat" gives "Genio.mat". Only "\" counts as a separator. Index 0 is never
+        ' "C:\Obras\Genio.mat" gives "Genio.mat". Only "\" counts as a separator. Index 0 is also
         ' read, and an empty FileName returns "".
-        For i = FileName.Length - 1 To 1 Step -1
+        For i = FileName.Length - 1 To 0 Step -1
             var = FileName(i)
             If var = "\" Then
                 Exit For
@@ -452,12 +452,15 @@ no_puede_eliminar_archivo_aun_abierto:
                         ElseIf cntrl.Tag = "GroupBox" Or cntrl.Tag = "TabControl" Or cntrl.Tag = "TabPage" Then
                             ' Only GroupBox, TabControl and TabPage containers are searched
                             ' recursively, which lets the parent sit at any depth.
-                            InsertarControl(control, cntrl, padre)
+                            If InsertarControl(control, cntrl, padre) Then
+                                InsertarControl = True
+                                Exit Function
+                            End If
                         End If
                     End If
                 Next
             End If
-            ' Reached when no container at this level has the name padre. If an exception occurs,
+            ' Reached when no container at this level or below has the name padre. If an exception occurs,
             ' the message is shown and the function also returns False.
             InsertarControl = False
         Catch ex As Exception
@@ -471,7 +474,7 @@ no_puede_eliminar_archivo_aun_abierto:
         Dim s As String
         ' The file goes in the startup folder held by the Path field, not the temp folder.
         s = Path & "\Concepto.Gen"
-        Dim flujo As Stream = File.OpenWrite(s)
+        Dim flujo As Stream = File.Create(s)
         ' Encoding.ASCII writes any character outside ASCII, such as accented letters, as "?".
         Dim Escritura As New StreamWriter(flujo, System.Text.Encoding.ASCII)
 
