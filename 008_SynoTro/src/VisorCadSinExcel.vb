@@ -104,7 +104,10 @@ Public Class VisorCadSinExcel
             VDrawPro.ActiveDocument.Open("", 0, 0)
             ArcCad = VDrawPro.ActiveDocument.FileName
         Catch ex As Exception
-
+            Titulo(1) = "Abrir"
+            Titulo(2) = ex.ToString
+            mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
         End Try
 
     End Sub
@@ -439,6 +442,7 @@ Public Class VisorCadSinExcel
                     icEn.Invalidate()
                     icEn.MoveGripPointsAt(IndexArray, Resultado2(0) - GripValue(0), Resultado2(1) - GripValue(1), 0)
                     icEn.Invalidate()
+                    Exit Sub
                 Else
                     icEn = VDrawPro.ActiveDocument.GetEntityFromPOINT(ptPoint)
                     If icEn Is Nothing Then
@@ -494,7 +498,7 @@ Public Class VisorCadSinExcel
             If Dir(archivo, FileAttribute.Archive) = "" Then
                 Exit Sub
             End If
-            Dim myStream As IO.Stream = System.IO.File.OpenRead(Path)
+            Dim myStream As IO.Stream = System.IO.File.OpenRead(archivo)
             Dim myReader As New IO.StreamReader(myStream)
 
             myReader.Close()
