@@ -28,6 +28,7 @@ Module mail
         MAPIMessages1.AttachmentPathName = Attach
         ' Send the message
         MAPIMessages1.Send(True)
+        MAPISession1.Action = 2
         MAPIMessages1 = Nothing
         MAPISession1 = Nothing
 
