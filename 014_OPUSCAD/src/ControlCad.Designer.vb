@@ -8,6 +8,7 @@ Partial Class ControlCad
         Try
             If disposing Then
                 If components IsNot Nothing Then
+                    components.Dispose()
                 End If
             End If
         Finally
