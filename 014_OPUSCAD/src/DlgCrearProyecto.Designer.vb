@@ -141,7 +141,6 @@ Partial Class DlgCrearProyecto
         '
         'btnAyuda
         '
-        Me.btnAyuda.DialogResult = System.Windows.Forms.DialogResult.No
         Me.btnAyuda.Image = My.Resources.Resource.ayuda161
         Me.btnAyuda.ImageIndex = 0
         Me.btnAyuda.Location = New System.Drawing.Point(481, 287)
