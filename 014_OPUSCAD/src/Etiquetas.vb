@@ -35,7 +35,7 @@ Public Class Etiquetas
             Dim etiqueta As String = CStr(comboEtiquetas.SelectedItem)
             ' Prefixes are unique regardless of case, and a match aborts without adding.
             For Each Fila As DataRow In Me.tblEtiquetas.Rows
-                If (Fila("Prefijo").ToString.ToUpper = etiqueta.ToUpper) Then
+                If Fila.RowState <> DataRowState.Deleted AndAlso (Fila("Prefijo").ToString.ToUpper = etiqueta.ToUpper) Then
                     MsgBox("Ya existe el prefijo", vbExclamation, "OPUS CAD")
                     Exit Sub
                 End If
@@ -61,7 +61,7 @@ Public Class Etiquetas
         Dim pref = CStr(comboEtiquetas.SelectedItem)
 
         For Each fila As DataRow In Me.tblEtiquetas.Rows
-            If fila("Prefijo").ToString.ToUpper = pref.ToUpper Then
+            If fila.RowState <> DataRowState.Deleted AndAlso fila("Prefijo").ToString.ToUpper = pref.ToUpper Then
                 ' Stores the prefix as written in the table, not as selected.
                 listaBorrados.Add(CStr(fila("Prefijo")))
                 ' Stop here, because Delete can drop an added row from Rows mid-enumeration.
@@ -79,7 +79,7 @@ Public Class Etiquetas
     Private Sub Etiquetas_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         comboEtiquetas.Properties.Items.Clear()
         For Each Fila As DataRow In Me.tblEtiquetas.Rows
-            comboEtiquetas.Properties.Items.Add(Fila("Prefijo"))
+            If Fila.RowState <> DataRowState.Deleted Then comboEtiquetas.Properties.Items.Add(Fila("Prefijo"))
         Next
         If (comboEtiquetas.Properties.Items.Count > 0) Then
             comboEtiquetas.SelectedIndex = 0
