@@ -136,6 +136,9 @@ Partial Public Class OPUSCad
             ' Each call replaces the panel's sheet control with a new one. Reassigning the WithEvents
             ' field moves its handlers to the new instance.
             SplitContainerControl1.Panel1.Controls.Remove(SpreadSheet)
+            If SpreadSheet IsNot Nothing Then
+                SpreadSheet.Dispose()
+            End If
             SpreadSheet = New SpreadSheet()
             SplitContainerControl1.Panel1.Controls.Add(SpreadSheet)
             SpreadSheet.Dock = DockStyle.Fill
@@ -167,20 +170,21 @@ Partial Public Class OPUSCad
     End Sub
 
     Private Sub SeleccionArchivoExcel()
-        Dim eco = New OpenFileDialog
+        Using eco As New OpenFileDialog
 
-        eco.InitialDirectory = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-        eco.Filter = "Hojas de cálculo|*.xls;*.xlsx"
-        eco.Title = "Seleccione una hoja de números generadores"
+            eco.InitialDirectory = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            eco.Filter = "Hojas de cálculo|*.xls;*.xlsx"
+            eco.Title = "Seleccione una hoja de números generadores"
 
-        If eco.ShowDialog = System.Windows.Forms.DialogResult.OK Then
+            If eco.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
-            AbrirExcel(eco.FileName)
-            ' Set only after the user confirms the dialog. Cancelling leaves the current workbook
-            ' and flag as they were.
-            cambioArchivo = True
+                AbrirExcel(eco.FileName)
+                ' Set only after the user confirms the dialog. Cancelling leaves the current workbook
+                ' and flag as they were.
+                cambioArchivo = True
 
-        End If
+            End If
+        End Using
 
 
     End Sub
