@@ -51,7 +51,7 @@ Partial Public Class OPUSCad
     ''' <summary>
     ''' Win32 import from user32 that asks the system to bring the given window to the foreground.
     ''' </summary>
-    Private Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
+    Private Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
 
     ''' <summary>
     ''' Public field, so code outside the control can read or replace it; it is Nothing until
