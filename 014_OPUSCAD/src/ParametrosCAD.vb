@@ -32,11 +32,14 @@ Public Class ParametrosCAD
         End If
     End Sub
     Private Sub TxtPrefijo_KeyUp(sender As Object, e As KeyEventArgs) Handles TxtPrefijo.KeyUp
-        ' A typed minus is removed again by dropping the last character. SendKeys then puts the
-        ' caret back at the end after Text is reset.
+        ' A typed minus is removed again from just before the caret. The caret is then put
+        ' back where the minus was after Text is reset.
         If e.KeyCode = Keys.Subtract Or e.KeyCode = Keys.OemMinus Then
-            Me.TxtPrefijo.Text = Mid(TxtPrefijo.Text, 1, Me.TxtPrefijo.Text.Length - 1)
-            SendKeys.Send("{END}")
+            Dim pos As Integer = Me.TxtPrefijo.SelectionStart
+            If pos > 0 AndAlso Me.TxtPrefijo.Text.Substring(pos - 1, 1) = "-" Then
+                Me.TxtPrefijo.Text = Me.TxtPrefijo.Text.Remove(pos - 1, 1)
+                Me.TxtPrefijo.SelectionStart = pos - 1
+            End If
         End If
         prefijo = Me.TxtPrefijo.Text & ""
         LanzarEvento()
