@@ -3,7 +3,8 @@ Imports SpreadsheetGear.Windows.Forms
 ''' <summary>
 ''' Spreadsheet panel built from a SpreadsheetGear WorkbookView and a DevExpress ribbon. Every
 ''' member that reads or writes the workbook takes the view's lock and releases it on both the
-''' normal and the error path, and errors are swallowed.
+''' normal and the error path, and errors are swallowed, except that save failures are shown
+''' to the user.
 ''' </summary>
 Public Class SpreadSheet
     Public orden As Boolean
@@ -299,10 +300,11 @@ Public Class SpreadSheet
 
             WorkbookView1.ActiveWorkbook.Save()
             WorkbookView1.ReleaseLock()
-        Catch
+        Catch ex As Exception
             If WorkbookView1 IsNot Nothing Then
                 WorkbookView1.ReleaseLock()
             End If
+            MessageBox.Show(Me, ex.Message)
         End Try
     End Sub
     'Guardar libro como
@@ -312,10 +314,11 @@ Public Class SpreadSheet
             ' Excel8 is the .xls format, matching the *.xls filter of the open and save dialogs.
             WorkbookView1.ActiveWorkbook.SaveAs(fileName, SpreadsheetGear.FileFormat.Excel8)
             WorkbookView1.ReleaseLock()
-        Catch
+        Catch ex As Exception
             If WorkbookView1 IsNot Nothing Then
                 WorkbookView1.ReleaseLock()
             End If
+            MessageBox.Show(Me, ex.Message)
         End Try
     End Sub
     'cerrar libro excel
@@ -337,7 +340,11 @@ Public Class SpreadSheet
         op.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
         op.Filter = "Hojas de cálculo|*.xls"
         If op.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-            Abrir(op.FileName)
+            Try
+                Abrir(op.FileName)
+            Catch ex As Exception
+                MessageBox.Show(Me, ex.Message)
+            End Try
         End If
     End Sub
 
@@ -361,9 +368,13 @@ Public Class SpreadSheet
 
     Private Sub btnExcelFuente_EditValueChanged(sender As Object, e As EventArgs) Handles btnExcelFuente.EditValueChanged
         ' A Font built from a family name that is not installed falls back to a default family, so
-        ' Name gives a family that exists on this machine.
-        Dim nuevaFuente As New System.Drawing.Font(btnExcelFuente.EditValue.ToString, 10)
-        Fuente(nuevaFuente.Name)
+        ' Name gives a family that exists on this machine. A name that is not installed is not
+        ' written to the selection.
+        Using nuevaFuente As New System.Drawing.Font(btnExcelFuente.EditValue.ToString, 10)
+            If String.Equals(nuevaFuente.Name, btnExcelFuente.EditValue.ToString, StringComparison.OrdinalIgnoreCase) Then
+                Fuente(nuevaFuente.Name)
+            End If
+        End Using
     End Sub
 
     ''' <summary>
