@@ -378,6 +378,14 @@ Partial Public Class OPUSCad
         Dim tblEti As New DataTable
         fEtiqueta.tblEtiquetas = tblEtiquetas
         fEtiqueta.ShowDialog()
+
+        ' Deletions run before the inserts, over the prefixes the form reports as removed, so a
+        ' prefix deleted and created again in the form is inserted anew.
+        For Each prefijoEliminar In fEtiqueta.listaBorrados
+            ControlCad1.ParametrosCAD1.comboPrefijos.Properties.Items.Remove(prefijoEliminar)
+            EliminarDeTblEtiquetas(prefijoEliminar)
+        Next
+
         Dim fila As DataRow
         Dim i As Integer = 0
         For Each fila In tblEtiquetas.Rows
@@ -389,12 +397,6 @@ Partial Public Class OPUSCad
                 ControlCad1.ParametrosCAD1.comboPrefijos.Properties.Items.Add(fila("Prefijo"))
             End If
             i += 1
-        Next
-
-        ' Deletions run after the inserts, over the prefixes the form reports as removed.
-        For Each prefijoEliminar In fEtiqueta.listaBorrados
-            ControlCad1.ParametrosCAD1.comboPrefijos.Properties.Items.Remove(prefijoEliminar)
-            EliminarDeTblEtiquetas(prefijoEliminar)
         Next
 
     End Sub
