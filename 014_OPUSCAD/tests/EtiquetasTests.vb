@@ -137,6 +137,43 @@ Public Class EtiquetasTests
     End Sub
 
     <Fact>
+    Public Sub DialogoDePrefijosCreaTrasBorrarUnoDelProyectoYSeAbreOtraVez()
+        Using s As New Sesion
+            Preparar(s)
+            ' The project's ETI-1 deleted first, then MURO, LOSA and ETI-1 again created, and MURO deleted.
+            s.Responder(Sub(f)
+                            Dim d = DirectCast(f, Etiquetas)
+                            d.comboEtiquetas.SelectedIndex = 0
+                            d.btnBorrar.PerformClick()
+                            For Each prefijo In {"MURO", "LOSA", "ETI-1"}
+                                d.comboEtiquetas.EditValue = prefijo
+                                d.btnCrear.PerformClick()
+                            Next
+                            d.comboEtiquetas.SelectedIndex = 0
+                            d.btnBorrar.PerformClick()
+                            d.btnCancelar.PerformClick()
+                        End Sub, Sesion.Si, Sesion.Si, Sesion.Si, Sesion.Si, Sesion.Si)
+            s.Opus.ControlCad1.MuestraParámetros()
+            s.Opus.ControlCad1.ParametrosCAD1.btnEtiquetas.PerformClick()
+            Assert.Equal(0, s.Pendientes)
+
+            Dim prefijos = s.Consulta("SELECT PREFIJO FROM ETIQUETAS").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))
+            Assert.Equal({"ETI-1", "LOSA"}, prefijos.OrderBy(Function(p) p))
+            Assert.Equal({"LOSA", "ETI-1"}, s.Opus.ControlCad1.ParametrosCAD1.comboPrefijos.Properties.Items.Cast(Of Object).Select(Function(o) CStr(o)))
+
+            ' Opened again, the dialog lists the prefixes left.
+            Dim lista As String() = Nothing
+            s.Responder(Sub(f)
+                            Dim d = DirectCast(f, Etiquetas)
+                            lista = d.comboEtiquetas.Properties.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray()
+                            d.btnCancelar.PerformClick()
+                        End Sub)
+            s.Opus.ControlCad1.ParametrosCAD1.btnEtiquetas.PerformClick()
+            Assert.Equal({"LOSA", "ETI-1"}, lista)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EnviarAHojaEscribeCadaEtiquetaYSuMedidaPorElFactor()
         Using s As New Sesion
             Preparar(s)

@@ -29,6 +29,25 @@ Public Class ProyectoTests
     End Sub
 
     <Fact>
+    Public Sub AyudaDeCrearProyectoDejaElDialogoAbierto()
+        Using s As New Sesion
+            Dim abierto As Boolean
+            s.Responder(Sub(f)
+                            Dim d = DirectCast(f, DlgCrearProyecto)
+                            d.txtProyecto.Text = "Obra"
+                            d.btnEditDirectorio.Text = s.Carpeta
+                            d.btnAyuda.PerformClick()
+                            abierto = d.DialogResult = DialogResult.None
+                            d.brtnCrearProyecto.PerformClick()
+                        End Sub)
+            s.Opus.btnBarCrearProyecto.PerformClick()
+
+            Assert.True(abierto)
+            Assert.True(File.Exists(Path.Combine(s.Carpeta, "Obra.poc")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AbrirProyectoReabreElUltimoPlano()
         Dim carpeta As String
         Using s As New Sesion
