@@ -104,6 +104,21 @@ Public Class HojaTests
     End Sub
 
     <Fact>
+    Public Sub ElegirUnaCeldaDejaSuFuente()
+        Using s As New Sesion
+            s.AbrirHoja("generadora.xls")
+            Dim hoja = s.Opus.SpreadSheet.WorkbookView1.ActiveWorksheet
+            Dim fuente = hoja.Cells("B3").Font.Name
+            ' A click on B3.
+            Dim rejilla = Sesion.Controles(s.Opus.SpreadSheet).OfType(Of DataGridView).Single()
+            rejilla.CurrentCell = rejilla(1, 2)
+            Application.DoEvents()
+            Assert.Equal("B3", s.Opus.ObtenerCeldaActiva())
+            Assert.Equal(fuente, hoja.Cells("B3").Font.Name)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GrisesPesanRojoVerdeYAzul()
         Using s As New Sesion
             Dim color As New Bitmap(2, 1)
