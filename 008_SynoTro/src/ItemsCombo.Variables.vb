@@ -590,6 +590,7 @@ VerError:
                 Dim Sigla As Imagen
                 Sigla = New Imagen(sender, Me.Width, Me.Height, Me.Left, Me.Top)
                 Sigla.ShowDialog()
+                Sigla.Dispose()
             Case Else
                 Process.Start(SCIRD)
 

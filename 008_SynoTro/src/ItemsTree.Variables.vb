@@ -214,6 +214,7 @@ Error1:
             Case "Imagen"
                 Dim image As New Imagen(CType(sender, PictureBox), Me.Width, Me.Height, Me.Left, Me.Top)
                 image.ShowDialog()
+                image.Dispose()
                 Exit Sub
             Case Else
                 Process.Start(Path)
