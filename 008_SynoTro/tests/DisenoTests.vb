@@ -35,6 +35,11 @@ Public Class DisenoTests
     End Sub
 
     <Fact>
+    Public Sub El_editor_de_una_estructura_muestra_la_imagen_vacia_de_un_item_sin_imagen()
+        Correr("DisenoTests.ImagenVaciaDeUnItemDeUnArbol")
+    End Sub
+
+    <Fact>
     Public Sub El_editor_de_formulas_verifica_con_la_hoja_de_calculo()
         Correr("DisenoTests.VerificarFormulas")
     End Sub
@@ -360,6 +365,37 @@ Public Class DisenoTests
                                              Next
                                          End Sub)
             Assert.Equal({"SubItem1", "SubItem2"}, nodos)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A selection structure's item editor: an item without a picture, when clicked, shows the empty picture.
+    ''' </summary>
+    Public Sub ImagenVaciaDeUnItemDeUnArbol()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim imagen As String = Nothing
+            Disenar(f, plantilla, False, Sub(m)
+                                             Soltar(m, m.Panel1, m.NavBartree, 40, 40)
+                                             Seleccionar(m, Hijos(m.Panel1).First())
+                                             Responder(En(Of ItemsTree)(Sub(editor)
+                                                          Dim raiz As Rectangle = editor.TreeView1.Nodes(0).Bounds
+                                                          Raton(editor.TreeView1, "OnMouseDown", MouseButtons.Left, raiz.X + 2, raiz.Y + 2)
+                                                          editor.MenuCAgregarItem.PerformClick()
+                                                          editor.TreeView1.Nodes(0).Expand()
+                                                          Dim item As Rectangle = editor.TreeView1.Nodes(0).Nodes(0).Bounds
+                                                          editor.TreeView1.SelectedNode = editor.TreeView1.Nodes(0).Nodes(0)
+                                                          Raton(editor.TreeView1, "OnMouseDown", MouseButtons.Left, item.X + 2, item.Y + 2)
+                                                          Raton(editor.TreeView1, "OnClick", MouseButtons.Left, item.X + 2, item.Y + 2)
+                                                          imagen = editor.PathImagenActual
+                                                          editor.btnAceptar.PerformClick()
+                                                      End Sub))
+                                             m.MenuCEditarItemsTree.PerformClick()
+                                         End Sub)
+            Assert.Equal("ImgNull.gif", IO.Path.GetFileName(If(imagen, "").Replace("\", "/")))
             f.Close()
         End Using
     End Sub
