@@ -181,6 +181,7 @@ Private Sub Inserta_Nivel_0()
                         Redetermina_ID()
                         id = GridViewAgrupa.GetDataRow(Fila).Item("Pre_Id")
                         id = id + 1
+                        GridViewAgrupa.GetDataRow(k).Item("PRE_ID") = id
                         Try
                             i = GridViewAgrupa.GetDataRow(Fila).Item("Pre_Id")
                         Catch

@@ -136,7 +136,8 @@ Partial Public Class GeneradorProyectos
                             Else
 
                                 ' No free id lies between m and n, so the new row gets 999999,
-                                ' Redetermina_ID runs, and m and n are read again from Fila.
+                                ' Redetermina_ID runs, m and n are read again from Fila and the
+                                ' row takes m.
                                 ' MovePrev/MoveNext first moves focus off the new row so its edit
                                 ' is posted before the ids are recomputed.
                                 GridViewAgrupa.MovePrev()
@@ -149,6 +150,7 @@ Partial Public Class GeneradorProyectos
                                 ' LEE ID DEL RENGLON ANTERIOR
                                 m = GridViewAgrupa.GetDataRow(Fila).Item("Pre_Id")
                                 m += 1  ' CALCULA ID DEL NUEVO CONCEPTO
+                                GridViewAgrupa.GetDataRow(k).Item("PRE_ID") = m
 
                                 Try
                                     n = GridViewAgrupa.GetDataRow(Fila + 1).Item("Pre_Id")  ' LEE ID DEL RENGLON SIGUIENTE
