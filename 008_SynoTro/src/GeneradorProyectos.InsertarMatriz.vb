@@ -24,12 +24,14 @@ Partial Public Class GeneradorProyectos
         Dim Opc As Integer
         Dim obj_Todo As New Si_a_Todo
         Dim Fila_Inicial As Integer
+        Dim Ordenando As Boolean = False
 
         Try
             ' Fila and Fila + 1 are read as neighbouring rows, so the view must be unfiltered and
             ' sorted by the first column.
             GridViewAgrupa.ClearColumnsFilter()
             GridViewAgrupa.BeginSort()
+            Ordenando = True
             GridViewAgrupa.ClearSorting()
             GridViewAgrupa.Columns.Item(0).SortOrder = DevExpress.Data.ColumnSortOrder.Ascending
 
@@ -218,6 +220,7 @@ Partial Public Class GeneradorProyectos
 
             ' Closes the BeginSort above, so the pending sort is applied once.
             GridViewAgrupa.EndSort()
+            Ordenando = False
             GridViewAgrupa.MovePrev()
             GridViewAgrupa.MoveNext()
 
@@ -226,12 +229,14 @@ Partial Public Class GeneradorProyectos
             Conexion_Cerrar(Cnx_Fox_Agr, True)
 
         Catch ex As Exception
+            If Ordenando Then GridViewAgrupa.EndSort()
             If Cnx_Fox_Agr IsNot Nothing Then Conexion_Cerrar(Cnx_Fox_Agr, True)
             Titulo(1) = "Inserta_Ensamblado_en_Grid"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
             Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
         End Try
+        obj_Todo.Dispose()
     End Sub
 
     ''' <summary>
