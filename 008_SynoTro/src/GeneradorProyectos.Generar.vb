@@ -280,6 +280,7 @@ Partial Public Class GeneradorProyectos
             mensaje = Centrar_MsgBox(Titulo, 1)
             Opcion = MsgBox(mensaje, MsgBoxStyle.Information, "SYNOTRO")
         Catch ex As Exception
+            If CnDestino IsNot Nothing Then Conexion_Cerrar(CnDestino, True)
             Titulo(1) = "Generar Gran Ensamblado"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
@@ -409,6 +410,7 @@ Error_Rutina:
             ' Any other error shows the message and leaves the sub. The rest of this assembly's
             ' tables are not copied, but the loop in Generar_Gran_Ensamblado goes on with the next
             ' assembly.
+            If CnFuente IsNot Nothing Then Conexion_Cerrar(CnFuente, True)
             Titulo(1) = "Copiar Ensamblado"
             Titulo(2) = Err.Number & "   " & Err.Description
             mensaje = Centrar_MsgBox(Titulo, 2)

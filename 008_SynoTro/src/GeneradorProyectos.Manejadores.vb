@@ -120,6 +120,7 @@ Partial Public Class GeneradorProyectos
             Cerrar_DataSet(DsLoad, True)
             Conexion_Cerrar(con, True)
         Catch ex As Exception
+            If con IsNot Nothing Then Conexion_Cerrar(con, True)
             Titulo(1) = "Cargar_Ensamblados"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
@@ -269,6 +270,7 @@ Partial Public Class GeneradorProyectos
             GridAgrupadores.Enabled = True
             GridViewAgrupa.MoveFirst()
         Catch ex As Exception
+            If cn IsNot Nothing Then Conexion_Cerrar(cn, True)
             Titulo(1) = "Abrir_Obra"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
