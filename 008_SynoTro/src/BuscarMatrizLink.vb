@@ -63,7 +63,7 @@ Public Class BuscarMatrizLink
         ' If the link is C:\M\Obra1.mat and nom is Obra1.mat, Carpeta becomes C:\M\ and then C:\M
         ' once the trailing separator is removed.
         Dim nom As String = ObtenerNombreMatriz(ItControles.LinkMatriz)
-        Dim Carpeta As String = ItControles.LinkMatriz.Replace(nom, "")
+        Dim Carpeta As String = ItControles.LinkMatriz.Substring(0, ItControles.LinkMatriz.Length - nom.Length)
         If Carpeta = "" Then Carpeta = DirectorioMatrices & "\"
         Carpeta = Carpeta.Remove(Carpeta.Length - 1, 1)
 
