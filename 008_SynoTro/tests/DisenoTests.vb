@@ -65,6 +65,11 @@ Public Class DisenoTests
     End Sub
 
     <Fact>
+    Public Sub Los_operadores_del_SELECT_se_agregan_a_la_opcion()
+        Correr("DisenoTests.OperadoresDelSelect")
+    End Sub
+
+    <Fact>
     Public Sub Los_porcentajes_se_guardan_al_aplicarlos()
         Correr("DisenoTests.PorcentajesDeLaPlantilla")
     End Sub
@@ -600,6 +605,45 @@ Public Class DisenoTests
             Assert.Equal("2*SELECT(TIPO:( ( 1) ; TIPO+1 ); ( (ELSE); 0 ) )", formula)
             Assert.Equal("La Formula es Correcta", aviso)
             Assert.StartsWith("ESPESOR=0.14", variables)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' An operator button of the SELECT editor adds to the selected option's value as it stands: a SELECT read back
+    ''' from the formula gives the option "5", "a" makes it "5 to ", and "|" after typing 9 makes it "5 to 9|".
+    ''' </summary>
+    Public Sub OperadoresDelSelect()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim valores As New List(Of String)
+            Disenar(f, plantilla, False, Sub(m)
+                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
+                                             Dim cantidad As Control = Hijos(m.Panel1).First(Function(c) c.Tag = "TextBox")
+                                             Escribir(m, cantidad, "TIPO")
+                                             Seleccionar(m, cantidad)
+                                             Responder(En(Of Expresion)(Sub(editor)
+                                                           editor.txtExpresion.Text = "SELECT(TIPO:( ( 5) ; 1 ))"
+                                                           editor.txtExpresion.SelectionStart = 3
+                                                           Responder(En(Of EditorSelect)(Sub(sel)
+                                                                         Dim opcion As DataRow = sel.gridView1.GetDataRow(0)
+                                                                         valores.Add(Trim(opcion("Primera")))
+                                                                         sel.gridView1.FocusedRowHandle = 0
+                                                                         sel.btnTo.PerformClick()
+                                                                         valores.Add(opcion("Primera"))
+                                                                         opcion("Primera") = opcion("Primera") & "9"
+                                                                         sel.btnBarra.PerformClick()
+                                                                         valores.Add(opcion("Primera"))
+                                                                         sel.btnCancelar.PerformClick()
+                                                                     End Sub))
+                                                           editor.btnSELECT.PerformClick()
+                                                           editor.btnCancelar.PerformClick()
+                                                       End Sub))
+                                             m.MenuCAsignarFormula.PerformClick()
+                                         End Sub)
+            Assert.Equal({"5", "5 to ", "5 to 9|"}, valores.Select(Function(v) v.TrimStart()))
             f.Close()
         End Using
     End Sub

@@ -25,6 +25,10 @@ Public Class ProyectosTests
         Correr("ProyectosTests.Obra_abierta")
     End Sub
 
+    <Fact> Public Sub Lo_soltado_junto_a_un_concepto_de_un_capitulo_queda_en_ese_capitulo()
+        Correr("ProyectosTests.Junto_a_un_concepto")
+    End Sub
+
 #Region "Preparation"
 
     Private raiz, opus, proyecto As String
@@ -315,6 +319,37 @@ Public Class ProyectosTests
         Dim obra As String = opus & "\Obras\PRUEBA"
         Assert.Equal({"MURO"}, Leer(obra, "SELECT PRE_COM FROM PRUEBA1").Rows.Cast(Of DataRow)().Select(Function(r) Trim(r(0))).ToArray())
         Assert.Equal(0, Leer(obra, "SELECT * FROM PRUEBAA").Rows.Count)
+    End Sub
+
+    ' The obra's budget opened and, with its chapters, the template and the assembly dropped on the slab LOSA01 (level 2
+    ' in the chapter LOSAS): both go beside it, in LOSAS, the assembly's chapter holding its own slab.
+    Public Sub Junto_a_un_concepto()
+        Preparar()
+        Proyecto_con_items()
+        Obra_con_presupuesto()
+        Desde_Principal(
+            Sub(f) f.Usar.PerformClick(),
+            Sub(v)
+                Dim g As GeneradorProyectos = DirectCast(v, GeneradorProyectos)
+                g.ListaObras.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "PRUEBA").Selected = True
+                g.BtnAbrir.PerformClick()
+                g.CheckPartidas.Checked = True
+                Dim losa As DataRow = Presupuesto(g)(2)
+                Dim fila As Func(Of Integer) = Function() Enumerable.Range(0, g.GridViewAgrupa.RowCount).First(Function(i) g.GridViewAgrupa.GetDataRow(i) Is losa)
+                Soltar(g, "Muro", fila())
+                ' The assembly's slab is the budget's own too: "No" puts it apart, in the new chapter.
+                Responder(Pulsar("No"))
+                Soltar(g, "Losa", fila())
+                ' Level and parent of the row dropped: the budget's own rows are IDUNI 1 to 3.
+                Dim nuevo As Func(Of String, Integer()) = Function(c)
+                                                             Dim r As DataRow = Presupuesto(g).Single(Function(x) Trim(x("PRE_COM")) = c AndAlso CInt(x("PRE_IDUNI")) > 3)
+                                                             Return {CInt(r("PRE_NIVEL")), CInt(r("PRE_IDPAD")), CInt(r("PRE_IDUNI"))}
+                                                         End Function
+                Assert.Equal({2, 1}, nuevo("Muro").Take(2))
+                Assert.Equal({2, 1}, nuevo("LOSAS").Take(2))
+                Assert.Equal({3, nuevo("LOSAS")(2)}, nuevo("LOSA01").Take(2))
+                g.BtnCancelar.PerformClick()
+            End Sub)
     End Sub
 
 End Class
