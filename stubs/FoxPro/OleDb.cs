@@ -232,17 +232,22 @@ namespace FoxPro
         }
 
         public new OleDbDataReader ExecuteReader() { return ExecuteReader(CommandBehavior.Default); }
-        public new OleDbDataReader ExecuteReader(CommandBehavior behavior) { return new OleDbDataReader(Run((behavior & CommandBehavior.SchemaOnly) != 0)); }
+        public new OleDbDataReader ExecuteReader(CommandBehavior behavior)
+        {
+            return new OleDbDataReader(Run((behavior & CommandBehavior.SchemaOnly) != 0), (behavior & CommandBehavior.CloseConnection) != 0 ? Connection : null);
+        }
         protected override DbDataReader ExecuteDbDataReader(CommandBehavior behavior) { return ExecuteReader(behavior); }
     }
 
     public sealed class OleDbDataReader : DbDataReader
     {
         readonly Result result;
+        readonly OleDbConnection closing;
         int row = -1;
         bool closed;
 
-        internal OleDbDataReader(Result result) { this.result = result; }
+        /// <summary>A reader of CommandBehavior.CloseConnection gets its connection, which its Close then closes.</summary>
+        internal OleDbDataReader(Result result, OleDbConnection closing) { this.result = result; this.closing = closing; }
 
         object[] Row
         {
@@ -263,7 +268,11 @@ namespace FoxPro
 
         public override bool Read() { return ++row < result.Rows.Count; }
         public override bool NextResult() { row = result.Rows.Count; return false; }
-        public override void Close() { closed = true; }
+        public override void Close()
+        {
+            closed = true;
+            if (closing != null) closing.Close();
+        }
         public override string GetName(int ordinal) { return result.Columns[ordinal].Name; }
         public override int GetOrdinal(string name)
         {
