@@ -29,6 +29,10 @@ Public Class ProyectosTests
         Correr("ProyectosTests.Junto_a_un_concepto")
     End Sub
 
+    <Fact> Public Sub Subir_tras_abrir_otra_carpeta_lista_la_de_arriba()
+        Correr("ProyectosTests.Subir_tras_abrir_otra_carpeta")
+    End Sub
+
 #Region "Preparation"
 
     Private raiz, opus, proyecto As String
@@ -350,6 +354,36 @@ Public Class ProyectosTests
                 Assert.Equal({3, nuevo("LOSAS")(2)}, nuevo("LOSA01").Take(2))
                 g.BtnCancelar.PerformClick()
             End Sub)
+    End Sub
+
+    ' In the project's folder browser: into the start folder's "Uno", up, into its "Dos", up again lists the start folder.
+    Public Sub Subir_tras_abrir_otra_carpeta()
+        Preparar()
+        For Each carpeta As String In {"Uno", "Dos"}
+            IO.Directory.CreateDirectory(IO.Path.Combine(raiz.Replace("\", "/"), carpeta))
+        Next
+        Dim listado As String() = Nothing
+        Desde_Principal(
+            Sub(f) f.Modificar.PerformClick(),
+            Sub(v)
+                Dim e As ExploradorProyectos = DirectCast(v, ExploradorProyectos)
+                Dim abrir = Sub(carpeta As String)
+                                e.Lista_Resultado.SelectedItems.Clear()
+                                e.Lista_Resultado.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = carpeta).Selected = True
+                                GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(e.Lista_Resultado, {EventArgs.Empty})
+                            End Sub
+                e.ComboUnidades.SelectedIndex = e.ComboUnidades.Properties.Items.Cast(Of Object)().ToList().FindIndex(Function(i) CStr(i.Value) = "/")
+                For Each carpeta As String In raiz.Split("\"c).Where(Function(c) c <> "").Concat({"Uno"})
+                    abrir(carpeta)
+                Next
+                e.btnSubirNivel.PerformClick()
+                abrir("Dos")
+                e.btnSubirNivel.PerformClick()
+                listado = e.Lista_Resultado.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
+                e.BtnCancelar.PerformClick()
+            End Sub)
+        Assert.Contains("Muro", listado)
+        Assert.Contains("Dos", listado)
     End Sub
 
 End Class
