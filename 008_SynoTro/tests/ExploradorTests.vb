@@ -17,6 +17,7 @@ Public Class ExploradorTests
     <InlineData("Atras_y_adelante_recorren_las_carpetas_abiertas")>
     <InlineData("Abrir_otra_carpeta_tras_volver_corta_el_historial")>
     <InlineData("Una_plantilla_nueva_lleva_las_tablas_de_Vacio")>
+    <InlineData("Una_plantilla_sin_CONFIG_ni_HP_los_recibe_al_abrirse")>
     <InlineData("Matriz_nueva")>
     <InlineData("Wizard_nuevo")>
     <InlineData("Ensamblado_nuevo")>
@@ -176,6 +177,28 @@ Public Class ExploradorTests
         Finally
             SqlCerrarConexion(cn)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' An older template without the tables CONFIG and HP, opened as an assembly is (VerificaExistenTablas): both are made,
+    ''' CONFIG with its default row, and no error is shown.
+    ''' </summary>
+    Public Sub Una_plantilla_sin_CONFIG_ni_HP_los_recibe_al_abrirse()
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(carpeta)
+        CopiarVacio(carpeta)
+        Dim cn As SqlCeConnection
+        SqlConexionNueva(IO.Path.Combine(carpeta, sqlFileName), cn, True)
+        For Each tabla As String In {"CONFIG", "HP"}
+            Call New SqlCeCommand("DROP TABLE " & tabla, cn).ExecuteNonQuery()
+        Next
+        SqlCerrarConexion(cn)
+        ' As Diseñar or Utilizar leave them for the template opened.
+        DirectorioMatrices = carpeta
+        Ensamblado = True
+        VerificaExistenTablas(IO.Path.Combine(carpeta, sqlFileName))
+        Assert.Equal(1, Filas(carpeta, "CONFIG"))
+        Assert.Equal(0, Filas(carpeta, "HP"))
     End Sub
 
     ''' <summary>Nuevo > the item, the name typed in place: the template's folder with its database and the row that shows it.</summary>
