@@ -29,8 +29,8 @@ Partial Public Class Matriz
                 DirectCast(control, Windows.Forms.Button).TextAlign = ContentAlignment.TopCenter
         End Select
 
-        ' The control changes before its record does. If an error other than 5 stops the record
-        ' step, the control shows the new position while the saved list keeps the old one.
+        ' The control changes before its record does. If an error stops the record step, the
+        ' control shows the new position while the saved list keeps the old one.
         Dim nombrecontrol As String
         nombrecontrol = control.Name
         ' Records are keyed by the control's Name, so a renamed control no longer finds its entry
@@ -47,11 +47,11 @@ Partial Public Class Matriz
         ' Leaves before claves so a successful run never reaches the error report.
         Exit Sub
 claves:
-        ' Error 5 resumes at the statement after the failing one, so only that line is skipped and
-        ' the remaining steps still run. Any other error is reported and ends the handler.
+        ' Error 5, such as a missing record for this name, ends the handler without storing. Any
+        ' other error is reported and ends the handler.
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         ' Slot 1 holds the handler name and slot 2 the error text; both go to Centrar_MsgBox
@@ -90,7 +90,7 @@ claves:
 claves:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         Titulo(1) = "MenuCArribaDer_ItemClick"
@@ -127,7 +127,7 @@ claves:
 claves:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         Titulo(1) = "MenuCMedioIzq_ItemClick"
@@ -164,7 +164,7 @@ claves:
 claves:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         Titulo(1) = "MenuCMedioCen_ItemClick"
@@ -201,7 +201,7 @@ claves:
 claves:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         Titulo(1) = "MenuCMedioDer_ItemClick"
@@ -238,7 +238,7 @@ claves:
 claves:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         Titulo(1) = "MenuCAbajoIzq_ItemClick"
@@ -275,7 +275,7 @@ claves:
 claves:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         Titulo(1) = "MenuCAbajoCen_ItemClick"
@@ -312,7 +312,7 @@ claves:
 claves:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         Titulo(1) = "MenuCAbajoDer_ItemClick"
@@ -351,7 +351,7 @@ claves:
 claves:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         Titulo(1) = "ImagenArribaIzq_ItemClick"
@@ -388,7 +388,7 @@ claves:
 claves:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         Titulo(1) = "ImagenArribaCentro_ItemClick"
@@ -425,7 +425,7 @@ claves:
 claves:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         Titulo(1) = "ImagenArribaDer_ItemClick"
@@ -462,7 +462,7 @@ claves:
 claves:
         Select Case Err.Number
             Case 5
-                Resume Next
+                Exit Sub
         End Select
 
         Titulo(1) = "ImagenMedioIzq_ItemClick"
