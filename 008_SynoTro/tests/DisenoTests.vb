@@ -109,6 +109,11 @@ Public Class DisenoTests
         Correr("DisenoTests.SoltarEnUnEnsamblado")
     End Sub
 
+    <Fact>
+    Public Sub La_formula_de_una_lista_guarda_sus_cantidades_por_numero_y_sus_constantes()
+        Correr("DisenoTests.FormulaDeUnaLista")
+    End Sub
+
 #Region "Scenarios"
 
     ''' <summary>
@@ -932,6 +937,37 @@ Public Class DisenoTests
             Assert.Equal({"HP", "Precios", "Label", "Label", "Label", "Label", "Label", "Label"}, disenados.Select(Function(d) d.Split(" "c)(0)))
             Assert.Equal(6, etiquetas)
             Assert.Equal(disenados, reabiertos)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A list's formula of a function, a quantity and a number: when the template is saved, the list's formula by
+    ''' number has the quantity written by its number among the surface's controls, and the function's name and the
+    ''' numbers as the user wrote them.
+    ''' </summary>
+    Public Sub FormulaDeUnaLista()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim lista As Control = Nothing
+            Disenar(f, plantilla, True, Sub(m)
+                                            Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
+                                            Soltar(m, m.Panel1, m.NavBarComboBox, 20, 60)
+                                            Escribir(m, Hijos(m.Panel1).First(Function(c) c.Tag = "TextBox"), "LARGO")
+                                            lista = Hijos(m.Panel1).First(Function(c) c.Tag = "ComboBox")
+                                            Seleccionar(m, lista)
+                                            Responder(En(Of Expresion)(Sub(editor)
+                                                          editor.txtExpresion.Text = "REDONDEAR(LARGO*2;0)"
+                                                          Responder(Contestar(DialogResult.OK))
+                                                          editor.btnVerificar.PerformClick()
+                                                          editor.btnAceptar.PerformClick()
+                                                      End Sub))
+                                            m.MenuCAsignarFormula.PerformClick()
+                                        End Sub)
+            Assert.Equal("REDONDEAR(LARGO*2;0)", lista.AccessibleDescription)
+            Assert.Matches("^REDONDEAR\(\d+\*2;0\)$", lista.AccessibleName)
             f.Close()
         End Using
     End Sub
