@@ -384,7 +384,11 @@ Partial Public Class Principal
             If Wizard Then
                 treeList2.Selection(0).ImageIndex = 7
             End If
-        Catch
+        Catch ex As Exception
+            Titulo(1) = "Crear Wizard"
+            Titulo(2) = ex.ToString
+            mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, vbCritical, "ERROR INESPERADO")
         End Try
     End Sub
 

@@ -475,12 +475,14 @@ NoPudoObtenerDirectorio:
         Try
             Crear_Carpeta("E")
             treeList2.FocusedNode.Nodes.TreeList.ShowEditor()
-            ' Image index 7 marks a wizard and 15 an assembly. Exceptions in this method are
-            ' swallowed without a message.
+            ' Image index 7 marks a wizard and 15 an assembly.
             If Wizard = True Then treeList2.Selection(0).ImageIndex = 7
             If Ensamblado = True Then treeList2.Selection(0).ImageIndex = 15
         Catch ex As Exception
-
+            Titulo(1) = "CrearEnsamblado"
+            Titulo(2) = ex.ToString
+            mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, vbCritical, "ERROR INESPERADO")
         End Try
     End Sub
     Private Sub treeList2_DragDrop(sender As Object, e As DragEventArgs) Handles treeList2.DragDrop
