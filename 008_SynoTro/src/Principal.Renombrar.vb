@@ -390,6 +390,7 @@ Error_Handler:
         Proyecto = True
         ModiPro.PathProy = PathProy
         ModiPro.ShowDialog()
+        ModiPro.Dispose()
         Proyecto = False
         Dim INIFile As New INIFile(Application.StartupPath & "\Config.Ini")
         INIFile.WriteString("INICIO", "Path", PathProy)
@@ -401,6 +402,7 @@ Error_Handler:
         Proyecto = True
         UsaPro.PathProy = PathProy
         UsaPro.ShowDialog()
+        UsaPro.Dispose()
         Proyecto = False
         Dim INIFile As New INIFile(Application.StartupPath & "\Config.Ini")
         INIFile.WriteString("INICIO", "Path", PathProy)
