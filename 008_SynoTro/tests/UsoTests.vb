@@ -83,6 +83,11 @@ Public Class UsoTests
     End Sub
 
     <Fact>
+    Public Sub A_otra_obra_van_la_foto_del_recurso_y_el_campo_de_rendimiento_del_componente()
+        Correr("UsoTests.FotoYCampoDeRendimiento")
+    End Sub
+
+    <Fact>
     Public Sub El_escritor_OG_guarda_registros_con_el_tipo_de_cada_campo()
         Correr("UsoTests.EscritorOG")
     End Sub
@@ -570,6 +575,32 @@ Public Class UsoTests
         Assert.Equal({"CEMENTO 0.3", "ARENA 1"}, f2.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("componente")).Trim() & " " & CDec(x("cantidad")).ToString("0.####", Globalization.CultureInfo.InvariantCulture)))
         Dim j As DataTable = Uso.Fox(Application.StartupPath, "SELECT * FROM OGJ")
         Assert.Equal({"REVOLVEDORA 85 25000"}, j.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("nombre")).Trim() & " " & CDec(x("renta_hora")).ToString("0.##", Globalization.CultureInfo.InvariantCulture) & " " & CDec(x("costo_base")).ToString("0.##", Globalization.CultureInfo.InvariantCulture)))
+    End Sub
+
+    ''' <summary>
+    ''' As A_una_obra_sin_los_recursos, with a photo named in a resource (ARCHIFOTO of P) and the yield field of a
+    ''' component (CAMPOREND of F): both go with their records.
+    ''' </summary>
+    Public Sub FotoYCampoDeRendimiento()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
+        Dim plantilla As String = Uso.Preparar()
+        Dim cn As SqlCeConnection
+        SqlConexionNueva(IO.Path.Combine(plantilla.Replace("\", "/"), sqlFileName), cn, True)
+        Call New SqlCeCommand("UPDATE GenioP SET Archifoto = 'block15.jpg' WHERE Nombre = 'BLOCK15'", cn).ExecuteNonQuery()
+        Call New SqlCeCommand("UPDATE GenioF SET CampoRend = 'RENDTO' WHERE Componente = 'ARENA'", cn).ExecuteNonQuery()
+        SqlCerrarConexion(cn)
+        Dim nueva As String = Uso.ObraVacia("NUEVA")
+        Using f As Principal = Abrir()
+            Uso.ComoLoIniciaOpus("MURO-02", "Muro")
+            Recibido_Obra = "NUEVA"
+            Recibido_Directorio = nueva.Replace("/", "\")
+            Responder(Uso.GenerarYEnviar("MURO-02"))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
+        Assert.Equal("block15.jpg", CStr(Uso.Fox(Application.StartupPath, "SELECT * FROM OGP WHERE nombre = 'BLOCK15'").Rows(0)("archifoto")).Trim())
+        Assert.Equal("RENDTO", CStr(Uso.Fox(Application.StartupPath, "SELECT * FROM OGF WHERE nombre = 'MORTERO' AND componente = 'ARENA'").Rows(0)("camporend")).Trim())
     End Sub
 
     ''' <summary>
