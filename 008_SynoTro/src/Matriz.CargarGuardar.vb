@@ -73,9 +73,9 @@ manejaerror:
             End If
             Conceptos1.CargarTablaMapeo(Conceptos1.TablaMapeo)
             DirectorioMatrices = NombreArchivoBin
-            ' Removing the text returned by ObtenerNombreMatriz from the file path leaves its
-            ' directory.
-            DirectorioMatrices = DirectorioMatrices.Replace(ObtenerNombreMatriz(NombreArchivoBin), "")
+            ' Cutting the name returned by ObtenerNombreMatriz from the end of the file path leaves
+            ' its directory.
+            DirectorioMatrices = DirectorioMatrices.Substring(0, DirectorioMatrices.Length - ObtenerNombreMatriz(NombreArchivoBin).Length)
             ' The supply table is written only for a matrix that already exists, not while it is
             ' being created.
             If creandoMatriz = False Then
@@ -99,7 +99,7 @@ manejaerror:
             End If
             InsertarControles(Panel1)
             DirectorioMatrices = NombreArchivoBin
-            DirectorioMatrices = DirectorioMatrices.Replace(ObtenerNombreMatriz(NombreArchivoBin), "")
+            DirectorioMatrices = DirectorioMatrices.Substring(0, DirectorioMatrices.Length - ObtenerNombreMatriz(NombreArchivoBin).Length)
             Controles.GuardarDTControles(DirectorioMatrices, Me.NombreMatriz)
             Eliminar_Archivos_Eliminados()
             Dispose_Imagen(Panel1)

@@ -36,9 +36,9 @@ Partial Public Class Principal
             ElseIf filename.Substring(filename.Length - 4, 4) = ".ens" Then
                 nombreMatrizD = nombreMatrizD.Replace(".mat", ".ens")
             End If
-            ' Removing the chosen name from the full path leaves the folder with its trailing
-            ' backslash, so ddestino + name rebuilds a full path.
-            ddestino = SaveFileDialog1.FileName.Replace(ObtenerNombreMatriz(SaveFileDialog1.FileName), "")
+            ' Cutting the chosen name from the end of the full path leaves the folder with its
+            ' trailing backslash, so ddestino + name rebuilds a full path.
+            ddestino = SaveFileDialog1.FileName.Substring(0, SaveFileDialog1.FileName.Length - ObtenerNombreMatriz(SaveFileDialog1.FileName).Length)
             nombreMatrizFuente = ObtenerNombreMatriz(filename)
             dfuente = filename.Replace(nombreMatrizFuente, "")
             Dim nombreDestino As String = ddestino + nombreMatrizD
@@ -282,7 +282,7 @@ ErrorCarpeta:
         End If
         ' The dynamic-images gif is looked for in the folder that contains the matrix, not beside
         ' its base name.
-        Archivo = origen.Replace(ObtenerNombreMatriz(origen), "") & "Imagenesdinamicas.gif"
+        Archivo = origen.Substring(0, origen.Length - ObtenerNombreMatriz(origen).Length) & "Imagenesdinamicas.gif"
         If File.Exists(Archivo) Then
             ZipearArchivo(Archivo, Destino)
         End If

@@ -80,10 +80,9 @@ Partial Public Class Principal
             Dim PadreHP As String
             ExisteMatriz = True
             Matriz.NombreArchivoBin = fileName
-            ' Replace removes every occurrence of the text returned by ObtenerNombreMatriz from
-            ' the path, not only the last one. The .ini file is then named after MatrizName, with
-            ' ".mat" replaced by ".ini".
-            PathINI = fileName.Replace(ObtenerNombreMatriz(fileName), "") & MatrizName.Replace(".mat", ".ini")
+            ' The name returned by ObtenerNombreMatriz is cut from the end of the path. The .ini
+            ' file is then named after MatrizName, with ".mat" replaced by ".ini".
+            PathINI = fileName.Substring(0, fileName.Length - ObtenerNombreMatriz(fileName).Length) & MatrizName.Replace(".mat", ".ini")
             Dim archivoini1 As New INIFile(PathINI)
             SelUltimaObra = archivoini1.GetString("ULTIMAOBRA", "SelUltimaObra", "")
             Nombre = Mid(Matriz.NombreArchivoBin, 1, Len(Matriz.NombreArchivoBin) - 4)

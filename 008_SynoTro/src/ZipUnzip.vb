@@ -68,14 +68,14 @@ Module ZipUnzip
                 'Borro la Carpeta Generada
                 If Dir(Directorio_Final, FileAttribute.Directory) <> "" Then fso.DeleteFolder(Directorio_Final)
                 ' comparo con la carpeta matriz para eliminar las vacias
-                Directorio_Final = Directorio_Final.Replace(ObtenerNombreMatriz(Directorio_Final), "")
+                Directorio_Final = Directorio_Final.Substring(0, Directorio_Final.Length - ObtenerNombreMatriz(Directorio_Final).Length)
                 Directorio_Final = Directorio_Final.Remove(Directorio_Final.Length - 1, 1)
                 While Directory.GetFiles(Directorio_Final).Length = 0 _
                         And Directorio_Final <> Fuente _
                         And Directory.GetDirectories(Directorio_Final).Length = 0
 
                     fso.DeleteFolder(Directorio_Final)
-                    Directorio_Final = Directorio_Final.Replace(ObtenerNombreMatriz(Directorio_Final), "")
+                    Directorio_Final = Directorio_Final.Substring(0, Directorio_Final.Length - ObtenerNombreMatriz(Directorio_Final).Length)
                     Directorio_Final = Directorio_Final.Remove(Directorio_Final.Length - 1, 1)
                 End While
 
