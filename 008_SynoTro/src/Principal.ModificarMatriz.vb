@@ -554,6 +554,7 @@ Partial Public Class Principal
                         ItControles.ToolTip = ClaseSerializable.DTControles.Rows(T).Item("ToolTip") & "" & ""
                         ItControles.NombreUser = ClaseSerializable.DTControles.Rows(T).Item("NombreUser")
                         ItControles.Visible = ClaseSerializable.DTControles.Rows(T).Item("Visible")
+                        ItControles.FormulaExp = ""
                         ItControles.Variables = ""
                         ItControles.Comentario = ""
                         ItControles.Max = ""
