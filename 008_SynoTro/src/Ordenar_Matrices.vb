@@ -224,6 +224,7 @@ Errores:
             Titulo(1) = "Ordena En Group"
             Titulo(2) = ex.ToString & "   " & Ctrl.Tag
             mensaje = Centrar_MsgBox(Titulo, 2)
+            Opcion = MsgBox(mensaje, vbCritical, "ERROR INESPERADO")
         End Try
     End Sub
 
