@@ -120,6 +120,7 @@ DOBLE:
             Case 5
                 Dim ic As New Imagen(sender, Width, Height, Left, Top)
                 ic.ShowDialog()
+                ic.Dispose()
             Case 91
 
             Case Else
