@@ -76,9 +76,9 @@ Partial Public Module Variables_Globales
 
 						' A disabled source control always counts as a match.
 						If Dx = Trim(Ctext.ToUpper) Or ItUser.Control.Enabled = False Then
-							evaluarC = evaluarC.Replace(Cvar & ":" & Ctext, "1")
+							evaluarC = ReemplazarPrimero(evaluarC, Cvar & ":" & Ctext, "1")
 						Else
-							evaluarC = evaluarC.Replace(Cvar & ":" & Ctext, "0")
+							evaluarC = ReemplazarPrimero(evaluarC, Cvar & ":" & Ctext, "0")
 						End If
 					ElseIf ItUser.Control.Tag = "Tree" Then
                         If IsNothing(CType(ItUser.Control, Tree).TreeView1.SelectedNode) = False Then
@@ -86,20 +86,20 @@ Partial Public Module Variables_Globales
                             ' selected node.
                             If ItUser.Control.Name <> CtrlReplica Then
                                 If Trim(UCase(CType(ItUser.Control, Tree).TreeView1.SelectedNode.Text)) = Trim(Ctext.ToUpper) Or ItUser.Control.Enabled = False Then
-                                    evaluarC = evaluarC.Replace(Cvar & ":" & Ctext, "1")
+                                    evaluarC = ReemplazarPrimero(evaluarC, Cvar & ":" & Ctext, "1")
                                 Else
-                                    evaluarC = evaluarC.Replace(Cvar & ":" & Ctext, "0")
+                                    evaluarC = ReemplazarPrimero(evaluarC, Cvar & ":" & Ctext, "0")
                                 End If
                             Else
                                 If Trim(UCase(Search)) = Trim(Ctext.ToUpper) Then
-                                    evaluarC = evaluarC.Replace(Cvar & ":" & Ctext, "1")
+                                    evaluarC = ReemplazarPrimero(evaluarC, Cvar & ":" & Ctext, "1")
                                 Else
-                                    evaluarC = evaluarC.Replace(Cvar & ":" & Ctext, "0")
+                                    evaluarC = ReemplazarPrimero(evaluarC, Cvar & ":" & Ctext, "0")
                                 End If
                             End If
                         Else
                             ' A tree with no selected node never matches.
-                            evaluarC = evaluarC.Replace(Cvar & ":" & Ctext, "0")
+                            evaluarC = ReemplazarPrimero(evaluarC, Cvar & ":" & Ctext, "0")
                         End If
                     ElseIf ItUser.Control.Tag = "Check" Then
 						Dim opc As Boolean
@@ -111,9 +111,9 @@ Partial Public Module Variables_Globales
 							opc = False
 						End If
 						If CType(ItUser.Control, CheckBox).Checked = opc Or ItUser.Control.Enabled = False Then
-							evaluarC = evaluarC.Replace(Cvar & ":" & Ctext, "1")
+							evaluarC = ReemplazarPrimero(evaluarC, Cvar & ":" & Ctext, "1")
 						Else
-							evaluarC = evaluarC.Replace(Cvar & ":" & Ctext, "0")
+							evaluarC = ReemplazarPrimero(evaluarC, Cvar & ":" & Ctext, "0")
 						End If
 					Else
 						' In this branch every tag other than ComboBox, Tree or Check is cast to
@@ -125,9 +125,9 @@ Partial Public Module Variables_Globales
 							opc = False
 						End If
 						If CType(ItUser.Control, RadioButton).Checked = opc Or ItUser.Control.Enabled = False Then
-							evaluarC = evaluarC.Replace(Cvar & ":" & Ctext, "1")
+							evaluarC = ReemplazarPrimero(evaluarC, Cvar & ":" & Ctext, "1")
 						Else
-							evaluarC = evaluarC.Replace(Cvar & ":" & Ctext, "0")
+							evaluarC = ReemplazarPrimero(evaluarC, Cvar & ":" & Ctext, "0")
 						End If
 					End If
 					xOper = True
