@@ -461,8 +461,8 @@ Public Class DisenoTests
     End Sub
 
     ''' <summary>
-    ''' The limits of a quantity: a lower limit above the upper one is refused; accepted limits are the control's and
-    ''' are saved with it.
+    ''' The limits of a quantity: a lower limit above the upper one, or one that is no number, is refused; accepted
+    ''' limits are the control's and are saved with it.
     ''' </summary>
     Public Sub ValoresTope()
         Dim plantilla As String = Entorno.Preparar()
@@ -470,6 +470,7 @@ Public Class DisenoTests
             f.Show()
             Application.DoEvents()
             Dim aviso As String = ""
+            Dim avisoNoNumero As String = ""
             Disenar(f, plantilla, True, Sub(m)
                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
                                             Seleccionar(m, Hijos(m.Panel1).First())
@@ -482,6 +483,12 @@ Public Class DisenoTests
                                                                         a.DialogResult = DialogResult.OK
                                                                     End Sub)
                                                           topes.BtnAceptar.PerformClick()
+                                                          topes.TxtMax.Text = "1O0"
+                                                          Responder(Sub(a)
+                                                                        avisoNoNumero = TextoDelMensaje(a)
+                                                                        a.DialogResult = DialogResult.OK
+                                                                    End Sub)
+                                                          topes.BtnAceptar.PerformClick()
                                                           topes.TxtMax.Text = "100"
                                                           topes.TxtMin.Text = "2.5"
                                                           topes.BtnAceptar.PerformClick()
@@ -489,6 +496,7 @@ Public Class DisenoTests
                                             m.MenuCTopes.PerformClick()
                                         End Sub)
             Assert.Equal("Tope Inferior mayor que Tope Superior", aviso)
+            Assert.Equal("Valor no numérico", avisoNoNumero)
             Dim cn As System.Data.SqlServerCe.SqlCeConnection
             SqlConexionNueva(plantilla & "\" & sqlFileName, cn, True)
             Dim cmd As New System.Data.SqlServerCe.SqlCeCommand("SELECT Maximo, Minimo FROM GenioCTL WHERE Tag = 'TextBox'", cn)
@@ -836,7 +844,8 @@ Public Class DisenoTests
 
     ''' <summary>
     ''' The enabling rules as the template in use applies them: a control is disabled while its rule holds (terms
-    ''' Name:Value of lists and boxes joined by AND / OR) and gets its colours back when it no longer does.
+    ''' Name:Value of lists and boxes joined by AND / OR) and gets its colours back when it no longer does. A value
+    ''' that begins another value of the same list is a term of its own.
     ''' </summary>
     Public Sub ReglasDeHabilitacion()
         Entorno.Preparar()
@@ -845,7 +854,7 @@ Public Class DisenoTests
             Application.DoEvents()
             Dim replica As New Panel
             Dim material As New ComboBox With {.Name = "1", .Tag = "ComboBox"}
-            material.Items.AddRange({"Tabique", "Block"})
+            material.Items.AddRange({"Tabique", "Block", "Block hueco"})
             Dim acabado As New CheckBox With {.Name = "2", .Tag = "Check"}
             Dim espesor As New TextBox With {.Name = "3", .Tag = "TextBox", .BackColor = Color.White}
             replica.Controls.AddRange({material, acabado, espesor})
@@ -871,13 +880,20 @@ Public Class DisenoTests
             Assert.Equal(SystemColors.Control.ToArgb(), espesor.BackColor.ToArgb())
             Analiza_Habilitados("TRUE", espesor, "", replica)
             Assert.False(espesor.Enabled)
+            material.SelectedItem = "Tabique"
+            Analiza_Habilitados("MATERIAL:Block OR MATERIAL:Block hueco", espesor, "", replica)
+            Assert.True(espesor.Enabled)
+            material.SelectedItem = "Block hueco"
+            Analiza_Habilitados("MATERIAL:Block OR MATERIAL:Block hueco", espesor, "", replica)
+            Assert.False(espesor.Enabled)
             f.Close()
         End Using
     End Sub
 
     ''' <summary>
     ''' A workbook linked to the template (kept in it) and a cell of it linked to a quantity: picked by a double-click
-    ''' on the cell in the workbook's window, as the designer asks for it.
+    ''' on the cell in the workbook's window, as the designer asks for it. The working copy of the workbook is the
+    ''' linked one, also where a longer workbook was there before.
     ''' </summary>
     Public Sub LibroYCeldaDeExcel()
         Dim plantilla As String = Entorno.Preparar()
@@ -888,10 +904,13 @@ Public Class DisenoTests
             Application.DoEvents()
             Dim celda As String = ""
             Dim abrirExcel As Boolean
+            Dim copia As Byte() = Nothing
             Disenar(f, plantilla, True, Sub(m)
+                                            IO.File.WriteAllBytes(ObtienePathExcel(), New Byte(CInt(New IO.FileInfo(libro).Length) + 4095) {})
                                             Responder(ElegirArchivo(libro))
                                             m.MenuCAsociarExcel.PerformClick()
                                             abrirExcel = m.NavBarAbreExcel.Visible And tieneExcelAsociado
+                                            copia = IO.File.ReadAllBytes(ObtienePathExcel())
                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
                                             Dim cantidad As Control = Hijos(m.Panel1).First()
                                             Seleccionar(m, cantidad)
@@ -900,6 +919,7 @@ Public Class DisenoTests
                                             celda = CType(DatosControles(cantidad.Name), DatosControlesItems).SalidaXLS
                                         End Sub)
             Assert.True(abrirExcel)
+            Assert.Equal(IO.File.ReadAllBytes(libro), copia)
             Assert.Matches("^\{.+\$B3\}$", celda)
             Dim cn As System.Data.SqlServerCe.SqlCeConnection
             SqlConexionNueva(plantilla & "\" & sqlFileName, cn, True)
