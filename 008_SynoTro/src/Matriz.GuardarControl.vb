@@ -371,11 +371,11 @@ salir:
                     Dim DirCon As String
                     ' Mid is 1-based and LastIndexOf is 0-based, so +2 starts just after the last
                     ' backslash. For example, "C:\x\Valvula.con" gives 4 + 2 = 6, so the result is
-                    ' "Valvula.con", which becomes "Valvula.ctr". The path is relative, so the
-                    ' empty marker file lands in the current working directory.
+                    ' "Valvula.con", which becomes "Valvula.ctr". The empty marker file is created
+                    ' beside DirCn, in its parent folder, where Obtener Control looks for it.
                     DirCon = Mid(DirCn, DirCn.LastIndexOf("\") + 2, DirCn.Length)
                     DirCon = DirCon.Replace(".con", ".ctr")
-                    s = System.IO.File.OpenWrite(DirCon)
+                    s = System.IO.File.Create(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(DirCn), DirCon))
                     sw = New System.IO.StreamWriter(s, System.Text.Encoding.UTF8)
                     sw.Close()
                 Catch ex As Exception

@@ -166,7 +166,7 @@ Partial Public Class Principal
             ' Obra name, then its Directorio.
             Dim RutaArchivoTemp As String = IO.Path.GetTempPath() & "Obras.txt"
             Dim myStream As IO.Stream
-            myStream = System.IO.File.OpenWrite(RutaArchivoTemp)
+            myStream = System.IO.File.Create(RutaArchivoTemp)
             Dim SW1 As New System.IO.StreamWriter(myStream, System.Text.ASCIIEncoding.ASCII)
             If Not IsNothing(Obras) Then
                 For j As Integer = 0 To Obras.RowCount - 1
@@ -193,7 +193,7 @@ Partial Public Class Principal
                 If Obtener_directorio(DirSel, RootDir) Then
                     Dim RutaArchivoTemp As String = IO.Path.GetTempPath() & "RootDir.txt"
                     Dim myStream As IO.Stream
-                    myStream = System.IO.File.OpenWrite(RutaArchivoTemp)
+                    myStream = System.IO.File.Create(RutaArchivoTemp)
                     Dim SW1 As New System.IO.StreamWriter(myStream, System.Text.ASCIIEncoding.ASCII)
                     SW1.WriteLine(RootDir)
                     SW1.Close()
@@ -240,7 +240,7 @@ Partial Public Class Principal
         ZipearDirectorio(Directorio, Destino, True)
         'Guardo en el archivo el directorio del Directorio.Ese directorio no se mapea desde el Zip
         RutaArchivoTemp = IO.Path.GetTempPath() & "RootDir.txt"
-        myStream = System.IO.File.OpenWrite(RutaArchivoTemp)
+        myStream = System.IO.File.Create(RutaArchivoTemp)
         SW1 = New System.IO.StreamWriter(myStream, System.Text.ASCIIEncoding.ASCII)
         SW1.WriteLine(Directorio)
         SW1.Close()

@@ -331,7 +331,7 @@ Partial Public Class ResumenMatriz
     End Function
     Public Sub ConceptoTexto(Concepto As String)
         Dim Nombre_Archivo_Desti As String = Variables_Globales.Path + "\Concepto.Gen"
-        Dim ot As Stream = File.OpenWrite(Nombre_Archivo_Desti)
+        Dim ot As Stream = File.Create(Nombre_Archivo_Desti)
         ' Non-ASCII characters are written as '?' by the ASCII encoding.
         Dim ofs As New StreamWriter(ot, System.Text.Encoding.ASCII)
         ofs.WriteLine(Concepto)
