@@ -1122,6 +1122,11 @@ Public Class DisenoTests
         ClicX(c, 5, 5, 3)
         Dim menu As ContextMenuStrip = CType(GetType(DevExpress.XtraBars.PopupMenu).GetField("menu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m.PopupMenu2), ContextMenuStrip)
         Dim item As ToolStripItem = menu.Items.OfType(Of ToolStripItem)().First(Function(i) i.Text = opcion)
+        ' The pointer moves onto the item before the click, as the user's does: the menu clicks the item under it.
+        Dim pantalla As IntPtr = XOpenDisplay(IntPtr.Zero)
+        XSendEvent(pantalla, menu.Handle, False, IntPtr.Zero, New XEventoDeRaton With {.Tipo = 6, .Ventana = menu.Handle, .X = item.Bounds.X + 5, .Y = item.Bounds.Y + 5, .MismaPantalla = 1})
+        XCloseDisplay(pantalla)
+        Esperar()
         ClicX(menu, item.Bounds.X + 5, item.Bounds.Y + 5)
     End Sub
 
