@@ -92,10 +92,10 @@ Module Conexiones_Fox
     ''' Estado is only ever set to False here, so callers must pass True in. The returned reader
     ''' keeps Cn busy until it is closed.
     ''' </summary>
-    Public Sub Llenar_DataReader(ByRef Dr As OleDb.OleDbDataReader, ByVal Cn As OleDb.OleDbConnection, ByVal SqlStmt As String, Optional ByRef Estado As Boolean = True)
+    Public Sub Llenar_DataReader(ByRef Dr As OleDb.OleDbDataReader, ByVal Cn As OleDb.OleDbConnection, ByVal SqlStmt As String, Optional ByRef Estado As Boolean = True, Optional ByVal Comportamiento As CommandBehavior = CommandBehavior.Default)
         Dim CmdDR As OleDb.OleDbCommand = New OleDb.OleDbCommand(SqlStmt, Cn)
         Try
-            Dr = CmdDR.ExecuteReader
+            Dr = CmdDR.ExecuteReader(Comportamiento)
             CmdDR.Dispose()
             CmdDR = Nothing
         Catch ex As Exception
@@ -238,18 +238,9 @@ Module Conexiones_Fox
         directorio = Obtener_Directorio_Opus()
         Fox_Conexion_Nueva(directorio, cn, Estado)
         sqlstmt = "SELECT nombre,directorio FROM cucb ORDER BY nombre"
-        Try
-            Dim CmdDR As New OleDb.OleDbCommand(sqlstmt, cn)
-            ' Closing the returned reader also closes cn.
-            Dr = CmdDR.ExecuteReader(CommandBehavior.CloseConnection)
-            CmdDR.Dispose()
-        Catch ex As Exception
-            cn.Close()
-            Titulo(1) = "Llenar DataReader"
-            Titulo(2) = ex.ToString
-            mensaje = Centrar_MsgBox(Titulo, 2)
-            Opcion = MsgBox(mensaje, MsgBoxStyle.Critical, "ERROR INESPERADO")
-        End Try
+        ' Closing the returned reader also closes cn.
+        Llenar_DataReader(Dr, cn, sqlstmt, Estado, CommandBehavior.CloseConnection)
+        If Not Estado Then cn.Close()
         Return Dr
     End Function
     Public Sub Crear_Tabla_Nueva(ByRef cn As OleDb.OleDbConnection, ByVal Nombre_Tabla As String)
