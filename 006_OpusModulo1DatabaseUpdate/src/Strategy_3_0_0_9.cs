@@ -87,8 +87,8 @@ namespace Opus.Modulo1.DatabaseUpdate
                 UniqueConn.Connection.Open();
             cmd.CommandText = UPDATE_CMD;
 
-            cmd.Parameters.AddWithValue("CapacidadProducto", datos.CapacidadProducto);
-            cmd.Parameters.AddWithValue("ProduccionEstimadaHora", datos.ProduccionEstimadaHora);
+            cmd.Parameters.AddWithValue("CapacidadProducto", (object)datos.CapacidadProducto ?? DBNull.Value);
+            cmd.Parameters.AddWithValue("ProduccionEstimadaHora", (object)datos.ProduccionEstimadaHora ?? DBNull.Value);
             cmd.Parameters.AddWithValue("Oid", datos.Oid);
 
             cmd.ExecuteNonQuery();
@@ -100,10 +100,9 @@ namespace Opus.Modulo1.DatabaseUpdate
             var datos = new Equipo.DatosEquipo();
 
             datos.Oid = Convert.ToInt32(row["Oid"]);
-            // Convert.ToDecimal throws on DBNull, yet the query allows one of the two columns to
-            // be null.
-            datos.ProduccionEstimadaHora = Convert.ToDecimal(row["ProduccionEstimadaHora"]);
-            datos.CapacidadProducto = Convert.ToDecimal(row["CapacidadProducto"]);
+            // The query allows one of the two columns to be null; a null one stays null.
+            datos.ProduccionEstimadaHora = row.IsNull("ProduccionEstimadaHora") ? (decimal?)null : Convert.ToDecimal(row["ProduccionEstimadaHora"]);
+            datos.CapacidadProducto = row.IsNull("CapacidadProducto") ? (decimal?)null : Convert.ToDecimal(row["CapacidadProducto"]);
 
             return datos;
         }

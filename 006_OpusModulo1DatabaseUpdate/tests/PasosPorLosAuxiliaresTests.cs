@@ -75,6 +75,25 @@ namespace Opus.Modulo1.DatabaseUpdate.Tests
         }
 
         [Fact]
+        public void PositionsWithOnlyOneOfCapacityAndProductionKeepTheOtherEmpty()
+        {
+            // 012 makes no ModuloUno schema: the two tables of the step are made here.
+            baseDeDatos.Consulta("CREATE SCHEMA ModuloUno; " +
+                "CREATE TABLE ModuloUno.ConfigDecimales (Oid int, DecimalesCantidadRebCarg int, DecimalesCampoPotencia int); " +
+                "CREATE TABLE ModuloUno.Posicion (Oid int, CapacidadProducto numeric, ProduccionEstimadaHora numeric); " +
+                "INSERT INTO ModuloUno.ConfigDecimales VALUES (2, 4, 0); " +
+                "INSERT INTO ModuloUno.Posicion VALUES (1, 2.5, 10), (2, 3, NULL), (3, NULL, 7.25), (4, NULL, NULL)");
+
+            updater.Run(new Strategy_3_0_0_9());
+
+            var posiciones = baseDeDatos.Consulta("SELECT * FROM ModuloUno.Posicion ORDER BY Oid").Rows;
+            Assert.Equal(new object[] { 2.5m, 3m, DBNull.Value, DBNull.Value }, posiciones.Cast<DataRow>().Select(p => p["CapacidadProducto"]));
+            Assert.Equal(new object[] { 10m, DBNull.Value, 7.25m, DBNull.Value }, posiciones.Cast<DataRow>().Select(p => p["ProduccionEstimadaHora"]));
+            var decimales = baseDeDatos.Consulta("SELECT * FROM ModuloUno.ConfigDecimales").Rows[0];
+            Assert.Equal(new object[] { 6, 2 }, new[] { decimales["DecimalesCantidadRebCarg"], decimales["DecimalesCampoPotencia"] });
+        }
+
+        [Fact]
         public void ExpressionsWithAShortExchangeRateFactorLetTheStepEnd()
         {
             baseDeDatos.Consulta("INSERT INTO MonedaUtilizada (Oid, AliasSuperMoneda1) VALUES (1, 'USD'); " +

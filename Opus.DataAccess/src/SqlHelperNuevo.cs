@@ -88,8 +88,8 @@ namespace Opus.DataAccess
         public class DatosEquipo
         {
             public int Oid { get; set; }
-            public decimal CapacidadProducto { get; set; }
-            public decimal ProduccionEstimadaHora { get; set; }
+            public decimal? CapacidadProducto { get; set; }
+            public decimal? ProduccionEstimadaHora { get; set; }
         }
     }
 
