@@ -94,6 +94,35 @@ namespace Opus.Modulo1.DatabaseUpdate.Tests
         }
 
         [Fact]
+        public void TheFsrTemplateHoldsTheInputSheetWithTheSumOfEachChapter()
+        {
+            var libro = SpreadsheetGear.Factory.GetWorkbook();
+            libro.Worksheets[0].Name = "Capitulos";
+            libro.Worksheets[0].Cells["A1"].Value = "Obra";
+            libro.Worksheets[0].Cells["A2"].Value = "Equipo";
+            var obra = libro.Worksheets.Add();
+            obra.Name = "Obra";
+            obra.Cells["A1"].Value = 1.5;
+            obra.Cells["B3"].Value = 2.0;
+            var equipo = libro.Worksheets.Add();
+            equipo.Name = "Equipo";
+            equipo.Cells["C2"].Value = 5.0;
+            baseDeDatos.Consulta("INSERT INTO AlmacenDocumento VALUES (1, decode('" + BitConverter.ToString(libro.ToByteArray()).Replace("-", "") +
+                "', 'hex'), 'NOPNO6. FsR obra', 1, 0)");
+            var inicio = DateTime.Now;
+
+            updater.Run(new Strategy_3_0_0_33());
+
+            // The step saves the template in a new folder of the temporary folder, in a folder named after the view.
+            var plantilla = Directory.GetDirectories(Path.GetTempPath()).Select(d => Path.Combine(d, AccionesRapidas.CAPTURA_DE_FSR, "06, FSR a utilizar.xlsx"))
+                .Single(f => File.Exists(f) && File.GetLastWriteTime(f) >= inicio.AddSeconds(-1));
+            var hoja = SpreadsheetGear.Factory.GetWorkbook(plantilla).Worksheets[0];
+            Assert.Equal("Datos de Ingreso", hoja.Name);
+            Assert.Equal(new object[] { "Obra", 3.5, "Equipo", 5.0 },
+                new[] { hoja.Cells["A1"].Value, hoja.Cells["B1"].Value, hoja.Cells["A2"].Value, hoja.Cells["B2"].Value });
+        }
+
+        [Fact]
         public void ExpressionsWithAShortExchangeRateFactorLetTheStepEnd()
         {
             baseDeDatos.Consulta("INSERT INTO MonedaUtilizada (Oid, AliasSuperMoneda1) VALUES (1, 'USD'); " +
