@@ -518,12 +518,12 @@ Err:
 
     ''' <summary>
     ''' Builds the set of files still in use: every image in DatosImagenes plus every picture box
-    ''' image. Each is keyed by its full path.
+    ''' image. Each is keyed by its full path, and an image that two items share is listed once.
     ''' </summary>
     Private Sub ArmaColeccionDepurar()
         For Each m In DatosImagenes
             ItImagenes = CType(m, DatosImagenesItems)
-            coleccionDepurar.Add(DirectorioMatrices & "\" & ItImagenes.imagen, DirectorioMatrices & "\" & ItImagenes.imagen)
+            If Not coleccionDepurar.Contains(DirectorioMatrices & "\" & ItImagenes.imagen) Then coleccionDepurar.Add(DirectorioMatrices & "\" & ItImagenes.imagen, DirectorioMatrices & "\" & ItImagenes.imagen)
         Next
         ArmaColeccionDepurarDesdeControles(Panel1)
     End Sub
@@ -576,6 +576,9 @@ Err:
     ''' per file and deletes nothing.
     ''' </summary>
     Private Sub Depura()
+        ' Both sets are built afresh on each click.
+        coleccionDepurar.Clear()
+        coleccionArchivos.Clear()
 
         ArmaColeccionDepurar()
 

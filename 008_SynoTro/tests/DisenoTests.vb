@@ -114,6 +114,11 @@ Public Class DisenoTests
         Correr("DisenoTests.FormulaDeUnaLista")
     End Sub
 
+    <Fact>
+    Public Sub Depurar_lista_una_vez_cada_archivo_sin_uso_tambien_la_segunda_vez()
+        Correr("DisenoTests.DepurarDosVeces")
+    End Sub
+
 #Region "Scenarios"
 
     ''' <summary>
@@ -988,6 +993,51 @@ Public Class DisenoTests
                                         End Sub)
             Assert.Equal("REDONDEAR(LARGO*2;0)", lista.AccessibleDescription)
             Assert.Matches("^REDONDEAR\(\d+\*2;0\)$", lista.AccessibleName)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Depurar, clicked twice, on a template whose list has one picture for two of its items and a picture that nothing
+    ''' uses: the second click names the same files as the first, the unused picture among them, each once.
+    ''' </summary>
+    Public Sub DepurarDosVeces()
+        Dim plantilla As String = Entorno.Preparar()
+        Dim imagen As String = IO.Path.Combine(Entorno.Carpeta, "Ladrillo.jpg")
+        IO.File.WriteAllText(imagen, "jpg")
+        IO.File.WriteAllText(IO.Path.Combine(plantilla.Replace("\", "/"), "Sobra.jpg"), "jpg")
+        ' Each "Voy a borrar" message is noted and accepted.
+        Dim avisos As New List(Of String)
+        Dim vistos As New HashSet(Of Form)
+        Dim reloj As New Timer With {.Interval = 100}
+        AddHandler reloj.Tick, Sub()
+                                   For Each a As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm" AndAlso x.Visible AndAlso Not vistos.Contains(x)).ToList()
+                                       If Not TextoDelMensaje(a).StartsWith("Voy a borrar") Then Continue For
+                                       vistos.Add(a)
+                                       avisos.Add(IO.Path.GetFileName(TextoDelMensaje(a).Replace("\", "/")))
+                                       a.DialogResult = DialogResult.OK
+                                   Next
+                               End Sub
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim primera, segunda As String
+            Disenar(f, plantilla, False, Sub(m)
+                                             Soltar(m, m.Panel1, m.NavBarComboBox, 20, 20)
+                                             Dim lista As Control = Hijos(m.Panel1).First()
+                                             ' What the list's item editor does on Aceptar for each item given a picture.
+                                             m.InsertarImagenItem(imagen.Replace("/", "\"), CInt(lista.Name), 0)
+                                             m.InsertarImagenItem(imagen.Replace("/", "\"), CInt(lista.Name), 1)
+                                             reloj.Start()
+                                             m.btnDepurar.PerformClick()
+                                             primera = String.Join(",", avisos)
+                                             avisos.Clear()
+                                             m.btnDepurar.PerformClick()
+                                             segunda = String.Join(",", avisos)
+                                             reloj.Stop()
+                                         End Sub)
+            Assert.Contains("Sobra.jpg", primera.Split(","c))
+            Assert.Equal(primera, segunda)
             f.Close()
         End Using
     End Sub
