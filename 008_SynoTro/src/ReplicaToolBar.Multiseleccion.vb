@@ -151,6 +151,8 @@ Err_Executed:
                 ComboMultiSelect.DropDownStyle = ComboBoxStyle.DropDownList
             End If
 
+            ' Taken off first, so the combo keeps one click handler however often this runs.
+            If Not IsNothing(ComboMultiSelect) Then RemoveHandler ComboMultiSelect.Click, AddressOf ControlMulti_Click
             If Not IsNothing(ComboMultiSelect) Then AddHandler ComboMultiSelect.Click, AddressOf ControlMulti_Click
         Catch ex As Exception : End Try
     End Sub
@@ -169,6 +171,7 @@ Err_Executed:
 
     Public Sub ControlMulti_Click(sender As Object, e As EventArgs)
         On Error GoTo Err_Executed
+        RemoveHandler ComboMultiSelect.Click, AddressOf ControlMulti_Click
         AddHandler ComboMultiSelect.Click, AddressOf ControlMulti_Click
         Verifica_MultiSelect()
         Exit Sub

@@ -63,6 +63,11 @@ Public Class UsoTests
     End Sub
 
     <Fact>
+    Public Sub La_seleccion_multiple_cerrada_atiende_cada_clic_una_vez()
+        Correr("UsoTests.ClicsEnLaSeleccionMultiple")
+    End Sub
+
+    <Fact>
     Public Sub Los_ultimos_valores_y_los_guardados_vuelven_al_formulario()
         Correr("UsoTests.ValoresDelFormulario")
     End Sub
@@ -432,6 +437,32 @@ Public Class UsoTests
         Assert.Equal("10", CStr(largo))
         Assert.Equal("BLOCK15", CStr(clave))
         Assert.True(visible, "la hoja de cálculo a la vista")
+    End Sub
+
+    ''' <summary>
+    ''' The multiple selection's list shown and closed by a click elsewhere (the mortar check), then its combo clicked again
+    ''' and again: the combo keeps the one handler of its clicks that it got when the list closed, and each click runs it once.
+    ''' </summary>
+    Public Sub ClicsEnLaSeleccionMultiple()
+        Dim plantilla As String = Uso.Preparar()
+        Dim manejadores As New List(Of Integer)
+        Using f As Principal = Abrir()
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Dim extras As ComboBox = CType(Uso.Buscar(r, "9"), ComboBox)
+                                            r.ComboBox_DropDown(extras, EventArgs.Empty)
+                                            Dim clic As Reflection.MethodInfo = GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                            clic.Invoke(Uso.Buscar(r, "4"), New Object() {EventArgs.Empty})
+                                            manejadores.Add(Uso.ClicsAtendidos(extras))
+                                            For i As Integer = 1 To 6
+                                                clic.Invoke(extras, New Object() {EventArgs.Empty})
+                                            Next
+                                            manejadores.Add(Uso.ClicsAtendidos(extras))
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Assert.Equal({1, 1}, manejadores)
     End Sub
 
     ''' <summary>
@@ -942,6 +973,14 @@ Friend Module Uso
         t.TreeView1.SelectedNode = n
         t.popupContainerEdit1.Text = n.Text
     End Sub
+
+    ''' <summary>How many handlers the control's Click runs.</summary>
+    Public Function ClicsAtendidos(ByVal c As Control) As Integer
+        Dim clave As Object = GetType(Control).GetField("ClickEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Dim eventos As System.ComponentModel.EventHandlerList = CType(GetType(System.ComponentModel.Component).GetProperty("Events", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(c), System.ComponentModel.EventHandlerList)
+        Dim d As [Delegate] = eventos(clave)
+        Return If(d Is Nothing, 0, d.GetInvocationList().Length)
+    End Function
 
     ''' <summary>The first page's values and the tree's node: "Largo Alto Material ConMortero Acabado".</summary>
     Public Function Valores(ByVal r As ReplicaToolBar) As String
