@@ -119,9 +119,9 @@ Partial Public Class ReplicaToolBar
     Public Sub HP_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         ' Verificamos que se haya presionado (al mover el cursor) el botón izquierdo del 
         ' mouse
-        If e.Button = System.Windows.Forms.MouseButtons.Left AndAlso Not IsNothing(info) AndAlso Not IsNothing(info.Node) Then
+        If e.Button = System.Windows.Forms.MouseButtons.Left AndAlso Not IsNothing(dragStartHitInfo) AndAlso Not IsNothing(dragStartHitInfo.Node) Then
             Dim dragSize As Size = SystemInformation.DragSize
-            Dim dragRect As Rectangle = New Rectangle(New Point(CInt(info.MousePoint.X - dragSize.Width / 2), CInt(dragStartHitInfo.MousePoint.Y - dragSize.Height / 2)), dragSize)
+            Dim dragRect As Rectangle = New Rectangle(New Point(CInt(dragStartHitInfo.MousePoint.X - dragSize.Width / 2), CInt(dragStartHitInfo.MousePoint.Y - dragSize.Height / 2)), dragSize)
 
             ' The drag begins only once the cursor leaves a system drag-size rectangle, so a small
             ' movement during a click does not start one.

@@ -54,6 +54,10 @@ Public Class HojaTests
         Correr("HojaTests.ExportarLaHoja")
     End Sub
 
+    <Fact> Public Sub Un_renglon_de_la_hoja_se_arrastra_sin_haber_soltado_antes()
+        Correr("HojaTests.ArrastrarUnRenglon")
+    End Sub
+
 #Region "Scenarios"
 
     ''' <summary>
@@ -563,6 +567,41 @@ Public Class HojaTests
         Assert.True(New IO.FileInfo(xls).Length > 0)
     End Sub
 
+    ''' <summary>
+    ''' A row of the sheet pressed with the left button, then the mouse moved off it, starts the drag of the rows
+    ''' selected, though nothing was dropped on the sheet before; letting the button go ends it.
+    ''' </summary>
+    Public Sub ArrastrarUnRenglon()
+        Dim inicio As String = CarpetaDeInicio()
+        Plantilla(inicio, "Presupuesto.ens", ControlDe("HP", 1, 0, 10, 10, "1", 300, 760))
+        Dim arrastrando As Boolean = False
+        Using f As Principal = Abrir()
+            Utilizar(f, "Presupuesto", Sub(v)
+                                           Dim r As ReplicaToolBar = CType(v, ReplicaToolBar)
+                                           r.btnInsertarMismoNivelHP.PerformClick()
+                                           Renglon(arbolHP.FocusedNode, "C1", "Excavación", 3, 12.5)
+                                           Esperar()
+                                           Dim punto As Drawing.Point = Enumerable.Range(0, arbolHP.Height).Select(Function(y) New Drawing.Point(60, y)).First(Function(p) arbolHP.GetHitInfo(p).Node IsNot Nothing)
+                                           Dim enElMovimiento As Boolean = True
+                                           Dim reloj As New Timer With {.Interval = 500}
+                                           AddHandler reloj.Tick, Sub()
+                                                                      reloj.Stop()
+                                                                      arrastrando = enElMovimiento
+                                                                      If arrastrando Then Soltar(arbolHP)
+                                                                  End Sub
+                                           reloj.Start()
+                                           DisenoTests.Raton(arbolHP, "OnMouseDown", MouseButtons.Left, punto.X, punto.Y)
+                                           DisenoTests.Raton(arbolHP, "OnMouseMove", MouseButtons.Left, punto.X + 40, punto.Y + 40)
+                                           enElMovimiento = False
+                                           Esperar(800)
+                                           reloj.Dispose()
+                                           v.Close()
+                                       End Sub)
+            f.Close()
+        End Using
+        Assert.True(arrastrando)
+    End Sub
+
 #End Region
 
 #Region "What the scenarios are made of"
@@ -735,6 +774,15 @@ Public Class HojaTests
             String.Join(vbLf, "0", "LINE", "5", "A3", "8", "EJES", "10", "0", "20", "5", "11", "3", "21", "9", "0", "ENDSEC", "0", "EOF") & vbLf)
         Return ruta
     End Function
+
+    ''' <summary>The left button let go over the control, as the X server tells it.</summary>
+    Private Shared Sub Soltar(ByVal c As Control)
+        Dim conexion As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim e As New XEventoDeRaton With {.Tipo = 5, .Enviado = 1, .Pantalla = conexion, .Ventana = c.Handle, .Raiz = XDefaultRootWindow(conexion), .Estado = &H100UI, .Boton = 1UI, .MismaPantalla = 1}
+        XSendEvent(conexion, c.Handle, True, New IntPtr(8), e)
+        XFlush(conexion)
+        XCloseDisplay(conexion)
+    End Sub
 
     ''' <summary>Clicks each control at its point, one after another, as the mouse does (moved there, pressed, let go),
     ''' while the program goes on handling its messages.</summary>
