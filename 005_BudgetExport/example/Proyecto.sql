@@ -8,12 +8,12 @@ INSERT INTO MonedaPropuesta (MonedaPropuestaId, Indice, Nombre, Abreviacion, Sim
   (2, 1, 'Pesos', 'MN', '$', 'centavos', 1),
   (3, 2, 'Dólares', 'USD', 'US$', 'cents', 17.5);
 INSERT INTO HojaDePresupuesto (HojaDePresupuestoId, CantidadesEnAgrupadores) VALUES (1, true);
-INSERT INTO ProyectoPropuesta (ProyectoPropuestaId, Nombre, Autor, Descripcion, FechaCreacion, FechaFinProyecto,
+INSERT INTO ProyectoPropuesta (ProyectoPropuestaId, Nombre, Autor, Descripcion, FechaCreacion, FechaInicioProyecto, FechaFinProyecto,
   ConcursoFechaDeConcurso, ConcursoNumero, Calle, Ciudad, CalculosNombreImpuesto, CalculosPorcentajeImpuesto,
   IndirectoOficina, IndirectoCampo, Financiamiento, Utilidad, CargosAdicionales, OtrosPorcentajes,
   CalculosDecimalesEnCostos, CalculosDecimalesEnCantidadesMatrices, CalculosDecimalesEnCantidadesPresupuesto,
   CalculosDecimalesEnPorcentajes, CalculosDecimalesEnEscalatoria, MonedaBaseId, Moneda1Id, Moneda2Id, HojaDePresupuestoId)
-  VALUES (1, 'Casa habitación', 'Ing. Laura Méndez', 'Casa habitación de dos niveles', '2024-02-01', '2024-09-30',
+  VALUES (1, 'Casa habitación', 'Ing. Laura Méndez', 'Casa habitación de dos niveles', '2024-02-01', '2024-03-01', '2024-09-30',
   '2024-02-20', 'LO-009-2024', 'Av. Juárez 120', 'Puebla', 'IVA', 16, 'Indirectos de oficina', 'Indirectos de campo',
   'Financiamiento', 'Utilidad', 'Cargos adicionales', 0, 2, 4, 3, 2, 2, 1, 2, 3, 1);
 INSERT INTO Cliente (ClienteId, Nombre, Division1, Division2, Division3, Division4) VALUES

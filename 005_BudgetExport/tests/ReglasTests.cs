@@ -34,6 +34,9 @@ namespace BudgetExport.Tests
             Assert.Equal("Casa habitación de dos niveles", Texto(c, "OBRDES"));
             Assert.Equal("Ing. Laura Méndez", Texto(c, "AUTOR"));
             Assert.Equal(new DateTime(2024, 2, 1), c["OBRFEC"]);
+            // The works run from the project's start to its end.
+            Assert.Equal(new DateTime(2024, 3, 1), c["OBRFINI"]);
+            Assert.Equal(new DateTime(2024, 9, 30), c["OBRFTER"]);
             Assert.Equal("LO-009-2024", Texto(c, "CONNUM"));
             Assert.Equal("Inmobiliaria del Centro", Texto(c, "DEPREN1"));
             Assert.Equal("Compras", Texto(c, "DEPREN5"));

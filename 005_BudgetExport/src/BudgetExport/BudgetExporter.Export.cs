@@ -336,7 +336,7 @@ namespace BudgetExport
             // table.
             tablaC.AUTOR = GetStringValue(LoadProjectTable(), "Autor");
             tablaC.OBRFEC = GetDateValue(LoadProjectTable(), "FechaCreacion");
-            tablaC.OBRFINI = GetDateValue(LoadProjectTable(), "FechaFinProyecto");
+            tablaC.OBRFINI = GetDateValue(LoadProjectTable(), "FechaInicioProyecto");
             tablaC.OBRFTER = GetDateValue(LoadProjectTable(), "FechaFinProyecto");
             tablaC.OBRDES = GetStringValue(LoadProjectTable(), "Descripcion");
             tablaC.CONFEC = GetDateValue(LoadProjectTable(), "ConcursoFechaDeConcurso");

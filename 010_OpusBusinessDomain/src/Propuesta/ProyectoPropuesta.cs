@@ -18,6 +18,7 @@ namespace Opus.BusinessDomain.Propuesta
         public virtual string Autor { get; set; }
         public virtual string Descripcion { get; set; }
         public virtual DateTime? FechaCreacion { get; set; }
+        public virtual DateTime? FechaInicioProyecto { get; set; }
         public virtual DateTime? FechaFinProyecto { get; set; }
         public virtual DateTime? ConcursoFechaDeConcurso { get; set; }
         public virtual string ConcursoNumero { get; set; }
