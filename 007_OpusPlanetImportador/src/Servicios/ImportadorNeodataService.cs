@@ -42,7 +42,8 @@ namespace Opus.Planet.Importador.Servicios
             }
             catch(Exception)
             {
-                this.Importar();
+                // One more try at the window; a second failure goes to the caller.
+                this.MuestraInforme();
             }
 
             var importador = new ImportadorNeodata(this.obraOpus, this.rutaObraOPUS, this.infoConexion);
