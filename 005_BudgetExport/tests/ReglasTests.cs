@@ -212,5 +212,11 @@ namespace BudgetExport.Tests
             Assert.Equal("Obra_1", sanea.Invoke(form, new object[] { "Obra_1" }));
             Assert.Equal("Torre_A__fase_2_", sanea.Invoke(form, new object[] { "Torre A (fase 2)" }));
         }
+
+        [Fact]
+        public void TheObraLocationIsTheProjectStreetAndCity()
+        {
+            Assert.Equal("Av. Juárez 120, Puebla", Texto(Assert.Single(Filas("C")), "OBRUBI"));
+        }
     }
 }

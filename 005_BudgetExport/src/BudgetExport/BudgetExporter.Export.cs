@@ -347,8 +347,10 @@ namespace BudgetExport
             tablaC.DECPORCE = GetIntValue(LoadProjectTable(), "CalculosDecimalesEnPorcentajes");
             tablaC.TITIVA = GetStringValue(LoadProjectTable(), "CalculosNombreImpuesto");
             tablaC.Impuesto = GetDecimalValue(LoadProjectTable(), "CalculosPorcentajeImpuesto");
+            // The obra has one location field: the street, then the city ("Calle, Ciudad"); an
+            // empty part leaves no comma.
             tablaC.OBRUBI = GetStringValue(LoadProjectTable(), "Calle");
-            tablaC.OBRUBI = GetStringValue(LoadProjectTable(), "Ciudad");
+            tablaC.OBRUBI = (tablaC.OBRUBI + ", " + GetStringValue(LoadProjectTable(), "Ciudad")).Trim(' ', ',');
         }
     }
 }
