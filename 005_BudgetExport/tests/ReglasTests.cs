@@ -1,7 +1,11 @@
 using System;
 using System.Data;
+using System.IO;
 using System.Linq;
 using System.Reflection;
+using DevExpress.XtraEditors;
+using Jalrerex.Commons.Services.Utility.DataBaseManagement;
+using Npgsql;
 using OpusExport;
 using Xunit;
 using static BudgetExport.Tests.Entorno;
@@ -217,6 +221,36 @@ namespace BudgetExport.Tests
         public void TheObraLocationIsTheProjectStreetAndCity()
         {
             Assert.Equal("Av. Juárez 120, Puebla", Texto(Assert.Single(Filas("C")), "OBRUBI"));
+        }
+
+        [Fact]
+        public void AConceptLineWithItsOwnOverheadsButNoResourceIsExported()
+        {
+            string obra = Path.Combine(Carpeta, "Limpieza");
+            Directory.CreateDirectory(obra);
+            foreach (var archivo in Directory.GetFiles(Obra))
+                File.Copy(archivo, Path.Combine(obra, Path.GetFileName(archivo)));
+            string conexion = SQLServerConnectionStringFactory.Create(new InfoConexion("localhost", "opus", "opus", false), Base);
+            using (var connection = new NpgsqlConnection(conexion))
+            {
+                connection.Open();
+                new NpgsqlCommand("INSERT INTO RenglonDePresupuesto (RenglonDePresupuestoId, HojaDePresupuestoId, RenglonPadreId, ClaveDeRenglon, " +
+                    "Descripcion, TipoRenglonPresupuesto, Indice, Nivel, Cantidad, ExpresionCantidad, PrecioUnitario, PrecioUnitarioMonedaNacional, " +
+                    "PrecioUnitarioMonedaExtranjera, Comentarios, TipoDePieDePrecios, FechaInicio, FechaFin, CantidadProgramada, TotalProgramado, " +
+                    "DiasCalendario, DiasTrabajables, Familia) VALUES (207, 1, 205, 'LIM-01', 'Limpieza final', 2, 2, 1, 1, '1', 500, 500, 0, '', 1, " +
+                    "'2024-04-20', '2024-04-30', 1, 500, 10, 9, '')", connection).ExecuteNonQuery();
+                try
+                {
+                    var exporter = new BudgetExporter();
+                    Invoca(exporter, "InitializeReport", "", "CASA_R_O_2", obra, new LabelControl(), conexion);
+                    exporter.Export();
+                    Assert.Equal("-", exporter.GetResources().Single(l => l.Oid == 207).Pre_signo);
+                }
+                finally
+                {
+                    new NpgsqlCommand("DELETE FROM RenglonDePresupuesto WHERE RenglonDePresupuestoId = 207", connection).ExecuteNonQuery();
+                }
+            }
         }
     }
 }

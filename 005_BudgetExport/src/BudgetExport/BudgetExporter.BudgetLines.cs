@@ -166,10 +166,9 @@ namespace BudgetExport
             {
                 // A parent that holds kind 0 children is marked with "*".
                 parent.Pre_signo = "*";
-                if (Convert.ToBoolean(row["TipoDePieDePrecios"]))
+                // A line without a resource has no section to take its own overheads.
+                if (Convert.ToBoolean(row["TipoDePieDePrecios"]) && resource != null)
                 {
-                    // resource is dereferenced here without a null check, so this branch expects
-                    // the row to have resolved a resource.
                     TablaN section = FindSectionById(resource.Oid);
                     if (section != null)
                     {
