@@ -65,7 +65,7 @@ namespace Opus.Modulo1.DatabaseUpdate {
                                 new SqlParameter("CostoDirecto", r["VALUAMENSUAL"]));
                 // Moves the counter past the id just used so the next GetNextHi call does not hand
                 // it out again. Example: inserting id 40 stores 41.
-                sqlQuery = "UPDATE Hi SET idReferencia = " + (idClaveRecuso + 1) + " WHERE idReferencia = 'ClaveRecurso'";
+                sqlQuery = "UPDATE Hi SET Hi = " + (idClaveRecuso + 1) + " WHERE idReferencia = 'ClaveRecurso'";
                 this.EjecutaSQL(sqlQuery);
             }
         }
