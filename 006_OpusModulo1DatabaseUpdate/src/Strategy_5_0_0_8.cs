@@ -47,8 +47,7 @@ namespace Opus.Modulo1.DatabaseUpdate {
                     idPadre = idClaveRecuso;
                 }
 
-                // If the code is already taken, "1" is appended once. That new key is not checked
-                // again, so it can still collide.
+                // While the code is already taken, "1" is appended, so the key is always a free one.
                 var claveRecurso = this.ObtenerClaveValida(codigo);
 
                 // The id comes from the Hi counter instead of the identity column, so identity
@@ -88,14 +87,14 @@ namespace Opus.Modulo1.DatabaseUpdate {
         }
 
         /// <summary>
-        /// Returns the code unchanged when no ClaveRecurso row uses it, otherwise the code with "1"
-        /// appended. Example: "MO01" becomes "MO011".
+        /// Returns the code unchanged when no ClaveRecurso row uses it, otherwise the first free key
+        /// made by appending "1"s. Example: "MO01" becomes "MO011", or "MO0111" when that is taken too.
         /// </summary>
         private string ObtenerClaveValida(string claveRecuro) {
             var sqlQuery = "SELECT COUNT(1) FROM ClaveRecurso WITH(NOLOCK) WHERE ClaveRecurso = @ClaveRecurso";
             var cantidad = SqlHelperNuevo.GetDataTableFromSql(sqlQuery, null, new SqlParameter("ClaveRecurso", claveRecuro)).Rows[0][0].ToString().ConvertTo<int>();
 
-            return cantidad < 1 ? claveRecuro : claveRecuro + "1";
+            return cantidad < 1 ? claveRecuro : this.ObtenerClaveValida(claveRecuro + "1");
         }
 
         private int GetNextHi() {
