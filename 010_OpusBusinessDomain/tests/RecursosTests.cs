@@ -139,5 +139,18 @@ namespace Opus.BusinessDomain.Tests
             b.Unidad = new UnidadMedida("kg");
             Assert.NotEqual(a, b);
         }
+
+        [Fact]
+        public void FormulasSetTogetherAfterARecalculationAreParsedAnew()
+        {
+            var acero = Crear(TipoDeRecurso.Material, "ACE", 20m);
+            acero.SetFormulas(("CostoMonedaNacional * 2", null));
+            acero.RecalculaCostos(Info());
+            Assert.Equal(40m, acero.CostoUnitario);
+
+            acero.SetFormulas(("CostoMonedaNacional * 3", null));
+            acero.RecalculaCostos(Info());
+            Assert.Equal(60m, acero.CostoUnitario);
+        }
     }
 }

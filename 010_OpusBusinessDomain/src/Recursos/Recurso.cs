@@ -1395,12 +1395,14 @@ namespace Opus.BusinessDomain.Recursos
 
         /// <summary>
         /// The fields are written directly, so no notification is raised and the Compuesto rule is
-        /// not applied.
+        /// not applied. The parsed trees are cleared, so the next evaluation parses the new formulas.
         /// </summary>
         public virtual void SetFormulas((string, string) formulas)
         {
             formulaDeCostoUnitarioMn = formulas.Item1;
             formulaDeCostoUnitarioMe = formulas.Item2;;
+            expressionTreeMN = null;
+            expressionTreeME = null;
         }
 
         /// <summary>
