@@ -347,15 +347,19 @@ errores:
 
         ' Only rows whose RowState is Added, Modified or Deleted are sent to the database.
         ' Unchanged rows are not written.
-        dataAdapt.Update(DS, cabeza)
+        Try
+            dataAdapt.Update(DS, cabeza)
+        Finally
+            ' Also when the update fails, so that the connection is closed and the next save
+            ' starts from an empty table that it can add again.
+            SqlCerrarConexion(Conexión)
 
-        SqlCerrarConexion(Conexión)
+            Cerrar_DataSet(DS, True)
 
-        Cerrar_DataSet(DS, True)
-
-        ' Without this removal, the next call would fail at DS.Tables.Add because the table would
-        ' still belong to this DataSet.
-        DS.Tables.Remove(Conceptos1.TablaMapeo)
+            ' Without this removal, the next call would fail at DS.Tables.Add because the table would
+            ' still belong to this DataSet.
+            DS.Tables.Remove(Conceptos1.TablaMapeo)
+        End Try
     End Sub
 
 End Class
