@@ -30,8 +30,8 @@ manejaerror:
     End Sub
     Private Sub CerrarMatriz()
         Try
-            ' Reset on every call so the caller only sees True when the user chose Cancel or
-            ' closed the dialog.
+            ' Reset on every call so the caller only sees True when the user chose Cancel, closed
+            ' the dialog or the save failed.
             CancelarSalir = False
             If GuardarClic = False Then
                 Dim opcion As Integer
@@ -42,6 +42,11 @@ manejaerror:
                     Case MsgBoxResult.Yes
                         ' GuardarMatriz closes the form itself once the save succeeds.
                         GuardarMatriz()
+                        ' A failed save leaves GuardarClic False: the form stays open with its edits.
+                        If GuardarClic = False Then
+                            CancelarSalir = True
+                            Exit Sub
+                        End If
                         Eliminar_Archivos_Eliminados()
                         Dispose_Imagen(Panel1)
                     Case MsgBoxResult.No
@@ -66,7 +71,8 @@ manejaerror:
             ' auto-scrolling panel are relative to the scrolled view.
             Panel1.AutoScrollPosition = New Point(0, 0)
             Controles.main()
-            ' Set before Me.Close below, so Matriz_Closing does not ask to save a second time.
+            ' Set before Me.Close below, so Matriz_Closing does not ask to save a second time. The
+            ' Catch sets it back when a later step fails, so the form is not taken as saved.
             GuardarClic = True
             If GuardarImgResumen = True Then
                 Establece_Imagen_Resumen()
@@ -105,6 +111,7 @@ manejaerror:
             Dispose_Imagen(Panel1)
             Me.Close()
         Catch ex As Exception
+            GuardarClic = False
             Titulo(1) = "GuardarMatriz"
             Titulo(2) = ex.ToString
             mensaje = Centrar_MsgBox(Titulo, 2)
@@ -122,6 +129,11 @@ manejaerror:
                 Select Case opcion
                     Case MsgBoxResult.Yes
                         GuardarMatriz()
+                        ' A failed save leaves GuardarClic False: the form stays open with its edits.
+                        If GuardarClic = False Then
+                            e.Cancel = True
+                            Exit Sub
+                        End If
                         Eliminar_Archivos_Eliminados()
                         Dispose_Imagen(Panel1)
                     Case MsgBoxResult.No

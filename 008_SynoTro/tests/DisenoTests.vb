@@ -1277,6 +1277,49 @@ Public Class DisenoTests
 
 #End Region
 
+    <Fact>
+    Public Sub Un_guardado_que_falla_al_cerrar_deja_abierta_la_plantilla_y_se_puede_repetir()
+        Correr("DisenoTests.GuardadoQueFallaAlCerrar")
+    End Sub
+
+    ''' <summary>
+    ''' The template closed with Yes to saving while its table of resources refuses the rows: the error is shown and
+    ''' the designer stays open with its edits; once the table takes rows again, Guardar saves them and closes it.
+    ''' </summary>
+    Public Sub GuardadoQueFallaAlCerrar()
+        Dim plantilla As String = Entorno.Preparar()
+        Dim cn As System.Data.SqlServerCe.SqlCeConnection
+        SqlConexionNueva(plantilla & "\" & sqlFileName, cn, True)
+        Call New System.Data.SqlServerCe.SqlCeCommand("CREATE TRIGGER Rechazo BEFORE INSERT ON Genio BEGIN SELECT RAISE(ABORT, 'fila rechazada'); END", cn).ExecuteNonQuery()
+        SqlCerrarConexion(cn)
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Disenar(f, plantilla, False, Sub(m)
+                                             Soltar(m, m.Panel1, m.NavBarComboBox, 20, 20)
+                                             Dim lista As ComboBox = CType(Hijos(m.Panel1).First(), ComboBox)
+                                             lista.Items.Add("Tabique")
+                                             Asignar(m, lista, 0, "", "CEM")
+                                             ' Yes to saving the changes, No to keeping the resources, then the error.
+                                             Responder(Contestar(DialogResult.Yes))
+                                             Responder(Contestar(DialogResult.No))
+                                             Responder(Contestar(DialogResult.OK))
+                                             m.Close()
+                                             Assert.True(m.Visible)
+                                             SqlConexionNueva(plantilla & "\" & sqlFileName, cn, True)
+                                             Call New System.Data.SqlServerCe.SqlCeCommand("DROP TRIGGER Rechazo", cn).ExecuteNonQuery()
+                                             SqlCerrarConexion(cn)
+                                             Responder(Contestar(DialogResult.No))
+                                             m.MenuPGuardarMatriz.PerformClick()
+                                         End Sub)
+            SqlConexionNueva(plantilla & "\" & sqlFileName, cn, True)
+            Dim guardado As Object = New System.Data.SqlServerCe.SqlCeCommand("SELECT Concepto FROM Genio", cn).ExecuteScalar()
+            SqlCerrarConexion(cn)
+            Assert.Equal("CEM01", CStr(guardado).Trim())
+            f.Close()
+        End Using
+    End Sub
+
 End Class
 
 ''' <summary>
