@@ -69,10 +69,11 @@ Err_Evento:
                 YaEnColeccion = True
                 Resume Next
 
-            ' Error 5 is skipped and execution continues with the next statement. Whatever that
-            ' statement depended on is left as it was.
+            ' Error 5 is what the lookup raises when the control has no entry. The control then
+            ' starts from a blank entry, not from the entry of the control read before it.
             Case 5
 
+                ItControles = New DatosControlesItems
                 Resume Next
 
             Case Else

@@ -158,9 +158,10 @@ Err:
             Case 457
                 NoEsta = True
                 Resume Next
-            ' Error 5 is what a Collection lookup raises for a missing key. It is skipped and
-            ' execution continues.
+            ' Error 5 is what a Collection lookup raises for a missing key. The control then starts
+            ' from a blank entry, not from the entry of the control read before it.
             Case 5
+                ItControles = New DatosControlesItems
                 Resume Next
             Case Else
                 MsgBox("Estado_Control " & Err.Number & "   " & Err.Description, MsgBoxStyle.Critical, " ERROR INSEPERADO")

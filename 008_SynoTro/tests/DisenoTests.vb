@@ -1282,6 +1282,11 @@ Public Class DisenoTests
         Correr("DisenoTests.GuardadoQueFallaAlCerrar")
     End Sub
 
+    <Fact>
+    Public Sub Un_control_sin_datos_no_toma_los_de_otro_al_cambiar_su_estado()
+        Correr("DisenoTests.EstadoDeUnControlSinDatos")
+    End Sub
+
     ''' <summary>
     ''' The template closed with Yes to saving while its table of resources refuses the rows: the error is shown and
     ''' the designer stays open with its edits; once the table takes rows again, Guardar saves them and closes it.
@@ -1316,6 +1321,41 @@ Public Class DisenoTests
             Dim guardado As Object = New System.Data.SqlServerCe.SqlCeCommand("SELECT Concepto FROM Genio", cn).ExecuteScalar()
             SqlCerrarConexion(cn)
             Assert.Equal("CEM01", CStr(guardado).Trim())
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A quantity with no entry of its own among the controls' data, made enabled or not and visible or not while the
+    ''' entry last read is a title's (just renamed): the quantity's entry is its own, not a copy of the title's.
+    ''' </summary>
+    Public Sub EstadoDeUnControlSinDatos()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Dim nombres As New List(Of String)
+            Disenar(f, plantilla, False, Sub(m)
+                                             Soltar(m, m.Panel1, m.NavBarLabel, 20, 20)
+                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 80)
+                                             Dim titulo As Control = Hijos(m.Panel1).First(Function(c) c.Tag = "Label")
+                                             Dim cantidad As Control = Hijos(m.Panel1).First(Function(c) c.Tag = "TextBox")
+                                             For Each cambio As Action In {Sub() m.MenuCHabilitada.Checked = Not m.MenuCHabilitada.Checked,
+                                                                           Sub() m.MenuCVisible.Checked = Not m.MenuCVisible.Checked}
+                                                 Seleccionar(m, titulo)
+                                                 Responder(Sub(d)
+                                                               CType(d, DialogGroupBox).txtNombre.Text = "Encabezado" & nombres.Count
+                                                               Pulsar("Aceptar")(d)
+                                                           End Sub)
+                                                 m.MenuCCambiarNombre.PerformClick()
+                                                 ' The quantity becomes the control at hand without a new read of its entry, which is gone.
+                                                 DatosControles.Remove(cantidad.Name)
+                                                 m.control = cantidad
+                                                 cambio()
+                                                 nombres.Add(CType(DatosControles(cantidad.Name), DatosControlesItems).NombreUser & "")
+                                             Next
+                                         End Sub)
+            Assert.Equal({"", ""}, nombres)
             f.Close()
         End Using
     End Sub
