@@ -241,7 +241,7 @@ Public Class VisorCadSinExcel
     End Sub
 
     ''' <summary>
-    ''' Collects clicked points until a pick is cancelled. It returns the area in mode 1 and the
+    ''' Collects clicked points until a pick is cancelled. It returns the area in mode 2 (area) and the
     ''' perimeter in every other mode.
     ''' </summary>
     Private Sub Area_Puntos()
@@ -281,7 +281,7 @@ Public Class VisorCadSinExcel
         ' once by the same factor, so an area of 12 with factor 2.5 gives 30.
         dArea = dArea * BtnUpDown.EditValue
         dPerimetro = dPerimetro * BtnUpDown.EditValue
-        If StatusMedir = 1 Then
+        If StatusMedir = 2 Then
             Medicion = dArea
         Else
             Medicion = dPerimetro
@@ -383,8 +383,8 @@ Public Class VisorCadSinExcel
     End Sub
 
     Private Sub BtnPolilinea_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BtnPolilinea.ItemClick
-        ' Polyline picking is allowed in modes 1 and 2. Mode 1 returns the area and mode 2 the
-        ' perimeter (see Area_Puntos).
+        ' Polyline picking is allowed in modes 1 and 2. Mode 1 returns the perimeter and mode 2 the
+        ' area (see Area_Puntos).
         If StatusMedir <> 1 And StatusMedir <> 2 Then Exit Sub
         Area_Puntos()
     End Sub

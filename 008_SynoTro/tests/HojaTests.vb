@@ -106,6 +106,7 @@ Public Class HojaTests
                                                               Tuple.Create(lienzo, New Drawing.Point(CInt(4 * escala), CInt(1 * escala))))
                                                        visor.GridView1.FocusedRowHandle = 2
                                                        dibujo.ActionUtility.Feed(New VectorDraw.Geometry.gPoint(0, 0, 0), New VectorDraw.Geometry.gPoint(4, 0, 0), New VectorDraw.Geometry.gPoint(4, 3, 0), New VectorDraw.Geometry.gPoint(0, 3, 0), "")
+                                                       visor.BtnMedirArea.PerformClick()
                                                        visor.BtnPolilinea.PerformClick()
                                                        visor.BtnAceptar.PerformClick()
                                                    End Sub)
@@ -810,5 +811,30 @@ Public Class HojaTests
     End Sub
 
 #End Region
+
+    <Fact> Public Sub Una_polilinea_mide_su_longitud_en_modo_lineal_y_su_area_en_modo_area()
+        Correr("HojaTests.MedirUnaPolilinea")
+    End Sub
+
+    ''' <summary>
+    ''' The points (0,0), (4,0), (4,3), (0,3) picked with Polilínea, ended with Enter: Medir lineal takes their length, 11;
+    ''' Medir área the area they enclose, 12.
+    ''' </summary>
+    Public Sub MedirUnaPolilinea()
+        Dim medidas As New List(Of Double)
+        Using visor As New VisorCad
+            visor.Show()
+            Application.DoEvents()
+            Dim dibujo As VectorDraw.Professional.vdObjects.vdDocument = visor.VDrawPro.ActiveDocument.Document
+            For Each modo As DevExpress.XtraBars.BarButtonItem In {visor.BtnMedirLineal, visor.BtnMedirArea}
+                modo.PerformClick()
+                dibujo.ActionUtility.Feed(New VectorDraw.Geometry.gPoint(0, 0, 0), New VectorDraw.Geometry.gPoint(4, 0, 0), New VectorDraw.Geometry.gPoint(4, 3, 0), New VectorDraw.Geometry.gPoint(0, 3, 0), "")
+                visor.BtnPolilinea.PerformClick()
+                medidas.Add(visor.Medicion)
+            Next
+            visor.Close()
+        End Using
+        Assert.Equal({11.0, 12.0}, medidas)
+    End Sub
 
 End Class
