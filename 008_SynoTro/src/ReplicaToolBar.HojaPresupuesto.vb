@@ -48,8 +48,11 @@ Partial Public Class ReplicaToolBar
                     ItControles = DatosControles(IdControl)
                     If ItControles.Habilitado <> "True" Then
                         If Not CType(control, Tree).TreeView1.CheckBoxes Then
-                            Dim idElemento As String = CType(control, Tree).TreeView1.SelectedNode.Tag
-                            ActualizaySeteaCantidades(IdControl, idElemento, True, control.Enabled)
+                            ' A tree with no node chosen has no item to update.
+                            If Not IsNothing(CType(control, Tree).TreeView1.SelectedNode) Then
+                                Dim idElemento As String = CType(control, Tree).TreeView1.SelectedNode.Tag
+                                ActualizaySeteaCantidades(IdControl, idElemento, True, control.Enabled)
+                            End If
                         Else
                             FiltraTreeMultiselect(IdControl, CType(control, Tree).TreeView1.Nodes(0))
                         End If

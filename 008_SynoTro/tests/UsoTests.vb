@@ -718,6 +718,35 @@ Public Class UsoTests
 
 #End Region
 
+    <Fact>
+    Public Sub Generar_con_el_arbol_sin_nodo_elegido_muestra_el_resumen()
+        Correr("UsoTests.GenerarConElArbolSinNodo")
+    End Sub
+
+    ''' <summary>
+    ''' The finishes tree left with no node chosen: Generar shows the summary with the first page's resources, and none
+    ''' of the tree's.
+    ''' </summary>
+    Public Sub GenerarConElArbolSinNodo()
+        Dim plantilla As String = Uso.Preparar()
+        Dim resumen As String = ""
+        Using f As Principal = Abrir()
+            Responder(Uso.EnLaPlantilla(Sub(r)
+                                            Uso.Llenar(r, 10, 2.5, 1, False)
+                                            CType(Uso.Buscar(r, "6"), Tree).TreeView1.SelectedNode = Nothing
+                                            Responder(Sub(s)
+                                                          If TypeOf s Is ResumenMatriz Then resumen = String.Join(" ", Uso.Cantidades(CType(s, ResumenMatriz)).Keys.OrderBy(Function(k) k)) Else resumen = s.Text
+                                                          s.Close()
+                                                      End Sub)
+                                            r.btnGenerar.PerformClick()
+                                            r.Close()
+                                        End Sub))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        Assert.Equal("HERRAMIENTA LADRILLO OFICIAL REVOLVEDORA", resumen)
+    End Sub
+
 End Class
 
 ''' <summary>
