@@ -110,6 +110,7 @@ Public Class DlgObra
 
             If resp = MsgBoxResult.Yes Then
                 CrearObra()
+                If Estado = False Then Exit Sub
             Else
                 Exit Sub
             End If
@@ -134,6 +135,7 @@ Public Class DlgObra
             ' The name is stored upper-cased, which the case-insensitive lookup relies on; the folder keeps its case
             ' (the folders of this machine tell case apart).
             Copiar_Obra(OGV, DirOGV, TxtDirectorio.Text, TxtObraNueva.Text.ToUpper, Estado, True, True)
+            If Estado = False Then Exit Sub
 
             Lista_Obras = Nothing
             Dim r As OleDbDataReader = CargarObras()

@@ -386,4 +386,35 @@ Public Class ProyectosTests
         Assert.Contains("Dos", listado)
     End Sub
 
+    <Fact> Public Sub Una_obra_que_no_se_pudo_crear_no_queda_elegida()
+        Correr("ProyectosTests.Obra_nueva_en_una_carpeta_que_falta")
+    End Sub
+
+    ' The obra dialog (where an assembly is sent): a new obra in a folder whose parent is missing can't be made; the
+    ' dialog says so and stays open, with no obra chosen.
+    Public Sub Obra_nueva_en_una_carpeta_que_falta()
+        DirectorioOpus = OpusDePrueba(IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N")))
+        Dim aviso As String = ""
+        Dim elegida As String = "?"
+        Using dlg As New DlgObra
+            Responder(Sub(d)
+                          dlg.TxtObraNueva.Text = "NUEVA"
+                          dlg.TxtDirectorio.Text = DirectorioOpus & "\Obras\FALTA\NUEVA"
+                          ' "No existe la obra. ¿Desea crearla?", then "Imposible Crear Obra".
+                          Responder(Contestar(DialogResult.Yes))
+                          Responder(Sub(m)
+                                        aviso = DisenoTests.TextoDelMensaje(m)
+                                        m.DialogResult = DialogResult.OK
+                                    End Sub)
+                          dlg.BtnAbrir.PerformClick()
+                          elegida = dlg.obra
+                          dlg.btnCancelar.PerformClick()
+                      End Sub)
+            dlg.ShowDialog()
+        End Using
+        Assert.Equal(0, RespuestasPendientes)
+        Assert.Contains("no Existe", aviso)
+        Assert.Null(elegida)
+    End Sub
+
 End Class
