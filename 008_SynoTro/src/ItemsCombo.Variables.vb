@@ -528,7 +528,7 @@ VerError:
         ' The index only advances when no row is deleted, because DeleteRow shifts the following
         ' rows up into position i.
         While i < Conceptos1.gridView1.RowCount
-            If Not IsDBNull(Conceptos1.gridView1.GetDataRow(i).Item(3)) Then
+            If Not IsDBNull(Conceptos1.gridView1.GetDataRow(i).Item(3)) AndAlso Not IsDBNull(Conceptos1.gridView1.GetDataRow(i).Item(4)) Then
 
                 If Conceptos1.gridView1.GetDataRow(i).Item(3) = control And Conceptos1.gridView1.GetDataRow(i).Item(4) = item Then
                     Conceptos1.gridView1.DeleteRow(i)

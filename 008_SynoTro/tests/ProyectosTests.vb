@@ -390,6 +390,10 @@ Public Class ProyectosTests
         Correr("ProyectosTests.Obra_nueva_en_una_carpeta_que_falta")
     End Sub
 
+    <Fact> Public Sub Eliminar_un_item_con_un_recurso_sin_item_borra_y_renumera()
+        Correr("ProyectosTests.Eliminar_item_con_recurso_sin_item")
+    End Sub
+
     ' The obra dialog (where an assembly is sent): a new obra in a folder whose parent is missing can't be made; the
     ' dialog says so and stays open, with no obra chosen.
     Public Sub Obra_nueva_en_una_carpeta_que_falta()
@@ -415,6 +419,22 @@ Public Class ProyectosTests
         Assert.Equal(0, RespuestasPendientes)
         Assert.Contains("no Existe", aviso)
         Assert.Null(elegida)
+    End Sub
+
+    ' The list's item editor: the resources of its first item (0) dropped as the item is deleted, while a resource of the
+    ' list has no item; the first item's resource goes, the second item's becomes item 0, and the one with no item stays.
+    Public Sub Eliminar_item_con_recurso_sin_item()
+        OpusDePrueba(IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N")))
+        Using editor As New ItemsCombo
+            Dim recursos As DataTable = CType(editor.Conceptos1.gridControl1.DataSource, DataTable)
+            For Each r As Object() In {New Object() {"TAB01", 8, 0}, New Object() {"CEM01", 8, 1}, New Object() {"ARE01", 8, DBNull.Value}}
+                Dim fila As DataRow = recursos.NewRow()
+                fila("Obra") = "CASA" : fila("Concepto") = r(0) : fila("Control") = r(1) : fila("Item") = r(2)
+                recursos.Rows.Add(fila)
+            Next
+            editor.BorrarInsumosCombo(8, 0)
+            Assert.Equal({"CEM01 8/0", "ARE01 8/"}, recursos.Rows.Cast(Of DataRow)().Select(Function(r) r("Concepto") & " " & r("Control") & "/" & r("Item").ToString()).ToArray())
+        End Using
     End Sub
 
 End Class
