@@ -288,8 +288,10 @@ oops:
             Case 457
                 remp = True
                 Resume Next
-            ' Error 5 resumes at the next statement instead of stopping the rename.
+            ' Error 5 is what the lookup raises when the control has no entry. The control then
+            ' starts from a blank entry, not from the entry of the control read before it.
             Case 5
+                ItControles = New DatosControlesItems
                 Resume Next
             Case Else
                 MsgBox("CambiarNombre " & Err.Number & "   " & Err.Description, vbCritical, " ERROR INSEPERADO")
@@ -353,6 +355,7 @@ oops:
                 remp = True
                 Resume Next
             Case 5
+                ItControles = New DatosControlesItems
                 Resume Next
             Case Else
                 MsgBox("CambiarNombre " & Err.Number & "   " & Err.Description, vbCritical, " ERROR INSEPERADO")

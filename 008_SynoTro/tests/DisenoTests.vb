@@ -1327,7 +1327,7 @@ Public Class DisenoTests
 
     ''' <summary>
     ''' A quantity with no entry of its own among the controls' data, made enabled or not and visible or not while the
-    ''' entry last read is a title's (just renamed): the quantity's entry is its own, not a copy of the title's.
+    ''' entry last read is a title's (just renamed), and renamed: the quantity's entry is its own, not the title's.
     ''' </summary>
     Public Sub EstadoDeUnControlSinDatos()
         Dim plantilla As String = Entorno.Preparar()
@@ -1354,8 +1354,21 @@ Public Class DisenoTests
                                                  cambio()
                                                  nombres.Add(CType(DatosControles(cantidad.Name), DatosControlesItems).NombreUser & "")
                                              Next
+                                             ' Renamed the same way, the quantity's dialog offers no name, not the title's.
+                                             Seleccionar(m, titulo)
+                                             For Each nombre As String In {"Titulo", "Cantidad"}
+                                                 Dim n As String = nombre
+                                                 Responder(Sub(d)
+                                                               If n = "Cantidad" Then nombres.Add(CType(d, DialogGroupBox).txtNombre.Text)
+                                                               CType(d, DialogGroupBox).txtNombre.Text = n
+                                                               Pulsar("Aceptar")(d)
+                                                           End Sub)
+                                                 m.MenuCCambiarNombre.PerformClick()
+                                                 DatosControles.Remove(cantidad.Name)
+                                                 m.control = cantidad
+                                             Next
                                          End Sub)
-            Assert.Equal({"", ""}, nombres)
+            Assert.Equal({"", "", ""}, nombres)
             f.Close()
         End Using
     End Sub
