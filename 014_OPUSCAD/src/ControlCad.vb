@@ -484,8 +484,7 @@ Public Class ControlCad
         texto.Label = Leyenda
         texto.InsertionPoint = puntoInsercion
         texto.Height = altura
-        ' The text goes on the document's active layer. VerificaCapas makes Capa active when that
-        ' layer already exists.
+        ' The text goes on the document's active layer, which VerificaCapas makes Capa.
         texto.Layer = VdFramedControl1.BaseControl.ActiveDocument.ActiveLayer
         texto.Height = altura
         texto.Style.FontFile = ParametrosCAD1.LetraTipo.FontFamily.Name
@@ -623,12 +622,13 @@ Public Class ControlCad
             l.PenColor.Red = r
             l.PenColor.Green = g
             l.PenColor.Blue = b
-            ' When the layer is new and CapaDefault exists, each figure's layer named CapaDefault
-            ' is renamed to Capa and l0 is marked deleted.
+            VdFramedControl1.BaseControl.ActiveDocument.ActiveLayer = l
+            ' When the layer is new and CapaDefault exists, each figure on CapaDefault moves to
+            ' Capa and l0 is marked deleted.
             If cambiar Then
                 For Each fig In VdFramedControl1.BaseControl.ActiveDocument.Model.Entities
                     If fig.Layer.Name = CapaDefault Then
-                        fig.Layer.Name = Capa
+                        fig.Layer = l
                     End If
                 Next
                 l0.Deleted = True

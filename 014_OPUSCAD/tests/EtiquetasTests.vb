@@ -216,4 +216,24 @@ Public Class EtiquetasTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub OtraCapaDeEtiquetasLlevaLasFigurasDeLaAnterior()
+        Using s As New Sesion
+            Preparar(s)
+            Dim l = Lineas(s)
+            Etiquetar(s, Sesion.No, l(0))
+            Etiquetar(s, Sesion.No, l(1))
+            ' Another layer typed in the parameters panel, applied as the box is left.
+            Dim panel = s.Opus.ControlCad1.ParametrosCAD1
+            panel.TxtCapa.Text = "MEDIDAS"
+            Sesion.Llamar(panel, "TxtCapa_Leave", panel.TxtCapa, EventArgs.Empty)
+
+            Dim capa = s.Doc.Layers.FindName("MEDIDAS")
+            Assert.All(Textos(s), Sub(t) Assert.Same(capa, t.Layer))
+            Assert.False(capa.Deleted)
+            Assert.Null(s.Doc.Layers.FindName("SOLDATIA"))
+        End Using
+    End Sub
+
+
 End Class
