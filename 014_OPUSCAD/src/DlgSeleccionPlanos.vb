@@ -105,9 +105,8 @@ Public Class DlgSeleccionPlanos
 
         If selectorCarpeta.ShowDialog() = DialogResult.OK Then
             gridPlanos.BeginUpdate()
-            ' Writes to the row held in fila, which is the row most recently added, not the
-            ' focused row. fila is Nothing until a row has been added.
-            fila("RutaReferencia") = selectorCarpeta.SelectedPath
+            ' Writes to the focused row, the one whose button was clicked.
+            gridviewPlanos.GetDataRow(gridviewPlanos.FocusedRowHandle)("RutaReferencia") = selectorCarpeta.SelectedPath
             gridPlanos.EndUpdate()
         End If
 

@@ -100,4 +100,26 @@ Public Class ProyectoTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CarpetaDeReferenciasVaALaFilaElegida()
+        Using s As New Sesion
+            Dim tabla As New DataTable
+            For Each c In {"Id", "Ruta", "Tipo", "RutaReferencia"}
+                tabla.Columns.Add(c)
+            Next
+            tabla.Rows.Add(1, "a.dxf", 0)
+            tabla.Rows.Add(2, "b.dxf", 0)
+            Using d As New DlgSeleccionPlanos
+                d.ConectaDataSource(tabla)
+                d.Show()
+                d.gridviewPlanos.FocusedRowHandle = 0
+                s.Responder(Sesion.Aceptar)
+                Sesion.Llamar(d, "SeleccionCarpetaReferencias")
+            End Using
+            Assert.False(IsDBNull(tabla.Rows(0)("RutaReferencia")))
+            Assert.True(IsDBNull(tabla.Rows(1)("RutaReferencia")))
+        End Using
+    End Sub
+
+
 End Class
