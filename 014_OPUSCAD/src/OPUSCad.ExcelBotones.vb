@@ -357,8 +357,10 @@ Partial Public Class OPUSCad
     End Function
 
     Private Function ObtenerNombreHoja(ByVal index As Integer)
+        Dim hoja As String
         If componente <> ComponenteExcel.consinExcel Then
-            Return CStr(ObtenerNombreHoja(index))
+            SpreadSheet.ObtenerNombreHoja(index, hoja)
+            Return hoja
         End If
     End Function
 

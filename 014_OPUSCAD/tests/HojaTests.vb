@@ -130,4 +130,13 @@ Public Class HojaTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub NombreDeHojaPorSuIndice()
+        Using s As New Sesion
+            s.AbrirHoja("generadora.xls")
+            Assert.Equal(s.Hoja, Sesion.Llamar(s.Opus, "ObtenerNombreHoja", 0))
+        End Using
+    End Sub
+
+
 End Class
