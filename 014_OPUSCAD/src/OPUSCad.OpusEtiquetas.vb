@@ -155,9 +155,8 @@ Partial Public Class OPUSCad
                     File.Copy(OpenFileDialog1.FileName, ecoCadXLS, True)
                     cambioArchivo = False
                 Catch ex As Exception
-                    File.Copy(OpenFileDialog1.FileName, ecoCadXLS, True)
-                    AbrirExcel(ecoCadXLS)
-
+                    MsgBox("No se pudo establecer la hoja generadora base: " & ex.Message, MsgBoxStyle.Exclamation, "OPUS CAD")
+                    Return
                 End Try
 
 

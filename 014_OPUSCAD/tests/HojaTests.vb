@@ -138,5 +138,19 @@ Public Class HojaTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EstablecerComoBaseLaMismaBaseLoAvisaSinRomper()
+        Using s As New Sesion
+            Dim base = Path.Combine(s.Carpeta, "SoldaTia.xls")
+            s.Responder(Sesion.Archivo(base))
+            s.Opus.btnAbrirGeneradora.PerformClick()
+            ' The copy over itself fails: its message only, not the one of a new base.
+            s.Responder(Sesion.Si, Sesion.Archivo(base), Sesion.Aceptar, Sesion.Aceptar)
+            s.Opus.btnEstablecerGeneradoraBase.PerformClick()
+
+            Assert.Equal(1, s.Pendientes)
+            Assert.Equal(base, s.Opus.ObtenerRutaExcel())
+        End Using
+    End Sub
 
 End Class
