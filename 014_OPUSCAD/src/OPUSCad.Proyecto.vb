@@ -176,7 +176,7 @@ Partial Public Class OPUSCad
         Dim hoja As String = ObtenerHojaActiva()
         Dim cmd As New SqlServerCe.SqlCeCommand
         Dim SQL As String = "INSERT INTO REFERENCIAS (LibroExcel,HojaExcel,CeldaExcel,Medicion,RutaPlano, Handle)"
-        SQL &= String.Format(" values ('{0}','{1}','{2}',{3},'{4}','{5}')", SqlTexto(libro), SqlTexto(hoja), SqlTexto(celda), medicion, SqlTexto(rutaPlano), SqlTexto(handle))
+        SQL &= String.Format(" values ('{0}','{1}','{2}',{3},'{4}','{5}')", SqlTexto(libro), SqlTexto(hoja), SqlTexto(celda), medicion.ToString(Globalization.CultureInfo.InvariantCulture), SqlTexto(rutaPlano), SqlTexto(handle))
         cmd.Connection = conexionProyecto
         cmd.CommandText = SQL
         cmd.ExecuteNonQuery()
@@ -187,7 +187,7 @@ Partial Public Class OPUSCad
         Dim libro As String = ObtenerLibroAbierto()
         Dim hoja As String = ObtenerHojaActiva()
         Dim cmd As New SqlServerCe.SqlCeCommand
-        Dim SQL As String = String.Format("UPDATE REFERENCIAS SET Medicion = '{0}', RutaPlano = '{1}', Handle= '{2}'", medicion, SqlTexto(rutaPlano), SqlTexto(handle))
+        Dim SQL As String = String.Format("UPDATE REFERENCIAS SET Medicion = '{0}', RutaPlano = '{1}', Handle= '{2}'", medicion.ToString(Globalization.CultureInfo.InvariantCulture), SqlTexto(rutaPlano), SqlTexto(handle))
         SQL &= String.Format(" WHERE LibroExcel = '{0}' AND HojaExcel = '{1}' AND CeldaExcel = '{2}'", SqlTexto(libro), SqlTexto(hoja), SqlTexto(celda))
         cmd.Connection = conexionProyecto
         cmd.CommandText = SQL

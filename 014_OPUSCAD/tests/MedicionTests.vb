@@ -184,4 +184,29 @@ Public Class MedicionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ReferenciaGuardaLaMedidaConDecimalesEnCulturaDeComa()
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+        Try
+            Using s As New Sesion
+                Preparar(s, "B3")
+                ' The cell's second measurement updates its reference.
+                For Each factor In {1.5, 2.5}
+                    s.Opus.btnBarFactorEscala.EditValue = factor
+                    s.Dar(New gPoint(0, 0), New gPoint(3, 4), "")
+                    s.Responder(Sesion.Si)
+                    s.Opus.btnBarLinea.PerformClick()
+                Next
+
+                Dim refs = s.Consulta("SELECT * FROM REFERENCIAS")
+                Assert.Equal(1, refs.Rows.Count)
+                Assert.Equal(Of Object)(12.5, refs.Rows(0)("Medicion"))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
+    End Sub
+
+
 End Class
