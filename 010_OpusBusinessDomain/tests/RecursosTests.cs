@@ -152,5 +152,18 @@ namespace Opus.BusinessDomain.Tests
             acero.RecalculaCostos(Info());
             Assert.Equal(60m, acero.CostoUnitario);
         }
+
+        [Fact]
+        public void EqualResourcesHashAlikeWhateverTheirIds()
+        {
+            var a = Crear(TipoDeRecurso.Material, "CEM", 1m);
+            var b = Crear(TipoDeRecurso.Material, "CEM", 1m);
+            a.Oid = 7;
+            var recursos = new HashSet<Recurso> { a, b };
+            Assert.Single(recursos);
+
+            b.Oid = 3;
+            Assert.Contains(b, recursos);
+        }
     }
 }

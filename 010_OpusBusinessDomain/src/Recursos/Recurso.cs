@@ -1327,7 +1327,7 @@ namespace Opus.BusinessDomain.Recursos
             // A resource without a key falls back to the base hash code.
             return string.IsNullOrEmpty(Clave) 
                        ? base.GetHashCode() 
-                       : Oid.GetHashCode() ^ Clave.GetHashCode();
+                       : Clave.GetHashCode();
         }
 
         public override string ToString()
