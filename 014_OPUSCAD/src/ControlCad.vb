@@ -756,7 +756,7 @@ Public Class ControlCad
 #Region "Botonera Edición"
 
     Public Sub BorrarEntidad(ByVal handle As String)
-        Dim fig As vdPrimaries.vdFigure = VdFramedControl1.BaseControl.ActiveDocument.FindFromHandle(handler, GetType(vdPrimaries.vdFigure))
+        Dim fig As vdPrimaries.vdFigure = VdFramedControl1.BaseControl.ActiveDocument.FindFromHandle(New vdObjects.vdHandle(Convert.ToUInt64(handle)), GetType(vdPrimaries.vdFigure))
         fig.Deleted = True
         Redibujar()
     End Sub

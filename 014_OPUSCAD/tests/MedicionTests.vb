@@ -208,5 +208,20 @@ Public Class MedicionTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub BorrarEntidadBorraLaFiguraDelHandleDado()
+        Using s As New Sesion
+            Preparar(s, "A1")
+            ' A line drawn first, as the last command's figure.
+            s.Dar(New gPoint(0, 0), New gPoint(1, 1), "")
+            s.Responder(Sesion.No)
+            s.Opus.btnBarLinea.PerformClick()
+            Dim circulo = Figuras(Of vdCircle)(s).First()
+
+            s.Opus.ControlCad1.BorrarEntidad(circulo.Handle.Value.ToString)
+            Assert.True(circulo.Deleted)
+            Assert.Equal(3, Figuras(Of vdLine)(s).Count)
+        End Using
+    End Sub
 
 End Class
