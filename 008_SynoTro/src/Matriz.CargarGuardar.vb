@@ -50,6 +50,8 @@ manejaerror:
                         Eliminar_Archivos_Eliminados()
                         Dispose_Imagen(Panel1)
                     Case MsgBoxResult.No
+                        ' Set before Me.Close so Matriz_Closing does not ask to save a second time.
+                        GuardarClic = True
                         Dispose_Imagen(Panel1)
                         Me.Close()
                     Case MsgBoxResult.Cancel

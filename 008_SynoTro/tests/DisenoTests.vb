@@ -1373,6 +1373,29 @@ Public Class DisenoTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Cerrar_la_plantilla_sin_guardar_no_pregunta_dos_veces()
+        Correr("DisenoTests.CerrarSinGuardar")
+    End Sub
+
+    ''' <summary>
+    ''' The template closed through CerrarMatriz with No to saving its changes: the designer closes, asking once.
+    ''' </summary>
+    Public Sub CerrarSinGuardar()
+        Dim plantilla As String = Entorno.Preparar()
+        Using f As New Principal()
+            f.Show()
+            Application.DoEvents()
+            Disenar(f, plantilla, False, Sub(m)
+                                             Soltar(m, m.Panel1, m.NavBarTexBox, 20, 20)
+                                             Responder(Contestar(DialogResult.No))
+                                             GetType(Matriz).GetMethod("CerrarMatriz", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m, Nothing)
+                                             Assert.False(m.Visible)
+                                         End Sub)
+            f.Close()
+        End Using
+    End Sub
+
 End Class
 
 ''' <summary>
