@@ -30,7 +30,7 @@ Partial Public Class Principal
         Else
             newNameDir = treeList2.FocusedNode.GetDisplayText("Nombre2")
         End If
-        newFullPathDir = oldFullPathDir.Replace(oldNameDir, newNameDir)
+        newFullPathDir = oldFullPathDir.Remove(oldFullPathDir.Length - oldNameDir.Length) & newNameDir
         If Not IO.Directory.Exists(newFullPathDir) Then
             ' Pending finalizers run first, so files held by unreferenced objects are released
             ' before the folder is copied and deleted.
@@ -44,7 +44,7 @@ Partial Public Class Principal
             If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose() : PictureBox2.Image = Nothing
             Directory.Delete(oldFullPathDir, True)
             Dim varNodo As TreeListNode
-            treeList2.FocusedNode.SetValue("FullName2", oldFullPathDir.Replace(oldNameDir, newNameDir))
+            treeList2.FocusedNode.SetValue("FullName2", newFullPathDir)
             If Strings.Right(newNameDir, 4) = ".pry" Then treeList2.FocusedNode.SetValue("Nombre2", newNameDir)
             ' The selected folder in treeList1 is reloaded so it lists the renamed entry.
             varNodo = treeList1.Selection(0)
@@ -104,7 +104,9 @@ Partial Public Class Principal
         oldFullPathDir = treeList1.FocusedNode.GetDisplayText("FullName")
         oldNameDir = ObtenerNombreMatriz(oldFullPathDir)
         newNameDir = treeList1.FocusedNode.GetDisplayText("Nombre")
-        newFullPathDir = oldFullPathDir.Replace(oldNameDir, newNameDir)
+        ' The name is cut from the end of the path. A drive has no name, so Remove throws here,
+        ' before anything is copied or deleted.
+        newFullPathDir = oldFullPathDir.Remove(oldFullPathDir.Length - oldNameDir.Length) & newNameDir
         If Not IO.Directory.Exists(newFullPathDir) Then
             GC.Collect()
             GC.WaitForPendingFinalizers()
@@ -112,7 +114,7 @@ Partial Public Class Principal
             Copiar_Carpeta(oldFullPathDir, newFullPathDir, True)
             If Not IsNothing(PictureBox2.Image) Then PictureBox2.Image.Dispose() : PictureBox2.Image = Nothing
             Directory.Delete(oldFullPathDir, True)
-            treeList1.FocusedNode.SetValue("FullName", oldFullPathDir.Replace(oldNameDir, newNameDir))
+            treeList1.FocusedNode.SetValue("FullName", newFullPathDir)
             Dim varNodo As TreeListNode
             ' The parent is reloaded because the renamed node is one of its children.
             varNodo = treeList1.Selection(0).ParentNode

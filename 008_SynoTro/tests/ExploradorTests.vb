@@ -40,6 +40,7 @@ Public Class ExploradorTests
     <InlineData("Ayuda_abre_el_manual")>
     <InlineData("Acerca_de")>
     <InlineData("Disenar_y_Utilizar_abren_sus_ventanas")>
+    <InlineData("Renombrar_una_carpeta_cuyo_nombre_esta_en_su_ruta")>
     Public Sub Trabajo(ByVal escenario As String)
         Correr("ExploradorTests." & escenario)
     End Sub
@@ -724,6 +725,35 @@ Public Class ExploradorTests
             f.Close()
         End Using
         Assert.Equal({"Matriz", "ReplicaToolBar"}, abiertas)
+    End Sub
+
+#End Region
+
+#Region "Renaming a folder whose name is also in its path"
+
+    ''' <summary>Casa inside Casas, in the list, and Lote inside Lotes, in the tree: each is renamed where it lies.</summary>
+    Public Sub Renombrar_una_carpeta_cuyo_nombre_esta_en_su_ruta()
+        Dim inicio As String = CarpetaDeInicio()
+        IO.Directory.CreateDirectory(Local(inicio & "\Casas\Casa"))
+        IO.Directory.CreateDirectory(Local(inicio & "\Lotes\Lote"))
+        Using f As Principal = Abrir()
+            Dim inicial As TreeListNode = f.treeList1.FocusedNode
+            AbrirCarpeta(f, "Casas")
+            Renombrar(f, "Casa", "Casona")
+            Assert.True(IO.Directory.Exists(Local(inicio & "\Casas\Casona")))
+            Assert.False(IO.Directory.Exists(Local(inicio & "\Casonas")))
+            Assert.Equal(inicio & "\Casas\Casona", FilaDeLaLista(f, "Casona").GetDisplayText("FullName2"))
+
+            f.treeList1.FocusedNode = inicial
+            AbrirCarpeta(f, "Lotes")
+            f.treeList1.FocusedNode.Expanded = True
+            f.treeList1.FocusedNode = Hijo(f.treeList1.FocusedNode, "Lote")
+            f.CambiarNombreTree1.PerformClick()
+            Escribir(f, "Loteo", f.treeList1)
+            Assert.True(IO.Directory.Exists(Local(inicio & "\Lotes\Loteo")))
+            Assert.False(IO.Directory.Exists(Local(inicio & "\Loteos")))
+            f.Close()
+        End Using
     End Sub
 
 #End Region
