@@ -71,7 +71,7 @@ namespace Opus.Modulo1.DatabaseUpdate
 
             foreach (DataRow dr in dt.Rows)
             {
-                // Config is expected to hold both "Font" and "HeaderFont" keys.
+                // A "Font" or "HeaderFont" key missing from Config leaves that font empty.
                 var config = JsonConvert.DeserializeObject<JObject>(dr["Config"].ToString());
 
                 var columnFont = new ColumnFonts();
@@ -79,10 +79,12 @@ namespace Opus.Modulo1.DatabaseUpdate
                 columnFont.Id = Convert.ToInt32(dr["Id"]);
 
                 var fontSerialized = config["Font"];
-                columnFont.Font = this.GetFont(fontSerialized.ToString());
+                if (fontSerialized != null)
+                    columnFont.Font = this.GetFont(fontSerialized.ToString());
 
                 var headerFontSerialized = config["HeaderFont"];
-                columnFont.HeaderFont = this.GetFont(headerFontSerialized.ToString());
+                if (headerFontSerialized != null)
+                    columnFont.HeaderFont = this.GetFont(headerFontSerialized.ToString());
 
                 columnFonts.Add(columnFont);
             }

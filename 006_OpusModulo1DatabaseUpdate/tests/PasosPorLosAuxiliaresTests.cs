@@ -132,6 +132,21 @@ namespace Opus.Modulo1.DatabaseUpdate.Tests
             Assert.Null(Record.Exception(() => updater.Run(new Strategy_5_0_0_1())));
         }
 
+        [Fact]
+        public void AColumnConfigurationWithoutOneOfItsFontsKeepsTheOther()
+        {
+            baseDeDatos.Consulta("INSERT INTO ExcelRangoColumna (Id, Config) VALUES " +
+                "(3, '{\"Font\": \"Arial, 11pt\"}'), (4, '{\"HeaderFont\": \"Arial, 14pt\"}')");
+
+            updater.Run(new Strategy_3_0_0_14());
+
+            var columnas = baseDeDatos.Consulta("SELECT * FROM ExcelRangoColumna WHERE Id IN (3, 4) ORDER BY Id").Rows;
+            Assert.Equal(11f, Fuente(columnas[0]["FontSerialized"]).Size);
+            Assert.Equal(DBNull.Value, columnas[0]["HeaderFontSerialized"]);
+            Assert.Equal(DBNull.Value, columnas[1]["FontSerialized"]);
+            Assert.Equal(14f, Fuente(columnas[1]["HeaderFontSerialized"]).Size);
+        }
+
         private static Font Fuente(object bytes)
         {
             using (var stream = new MemoryStream((byte[])bytes))
