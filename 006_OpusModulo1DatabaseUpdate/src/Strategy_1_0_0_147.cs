@@ -116,9 +116,8 @@ namespace Opus.Modulo1.DatabaseUpdate
             dt.Load(reader);
 
             var sobrecostos = new List<Sobrecosto>();
-            // This starts as true. When Hp is null it is never recomputed, so no HP rows are
-            // saved.
-            var valoresQuemados = true;
+            // With no HP there are no preset values, so every HP row is saved.
+            var valoresQuemados = false;
             foreach (DataRow row in dt.Rows)
             {
                 var sobrecosto = new Sobrecosto();
