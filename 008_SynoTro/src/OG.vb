@@ -10,8 +10,7 @@ Imports FoxPro
 '   made from the OGV templates when missing): InsertEnTabla(c), AsignaEnTabla(field, value, c) and
 '   PostEnTabla(c) write a record of table <obra><c>; Existe1/Existe2 answer 1 when a record of the named table
 '   has those values; Destruye closes it.
-' Values come as text and are stored as the field's type (numbers, dates, logicals, text); a record's last value
-' may end with the "')" that closes the writer's INSERT statement.
+' Values come as text and are stored as the field's type (numbers, dates, logicals, text).
 Partial Module GeneradorMatrices
 
     Private ogSeparador As Char = charSep
@@ -148,9 +147,7 @@ Partial Module GeneradorMatrices
             ogFallas += 1
             Exit Sub
         End If
-        ' The callers end the last value of some records with the "')" that closes the writer's statement.
         Dim texto As String = OgTexto(valor)
-        If texto.EndsWith("')") Then texto = texto.Substring(0, texto.Length - 2)
         ogRegistros(tabla)(OgTexto(campo)) = texto
     End Sub
 

@@ -127,7 +127,7 @@ Partial Public Class ResumenMatriz
             C_PIEZ = rd("C_PIEZ") & charSep
             P_PIEZ = rd("P_PIEZ") & charSep
             POTENCIAKW = rd("POTENCIAKW") & charSep
-            FACOPERAKW = rd("FACOPERAKW") & "'" & ")" & charSep
+            FACOPERAKW = rd("FACOPERAKW") & charSep
 
             ' The AsignaEnTabla calls sit between InsertEnTabla and PostEnTabla, and all three use
             ' the same table letter 'J'. Keep these calls in this order and with the same letter,

@@ -141,9 +141,7 @@ Partial Public Class ResumenMatriz
         wbs1 = filaP("wbs1") & GeneradorMatrices.charSep
 
         clvopus = filaP("clv_bdopus") & GeneradorMatrices.charSep
-        ' Only this value gets a quote and a closing parenthesis before the separator. A key of
-        ' ABC is written as ABC').
-        clvprovee = filaP("clv_provee") & "'" & ")" & GeneradorMatrices.charSep
+        clvprovee = filaP("clv_provee") & GeneradorMatrices.charSep
 
 
         ' The record is built between InsertEnTabla and PostEnTabla on table 'P', and PostEnTabla

@@ -636,9 +636,9 @@ Public Class UsoTests
 
     ''' <summary>
     ''' The writer that stands in for OG.dll: Crea opens an obra (its P, F and J made from the program's empty tables when
-    ''' missing); a record begun with InsertEnTabla gets its fields (text, numbers, a date, a logical; the "')" that some
-    ''' callers end a record with is dropped) and is written by PostEnTabla; Existe1/Existe2 find it; ActualizaDatos runs
-    ''' the SQL it is given; Finaliza answers 0 once a field or a command failed. EcoConvertidor's RegistraObra lists an obra.
+    ''' missing); a record begun with InsertEnTabla gets its fields (text, numbers, a date, a logical) and is written by
+    ''' PostEnTabla; Existe1/Existe2 find it; ActualizaDatos runs the SQL it is given; Finaliza answers 0 once a field or a
+    ''' command failed. EcoConvertidor's RegistraObra lists an obra.
     ''' </summary>
     Public Sub EscritorOG()
         Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "SynoTro.Pruebas", Guid.NewGuid().ToString("N"))
@@ -648,7 +648,7 @@ Public Class UsoTests
         Assert.Equal(1, Crea((carpeta & s).ToCharArray, s.ToCharArray, charSep, ("PRU" & s).ToCharArray, 0))
         InsertEnTabla("P"c)
         For Each campo As String() In {({"Prefijo", "1"}), ({"Nombre", "CEMENTO"}), ({"unidad", "TON"}), ({"Precio", "3200.5"}),
-                                       ({"fecha", New Date(2021, 7, 9).ToShortDateString}), ({"descripcio", "Cemento gris"}), ({"clv_provee", "PROV-7')"})}
+                                       ({"fecha", New Date(2021, 7, 9).ToShortDateString}), ({"descripcio", "Cemento gris"}), ({"clv_provee", "PROV-7"})}
             AsignaEnTabla((campo(0) & s).ToCharArray, (campo(1) & s).ToCharArray, "P"c)
         Next
         PostEnTabla("P"c)
@@ -745,6 +745,37 @@ Public Class UsoTests
             f.Close()
         End Using
         Assert.Equal("HERRAMIENTA LADRILLO OFICIAL REVOLVEDORA", resumen)
+    End Sub
+
+    <Fact>
+    Public Sub A_otra_obra_van_tal_cual_la_clave_del_proveedor_y_el_factor_de_operacion()
+        Correr("UsoTests.ClaveDelProveedor")
+    End Sub
+
+    ''' <summary>
+    ''' As A_una_obra_sin_los_recursos, with a provider's key on a resource (CLV_PROVEE of P) and the operation factor of
+    ''' the machine (FACOPERAKW of J): both reach the OG tables as they are.
+    ''' </summary>
+    Public Sub ClaveDelProveedor()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
+        Dim plantilla As String = Uso.Preparar()
+        Dim cn As SqlCeConnection
+        SqlConexionNueva(IO.Path.Combine(plantilla.Replace("\", "/"), sqlFileName), cn, True)
+        Call New SqlCeCommand("UPDATE GenioP SET Clv_Provee = 'PROV-7' WHERE Nombre = 'BLOCK15'", cn).ExecuteNonQuery()
+        Call New SqlCeCommand("UPDATE GenioJ SET FacOperaKw = 0.8 WHERE Nombre = 'REVOLVEDORA'", cn).ExecuteNonQuery()
+        SqlCerrarConexion(cn)
+        Dim nueva As String = Uso.ObraVacia("NUEVA")
+        Using f As Principal = Abrir()
+            Uso.ComoLoIniciaOpus("MURO-02", "Muro")
+            Recibido_Obra = "NUEVA"
+            Recibido_Directorio = nueva.Replace("/", "\")
+            Responder(Uso.GenerarYEnviar("MURO-02"))
+            f.UsarMatriz(plantilla)
+            f.Close()
+        End Using
+        File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
+        Assert.Equal("PROV-7", CStr(Uso.Fox(Application.StartupPath, "SELECT * FROM OGP WHERE nombre = 'BLOCK15'").Rows(0)("clv_provee")).Trim())
+        Assert.Equal(0.8D, CDec(Uso.Fox(Application.StartupPath, "SELECT * FROM OGJ WHERE nombre = 'REVOLVEDORA'").Rows(0)("facoperakw")))
     End Sub
 
 End Class
