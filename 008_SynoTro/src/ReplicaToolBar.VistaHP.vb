@@ -168,8 +168,8 @@ Partial Public Class ReplicaToolBar
             Dim punto As Point = arbolOrigen.PointToClient(New Point(e.X, e.Y))
             info = arbolOrigen.GetHitInfo(punto)
 
-            ' Dropping a node onto itself does nothing.
-            If info.Node Is Nodo Then Exit Sub
+            ' Dropping a node onto itself, or onto no node, does nothing.
+            If info.Node Is Nodo OrElse info.Node Is Nothing Then Exit Sub
             ' Ancestro(target, dragged) is True when the drop target is the dragged node or lies
             ' inside its subtree. Moving a node there would make it its own ancestor, so the move
             ' is refused.
@@ -197,7 +197,7 @@ Partial Public Class ReplicaToolBar
         Dim punto1 As Point = DirectCast(sender, DevExpress.XtraTreeList.TreeList).PointToClient(New Point(e.X, e.Y))
         info = Variables_Globales.arbolHP.GetHitInfo(punto1)
 
-        If info.Node Is Nodos(0) Then Exit Sub
+        If info.Node Is Nodos(0) OrElse info.Node Is Nothing Then Exit Sub
 
         Dim xresult As Boolean = Ancestro(info.Node, Nodos(0))
         If Not Ancestro(info.Node, Nodos(0)) Then

@@ -837,4 +837,40 @@ Public Class HojaTests
         Assert.Equal({11.0, 12.0}, medidas)
     End Sub
 
+    <Fact> Public Sub Renglones_soltados_bajo_el_ultimo_se_quedan_donde_estaban()
+        Correr("HojaTests.SoltarBajoElUltimo")
+    End Sub
+
+    ''' <summary>
+    ''' Two rows of the sheet dropped on the empty space under the last one, both selected and then the first alone: no row
+    ''' is under the drop, so they stay where they were.
+    ''' </summary>
+    Public Sub SoltarBajoElUltimo()
+        Dim inicio As String = CarpetaDeInicio()
+        Plantilla(inicio, "Presupuesto.ens", ControlDe("HP", 1, 0, 10, 10, "1", 300, 760))
+        Dim renglones As New List(Of String)
+        Using f As Principal = Abrir()
+            Utilizar(f, "Presupuesto", Sub(v)
+                                           Dim r As ReplicaToolBar = CType(v, ReplicaToolBar)
+                                           r.btnInsertarMismoNivelHP.PerformClick()
+                                           Renglon(arbolHP.FocusedNode, "C1", "Excavación", 3, 12.5)
+                                           r.btnInsertarMismoNivelHP.PerformClick()
+                                           Renglon(arbolHP.FocusedNode, "C2", "Plantilla", 2, 10)
+                                           Esperar()
+                                           arbolHP.Selection.Clear()
+                                           For Each n As TreeListNode In arbolHP.Nodes : arbolHP.Selection.Add(n) : Next
+                                           Dim abajo As Drawing.Point = arbolHP.PointToScreen(New Drawing.Point(60, arbolHP.Height - 20))
+                                           Assert.Null(arbolHP.GetHitInfo(arbolHP.PointToClient(abajo)).Node)
+                                           For Each arrastrado As Object In {arbolHP.Selection, arbolHP.Nodes(0)}
+                                               Dim e As New DragEventArgs(New DataObject(arrastrado), 0, abajo.X, abajo.Y, DragDropEffects.Copy, DragDropEffects.Copy)
+                                               GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(arbolHP, {e})
+                                               renglones.Add(String.Join("|", arbolHP.Nodes.Cast(Of TreeListNode)().Select(Function(n) n.Item("Nombre") & "")))
+                                           Next
+                                           v.Close()
+                                       End Sub)
+            f.Close()
+        End Using
+        Assert.Equal({"C1|C2", "C1|C2"}, renglones)
+    End Sub
+
 End Class
