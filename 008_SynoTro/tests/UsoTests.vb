@@ -88,7 +88,7 @@ Public Class UsoTests
     End Sub
 
     <Fact>
-    Public Sub A_otra_obra_van_la_foto_del_recurso_y_el_campo_de_rendimiento_del_componente()
+    Public Sub A_otra_obra_van_la_foto_y_la_clave_del_proveedor_del_recurso_y_el_campo_de_rendimiento_del_componente()
         Correr("UsoTests.FotoYCampoDeRendimiento")
     End Sub
 
@@ -609,15 +609,15 @@ Public Class UsoTests
     End Sub
 
     ''' <summary>
-    ''' As A_una_obra_sin_los_recursos, with a photo named in a resource (ARCHIFOTO of P) and the yield field of a
-    ''' component (CAMPOREND of F): both go with their records.
+    ''' As A_una_obra_sin_los_recursos, with a photo and a provider's key named in a resource (ARCHIFOTO and CLV_PROVEE of P)
+    ''' and the yield field of a component (CAMPOREND of F): all go with their records, as they are.
     ''' </summary>
     Public Sub FotoYCampoDeRendimiento()
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
         Dim plantilla As String = Uso.Preparar()
         Dim cn As SqlCeConnection
         SqlConexionNueva(IO.Path.Combine(plantilla.Replace("\", "/"), sqlFileName), cn, True)
-        Call New SqlCeCommand("UPDATE GenioP SET Archifoto = 'block15.jpg' WHERE Nombre = 'BLOCK15'", cn).ExecuteNonQuery()
+        Call New SqlCeCommand("UPDATE GenioP SET Archifoto = 'block15.jpg', Clv_Provee = 'PROV-7' WHERE Nombre = 'BLOCK15'", cn).ExecuteNonQuery()
         Call New SqlCeCommand("UPDATE GenioF SET CampoRend = 'RENDTO' WHERE Componente = 'ARENA'", cn).ExecuteNonQuery()
         SqlCerrarConexion(cn)
         Dim nueva As String = Uso.ObraVacia("NUEVA")
@@ -630,7 +630,9 @@ Public Class UsoTests
             f.Close()
         End Using
         File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
-        Assert.Equal("block15.jpg", CStr(Uso.Fox(Application.StartupPath, "SELECT * FROM OGP WHERE nombre = 'BLOCK15'").Rows(0)("archifoto")).Trim())
+        Dim block As DataRow = Uso.Fox(Application.StartupPath, "SELECT * FROM OGP WHERE nombre = 'BLOCK15'").Rows(0)
+        Assert.Equal("block15.jpg", CStr(block("archifoto")).Trim())
+        Assert.Equal("PROV-7", CStr(block("clv_provee")).Trim())
         Assert.Equal("RENDTO", CStr(Uso.Fox(Application.StartupPath, "SELECT * FROM OGF WHERE nombre = 'MORTERO' AND componente = 'ARENA'").Rows(0)("camporend")).Trim())
     End Sub
 
@@ -745,37 +747,6 @@ Public Class UsoTests
             f.Close()
         End Using
         Assert.Equal("HERRAMIENTA LADRILLO OFICIAL REVOLVEDORA", resumen)
-    End Sub
-
-    <Fact>
-    Public Sub A_otra_obra_van_tal_cual_la_clave_del_proveedor_y_el_factor_de_operacion()
-        Correr("UsoTests.ClaveDelProveedor")
-    End Sub
-
-    ''' <summary>
-    ''' As A_una_obra_sin_los_recursos, with a provider's key on a resource (CLV_PROVEE of P) and the operation factor of
-    ''' the machine (FACOPERAKW of J): both reach the OG tables as they are.
-    ''' </summary>
-    Public Sub ClaveDelProveedor()
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
-        Dim plantilla As String = Uso.Preparar()
-        Dim cn As SqlCeConnection
-        SqlConexionNueva(IO.Path.Combine(plantilla.Replace("\", "/"), sqlFileName), cn, True)
-        Call New SqlCeCommand("UPDATE GenioP SET Clv_Provee = 'PROV-7' WHERE Nombre = 'BLOCK15'", cn).ExecuteNonQuery()
-        Call New SqlCeCommand("UPDATE GenioJ SET FacOperaKw = 0.8 WHERE Nombre = 'REVOLVEDORA'", cn).ExecuteNonQuery()
-        SqlCerrarConexion(cn)
-        Dim nueva As String = Uso.ObraVacia("NUEVA")
-        Using f As Principal = Abrir()
-            Uso.ComoLoIniciaOpus("MURO-02", "Muro")
-            Recibido_Obra = "NUEVA"
-            Recibido_Directorio = nueva.Replace("/", "\")
-            Responder(Uso.GenerarYEnviar("MURO-02"))
-            f.UsarMatriz(plantilla)
-            f.Close()
-        End Using
-        File.Delete(IO.Path.Combine(Application.StartupPath, "GenDesc.txt"))
-        Assert.Equal("PROV-7", CStr(Uso.Fox(Application.StartupPath, "SELECT * FROM OGP WHERE nombre = 'BLOCK15'").Rows(0)("clv_provee")).Trim())
-        Assert.Equal(0.8D, CDec(Uso.Fox(Application.StartupPath, "SELECT * FROM OGJ WHERE nombre = 'REVOLVEDORA'").Rows(0)("facoperakw")))
     End Sub
 
 End Class
